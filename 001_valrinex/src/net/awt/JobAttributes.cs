@@ -1,0 +1,9 @@
+/*
+ * Print job attribute type with no members.
+ */
+namespace net.awt
+{
+    public class JobAttributes
+    {
+    }
+}

@@ -1,0 +1,37 @@
+/*
+ * Wraps an integer price-type code; Equals compares codes and ToString gives the bare number.
+ */
+using ILOG.J2CsMapping.Util;
+namespace valrinex.prochart.studies
+{
+	public class PriceType
+	{
+		new internal int intValue = 0;
+
+		public PriceType(int type)
+		{
+			intValue = type;
+		}
+
+		public int IntValue()
+		{
+			return intValue;
+		}
+
+		public override string ToString()
+		{
+			return IlNumber.ToString(intValue);
+		}
+
+		/// <summary>
+		/// Reads type.intValue directly, so type must not be null.
+		/// </summary>
+		public bool Equals(PriceType type)
+		{
+			if (type.intValue == this.intValue)
+				return true;
+			else
+				return false;
+		}
+	}
+}

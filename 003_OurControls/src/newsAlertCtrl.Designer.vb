@@ -1,0 +1,62 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class newsAlertCtrl
+    Inherits baseAlertCtrl
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.tscbxCurrencies = New System.Windows.Forms.ComboBox
+        Me.SuspendLayout()
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(3, 0)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(154, 13)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "Alert me when news arrives for "
+        '
+        'tscbxCurrencies
+        '
+        Me.tscbxCurrencies.FormattingEnabled = True
+        Me.tscbxCurrencies.Location = New System.Drawing.Point(6, 20)
+        Me.tscbxCurrencies.Name = "tscbxCurrencies"
+        Me.tscbxCurrencies.Size = New System.Drawing.Size(121, 21)
+        Me.tscbxCurrencies.TabIndex = 1
+        '
+        'newsAlertCtrl
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.NavajoWhite
+        Me.Controls.Add(Me.tscbxCurrencies)
+        Me.Controls.Add(Me.Label1)
+        Me.Name = "newsAlertCtrl"
+        Me.Size = New System.Drawing.Size(269, 44)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents tscbxCurrencies As System.Windows.Forms.ComboBox
+
+End Class

@@ -1,0 +1,35 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FrmEcoCalendar
+    Inherits Utilities.BaseForm
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+
+    Friend WithEvents _wbrCalendar As System.Windows.Forms.WebBrowser = New System.Windows.Forms.WebBrowser()
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'FrmEcoCalendar
+        '
+        Me.ClientSize = New System.Drawing.Size(840, 535)
+        Me.Name = "FrmEcoCalendar"
+        Me.Text = "Economic Calendar"
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class
