@@ -158,14 +158,12 @@ namespace DbData
             get{return _providerConnection;}
         }
         /// <summary>
-        /// Requires _context to be non-null. The cast holds because the context was built from an
-        /// entity connection string, so Connection is an EntityConnection and StoreConnection is
-        /// its provider-level connection.
+        /// Requires _context to be non-null. Connection is the context's own SQLite connection.
         /// </summary>
         public void OpenConnection()
         {
             _context.Connection.Open();
-            _providerConnection = ((EntityConnection)_context.Connection).StoreConnection;
+            _providerConnection = _context.Connection;
         }
 
         /// <summary>
