@@ -6,6 +6,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 
 namespace Nevron.UI.WinForm.Controls
@@ -406,7 +407,7 @@ namespace Nevron.UI.WinForm.Controls
     public class NCommandBarsManager : Component, ISupportInitialize
     {
         private Control _parent;
-        private ToolStripPanel _area;
+        private Panel _area;
         private Form _keyForm;
 
         public NCommandBarsManager()
@@ -448,28 +449,41 @@ namespace Nevron.UI.WinForm.Controls
             return false;
         }
 
+        /// <summary>Stacks the toolbars in the area at the top of the parent: menu bars first, then by row.</summary>
         internal void Arrange()
         {
             if (_parent == null) return;
             if (_area == null)
             {
-                _area = new ToolStripPanel { Dock = DockStyle.Top, Orientation = Orientation.Horizontal };
+                _area = new Panel { Dock = DockStyle.Top, Height = 0 };
+                _area.Layout += (s, e) => FitArea();
                 _parent.Controls.Add(_area);
             }
+            List<NDockingToolbar> ordered = Toolbars.Items
+                .OrderBy(t => t is NMenuBar ? 0 : 1).ThenBy(t => t.RowIndex).ToList();
             _area.SuspendLayout();
-            var ordered = new List<NDockingToolbar>(Toolbars.Items);
-            ordered.Sort((a, b) => (a is NMenuBar ? 0 : 1).CompareTo(b is NMenuBar ? 0 : 1) != 0
-                ? (a is NMenuBar ? 0 : 1).CompareTo(b is NMenuBar ? 0 : 1)
-                : a.RowIndex.CompareTo(b.RowIndex));
-            int row = 0;
-            foreach (NDockingToolbar t in ordered)
+            for (int i = 0; i < ordered.Count; i++)
             {
-                if (t.Parent == _area) continue;
-                _area.Join(t, Math.Min(row, _area.Rows.Length));
-                row++;
+                NDockingToolbar t = ordered[i];
+                t.Dock = DockStyle.Top;
+                if (t.Parent != _area)
+                {
+                    _area.Controls.Add(t);
+                    t.SizeChanged += (s, e) => FitArea();
+                    t.VisibleChanged += (s, e) => FitArea();
+                }
+                // the control last in the collection is docked first, so the first toolbar goes last
+                _area.Controls.SetChildIndex(t, ordered.Count - 1 - i);
             }
             _area.ResumeLayout();
+            FitArea();
             KeepAreaOutermost();
+        }
+
+        private void FitArea()
+        {
+            int height = Toolbars.Items.Where(t => t.Parent == _area && t.Visible).Sum(t => t.Height);
+            if (_area.Height != height) _area.Height = height;
         }
 
         /// <summary>The toolbar area is docked before the parent's other controls, so it stays on top.</summary>
