@@ -270,7 +270,8 @@ namespace Nevron.UI.WinForm.Controls
             item.Image = _properties.ImageInfo.Image;
             item.Visible = _properties.Visible;
             item.Enabled = _enabled;
-            item.ToolTipText = string.IsNullOrEmpty(_properties.TooltipText) ? _properties.Text : _properties.TooltipText;
+            item.ToolTipText = _properties.TooltipText;
+            item.AutoToolTip = !(item is ToolStripMenuItem);
             bool showText = _properties.ShowText && _properties.Style != CommandStyle.ImageOnly;
             bool showImage = _properties.ImageInfo.Image != null && _properties.Style != CommandStyle.TextOnly;
             item.DisplayStyle = showText && showImage ? ToolStripItemDisplayStyle.ImageAndText

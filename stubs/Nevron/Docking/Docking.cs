@@ -273,7 +273,12 @@ namespace Nevron.UI.WinForm.Docking
                 (Parent as NDockZone)?.AddChild(child);
                 return;
             }
-            if (panel.Host != null && panel.Host != this) panel.Host.RemovePanel(panel);
+            if (panel.Host != null && panel.Host != this)
+            {
+                NDockingPanelHost old = panel.Host;
+                old.RemovePanel(panel);
+                if (old.Panels.Count == 0) old.Prune();
+            }
             if (!_panels.Contains(panel)) _panels.Add(panel);
             panel.Host = this;
             panel.Dock = DockStyle.Fill;
@@ -291,6 +296,20 @@ namespace Nevron.UI.WinForm.Docking
             panel.Host = null;
             if (_selected == panel) _selected = OpenPanels.FirstOrDefault();
             Relayout();
+        }
+
+        /// <summary>Takes this empty host out of its zone, and zones left empty out of theirs.</summary>
+        internal void Prune()
+        {
+            Control c = this;
+            var zone = Parent as NDockZone;
+            while (zone != null)
+            {
+                zone.RemoveChild(c);
+                if (zone.ChildList.Count > 0 || zone.RootManager != null) break;
+                c = zone;
+                zone = zone.Parent as NDockZone;
+            }
         }
 
         internal void Select(NDockingPanel panel)
