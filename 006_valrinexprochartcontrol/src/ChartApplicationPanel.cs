@@ -1145,17 +1145,17 @@ namespace valrinex.prochart.control
 			switch ((int) at)
 			{
 				
-				case (int) AxisType.Linear: 
+				case (int) AxisType.LinearAxis: 
 					
 					chart.DoCommand("YAX;-1;-1;0;#PCT;0");
 					break;
 				
-				case (int) AxisType.Logarithmic: 
+				case (int) AxisType.LogAxis: 
 
 					chart.DoCommand("YAX;-1;-1;1;#PCT;0");
 					break;
 				
-				case (int) AxisType.PercentageChange: 
+				case (int) AxisType.PercentAxis: 
 
 					chart.DoCommand("YAX;-1;-1;0;#PCT;1");
 					break;

@@ -12,6 +12,7 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using valrinex.prochart.alerts;
 using valrinex.prochart.studies;
+using valrinex.prochart.studies.patterns;
 using valrinex.prochart.tools;
 using valrinex.prochart.ui;
 using valrinex.prochart;
@@ -92,6 +93,7 @@ namespace valrinex.prochart.control {
         /// every later edit.
         /// </summary>
         internal IndividualStudyDialog individualStudyEditor;
+        internal ChartPatternDialog chartPatternEditor;
         
         public ProChartGUIConnector(PChart chart) {
             this.individualStudyEditor = null;
@@ -216,6 +218,10 @@ namespace valrinex.prochart.control {
         }
         
         public virtual void GeneralEventMessage(String s) {
+            IIterator<GUIConnector> it = new IteratorAdapter<GUIConnector>(this.multiCastGUIConnectors.GetEnumerator());
+            while (it.HasNext()) {
+                it.Next().GeneralEventMessage(s);
+            }
         }
         
         /**
@@ -439,12 +445,22 @@ namespace valrinex.prochart.control {
         * delete pattern
         */
         public virtual void DeleteChartPattern(int num) {
+            IIterator<GUIConnector> it = new IteratorAdapter<GUIConnector>(this.multiCastGUIConnectors.GetEnumerator());
+            while (it.HasNext()) {
+                it.Next().DeleteChartPattern(num);
+            }
         }
         
         /**
         * edit the pattern
         */
         public virtual void EditChartPattern(int num) {
+            // Opens one shared ChartPatternDialog, as EditStudy does with its study dialog.
+            if (this.chartPatternEditor == null) {
+                this.chartPatternEditor = new ChartPatternDialog(this.chart.GetChartPanel(), CommandProcessor.GetNearestJFrame(this.chart));
+            }
+            this.chartPatternEditor.SetCurrentPattern((ChartPattern)this.chart.GetChartPanel().innerChart.GetChartPattern(num));
+            this.chartPatternEditor.SetVisible(true);
         }
     }
 }

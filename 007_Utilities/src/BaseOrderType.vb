@@ -125,6 +125,16 @@ Public MustInherit Class BaseOrderType
     Public Shared LimitOrder As Char = "F"c
     Public Shared StopLimitOrder As Char = "4"c
     Public Shared StopOrder As Char = "3"c
+    Public Const MARKET_ORDER_TYPE As Char = QF_OrderType_Market
+    Public Const LIMIT_ORDER_TYPE As Char = QF_OrderType_Limit
+    Public Const LIMIT_WITH_DISCRETION As Char = QF_OrderType_LimitWithDiscretion
+    Public Const STOP_ORDER_TYPE As Char = QF_OrderType_Stop
+    Public Const STOPLimit As Char = QF_OrderType_StopLimit
+    Public Const TRAILING_ORDER_TYPE As Char = QF_OrderType_TrailingStop
+    Public Const ICEBERG_ORDER As Char = QF_IcebergSlice
+    Public Const OCO_ORDER_TYPE As Char = QF_ContainerType_OCO
+    Public Const IF_DONE As Char = QF_ContainerType_IFD
+    Public Const OTO_ORDER_TYPE As Char = QF_ContainerType_IFD_OCO
     ''' <summary>
     ''' These strings serve as both the acronym and, for GTC and IOC, the full text that
     ''' GetExpirationString returns.
@@ -183,12 +193,12 @@ Public MustInherit Class BaseOrderType
     ''' </summary>
     Public ReadOnly Property Leg1() As BaseOrderType
         Get
-            Return Me.Item(1)
+            Return Me(1)
         End Get
     End Property
     Public ReadOnly Property Leg2() As BaseOrderType
         Get
-            Return Me.Item(2)
+            Return Me(2)
         End Get
     End Property
     ''' <summary>
@@ -916,7 +926,7 @@ Public MustInherit Class BaseOrderType
             ' A leg inside a container is tagged with the container's type text plus its own type.
             ' The one exception is an IFD container whose _currentLink is 2, where only the leg's
             ' own type is shown.
-            If ParentOrder.OrderType <> QFOutrightForward.QF_ContainerType_IFD Or ParentOrder._currentLink <> 2 Then
+            If ParentOrder.OrderType <> QF_ContainerType_IFD Or ParentOrder._currentLink <> 2 Then
                 containerTag = String.Format("{0} {1}", ParentOrder.OrderTypeText, OrderTypeAsString())
             Else
                 containerTag = OrderTypeAsString()

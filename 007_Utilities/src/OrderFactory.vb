@@ -1,5 +1,5 @@
-Imports Foundation.Constants
-Imports Foundation.FX
+Imports Utilities.BaseOrderType
+Imports Utilities.Utils
 Imports Nevron.UI.WinForm.Controls
 Imports QuickFix
 

@@ -220,7 +220,7 @@ Public MustInherit Class QFBaseOrderType
 
     Public Overrides Sub SetSecondaryClOrdID()
 
-        QFMessage.setField(New QuickFix.SecondaryClOrdID(Me(False)))
+        QFMessage.setField(New QuickFix.SecondaryClOrdID(Me.SecondaryClOrdID(False)))
 
     End Sub
 

@@ -21,11 +21,11 @@ Public Class QFPositionRequest
         ' goes into tag 1.
         QFMessage.setField(453, "1")
         Dim group As New Group(453, 1)
-        group.setField(New PartyRole(3))
+        group.setField(New QuickFix.PartyRole(3))
         If (routedUserName <> "") Then
-            group.setField(New PartyID(routedUserName))
+            group.setField(New QuickFix.PartyID(routedUserName))
         Else
-            group.setField(New PartyID(userName))
+            group.setField(New QuickFix.PartyID(userName))
         End If
 
         QFMessage.addGroup(group)

@@ -10,11 +10,6 @@ Partial Public Class QuickFixEngine
 
 #Region "Raise Event Declarations"
 
-    ''' <summary>
-    ''' Carries the last error recorded while ParseTradeCaptureReport ran under On Error Resume
-    ''' Next.
-    ''' </summary>
-    Public Event QFEError As ErrorDel
 
 #End Region
 
@@ -170,8 +165,8 @@ Partial Public Class QuickFixEngine
         ' AllowDecimalPoint only, so a sign or a thousands separator, as in "1,000.50", throws
         ' there and that assignment is skipped.
         tradeObj.CounterAmount = Double.Parse(message.getField(119))
-        tradeObj.Amount = Double.Parse(message.getField(QuickFix.LastQty.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
-        tradeObj.Rate = Double.Parse(message.getField(31), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
+        tradeObj.Amount = Double.Parse(message.getField(QuickFix.LastQty.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+        tradeObj.Rate = Double.Parse(message.getField(31), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
         tradeObj.Broker = String.Empty
         ' Normal when Pair begins with Ccy, otherwise Inverse. For example, Pair "EUR/USD" with
         ' Ccy "EUR" gives Normal, and with Ccy "USD" gives Inverse.
@@ -184,9 +179,9 @@ Partial Public Class QuickFixEngine
 
         'Catch any and all errors and reraise them to the parent
         If Err.Number <> 0 Then
-            ' Err holds the most recent error that was skipped, so only that one reaches QFEError
+            ' Err holds the most recent error that was skipped, so only that one reaches QFEErrorEvent
             ' even if several statements failed.
-            RaiseEvent QFEError(Err.GetException)
+            RaiseEvent QFEErrorEvent(New QuickFixException(QuickFixException.ErrorTypeList.NoError, , Err.Description, , Err.GetException))
         End If
     End Sub
 
@@ -253,7 +248,7 @@ Partial Public Class QuickFixEngine
                     SetUnfilledStatus(bo, status, ordstatus)
                 ' For these statuses only container orders push the status down to their legs; a
                 ' plain order keeps just the OrdStatus set elsewhere.
-                Case QuickFix.OrdStatus.NEW, QuickFix.OrdStatus.PENDING_CANCEL, QuickFix.OrdStatus.CANCELED, QuickFix.OrdStatus.EXPIRED
+                Case QuickFix.OrdStatus.[NEW], QuickFix.OrdStatus.PENDING_CANCEL, QuickFix.OrdStatus.CANCELED, QuickFix.OrdStatus.EXPIRED
                     If BaseOrderType.IsContainer(bo) Then
                         SetUnfilledStatus(bo, status, ordstatus)
                     End If
@@ -378,26 +373,26 @@ Partial Public Class QuickFixEngine
     ''' but a sign, whitespace, an exponent or a thousands separator throws to the caller.
     ''' </summary>
     Private Function GetLimitPrice(ByVal message As QuickFix.Message) As Double
-        Return Double.Parse(message.getString(Fields.Price.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
+        Return Double.Parse(message.getString(Fields.Price.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
     End Function
     Private Function GetStopPrice(ByVal message As QuickFix.Message) As Double
-        Return Double.Parse(message.getString(Fields.StopPx.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
+        Return Double.Parse(message.getString(Fields.StopPx.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
     End Function
 
     Private Function GetIFDStopPrice(ByVal message As QuickFix.Message) As Double
-        Return Double.Parse(message.getString(7570), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
+        Return Double.Parse(message.getString(7570), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
     End Function
 
     Private Function GetIFDThenStopPrice(ByVal message As QuickFix.Message) As Double
-        Return Double.Parse(message.getField(7537), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
+        Return Double.Parse(message.getField(7537), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
     End Function
 
     Private Function GetIFDThenLimitPrice(ByVal message As QuickFix.Message) As Double
-        Return Double.Parse(message.getField(7538), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
+        Return Double.Parse(message.getField(7538), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
     End Function
 
     Private Function GetEffectiveStopPrice(ByVal message As QuickFix.Message) As Double
-        Return Double.Parse(message.getString(7589), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
+        Return Double.Parse(message.getString(7589), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
     End Function
 
     ''' <summary>
@@ -440,7 +435,7 @@ Partial Public Class QuickFixEngine
             If isStatusReport = True Then
                 If bo.OrdStatus <> "7" Then
                     isStatusReport = False
-                    ordstatus = QuickFix.ExecType.NEW
+                    ordstatus = QuickFix.ExecType.[NEW]
                 End If
             End If
         End If
@@ -522,9 +517,9 @@ Partial Public Class QuickFixEngine
             If message.isSetField(QuickFix.SecondaryClOrdID.FIELD) Then
                 ' The indexed property with argument False takes SecondaryClOrdID when present,
                 ' else the order's currency pair.
-                er.Order(False) = message.getString(QuickFix.SecondaryClOrdID.FIELD)
+                er.Order.SecondaryClOrdID(False) = message.getString(QuickFix.SecondaryClOrdID.FIELD)
             Else
-                er.Order(False) = baseOrder.CurrencyPair
+                er.Order.SecondaryClOrdID(False) = baseOrder.CurrencyPair
             End If
         End If
         If (isStatusRequest) Then
@@ -664,7 +659,7 @@ Partial Public Class QuickFixEngine
     ''' </summary>
     Private Shared Function GetPrice(ByVal isoco As Boolean, ByVal isLeg2 As Boolean, ByVal isStatusReport As Boolean, ByVal message As QuickFix.Message) As Double
         If isLeg2 AndAlso Not isoco AndAlso isStatusReport Then
-            Return Double.Parse(message.getField(7554), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
+            Return Double.Parse(message.getField(7554), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
         ElseIf isoco AndAlso isStatusReport Then
             Dim fieldNum As Integer
             If isLeg2 Then
@@ -672,11 +667,11 @@ Partial Public Class QuickFixEngine
             Else
                 fieldNum = 7548
             End If
-            Return Double.Parse(message.getField(fieldNum), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
+            Return Double.Parse(message.getField(fieldNum), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
         ElseIf isStatusReport Then
-            Return Double.Parse(message.getField(QuickFix.AvgPx.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
+            Return Double.Parse(message.getField(QuickFix.AvgPx.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
         ElseIf message.isSetField(Fields.LastPx.FIELD) Then
-            Return Double.Parse(message.getField(Fields.LastPx.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Utils.USACulture.NumberFormat)
+            Return Double.Parse(message.getField(Fields.LastPx.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
         End If
     End Function
 

@@ -137,8 +137,8 @@ Partial Public Class QuickFixEngine
         Next
 
         ' Without an Account field, accountName stays Nothing in the raised event.
-        If msg.isSetField(Account.FIELD) Then
-            accountName = msg.getString(Account.FIELD)
+        If msg.isSetField(QuickFix.Account.FIELD) Then
+            accountName = msg.getString(QuickFix.Account.FIELD)
         End If
 
         ' The value passed as bookedNetExposure is LongShortQty, which holds the quantity from the
@@ -164,7 +164,7 @@ Partial Public Class QuickFixEngine
                 message.setField(553, _routedUserName)
             End If
             If _SocketInitiator.isLoggedOn Then
-                Session.sendToTarget(message, _SessionId)
+                QuickFix.Session.sendToTarget(message, _SessionId)
             End If
         Catch ex As Exception
             ' Send failures are only logged; callers get no exception or event and cannot tell
@@ -402,7 +402,7 @@ Partial Public Class QuickFixEngine
     ''' </summary>
     Private Sub SubmitOrder(ByVal o As QFBaseOrderType, ByVal MessageType As String)
         If Not IsLoggedOn Then
-            RaiseEvent QFEError(New Exception("Not Logged in"))
+            RaiseEvent QFEErrorEvent(New QuickFixException(QuickFixException.ErrorTypeList.NotLoggedIn, , "Not Logged in"))
             Exit Sub
         End If
         Dim message As Message
@@ -701,7 +701,7 @@ Partial Public Class QuickFixEngine
             AddActiveOrder(o.ClientOrderId, o.CXOrderID, o)
             SendMessage(message)
         Else
-            RaiseEvent QFEError(New Exception("Not Logged in"))
+            RaiseEvent QFEErrorEvent(New QuickFixException(QuickFixException.ErrorTypeList.NotLoggedIn, , "Not Logged in"))
         End If
     End Sub
 

@@ -483,6 +483,8 @@ Public Class RetailWrapper
   Public Enum mode_t
     Synchronous
     ASynchronous
+    Live = ASynchronous
+    Simulation = Synchronous
   End Enum
   ''' <summary>
   ''' One WebProxy with the given credentials is built and the same object is assigned to each

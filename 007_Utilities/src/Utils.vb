@@ -455,6 +455,13 @@ Public Class Utils
 
     End Function
 
+    ''' <summary>
+    ''' The name of the program that runs, as the updater looks it up in the update specification.
+    ''' </summary>
+    Public Shared Function GetApplicationName() As String
+        Return Reflection.Assembly.GetEntryAssembly().GetName().Name
+    End Function
+
     Public Shared Function NewOrderID() As String
         Dim result As String = Date.Now.ToString("yyyyMMddhhmmsss") + _autoNumber.ToString
         _autoNumber += 1

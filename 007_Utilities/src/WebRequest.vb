@@ -30,6 +30,8 @@ Public Class Requester
     Public Enum queueType
         NORMAL
         FAILED
+        Prioritized = NORMAL
+        FAILQUEUE = FAILED
     End Enum
     Private _request As Request
     Private _abort As Boolean = False

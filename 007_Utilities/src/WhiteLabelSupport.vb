@@ -415,11 +415,16 @@ Public Class WhiteLabelSupport
     Private Shared aesKey As String = "YOUR_AES_KEY"
     Private Shared aesVector As String = "YOUR_AES_VECTOR"
     ''' <summary>
-    ''' Shared initializers run in textual order, so aesKey and aesVector are assigned before this
-    ''' encrypter is built from them. It is created once per process, and later changes to the two
-    ''' strings do not reach it.
+    ''' Built from aesKey and aesVector on first use, once per process; later changes to the two
+    ''' strings do not reach it. While the two stay placeholders, only the AES-encrypted settings fail.
     ''' </summary>
-    Private Shared aesEncrypter As AESEncrypter = New AESEncrypter(aesKey, aesVector)
+    Private Shared _aesEncrypter As AESEncrypter
+    Private Shared ReadOnly Property aesEncrypter As AESEncrypter
+        Get
+            If _aesEncrypter Is Nothing Then _aesEncrypter = New AESEncrypter(aesKey, aesVector)
+            Return _aesEncrypter
+        End Get
+    End Property
 
 #End Region
 

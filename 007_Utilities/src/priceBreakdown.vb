@@ -16,7 +16,7 @@ Public Class priceBreakdown
         Dim priceText As String
 
         priceText = Format(price, "0.000000000")
-        decimalpointLocation = priceText.IndexOf(Numberformat.NumberDecimalSeparator)
+        decimalpointLocation = priceText.IndexOf(Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
         ' For 1.23456 with 4 decimal places, the text is 1.234560000 and the separator sits at
         ' index 1, so spliceIndex is 5, NonPip is 1.23, Pip is 45 and FractionalPip is 6.
         spliceIndex = decimalpointLocation + numDecimalPlaces

@@ -160,8 +160,8 @@ Partial Public Class QuickFixEngine
                         ' the cancel carries only this one entry.
                         If cancelOrder.trader IsNot Nothing Then
                             Dim gr As New Group(QuickFixEngineConstants.Groups.NoPartyIds, 1)
-                            gr.SetField(New PartyRole(3))
-                            gr.SetField(New PartyID(cancelOrder.trader))
+                            gr.SetField(New QuickFix.PartyRole(3))
+                            gr.SetField(New QuickFix.PartyID(cancelOrder.trader))
                             cancelRequest.QFMessage.RemoveGroup(QuickFixEngineConstants.Groups.NoPartyIds)
                             cancelRequest.QFMessage.AddGroup(QuickFixEngineConstants.Groups.NoPartyIds, gr)
                         End If
@@ -538,6 +538,32 @@ Partial Public Class QuickFixEngine
     Public Delegate Sub ShowAgreementScrnDel()
     Public Delegate Sub TradeCaptureReportHandler(ByVal t As TradeCaptureReport)
     Public Delegate Sub TradeCaptureReportHandlerXML(ByVal result As String)
+    Public Delegate Sub ActiveOrderEventEventHandler(ByVal ccyPair As String, ByVal newOrder As Boolean)
+    Public Delegate Sub OrderHistoryRptEndEventEventHandler()
+    Public Delegate Sub FromAdminEventEventHandler(ByVal message As Message)
+    Public Delegate Sub FromAppEventEventHandler(ByVal message As Message)
+    Public Delegate Sub FixFailedToConnectEventEventHandler(ByVal reason As String)
+    Public Delegate Sub ReceivedUserPropertiesEventEventHandler(ByVal properties As Dictionary(Of String, String), ByVal isLast As Boolean, ByVal userName As String)
+    Public Delegate Sub BroadCastMessageEventEventHandler(ByVal origTime As String, ByVal subject As String, ByVal body As String)
+    Public Delegate Sub ReceivedOrderMassCancelReportEventHandler(ByVal accepted As Boolean, ByVal order As BaseOrderType)
+    Public Delegate Sub SecurityInfoReceivedEventEventHandler(ByVal info As Dictionary(Of String, CurrencyPairInformation))
+    Public Delegate Sub ChangePasswordCompleteEventEventHandler(ByVal userStatus As Integer, ByVal result As String)
+    Public Delegate Sub ChangePasswordCompleteExEventEventHandler(ByVal result As String)
+    Public Delegate Sub ReceivedServerNotificationEventEventHandler(ByVal account As String, ByVal alertType As Char, ByVal notificationType As QuickFixEngineConstants.notificationTypes, ByVal headerText As String, ByVal bodyText As String)
+    Public Delegate Sub FixLogOnAndTradeSsnOpenEventEventHandler()
+    Public Delegate Sub PasswordResetRequiredEventEventHandler()
+    Public Delegate Sub FixLogOnForSTPEventEventHandler()
+    Public Delegate Sub FixLogOutEventEventHandler(ByVal reason As String)
+    Public Delegate Sub MarketDataEventEventHandler(ByVal marketItems As ArrayList)
+    Public Delegate Sub MarketDataOfferEventHandler(ByVal marketItems As ArrayList)
+    Public Delegate Sub PeggedOrderUpdateEventEventHandler(ByVal order As BaseOrderType)
+    Public Delegate Sub ReceivedPositionUpdateEventEventHandler(ByVal account As String, ByVal symbol As String, ByVal amount As Double, ByVal realized As Double, ByVal marginReq As Double, ByVal vwap As Decimal, ByVal realizedPLHome As Double, ByVal unrealizedPL As Double, ByVal unrealizedPLHome As Double, ByVal positionId As String, ByVal isAnExecution As Boolean)
+    Public Delegate Sub ReceivedCommissionUpdateEventEventHandler(ByVal account As String, ByVal currency As String, ByVal tradeId As String, ByVal lastQty As Double, ByVal tradeDate As Date, ByVal text As String, ByVal commissionType As QuickFixEngineConstants.TempCommissionType, ByVal endBalance As Decimal)
+    Public Delegate Sub ReceivedUserDisabledEventEventHandler(ByVal account As String)
+    Public Delegate Sub CollateralReportEventEventHandler(ByVal partyId As String, ByVal currency As String, ByVal tradeId As String, ByVal qtyType As CollateralQtyType, ByVal quantity As Double, ByVal endCash As Decimal, ByVal tradeDate As Date)
+    Public Delegate Sub CollateralResponseEventEventHandler(ByVal partyId As String, ByVal financialStatus As Integer, ByVal currency As String, ByVal marginRatio As String, ByVal endCash As String)
+    Public Delegate Sub PartyDetailsEventEventHandler(ByVal partyId As String, ByVal type As PartyDetailsType)
+    Public Delegate Sub ReceivedSessionTicketEventEventHandler(ByVal sessionTicket As String)
 End Class
 #Region "Types..."
 ''' <summary>

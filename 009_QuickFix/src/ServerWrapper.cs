@@ -38,7 +38,7 @@ namespace QuickFix
         {
             if ( m_sockets.Contains( socket ) )
             {
-                SocketConnection invalidParam = m_server.accept(socket);
+                Socket invalidParam = m_server.accept(socket);
                 m_strategy.onConnect(m_server, socket, invalidParam);
             }
             else if (!m_strategy.onData(m_server, socket))

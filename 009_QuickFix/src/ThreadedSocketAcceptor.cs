@@ -352,8 +352,9 @@ namespace QuickFix
         }
 
         /// <summary>
-        /// Per-connection thread: keeps calling read until it returns false, then deregisters its
-        /// socket unless the acceptor is stopping.
+        /// Per-connection thread: keeps calling read until it returns false, then releases the
+        /// connection's session, so the counterparty can connect again, and deregisters its socket
+        /// unless the acceptor is stopping.
         /// </summary>
         public static void socketConnectionThread(Object data)
         {
@@ -366,6 +367,7 @@ namespace QuickFix
             {
                 // Do nothing!
             }
+            pConnection.Release();
 
             if (!pAcceptor.isStopped())
             {

@@ -164,9 +164,11 @@ public class ThreadedSocketConnection : Responder
 
     public virtual void disconnect()
     {
-        // Only sets the flag; read checks it after a receive failure so that a connection already
-        // being closed is not disconnected a second time.
+        // Sets the flag and shuts the socket down, so the next read fails and ends the read loop;
+        // read checks the flag after that failure so that a connection already being closed is
+        // not disconnected a second time.
         m_disconnect = true;
+        try { m_socket.Shutdown(SocketShutdown.Both); } catch (Exception) { }
     }
     #endregion
 

@@ -236,10 +236,11 @@ public class ThreadedSocketInitiator : Initiator
             IDictionary<Socket, Thread> cpy = m_threads;
             // cpy is the same dictionary as m_threads, so the Clear below empties m_threads
             // itself. Each socket is shut down both ways and closed first, so its reader's read
-            // fails and the thread can end within the 500 ms join.
+            // fails and the thread can end within the 500 ms join; a connection that has just
+            // ended may already be shut down, which is not an error here.
             foreach (KeyValuePair<Socket, Thread> iter in cpy)
             {
-                iter.Key.Shutdown(System.Net.Sockets.SocketShutdown.Both);
+                try { iter.Key.Shutdown(System.Net.Sockets.SocketShutdown.Both); } catch (SocketException) { }
                 iter.Key.Close();
                 if (iter.Value.IsAlive)
                     iter.Value.Join(500);

@@ -22,6 +22,8 @@ namespace QuickFix
         {
             m_startTime = startTime;
             m_endTime = endTime;
+            m_startDay = -1;
+            m_endDay = -1;
         }
 
         // returns true if the timestamp is in an intraday session

@@ -1,5 +1,5 @@
 /*
- * Static helpers for sleeping, backslash path joining, directory and file housekeeping, and IPv4
+ * Static helpers for sleeping, path joining, directory and file housekeeping, and IPv4
  * TCP sockets. socket_createpair builds a connected loopback pair by listening on an OS-chosen
  * port, connecting to it and accepting. It returns the connecting end first.
  */
@@ -31,12 +31,13 @@ namespace QuickFix
 
 		public static string file_appendpath(string path, string file)
 		{
-			// The path must be non-empty, since its last character is read. Only a backslash
-			// counts as a separator, so logs and a.txt give logs\a.txt.
+			// The path must be non-empty, since its last character is read. A backslash or a
+			// slash counts as a separator; otherwise the system's separator is put between them,
+			// so logs and a.txt give logs\a.txt on Windows and logs/a.txt elsewhere.
 			char lastChar = path[path.Length - 1];
-			if (lastChar == '\\')
+			if (lastChar == '\\' || lastChar == '/')
 				return path + file;
-			return path + @"\" + file;
+			return path + Path.DirectorySeparatorChar + file;
 		}
 		public static void file_unlink(string path)
 		{

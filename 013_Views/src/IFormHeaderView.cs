@@ -50,6 +50,18 @@ namespace Views
             get;
         }
 
+        /// <summary>
+        /// Where the offer's pip digits are drawn.
+        /// </summary>
+        System.Drawing.Point Loc { set; get; }
+
+        /// <summary>
+        /// The rate for the chosen side: the offer for a buy, the bid for a sell; 0 when there is none.
+        /// </summary>
+        double Price { set; get; }
+
+        int Mode { set; get; }
+
         void ThemeChanged();
 
         void EnableChangeSideButton(bool enable);

@@ -584,16 +584,6 @@ namespace ILOG.J2CsMapping {
         }
 
         /// <summary>
-        /// Java-style cursor with separate test and fetch calls and a Remove on the cursor itself,
-        /// in place of .NET's MoveNext and Current pair.
-        /// </summary>
-        public interface IIterator {
-            bool HasNext();
-            object Next();
-            void Remove();
-        }
-
-        /// <summary>
         /// Adds backward movement, index queries and in-place replacement. Unlike the generic
         /// IListIterator, it has no Add.
         /// </summary>
@@ -620,12 +610,6 @@ namespace ILOG.J2CsMapping {
             bool RetainAll(ICollection<T> c);
             T[] ToArray();
             T[] ToArray(T[] arr);
-        }
-
-        public interface IIterator<T> {
-            bool HasNext();
-            T Next();
-            void Remove();
         }
 
         /// <summary>
@@ -694,16 +678,6 @@ namespace ILOG.J2CsMapping {
             int GetIndex();
         }
 
-        /**
-        * Base interface for formatters
-        */
-        public interface IlFormat {
-            /// <summary>
-            /// Shared by DateFormat, which adds DateTime-typed overloads.
-            /// </summary>
-            String Format(Object obj);
-            Object ParseObject(String source);
-        }
     }
 
     namespace Undo {
@@ -800,23 +774,6 @@ namespace ILOG.J2CsMapping {
 
 namespace ILOG.J2CsMapping.XML.Sax {
     using System.IO;
-    /// <summary>
-    /// Attributes can be looked up three ways: by position, by qualified name, or by namespace URI
-    /// plus local name.
-    /// </summary>
-    public interface IAttributes {
-        int GetIndex(String qName);
-        int GetLength();
-        String GetLocalName(int index);
-        String GetQName(int index);
-        String GetType(int index);
-        String GetType(String qName);
-        String GetType(String uri, String localName);
-        String GetURI(int index);
-        String GetValue(int index);
-        String GetValue(String qName);
-        String GetValue(String uri, String localName);
-    }
 
     /// <summary>
     /// SAX-style content callbacks. Note that the locator parameter is typed Locator, not the

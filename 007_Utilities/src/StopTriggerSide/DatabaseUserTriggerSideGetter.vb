@@ -1,5 +1,5 @@
 Imports Foundation
-Imports Foundation.WhiteLabelSupport
+Imports Utilities.WhiteLabelSupport
 Namespace StopTriggerSide
 Public NotInheritable Class DatabaseUserTriggerSideGetter
     Inherits UserTriggerSideGetter

@@ -1,4 +1,4 @@
-Imports Foundation.WhiteLabelSupport
+Imports Utilities.WhiteLabelSupport
 Namespace StopTriggerSide
 Public NotInheritable Class StopTriggerSideCalculatorContext
 

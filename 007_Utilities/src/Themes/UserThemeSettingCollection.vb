@@ -1,4 +1,4 @@
-Imports Foundation.WhiteLabelSupport
+Imports Utilities.WhiteLabelSupport
 Imports System.IO
 Imports System.Text
 Imports System.Xml

@@ -1,4 +1,4 @@
-Imports Foundation.WhiteLabelSupport
+Imports Utilities.WhiteLabelSupport
 
 Namespace Themes
 Public Class UserThemeSettingPermissions

@@ -1,5 +1,5 @@
 Imports Foundation.TimeUtils
-Imports Foundation.QuickFixEngine
+Imports Utilities.QuickFixEngine
 
 Namespace TradeDates
 Partial Public Class TradeDate

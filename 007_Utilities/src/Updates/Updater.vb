@@ -1,5 +1,5 @@
 Imports Foundation
-Imports Foundation.WhiteLabelSupport
+Imports Utilities.WhiteLabelSupport
 
 Namespace Updates
 
@@ -13,9 +13,9 @@ Public Class Updater
     Public Sub CheckAndInstallUpdates()
 
         Dim applicationName As String = Utils.GetApplicationName()
-        Dim localAppVersion As Version = Utils.GetApplicationVersion()
+        Dim localAppVersion As Version = Foundation.Utils.GetApplicationVersion()
 
-        logger.AddLine(logger.MessageType.LogInfoToServer, "Client Version: " & Utils.GetApplicationInformationalVersion())
+        logger.AddLine(logger.MessageType.LogInfoToServer, "Client Version: " & Foundation.Utils.GetApplicationInformationalVersion())
 
         If Not (updateSpec.SuccessfullyRetrievedSpec) Then
             logger.AddLine(logger.MessageType.LogInfoToServer, "Unable to retrieve required version from update server.")

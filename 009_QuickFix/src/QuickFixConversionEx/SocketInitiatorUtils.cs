@@ -11,9 +11,9 @@ namespace QuickFixConversionEx
 {
     public class SocketInitiatorUtils
     {
-        public static Socket connectToSocket(Dictionary props, HostAndPort fixServer, SocketConnector connector, bool noDelay, Log log)
+        public static System.Net.Sockets.Socket connectToSocket(Dictionary props, HostAndPort fixServer, SocketConnector connector, bool noDelay, Log log)
         {
-            Socket socket = null;
+            System.Net.Sockets.Socket socket = null;
             if (useProxy(props))
             {
                 HostAndPort proxyServer = getProxyHostAndPort(props);
@@ -30,9 +30,9 @@ namespace QuickFixConversionEx
             return socket;
         }
 
-        internal static Socket connectToSocket(Dictionary props, HostAndPort fixServer , Log log)
+        internal static System.Net.Sockets.Socket connectToSocket(Dictionary props, HostAndPort fixServer , Log log)
         {
-            Socket socket = new Socket( AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp );
+            System.Net.Sockets.Socket socket = new System.Net.Sockets.Socket( AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp );
             if (useProxy(props)) 
             {
               HostAndPort proxyServer = getProxyHostAndPort( props );
@@ -119,7 +119,7 @@ namespace QuickFixConversionEx
             return new HostAndPort(proxyHost, proxyPort);
         }
 
-        private static void connectToFixHostViaProxy(Dictionary props, Socket socket, HostAndPort fixServer)
+        private static void connectToFixHostViaProxy(Dictionary props, System.Net.Sockets.Socket socket, HostAndPort fixServer)
         {
             if (useProxy(props))
             {

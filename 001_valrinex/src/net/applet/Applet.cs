@@ -7,7 +7,7 @@ using System;
 using net.awt;
 using test;
 
-public class Applet:Panel
+public class Applet:AWTContainer
 {
 	
 	public Applet()

@@ -1,8 +1,8 @@
 /*
  * Wraps Windows Forms cursors. Predefined ones come from the shared Cursors set, and custom ones
- * are loaded by name from an embedded ".cur" resource. Loading reads the resource into memory,
- * writes it to a temp file for the Win32 LoadImage call, wraps the returned handle, and then
- * deletes the file. The finalizer disposes only the custom cursors that this class created.
+ * are loaded by name from an embedded ".cur" resource. Loading reads the resource into memory
+ * and builds the Windows Forms cursor from those bytes. The finalizer disposes only the custom
+ * cursors that this class created.
  */
 using System;
 using System.IO;
@@ -63,22 +63,9 @@ namespace net.awt
                 }
             }
 
-            string tmpfile = Path.GetTempFileName();
-            using (FileStream fs = new FileStream(tmpfile, FileMode.Create, FileAccess.Write)) {
-                fs.Write(data, 0, data.Length);
-            }
-
-            // LR_LOADFROMFILE makes LoadImage take a file path, which is why the bytes go to disk
-            // first. A width and height of 0 use the size stored in the file.
-            IntPtr handle = LoadImage(IntPtr.Zero, tmpfile, IMAGE_CURSOR, 0, 0, LR_LOADFROMFILE);
-            // A zero handle is turned into a Win32Exception that carries the last error code.
-            if (handle == IntPtr.Zero) throw new Win32Exception(Marshal.GetLastWin32Error());
-            System.Windows.Forms.Cursor cur = new System.Windows.Forms.Cursor(handle);
-
-            // GetField returns null if the non-public field is absent, and SetValue then throws
-            // NullReferenceException.
-            typeof(System.Windows.Forms.Cursor).GetField("ownHandle", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(cur, true);
-            File.Delete(tmpfile);
+            // The Windows Forms cursor reads the .cur data itself, so no Win32 call is needed; the
+            // cursor keeps its own copy and disposes it.
+            System.Windows.Forms.Cursor cur = new System.Windows.Forms.Cursor(new MemoryStream(data));
 
             return cur;
         }

@@ -13,6 +13,10 @@ namespace net.awt
         {
         }
 
+        public GradientPaint(float x1, float y1, Color color1, float x2, float y2, Color color2) : this(x1, y1, color1, x2, y2, color2, false)
+        {
+        }
+
         private GradientPaint(LinearGradientBrush brush) : base(brush)
         {
         }

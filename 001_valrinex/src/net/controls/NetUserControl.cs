@@ -10,7 +10,7 @@ using net.awt.events;
 using valrinex.prochart.ui;
 
 using Graphics = net.awt.Graphics;
-using Image = net.awt.image.Image;
+using Image = net.awt.Image;
 using System.Windows.Forms;
 using System.Drawing;
 namespace net.controls{

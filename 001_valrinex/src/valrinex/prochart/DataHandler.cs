@@ -13,7 +13,6 @@ using System;
 using System.Collections;
 namespace valrinex.prochart {
 
-	using Strings = valrinex.prochart.resources.Strings;
 	using FinanceChart = valrinex.prochart.chart.FinanceChart;
 	using Datum = valrinex.prochart.chart.Datum;
 	using Globals = valrinex.prochart.chart.Globals;

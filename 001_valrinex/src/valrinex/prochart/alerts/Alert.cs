@@ -10,7 +10,7 @@ namespace valrinex.prochart.alerts
 	using System.Collections;
 	using valrinex.prochart.chart;
 	using Datum = valrinex.prochart.chart.Datum;
-	using DataHandler = valrinex.prochart.data.DataHandler;
+	using DataHandler = valrinex.prochart.DataHandler;
 	using valrinex.prochart.tools;
 	using UpDownMarker = valrinex.prochart.tools.UpDownMarker;
 	using VisualAlert = valrinex.prochart.ui.VisualAlert;

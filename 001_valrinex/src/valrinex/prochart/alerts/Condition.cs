@@ -11,7 +11,7 @@ namespace valrinex.prochart.alerts
 	using System;
 	using valrinex.prochart.chart;
 	using Datum = valrinex.prochart.chart.Datum;
-	using DataHandler = valrinex.prochart.data.DataHandler;
+	using DataHandler = valrinex.prochart.DataHandler;
 	using valrinex.prochart.studies;
 	using Study = valrinex.prochart.studies.Study;
 	using MetaIndicator = valrinex.prochart.studies.MetaIndicator;

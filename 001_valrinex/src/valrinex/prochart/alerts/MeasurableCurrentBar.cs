@@ -4,7 +4,7 @@
  */
 using ChartWindow = valrinex.prochart.chart.ChartWindow;
 using GeometryTransform = valrinex.prochart.chart.GeometryTransform;
-using PlotArea = valrinex.prochart.chart.PlotArea;
+using PlotArea = valrinex.prochart.chart.Plotarea;
 using ILOG.J2CsMapping.Util;
 using ILOG.J2CsMapping.Util.Logging;
 namespace valrinex.prochart.alerts

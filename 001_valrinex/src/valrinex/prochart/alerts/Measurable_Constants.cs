@@ -3,7 +3,7 @@
  */
 using valrinex.prochart.chart;
 using Datum = valrinex.prochart.chart.Datum;
-using DataHandler = valrinex.prochart.data.DataHandler;
+using DataHandler = valrinex.prochart.DataHandler;
 using valrinex.prochart.studies;
 using Indicator = valrinex.prochart.studies.Indicator;
 using Study = valrinex.prochart.studies.Study;

@@ -12,7 +12,7 @@ using ILOG.J2CsMapping.Collections;
 using DummyFormat = ILOG.J2CsMapping.Text.DummyFormat;
 using Point = net.awt.Point;
 using Rectangle = net.awt.Rectangle;
-using Annotation = valrinex.prochart.markers.Annotation;
+using Annotation = valrinex.prochart.Annotation;
 namespace valrinex.prochart.candlesticks
 {
 	

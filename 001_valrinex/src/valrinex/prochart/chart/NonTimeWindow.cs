@@ -17,6 +17,7 @@ using valrinex.prochart.studies;
 using valrinex.prochart.tools;
 using net.awt;
 using PColor = net.awt.Color;
+using Rectangle = net.awt.Rectangle;
 namespace valrinex.prochart.chart
 {
     public class NonTimeWindow : ChartWindow

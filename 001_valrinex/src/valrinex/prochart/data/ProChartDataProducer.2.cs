@@ -20,18 +20,18 @@ using net.lang;
 
 namespace valrinex.prochart.data
 {
-	public class ProChartDataProducer : valrinex.prochart.data.IDataProducer, Runnable
+	public class ProChartDataProducer : valrinex.prochart.IDataProducer, Runnable
 	{
 		/// <summary>
 		/// Receives the parsed bars, streaming info and ticks. FullUpdate sets it, so the update
 		/// methods need FullUpdate to have run first.
 		/// </summary>
-		internal valrinex.prochart.data.IDataConsumer dataConsumer;
+		internal valrinex.prochart.IDataConsumer dataConsumer;
 
 		/// <summary>
 		/// Last bar of the most recent completed load.
 		/// </summary>
-		internal valrinex.prochart.data.OHLCV lastVal = null;
+		internal valrinex.prochart.OHLCV lastVal = null;
 
 		/// <summary>
 		/// Sent as the p query parameter.
@@ -108,7 +108,7 @@ namespace valrinex.prochart.data
 		{
 		}
 
-		public virtual void FullUpdate(valrinex.prochart.data.IDataConsumer dataConsumer_0)
+		public virtual void FullUpdate(valrinex.prochart.IDataConsumer dataConsumer_0)
 		{
 			dataConsumer = dataConsumer_0;
 			// The load runs off the calling thread. SetDecimals is called right after Start, so it
@@ -307,7 +307,7 @@ namespace valrinex.prochart.data
 				// Overlay consumers skip this step. Otherwise the last bar's close seeds the
 				// streaming display, with zeros for the other values. An empty list throws here,
 				// and Run reports that as unavailable data.
-				dataConsumer.SetStreamingTickData(symbolDesc, ((valrinex.prochart.data.OHLCV) L[L.Count - 1]).close, 0.0, 0.0, 0.0);
+				dataConsumer.SetStreamingTickData(symbolDesc, ((valrinex.prochart.OHLCV) L[L.Count - 1]).close, 0.0, 0.0, 0.0);
 			}
 			if (dataConsumer != null)
 			{

@@ -18,8 +18,14 @@ namespace valrinex.prochart.orders
 	public abstract class Order : Annotation
 	{
 		internal System.Collections.ArrayList orderChangeListeners = new System.Collections.ArrayList();
+		/// <summary>Order kind code, price and identifier as the connector commands report them.</summary>
+		internal int kind;
+		internal double price;
+		internal long id;
 		public Order(long timeStamp, double price, ChartPanel p):base(timeStamp,price,p)
 		{
+			this.price = price;
+			this.id = timeStamp;
 			
 		}
 		public void  AddOrderChangeListener(OrderChangeListener ocl)

@@ -27,7 +27,7 @@ using net.util;
 
 namespace valrinex.prochart.sampledata
 {
-	public class DataReader : valrinex.prochart.data.IDataProducer, Runnable
+	public class DataReader : valrinex.prochart.IDataProducer, Runnable
 	{
 		/// <summary>
 		/// Taken from the handler's panel; FetchPrependData reads its axis range.

@@ -18,8 +18,9 @@ namespace valrinex.prochart.sampledata {
     using ILOG.J2CsMapping.Util;
     using net.applet;
     using net.lang;
-    using DataHandler = valrinex.prochart.chart.DataHandler;
+    using DataHandler = valrinex.prochart.DataHandler;
     using Axis = valrinex.prochart.chart.Axis;
+    using Calendar = ILOG.J2CsMapping.Util.ILOGCalendar;
     public class DemoDataReader : IDataProducer, Runnable {
         /// <summary>
         /// Tick period in milliseconds. It is static, so every instance shares it. Run sleeps this

@@ -22,7 +22,7 @@ namespace valrinex.prochart.studies
 			// that so the dashed style becomes the default.
 			Indicator adx = GetIndicator(indicatorNames[1]);
 			adx.SetLineStyle(2);
-            adx.SetDefaultProperties(new valrinex.prochart.chart.IndicatorProperties(adx));
+            adx.SetDefaultProperties(new valrinex.prochart.studies.IndicatorProperties(adx));
 			AddProperty(propertyNames[0], 14);
 		}
 

@@ -114,7 +114,7 @@ public class FiboGannPercent : valrinex.prochart.studies.ZigZagPercent
     /// <summary>
     /// Draw uses this for the "Change:" labels and limits it to three fraction digits on first use.
     /// </summary>
-    internal ILOG.J2CsMapping.Text.DummyFormat percentFormat = ILOG.J2CsMapping.Text.DummyFormat.GetPercentInstance(valrinex.prochart.studies.Strings.
+    internal ILOG.J2CsMapping.Text.DummyFormat percentFormat = ILOG.J2CsMapping.Text.DummyFormat.GetPercentInstance(valrinex.prochart.Strings.
         locale);
 
     /// <summary>
@@ -522,7 +522,7 @@ public class FiboGannPercent : valrinex.prochart.studies.ZigZagPercent
     /// A hover target registered with the chart. It is either a rectangle around a diamond or a
     /// line segment of the swing path, and Contains checks the rectangle first.
     /// </summary>
-    public class TooltipItem : valrinex.prochart.studies.Pickable
+    public class TooltipItem : valrinex.prochart.Pickable
     {
         private FiboGannPercent outer_FiboGannPercent;
 

@@ -28,6 +28,7 @@ namespace valrinex.prochart.studies
 		public const int DOT = 3;
 		public const int INVISIBLE = 4;
 		public const int STEP = 5;
+		public const int HISTOGRAM = BAR;
 		/// <summary>
 		/// Never stored in style by this class; GetStyle reports it when both span series are
 		/// resolved, and Draw's switch has no case for it.

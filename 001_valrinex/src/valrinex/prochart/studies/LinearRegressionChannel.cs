@@ -6,8 +6,8 @@
  */
 using System;
 using valrinex.prochart;
-using Indicator = valrinex.prochart.chart.Indicator;
-using IndicatorProperties = valrinex.prochart.chart.IndicatorProperties;
+using Indicator = valrinex.prochart.studies.Indicator;
+using IndicatorProperties = valrinex.prochart.studies.IndicatorProperties;
 
 using ILOG.J2CsMapping.Util.Logging;
 

@@ -13,7 +13,7 @@ namespace valrinex.prochart.studies
 			AddIndicator(indicatorNames[1], 3);
             AddIndicator(indicatorNames[2], 3);
             GetIndicator(indicatorNames[0]).SetLineStyle(1);
-            AddProperty(propertyNames[0], new valrinex.prochart.chart.PriceType(0));
+            AddProperty(propertyNames[0], new valrinex.prochart.studies.PriceType(0));
 		}
 
         public override void SetLocalParams(string s)

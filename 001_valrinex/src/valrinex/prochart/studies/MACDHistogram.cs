@@ -20,7 +20,7 @@ namespace valrinex.prochart.studies
 			AddProperty(propertyNames[0], 12);
 			AddProperty(propertyNames[1], 26);
 			AddProperty(propertyNames[2], 9);
-            AddProperty(propertyNames[3], new valrinex.prochart.chart.PriceType(0));
+            AddProperty(propertyNames[3], new valrinex.prochart.studies.PriceType(0));
 		}
 
         public override void Calculate()

@@ -7,6 +7,9 @@ namespace valrinex.prochart.studies
 	public class PriceType
 	{
 		new internal int intValue = 0;
+		/// <summary>Code of the close price, the default price type of a study.</summary>
+		public const int CLOSE_PRICETYPE = 0;
+		public const int CLOSES = CLOSE_PRICETYPE;
 
 		public PriceType(int type)
 		{

@@ -14,7 +14,7 @@ namespace valrinex.prochart.studies
 			AddIndicator(indicatorNames[1], 17);
             AddProperty(propertyNames[0], 15);
             AddProperty(propertyNames[1], 9);
-            AddProperty(propertyNames[2], new valrinex.prochart.chart.PriceType(0));
+            AddProperty(propertyNames[2], new valrinex.prochart.studies.PriceType(0));
 		}
 
         public override void SetLocalParams(string s)

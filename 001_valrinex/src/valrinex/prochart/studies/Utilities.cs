@@ -11,16 +11,16 @@ namespace valrinex.prochart.studies
 	public class Utilities
 	{
 		/// <summary>
-		/// Averages the length values before i, not vals[i] itself: vals {1,2,3,4}, length 2 gives
-		/// {0,0,1.5,2.5}.
+		/// Averages the length values ending at vals[i]: vals {1,2,3,4}, length 2 gives
+		/// {0,1.5,2.5,3.5}.
 		/// </summary>
 		public static double[] GetSAverages(double[] vals, int length)
 		{
 			double[] savgs = new double[vals.Length];
-			for (int i = length; i < savgs.Length; i++)
+			for (int i = length - 1; i < savgs.Length; i++)
 			{
 				double avg = 0;
-				for (int x = i - length, j = 0; j < length; x++, j++)
+				for (int x = i - length + 1, j = 0; j < length; x++, j++)
 				{
 					avg = avg + vals[x];
 				}

@@ -74,17 +74,17 @@ namespace valrinex.prochart.tools
 		
 		public virtual int ProcessMouseClick(net.awt.events.MouseEvent e)
 		{
-			return MouseActionProcessor.NOT_DONE_CONSUMED;
+			return MouseActionProcessor_Constants.NOT_DONE_CONSUMED;
 		}
 		
 		public virtual int ProcessMouseRelease(net.awt.events.MouseEvent e)
 		{
-			return MouseActionProcessor.NOT_DONE_CONSUMED;
+			return MouseActionProcessor_Constants.NOT_DONE_CONSUMED;
 		}
 		
 		public virtual int ProcessMouseDrag(net.awt.events.MouseEvent e)
 		{
-			return MouseActionProcessor.NOT_DONE_CONSUMED;
+			return MouseActionProcessor_Constants.NOT_DONE_CONSUMED;
 		}
 		
 		public virtual int ProcessMouseMove(net.awt.events.MouseEvent e)
@@ -92,7 +92,7 @@ namespace valrinex.prochart.tools
 			// Before the first press there is nothing to preview; after it, each move records the
 			// snapped cursor point that Paint uses.
 			if (firstMousePress == null)
-				return MouseActionProcessor.NOT_DONE_CONSUMED;
+				return MouseActionProcessor_Constants.NOT_DONE_CONSUMED;
 			
 			mouseMovePoint = panel.GetAssistedPoint(e.GetPoint());
 			if (secondMousePress == null)
@@ -120,7 +120,7 @@ namespace valrinex.prochart.tools
 				// If the snapped point is null, the press is not counted and the next press starts
 				// over as a first press.
 				if (firstMousePress == null)
-					return MouseActionProcessor.NOT_DONE_CONSUMED;
+					return MouseActionProcessor_Constants.NOT_DONE_CONSUMED;
 				window = this.chart.GetWindow(firstMousePress);
 				retVal = 0;
 			}
@@ -227,7 +227,7 @@ namespace valrinex.prochart.tools
 				return ;
 			}
 
-            int lineStyle = Int32.Parse(panel.commandProcessor.GetDefault((int)GraphicsManager.PropKeysForGraphicsManager.LINESTYLE));
+            int lineStyle = Int32.Parse(panel.commandProcessor.GetDefault(CommandProcessor.TREND_STYLE));
             net.awt.Color c = panel.commandProcessor.GetNextTrendColor();
 			
 			panel.dataHandler.AdjustAnchor(dat1);

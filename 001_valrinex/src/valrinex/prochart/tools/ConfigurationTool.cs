@@ -4,7 +4,6 @@
  */
 namespace valrinex.prochart.tools {
 using MouseEvent = net.awt.events.MouseEvent;
-using Configurable = valrinex.prochart.Configurable;
 using valrinex.prochart.ui;
 
 public class ConfigurationTool : MouseActionProcessor {

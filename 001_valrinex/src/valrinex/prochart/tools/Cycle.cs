@@ -20,12 +20,12 @@ namespace valrinex.prochart.tools {
     using net.awt;
     using net.awt.events;
 
-    public class Cycle : valrinex.prochart.tools.MouseActionProcessor, valrinex.prochart.tools.Saveable, valrinex.prochart.tools.Paintable, valrinex.prochart.tools.Pickable, valrinex.prochart.tools.Configurable, valrinex.prochart.tools.Moveable {
+    public class Cycle : valrinex.prochart.tools.MouseActionProcessor, valrinex.prochart.Saveable, valrinex.prochart.Paintable, valrinex.prochart.Pickable, valrinex.prochart.tools.Configurable, valrinex.prochart.Moveable {
         internal net.awt.Color color;
-        internal string defaultDescription = valrinex.prochart.tools.Strings.GetString("Cycle.defaultDescription");
+        internal string defaultDescription = valrinex.prochart.Strings.GetString("Cycle.defaultDescription");
         public int lineWidth = 1;
         internal int lineStyle = 2;
-        internal valrinex.prochart.tools.ChartPanel panel;
+        internal valrinex.prochart.ChartPanel panel;
         internal valrinex.prochart.chart.FinanceChart chart;
         /// <summary>
         /// Timestamps of the two chosen bars; their bar distance sets the cycle length, and line
@@ -52,7 +52,7 @@ namespace valrinex.prochart.tools {
         internal bool isMoving = false;
         public Cycle() {
         }
-        public Cycle(System.Nullable<System.DateTime> anchorBar_0, System.Nullable<System.DateTime> offsetBar_1, int lineStyle_2, net.awt.Color color_3, valrinex.prochart.tools.ChartPanel panel_4) {
+        public Cycle(System.Nullable<System.DateTime> anchorBar_0, System.Nullable<System.DateTime> offsetBar_1, int lineStyle_2, net.awt.Color color_3, valrinex.prochart.ChartPanel panel_4) {
             this.anchorBar = anchorBar_0;
             this.offsetBar = offsetBar_1;
             this.color = color_3;
@@ -60,7 +60,7 @@ namespace valrinex.prochart.tools {
             this.chart = panel_4.innerChart;
             this.panel = panel_4;
         }
-        public virtual void SetChartPanel(valrinex.prochart.tools.ChartPanel p) {
+        public virtual void SetChartPanel(valrinex.prochart.ChartPanel p) {
             this.panel = p;
             this.chart = p.innerChart;
         }
@@ -125,9 +125,9 @@ namespace valrinex.prochart.tools {
                 // Highlighting replaces each line with three markers at top, middle and bottom;
                 // with top 60 and bottom 300 the middle marker sits at 300 + (60 - 300) / 2 = 180.
                 if (highlight) {
-                    valrinex.prochart.tools.ChartPanel.DrawMarker(g, new net.awt.Point(loc, top));
-                    valrinex.prochart.tools.ChartPanel.DrawMarker(g, new net.awt.Point(loc, bottom + (top - bottom) / 2));
-                    valrinex.prochart.tools.ChartPanel.DrawMarker(g, new net.awt.Point(loc, bottom));
+                    valrinex.prochart.ChartPanel.DrawMarker(g, new net.awt.Point(loc, top));
+                    valrinex.prochart.ChartPanel.DrawMarker(g, new net.awt.Point(loc, bottom + (top - bottom) / 2));
+                    valrinex.prochart.ChartPanel.DrawMarker(g, new net.awt.Point(loc, bottom));
                 }
                 else {
                     // Style 4 draws dashed and style 3 dotted through the Trendline helpers; any
@@ -154,7 +154,7 @@ namespace valrinex.prochart.tools {
             string cr = format.Format(this.offsetBar);
             // The record is CYD, line style, colour, anchor time, offset time and line width,
             // joined with semicolons.
-            return "CYD;" + this.lineStyle + ";" + valrinex.prochart.tools.CommandProcessor.GetColorString(this.color) + ";" + cs + ";" + cr + ";" + this.lineWidth;
+            return "CYD;" + this.lineStyle + ";" + valrinex.prochart.CommandProcessor.GetColorString(this.color) + ";" + cs + ";" + cr + ";" + this.lineWidth;
         }
         public virtual int ProcessMouseRelease(net.awt.events.MouseEvent e) {
             return 2;
@@ -268,21 +268,21 @@ namespace valrinex.prochart.tools {
         public virtual valrinex.prochart.tools.ToolConfiguration GetConfiguration() {
             valrinex.prochart.tools.ToolConfiguration tc = new valrinex.prochart.tools.ToolConfiguration();
             tc.commandProcessor = this.panel.commandProcessor;
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("Cycle.anchorOne"), this.anchorBar);
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("Cycle.anchorTwo"), this.offsetBar);
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("Cycle.color"), this.color);
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("Cycle.lineStyle"), (int ?)this.lineStyle);
+            tc.AddItem(valrinex.prochart.Strings.GetString("Cycle.anchorOne"), this.anchorBar);
+            tc.AddItem(valrinex.prochart.Strings.GetString("Cycle.anchorTwo"), this.offsetBar);
+            tc.AddItem(valrinex.prochart.Strings.GetString("Cycle.color"), this.color);
+            tc.AddItem(valrinex.prochart.Strings.GetString("Cycle.lineStyle"), (int ?)this.lineStyle);
             // Line width is wrapped in LineWidth here and unwrapped with IntValue in
             // UpdateConfiguration; the item names must match the keys read there.
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("Cycle.lineWidth"), new valrinex.prochart.tools.LineWidth(this.lineWidth));
+            tc.AddItem(valrinex.prochart.Strings.GetString("Cycle.lineWidth"), new valrinex.prochart.tools.LineWidth(this.lineWidth));
             return tc;
         }
         public virtual void UpdateConfiguration(valrinex.prochart.tools.ToolConfiguration tc) {
-            this.anchorBar = ((System.Nullable<System.DateTime>)tc.GetValue(valrinex.prochart.tools.Strings.GetString("Cycle.anchorOne")));
-            this.offsetBar = ((System.Nullable<System.DateTime>)tc.GetValue(valrinex.prochart.tools.Strings.GetString("Cycle.anchorTwo")));
-            this.color = ((net.awt.Color)tc.GetValue(valrinex.prochart.tools.Strings.GetString("Cycle.color")));
-            this.lineStyle = ((int ?)tc.GetValue(valrinex.prochart.tools.Strings.GetString("Cycle.lineStyle"))).Value;
-            this.lineWidth = ((valrinex.prochart.tools.LineWidth)tc.GetValue(valrinex.prochart.tools.Strings.GetString("Cycle.lineWidth"))).IntValue();
+            this.anchorBar = ((System.Nullable<System.DateTime>)tc.GetValue(valrinex.prochart.Strings.GetString("Cycle.anchorOne")));
+            this.offsetBar = ((System.Nullable<System.DateTime>)tc.GetValue(valrinex.prochart.Strings.GetString("Cycle.anchorTwo")));
+            this.color = ((net.awt.Color)tc.GetValue(valrinex.prochart.Strings.GetString("Cycle.color")));
+            this.lineStyle = ((int ?)tc.GetValue(valrinex.prochart.Strings.GetString("Cycle.lineStyle"))).Value;
+            this.lineWidth = ((valrinex.prochart.tools.LineWidth)tc.GetValue(valrinex.prochart.Strings.GetString("Cycle.lineWidth"))).IntValue();
         }
         /// <summary>
         /// Move has already updated the timestamps, so finishing only tells the GUI connector, if

@@ -1,5 +1,5 @@
 namespace valrinex.prochart.tools{using System.Collections;using valrinex.prochart.chart;using System;using ILOG.J2CsMapping.Util;using ILOG.J2CsMapping.Text;using ILOG.J2CsMapping.Collections;using net.awt.events;using net.awt;
-public class Fibonacci:valrinex.prochart.tools.Pickable,valrinex.prochart.tools.MouseActionProcessor,valrinex.prochart.tools.Saveable,valrinex.prochart.tools.Configurable,valrinex.prochart.tools.Paintable,valrinex.prochart.tools.Moveable{static internal double fibo0=0.236;static internal double fibo1=0.382;static internal double fibo2=0.5;static internal double fibo3=0.618;static internal double fibo4=0.764;static internal double efibo0=0.618;static internal double efibo1=1.0;static internal double efibo2=1.618;
+public class Fibonacci:valrinex.prochart.Pickable,valrinex.prochart.tools.MouseActionProcessor,valrinex.prochart.Saveable,valrinex.prochart.tools.Configurable,valrinex.prochart.Paintable,valrinex.prochart.Moveable{static internal double fibo0=0.236;static internal double fibo1=0.382;static internal double fibo2=0.5;static internal double fibo3=0.618;static internal double fibo4=0.764;static internal double efibo0=0.618;static internal double efibo1=1.0;static internal double efibo2=1.618;
 System.Nullable<int> axisStartOnLastDraw, axisEndOnLastDraw;
 public virtual bool IsDrawTool(){
 return true;

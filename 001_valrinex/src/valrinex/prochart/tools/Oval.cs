@@ -17,10 +17,9 @@ namespace valrinex.prochart.tools
 	using Graphics2D = net.awt.Graphics2D;
 	using BasicStroke = net.awt.BasicStroke;
 	using Point = net.awt.Point;
-	using Rectangle = net.awt.Rectangle;
 	using Stroke = net.awt.Stroke;
 	using MouseEvent = net.awt.events.MouseEvent;
-	using ActionEvent = net.swing.events.ActionEvent;
+	using ActionEvent = net.awt.events.ActionEvent;
 	using StringBuilder = System.Text.StringBuilder;
 	using DateTime = System.Nullable<System.DateTime>;
 	using Math = System.Math;
@@ -265,8 +264,8 @@ namespace valrinex.prochart.tools
 
 		  // Edit boxes are rebuilt as 18-pixel squares centred on the shown anchors, so the grab
 		  // areas follow what is drawn.
-		  editAnchorOneBox = new Rectangle(onePoint.x - 9, onePoint.y - 9, 18, 18);
-		  editAnchorTwoBox = new Rectangle(twoPoint.x - 9, twoPoint.y - 9, 18, 18);
+		  editAnchorOneBox = new net.awt.Rectangle(onePoint.x - 9, onePoint.y - 9, 18, 18);
+		  editAnchorTwoBox = new net.awt.Rectangle(twoPoint.x - 9, twoPoint.y - 9, 18, 18);
 
 		  g.DrawOval(onePoint.x, Math.Min(onePoint.y, twoPoint.y), Math.Abs(twoPoint.x - onePoint.x), Math.Abs(twoPoint.y - onePoint.y));
 		}

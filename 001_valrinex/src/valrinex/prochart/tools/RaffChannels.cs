@@ -342,9 +342,9 @@ namespace valrinex.prochart.tools
 			// by semicolons. The panel must be set to produce the color string.
 			StringBuilder genericBuff = new StringBuilder("RFD;");
 			SimpleDateFormat df = new SimpleDateFormat("yyyy MMdd HH:mm");
-			String dateString = df.Format(new DateTime(anchorOne.GetX() * 10000L));
+			String dateString = df.Format(new DateTime((long) (anchorOne.GetX() * 10000L)));
 			genericBuff.Append(dateString + ";" + CommandProcessor.saveFormatter.Format(anchorOne.GetY()) + ";");
-			dateString = df.Format(new DateTime(anchorTwo.GetX() * 10000L));
+			dateString = df.Format(new DateTime((long) (anchorTwo.GetX() * 10000L)));
 			genericBuff.Append(dateString + ";" + CommandProcessor.saveFormatter.Format(anchorTwo.GetY()) + ";");
 			genericBuff.Append(CommandProcessor.saveFormatter.Format(doubleShift) + ";");
 			if (extendRight)

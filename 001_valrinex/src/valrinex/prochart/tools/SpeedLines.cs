@@ -18,7 +18,7 @@ namespace valrinex.prochart.tools {
     using net.awt;
     using net.awt.events;
 
-    public class SpeedLines : valrinex.prochart.tools.Pickable, valrinex.prochart.tools.MouseActionProcessor, valrinex.prochart.tools.Saveable, valrinex.prochart.tools.Paintable, valrinex.prochart.tools.Configurable, valrinex.prochart.tools.Moveable {
+    public class SpeedLines : valrinex.prochart.Pickable, valrinex.prochart.tools.MouseActionProcessor, valrinex.prochart.Saveable, valrinex.prochart.Paintable, valrinex.prochart.tools.Configurable, valrinex.prochart.Moveable {
         /// <summary>
         /// Price fractions applied to the move between the two points; the first entry, the full
         /// move, is drawn with style 2 and the rest with style 3.
@@ -36,16 +36,16 @@ namespace valrinex.prochart.tools {
         /// check.
         /// </summary>
         internal System.Collections.ArrayList trendlines = null;
-        internal valrinex.prochart.tools.ChartPanel panel = null;
+        internal valrinex.prochart.ChartPanel panel = null;
         internal valrinex.prochart.chart.FinanceChart chart = null;
-        internal valrinex.prochart.tools.DataHandler dataHandler = null;
-        internal valrinex.prochart.tools.CommandProcessor commandProcessor = null;
+        internal valrinex.prochart.DataHandler dataHandler = null;
+        internal valrinex.prochart.CommandProcessor commandProcessor = null;
         /// <summary>
         /// Shared by all instances; GetDescription sets the number format's minimum fraction digits
         /// on each call, so the chart described last decides it.
         /// </summary>
         internal static ILOG.J2CsMapping.Text.SimpleDateFormat dateFormat = ILOG.J2CsMapping.Text.SimpleDateFormat.GetDateTimeInstance();
-        internal static ILOG.J2CsMapping.Text.DummyFormat numberFormat = ILOG.J2CsMapping.Text.DummyFormat.GetInstance(valrinex.prochart.tools.Strings.locale);
+        internal static ILOG.J2CsMapping.Text.DummyFormat numberFormat = ILOG.J2CsMapping.Text.DummyFormat.GetInstance(valrinex.prochart.Strings.locale);
         public string descriptionString = "Speed Lines";
         public net.awt.Color color = net.awt.Color.black;
         internal bool extendRight = true;
@@ -92,9 +92,9 @@ namespace valrinex.prochart.tools {
         internal net.awt.Point anchorPointOne;
         internal net.awt.Point anchorPointTwo;
         public SpeedLines() {
-            this.descriptionString = valrinex.prochart.tools.Strings.GetString("SpeedLines.defaultDescription");
+            this.descriptionString = valrinex.prochart.Strings.GetString("SpeedLines.defaultDescription");
         }
-        public SpeedLines(valrinex.prochart.chart.Datum anchorOne, valrinex.prochart.chart.Datum anchorTwo, net.awt.Color c, bool extendRight_0, bool useLabels_1, valrinex.prochart.tools.ChartPanel panel_2, int window) {
+        public SpeedLines(valrinex.prochart.chart.Datum anchorOne, valrinex.prochart.chart.Datum anchorTwo, net.awt.Color c, bool extendRight_0, bool useLabels_1, valrinex.prochart.ChartPanel panel_2, int window) {
             this.startDat = anchorOne;
             this.endDat = anchorTwo;
             this.color = c;
@@ -158,8 +158,8 @@ namespace valrinex.prochart.tools {
         }
         public virtual string GetDescription() {
             if (this.startString == null) {
-                this.startString = valrinex.prochart.tools.Strings.GetString("SpeedLines.start");
-                this.endString = valrinex.prochart.tools.Strings.GetString("SpeedLines.end");
+                this.startString = valrinex.prochart.Strings.GetString("SpeedLines.start");
+                this.endString = valrinex.prochart.Strings.GetString("SpeedLines.end");
             }
             // Prices show at least as many decimals as the price axis labels.
             valrinex.prochart.tools.SpeedLines.numberFormat.SetMinimumFractionDigits(this.chart.priceWindow.yAxis.GetLabelPrecision());
@@ -190,9 +190,9 @@ namespace valrinex.prochart.tools {
             // X values are multiplied by 10000 into DateTime ticks, so X counts milliseconds;
             // times are written only to the minute.
             string ds = sdf.Format(new System.DateTime(((long)this.startDat.GetX()) * 10000L));
-            sb.Append(ds + ";" + valrinex.prochart.tools.CommandProcessor.saveFormatter.Format((object)this.startDat.GetY()) + ";");
+            sb.Append(ds + ";" + valrinex.prochart.CommandProcessor.saveFormatter.Format((object)this.startDat.GetY()) + ";");
             ds = sdf.Format(new System.DateTime(((long)this.endDat.GetX()) * 10000L));
-            sb.Append(ds + ";" + valrinex.prochart.tools.CommandProcessor.saveFormatter.Format((object)this.endDat.GetY()) + ";");
+            sb.Append(ds + ";" + valrinex.prochart.CommandProcessor.saveFormatter.Format((object)this.endDat.GetY()) + ";");
             sb.Append(this.commandProcessor.GetColorSaveString(this.color));
             sb.Append(";");
             if (this.extendRight) {
@@ -252,14 +252,14 @@ namespace valrinex.prochart.tools {
                 return 1;
             }
         }
-        public virtual void SetChartPanel(valrinex.prochart.tools.ChartPanel p) {
+        public virtual void SetChartPanel(valrinex.prochart.ChartPanel p) {
             this.panel = p;
             this.chart = p.innerChart;
             this.dataHandler = p.dataHandler;
             this.commandProcessor = p.commandProcessor;
             // A per-instance format that shows between decimals and decimals + 4 fraction digits,
             // following the data handler's decimals.
-            this.format = ILOG.J2CsMapping.Text.DummyFormat.GetInstance(valrinex.prochart.tools.Strings.locale);
+            this.format = ILOG.J2CsMapping.Text.DummyFormat.GetInstance(valrinex.prochart.Strings.locale);
             this.format.SetMaximumFractionDigits(this.dataHandler.decimals + 4);
             this.format.SetMinimumFractionDigits(this.dataHandler.decimals);
         }
@@ -280,8 +280,8 @@ namespace valrinex.prochart.tools {
                     ap2 = new net.awt.Point(this.anchorPointTwo.x + this.moveDeltaX, this.anchorPointTwo.y + this.moveDeltaY);
                 }
                 g.DrawLine(ap1.x, ap1.y, ap2.x, ap2.y);
-                valrinex.prochart.tools.ChartPanel.DrawMarker(g, ap1);
-                valrinex.prochart.tools.ChartPanel.DrawMarker(g, ap2);
+                valrinex.prochart.ChartPanel.DrawMarker(g, ap1);
+                valrinex.prochart.ChartPanel.DrawMarker(g, ap2);
                 // The boxes follow the anchors as painted, so after a drag they sit on the new
                 // positions.
                 this.editAnchorOneBox = new net.awt.Rectangle(ap1.x - 9, ap1.y - 9, 18, 18);
@@ -399,23 +399,23 @@ namespace valrinex.prochart.tools {
             // Takes the command processor from the data handler's panel, so dataHandler must be
             // set.
             tc.commandProcessor = this.dataHandler.panel.commandProcessor;
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("SpeedLines.description"), this.descriptionString);
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("SpeedLines.anchorOne"), this.startDat);
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("SpeedLines.anchorTwo"), this.endDat);
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("SpeedLines.color"), this.color);
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("SpeedLines.extendRight"), this.extendRight);
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("SpeedLines.useLabels"), this.useLabels);
-            tc.AddItem(valrinex.prochart.tools.Strings.GetString("SpeedLines.lineWidth"), new valrinex.prochart.tools.LineWidth(this.lineWidth));
+            tc.AddItem(valrinex.prochart.Strings.GetString("SpeedLines.description"), this.descriptionString);
+            tc.AddItem(valrinex.prochart.Strings.GetString("SpeedLines.anchorOne"), this.startDat);
+            tc.AddItem(valrinex.prochart.Strings.GetString("SpeedLines.anchorTwo"), this.endDat);
+            tc.AddItem(valrinex.prochart.Strings.GetString("SpeedLines.color"), this.color);
+            tc.AddItem(valrinex.prochart.Strings.GetString("SpeedLines.extendRight"), this.extendRight);
+            tc.AddItem(valrinex.prochart.Strings.GetString("SpeedLines.useLabels"), this.useLabels);
+            tc.AddItem(valrinex.prochart.Strings.GetString("SpeedLines.lineWidth"), new valrinex.prochart.tools.LineWidth(this.lineWidth));
             return tc;
         }
         public virtual void UpdateConfiguration(valrinex.prochart.tools.ToolConfiguration tc) {
-            this.descriptionString = (string)tc.GetValue(valrinex.prochart.tools.Strings.GetString("SpeedLines.description"));
-            this.startDat = (valrinex.prochart.chart.Datum)tc.GetValue(valrinex.prochart.tools.Strings.GetString("SpeedLines.anchorOne"));
-            this.endDat = (valrinex.prochart.chart.Datum)tc.GetValue(valrinex.prochart.tools.Strings.GetString("SpeedLines.anchorTwo"));
-            this.color = (net.awt.Color)tc.GetValue(valrinex.prochart.tools.Strings.GetString("SpeedLines.color"));
-            this.extendRight = (bool)tc.GetValue(valrinex.prochart.tools.Strings.GetString("SpeedLines.extendRight"));
-            this.useLabels = (bool)tc.GetValue(valrinex.prochart.tools.Strings.GetString("SpeedLines.useLabels"));
-            this.lineWidth = ((valrinex.prochart.tools.LineWidth)tc.GetValue(valrinex.prochart.tools.Strings.GetString("SpeedLines.lineWidth"))).IntValue();
+            this.descriptionString = (string)tc.GetValue(valrinex.prochart.Strings.GetString("SpeedLines.description"));
+            this.startDat = (valrinex.prochart.chart.Datum)tc.GetValue(valrinex.prochart.Strings.GetString("SpeedLines.anchorOne"));
+            this.endDat = (valrinex.prochart.chart.Datum)tc.GetValue(valrinex.prochart.Strings.GetString("SpeedLines.anchorTwo"));
+            this.color = (net.awt.Color)tc.GetValue(valrinex.prochart.Strings.GetString("SpeedLines.color"));
+            this.extendRight = (bool)tc.GetValue(valrinex.prochart.Strings.GetString("SpeedLines.extendRight"));
+            this.useLabels = (bool)tc.GetValue(valrinex.prochart.Strings.GetString("SpeedLines.useLabels"));
+            this.lineWidth = ((valrinex.prochart.tools.LineWidth)tc.GetValue(valrinex.prochart.Strings.GetString("SpeedLines.lineWidth"))).IntValue();
             // The lines are rebuilt with the chosen colour, so configuration edits show at once.
             this.GenerateTrendlines(this.startDat, this.endDat, this.color);
             if (this.panel != null) {

@@ -34,22 +34,22 @@ namespace valrinex.prochart.tools
 
 		public virtual int ProcessMouseClick(MouseEvent e)
 		{
-			return ChartPanel.NOT_PROCESSED;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 
 		public virtual int ProcessMouseDrag(MouseEvent e)
 		{
-			return ChartPanel.NOT_PROCESSED;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 
 		public virtual int ProcessMouseMove(MouseEvent e)
 		{
-			return ChartPanel.NOT_PROCESSED;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 
 		public virtual int ProcessMouseRelease(MouseEvent e)
 		{
-			return ChartPanel.NOT_PROCESSED;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 
 		public virtual int ProcessMousePress(MouseEvent e)
@@ -60,20 +60,20 @@ namespace valrinex.prochart.tools
 			{
 				firstMousePress = panel.GetAssistedPoint(e.GetPoint());
 				if (firstMousePress == null) 
-					return ChartPanel.NOT_PROCESSED;
+					return MouseActionProcessor_Constants.ACTION_IGNORED;
 				window = panel.innerChart.GetWindow(firstMousePress);
 				panel.MarkPoint(firstMousePress);
-				return ChartPanel.IN_PROGRESS;
+				return MouseActionProcessor_Constants.ACTION_CONSUMED;
 			}
             else if (secondMousePress == null) {
 				secondMousePress = panel.GetAssistedPoint(e.GetPoint());
 				panel.MarkPoint(secondMousePress);
-				return ChartPanel.IN_PROGRESS;
+				return MouseActionProcessor_Constants.ACTION_CONSUMED;
 			}
 
 			AddToChart(secondMousePress);
 			panel.ClearMarks();
-			return ChartPanel.FINISHED;
+			return MouseActionProcessor_Constants.ACTION_COMPLETE;
 		}
 
 		public virtual bool IsDrawTool()

@@ -179,8 +179,8 @@ namespace valrinex.prochart.tools
 		/// 18-pixel squares around each end, rebuilt by Paint while moving; StartMove tests them to
 		/// choose which anchor to drag.
 		/// </summary>
-		internal Rectangle editAnchorOneBox = null;
-		internal Rectangle editAnchorTwoBox = null;
+		internal net.awt.Rectangle editAnchorOneBox = null;
+		internal net.awt.Rectangle editAnchorTwoBox = null;
 		internal bool editingAnchorOne = false;
 		internal bool editingAnchorTwo = false;
 
@@ -1333,8 +1333,8 @@ namespace valrinex.prochart.tools
 				ChartPanel.DrawMarker(g, p2);
 				// The boxes are rebuilt on each paint at the previewed ends, and StartMove tests
 				// presses against them.
-				editAnchorOneBox = new Rectangle(p1.x - 9, p1.y - 9, 18, 18);
-				editAnchorTwoBox = new Rectangle(p2.x - 9, p2.y - 9, 18, 18);
+				editAnchorOneBox = new net.awt.Rectangle(p1.x - 9, p1.y - 9, 18, 18);
+				editAnchorTwoBox = new net.awt.Rectangle(p2.x - 9, p2.y - 9, 18, 18);
 
 				// For a horizontal line, a value tag is drawn at the chart's right edge on the
 				// unclipped context. Its value is read back from the screen row through the

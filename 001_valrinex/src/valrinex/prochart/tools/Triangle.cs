@@ -18,11 +18,10 @@ namespace valrinex.prochart.tools
 	using Graphics2D = net.awt.Graphics2D;
 	using BasicStroke = net.awt.BasicStroke;
 	using Point = net.awt.Point;
-	using Rectangle = net.awt.Rectangle;
 	using Stroke = net.awt.Stroke;
 	using MouseEvent = net.awt.events.MouseEvent;
 	using Polygon = net.awt.Polygon;
-	using ActionEvent = net.swing.events.ActionEvent;
+	using ActionEvent = net.awt.events.ActionEvent;
 	using StringBuilder = System.Text.StringBuilder;
 	using DateTime = System.Nullable<System.DateTime>;
 	using SimpleDateFormat = ILOG.J2CsMapping.Text.SimpleDateFormat;
@@ -51,7 +50,7 @@ namespace valrinex.prochart.tools
 
 	  internal Point anchorPointThree;
 
-	  internal Rectangle editAnchorThreeBox;
+	  internal net.awt.Rectangle editAnchorThreeBox;
 
 	  /// <summary>
 	  /// Time of the third anchor, cached by Draw; GetDescription reads it, so it stays null until
@@ -228,7 +227,7 @@ namespace valrinex.prochart.tools
 	  /// </summary>
 	  public override int VDistanceFromMouse(int x, int y)
 	  {
-		Rectangle bounds = polygon.GetBounds();
+		net.awt.Rectangle bounds = polygon.GetBounds();
 		if (x > bounds.x - 5 && x < bounds.x + bounds.width + 5)
 		{
 		  if (y > bounds.y && y < bounds.y + bounds.height + 5)
@@ -357,9 +356,9 @@ namespace valrinex.prochart.tools
 
 		  // Edit boxes are 18-pixel squares centred on the shown vertices, so the next StartMove
 		  // tests against where the vertices appear.
-		  editAnchorOneBox = new Rectangle(onePoint.x - 9, onePoint.y - 9, 18, 18);
-		  editAnchorTwoBox = new Rectangle(twoPoint.x - 9, twoPoint.y - 9, 18, 18);
-		  editAnchorThreeBox = new Rectangle(threePoint.x - 9, threePoint.y - 9, 18, 18);
+		  editAnchorOneBox = new net.awt.Rectangle(onePoint.x - 9, onePoint.y - 9, 18, 18);
+		  editAnchorTwoBox = new net.awt.Rectangle(twoPoint.x - 9, twoPoint.y - 9, 18, 18);
+		  editAnchorThreeBox = new net.awt.Rectangle(threePoint.x - 9, threePoint.y - 9, 18, 18);
 
 		  ChartPanel.DrawMarker(g, onePoint);
 		  ChartPanel.DrawMarker(g, twoPoint);

@@ -84,7 +84,7 @@ namespace valrinex.prochart.tools
 		{
 			g = GetClippedWindow(g);
 			g.SetFont(chart.styleConstants.GetSmallTextFont());
-			DateTime? timestamp = new DateTime(anchor.GetX() * 10000L);
+			DateTime? timestamp = new DateTime((long) (anchor.GetX() * 10000L));
 			double anchorIndex = chart.GetIndexForTime(timestamp);
 			Transform geomTransform = GetTransform();
 			Point pivot = geomTransform.Point(anchorIndex, anchor.GetY());
@@ -145,7 +145,7 @@ namespace valrinex.prochart.tools
 		public virtual string GetDescription()
 		{
 			StringBuilder sb = new StringBuilder();
-			sb.Append(dateFormat.Format(new DateTime(anchor.GetX() * 10000L)));
+			sb.Append(dateFormat.Format(new DateTime((long) (anchor.GetX() * 10000L))));
 			sb.Append("|" + format.Format(anchor.GetY()));
 			return sb.ToString();
 		}
@@ -214,7 +214,7 @@ namespace valrinex.prochart.tools
 		public virtual string GetSaveString()
 		{
 			SimpleDateFormat df = new SimpleDateFormat("yyyy MMdd HH:mm");
-			String dateString = df.Format(new DateTime(anchor.GetX() * 10000L));
+			String dateString = df.Format(new DateTime((long) (anchor.GetX() * 10000L)));
 			String str = "UPD;" + (upOrDown - 1) + ";" + dateString + ";" + CommandProcessor.saveFormatter.Format(anchor.GetY()) + ";" + window;
 			return str;
 		}

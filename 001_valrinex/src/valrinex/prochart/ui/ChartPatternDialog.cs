@@ -117,7 +117,7 @@ namespace valrinex.prochart.ui
         /// </summary>
         public ChartPatternDialog(ChartPanel chart, JFrame f) : base(f, Strings.GetString("IndividualStudyDialog.studyProperties"), true)
         {
-            SetDefaultCloseOperation(WindowConstants.EXIT_ON_CLOSE);
+            SetDefaultCloseOperation(WindowConstants_Constants.EXIT_ON_CLOSE);
             SetModal(true);
             this.chart = chart;
             JPanel contents = new JPanel(new VerticalLayoutManager());

@@ -21,12 +21,12 @@ namespace valrinex.prochart.ui
 		/// Create and cancel are shown in create mode, modify and delete in edit mode; all four
 		/// share ActionPerformed, which tells them apart by event source.
 		/// </summary>
-		internal net.swing.JButton createConditionSetButton = new net.swing.JButton(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.createConditionSetButton"));
+		internal net.swing.JButton createConditionSetButton = new net.swing.JButton(valrinex.prochart.Strings.GetString("ConditionSetDialog.createConditionSetButton"));
 		internal net.swing.JTextField nameField;
-		internal valrinex.prochart.ui.ChartPanel chartPanel;
-		internal net.swing.JButton cancelButton = new net.swing.JButton(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.cancelButton"));
-		internal net.swing.JButton modifyConditionSetButton = new net.swing.JButton(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.modifyConditionSetButton"));
-		internal net.swing.JButton deleteButton = new net.swing.JButton(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.deleteConditionSetButton"));
+		internal valrinex.prochart.ChartPanel chartPanel;
+		internal net.swing.JButton cancelButton = new net.swing.JButton(valrinex.prochart.Strings.GetString("ConditionSetDialog.cancelButton"));
+		internal net.swing.JButton modifyConditionSetButton = new net.swing.JButton(valrinex.prochart.Strings.GetString("ConditionSetDialog.modifyConditionSetButton"));
+		internal net.swing.JButton deleteButton = new net.swing.JButton(valrinex.prochart.Strings.GetString("ConditionSetDialog.deleteConditionSetButton"));
 		/// <summary>
 		/// Holds exactly one child: either the editor for the selected condition or the help
 		/// message shown while a new condition's operand is being picked.
@@ -39,7 +39,7 @@ namespace valrinex.prochart.ui
 		/// </summary>
 		internal valrinex.prochart.alerts.ConditionSet myConditions;
 		internal net.swing.JPanel selectNewConditionWindowPanel = new net.swing.JPanel();
-		internal net.swing.JLabel selectNewConditionWindowMessage = new net.swing.JLabel(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.addConditionHelpMessage"));
+		internal net.swing.JLabel selectNewConditionWindowMessage = new net.swing.JLabel(valrinex.prochart.Strings.GetString("ConditionSetDialog.addConditionHelpMessage"));
 		/// <summary>
 		/// Working list shown in conditionsList. Each condition's ID is kept equal to its position,
 		/// and the list only reaches myConditions when create or modify is pressed.
@@ -58,7 +58,7 @@ namespace valrinex.prochart.ui
 		/// handler's decimals, and each ConditionEditorPanel resets the maximum from its window's
 		/// label precision.
 		/// </summary>
-		internal ILOG.J2CsMapping.Text.DummyFormat numberFormat = ILOG.J2CsMapping.Text.DummyFormat.GetInstance(valrinex.prochart.ui.Strings.locale);
+		internal ILOG.J2CsMapping.Text.DummyFormat numberFormat = ILOG.J2CsMapping.Text.DummyFormat.GetInstance(valrinex.prochart.Strings.locale);
 		internal net.swing.JPanel conditionChooser = null;
 		internal net.swing.JPanel conditionEditor = null;
 		internal valrinex.prochart.ui.color.ColorIndexPicker colorPicker = null;
@@ -68,7 +68,7 @@ namespace valrinex.prochart.ui
 		/// is open. An earlier dialog registered on the panel is cancelled before this one takes
 		/// its place. The dialog opens 50 pixels right of and below the frame's top left corner.
 		/// </summary>
-		public ConditionSetDialog(valrinex.prochart.ui.ChartPanel panel, net.swing.JFrame nearestFrame, bool createMode) : base((net.awt.Window)nearestFrame, valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.createFrameTitle"), false)
+		public ConditionSetDialog(valrinex.prochart.ChartPanel panel, net.swing.JFrame nearestFrame, bool createMode) : base((net.awt.Window)nearestFrame, valrinex.prochart.Strings.GetString("ConditionSetDialog.createFrameTitle"), false)
 		{
 			if (panel != null)
 				numberFormat.SetMinimumFractionDigits(panel.dataHandler.decimals);
@@ -170,7 +170,7 @@ namespace valrinex.prochart.ui
 			// Default name is the localized label plus the number of existing sets plus one, made
 			// unique; with two sets present the suggestion ends in 3, or in 3_1 if that name is
 			// already used.
-			nameField.SetText(CheckNameForUniqueness(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.conditionName") + " " + (chartPanel.innerChart.conditionSets.Count + 1)));
+			nameField.SetText(CheckNameForUniqueness(valrinex.prochart.Strings.GetString("ConditionSetDialog.conditionName") + " " + (chartPanel.innerChart.conditionSets.Count + 1)));
 			colorPicker = new valrinex.prochart.ui.color.ColorIndexPicker();
 			colorPicker.chart = chartPanel;
 			colorPicker.SetColorPalette(chartPanel.commandProcessor.defaultColors);
@@ -178,7 +178,7 @@ namespace valrinex.prochart.ui
 			// 5 colors, index 2 is chosen.
 			colorPicker.SetSelectedIndex(chartPanel.innerChart.conditionSets.Count % chartPanel.commandProcessor.defaultColors.Length);
 			net.swing.JPanel tt = new net.swing.JPanel();
-			tt.Add(new net.swing.JLabel(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.name")));
+			tt.Add(new net.swing.JLabel(valrinex.prochart.Strings.GetString("ConditionSetDialog.name")));
 			tt.Add(nameField);
 			p1.Add(tt);
 			p1.Add(colorPicker);
@@ -202,13 +202,13 @@ namespace valrinex.prochart.ui
 			{
 				modifyConditionSetButton.SetVisible(false);
 				deleteButton.SetVisible(false);
-				SetTitle(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.createFrameTitle"));
+				SetTitle(valrinex.prochart.Strings.GetString("ConditionSetDialog.createFrameTitle"));
 			}
 			else
 			{
 				createConditionSetButton.SetVisible(false);
 				cancelButton.SetVisible(false);
-				SetTitle(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.modifyFrameTitle"));
+				SetTitle(valrinex.prochart.Strings.GetString("ConditionSetDialog.modifyFrameTitle"));
 			}
 			p2.Add(p3, net.awt.BorderLayout.SOUTH);
 			p2.Add(p1, net.awt.BorderLayout.NORTH);
@@ -233,7 +233,7 @@ namespace valrinex.prochart.ui
 		internal net.swing.JPanel GetConditionChooser()
 		{
 			net.swing.JPanel p = new net.swing.JPanel(new valrinex.prochart.ui.VerticalLayoutManager());
-			addConditionButton = new net.swing.JButton(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.addConditionButton"));
+			addConditionButton = new net.swing.JButton(valrinex.prochart.Strings.GetString("ConditionSetDialog.addConditionButton"));
 			addConditionButton.AddActionListener(this);
 			conditionsInUseList = new net.swing.DefaultListModel();
 			conditionsList = new net.swing.JList(conditionsInUseList);
@@ -313,7 +313,7 @@ namespace valrinex.prochart.ui
 							if (cond.measurable2 is valrinex.prochart.alerts.MeasurableDate)
 							{
 								System.DateTime? d = ((valrinex.prochart.alerts.MeasurableDate)cond.measurable2).GetDate();
-								valrinex.prochart.tools.FixedVerticalLine vl = new valrinex.prochart.tools.FixedVerticalLine(d, chartPanel.styleConstants.axisLabelColor, 0, 1, chartPanel.innerChart, valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.timeAlertDescription"));
+								valrinex.prochart.tools.FixedVerticalLine vl = new valrinex.prochart.tools.FixedVerticalLine(d, chartPanel.styleConstants.axisLabelColor, 0, 1, chartPanel.innerChart, valrinex.prochart.Strings.GetString("ConditionSetDialog.timeAlertDescription"));
 								vl.conditionOwner = cond;
 								vl.SetChartPanel(chartPanel);
 								cond.measurable2 = vl;
@@ -394,7 +394,7 @@ namespace valrinex.prochart.ui
 					// deleting and leaves the dialog open.
 					if (chartPanel.ConditionSetInAlert(myConditions))
 					{
-						int n = net.swing.JOptionPane.ShowConfirmDialog(chartPanel, valrinex.prochart.ui.Strings.GetString("Alert.deleteWarning"), valrinex.prochart.ui.Strings.GetString("Alert.deleteWarningFrameTitle"), 0);
+						int n = net.swing.JOptionPane.ShowConfirmDialog(chartPanel, valrinex.prochart.Strings.GetString("Alert.deleteWarning"), valrinex.prochart.Strings.GetString("Alert.deleteWarningFrameTitle"), 0);
 						if (n == 1)
 							return;
 					}
@@ -550,7 +550,7 @@ namespace valrinex.prochart.ui
 				valrinex.prochart.chart.Datum p2 = new valrinex.prochart.chart.Datum(times[times.Length - 1].Value.Ticks / 10000, measurable.ValueAtIndex(0), null);
 				int win = c.chartWindow.GetWindowID();
 				valrinex.prochart.tools.Trendline l = new valrinex.prochart.tools.Trendline(p1, p2, 2, valrinex.prochart.ui.StyleConstants.subtleTextColor, chartPanel, win);
-				l.descriptionString = valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.valueLineDescription");
+				l.descriptionString = valrinex.prochart.Strings.GetString("ConditionSetDialog.valueLineDescription");
 				l.conditionSetOwner = myConditions;
 				l.extendRight = true;
 				l.extendLeft = true;
@@ -616,7 +616,7 @@ namespace valrinex.prochart.ui
 			/// </summary>
 			private void InitBlock()
 			{
-				deleteConditionButton = new net.swing.JButton(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.deleteConditionButton"));
+				deleteConditionButton = new net.swing.JButton(valrinex.prochart.Strings.GetString("ConditionSetDialog.deleteConditionButton"));
 				measurableOneMenu = new net.swing.JComboBox();
 				measurableOneSubMenu = new net.swing.JComboBox();
 				measurableTwoMenu = new net.swing.JComboBox();
@@ -625,8 +625,8 @@ namespace valrinex.prochart.ui
 				candlePatternMenu = new net.swing.JComboBox();
 				measurableOneField = new valrinex.prochart.ui.NumericTextField(7);
 				measurableTwoField = new valrinex.prochart.ui.NumericTextField(7);
-				comparisons = new string[] {valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.comparison0"), valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.comparison1"), valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.comparison2"), valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.comparison3"), valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.comparison4")};
-				periods = new string[] {valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.period0"), valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.period1")};
+				comparisons = new string[] {valrinex.prochart.Strings.GetString("ConditionSetDialog.comparison0"), valrinex.prochart.Strings.GetString("ConditionSetDialog.comparison1"), valrinex.prochart.Strings.GetString("ConditionSetDialog.comparison2"), valrinex.prochart.Strings.GetString("ConditionSetDialog.comparison3"), valrinex.prochart.Strings.GetString("ConditionSetDialog.comparison4")};
+				periods = new string[] {valrinex.prochart.Strings.GetString("ConditionSetDialog.period0"), valrinex.prochart.Strings.GetString("ConditionSetDialog.period1")};
 			}
 
 			private ConditionSetDialog outer_ConditionSetDialog;
@@ -743,56 +743,56 @@ namespace valrinex.prochart.ui
 				// menu nor field.
 				if (condition.measurable1 is valrinex.prochart.alerts.MeasurablePrice)
 				{
-					measurableOneMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.price"));
+					measurableOneMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.price"));
 					measurableOneMenu.SetVisible(true);
 					measurableOneSubMenu.SetVisible(false);
 					measurableOneField.SetVisible(false);
 				}
 				if (condition.measurable2 is valrinex.prochart.alerts.MeasurablePrice)
 				{
-					measurableTwoMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.price"));
+					measurableTwoMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.price"));
 					measurableTwoMenu.SetVisible(true);
 					measurableTwoSubMenu.SetVisible(false);
 					measurableTwoField.SetVisible(false);
 				}
 				if (condition.measurable1 is valrinex.prochart.alerts.MeasurableHigh)
 				{
-					measurableOneMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.high"));
+					measurableOneMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.high"));
 					measurableOneMenu.SetVisible(true);
 					measurableOneSubMenu.SetVisible(false);
 					measurableOneField.SetVisible(false);
 				}
 				if (condition.measurable2 is valrinex.prochart.alerts.MeasurableHigh)
 				{
-					measurableTwoMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.high"));
+					measurableTwoMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.high"));
 					measurableTwoMenu.SetVisible(true);
 					measurableTwoSubMenu.SetVisible(false);
 					measurableTwoField.SetVisible(false);
 				}
 				if (condition.measurable1 is valrinex.prochart.alerts.MeasurableLow)
 				{
-					measurableOneMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.low"));
+					measurableOneMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.low"));
 					measurableOneMenu.SetVisible(true);
 					measurableOneSubMenu.SetVisible(false);
 					measurableOneField.SetVisible(false);
 				}
 				if (condition.measurable2 is valrinex.prochart.alerts.MeasurableLow)
 				{
-					measurableTwoMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.low"));
+					measurableTwoMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.low"));
 					measurableTwoMenu.SetVisible(true);
 					measurableTwoSubMenu.SetVisible(false);
 					measurableTwoField.SetVisible(false);
 				}
 				if (condition.measurable1 is valrinex.prochart.alerts.MeasurableOpen)
 				{
-					measurableOneMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.open"));
+					measurableOneMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.open"));
 					measurableOneMenu.SetVisible(true);
 					measurableOneSubMenu.SetVisible(false);
 					measurableOneField.SetVisible(false);
 				}
 				if (condition.measurable2 is valrinex.prochart.alerts.MeasurableOpen)
 				{
-					measurableTwoMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.open"));
+					measurableTwoMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.open"));
 					measurableTwoMenu.SetVisible(true);
 					measurableTwoSubMenu.SetVisible(false);
 					measurableTwoField.SetVisible(false);
@@ -802,7 +802,7 @@ namespace valrinex.prochart.ui
 				// builds; its Y is shown in the value field.
 				if (condition.measurable1 is valrinex.prochart.alerts.MeasurableValue || ((condition.measurable1 is valrinex.prochart.tools.Trendline) && ((valrinex.prochart.tools.Trendline)condition.measurable1).anchorOne.GetY() == ((valrinex.prochart.tools.Trendline)condition.measurable1).anchorTwo.GetY() && ((valrinex.prochart.tools.Trendline)condition.measurable1).conditionSetOwner != null))
 				{
-					measurableOneMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.value"));
+					measurableOneMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.value"));
 					measurableOneMenu.SetVisible(true);
 					measurableOneSubMenu.SetVisible(false);
 					measurableOneField.SetVisible(true);
@@ -817,7 +817,7 @@ namespace valrinex.prochart.ui
 				}
 				if (condition.measurable2 is valrinex.prochart.alerts.MeasurableValue || ((condition.measurable2 is valrinex.prochart.tools.Trendline) && ((valrinex.prochart.tools.Trendline)condition.measurable2).anchorOne.GetY() == ((valrinex.prochart.tools.Trendline)condition.measurable2).anchorTwo.GetY() && ((valrinex.prochart.tools.Trendline)condition.measurable2).conditionSetOwner != null))
 				{
-					measurableTwoMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.value"));
+					measurableTwoMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.value"));
 					measurableTwoMenu.SetVisible(true);
 					measurableTwoSubMenu.SetVisible(false);
 					measurableTwoField.SetVisible(true);
@@ -835,8 +835,8 @@ namespace valrinex.prochart.ui
 				// anchor's Y.
 				if (condition.measurable1 is valrinex.prochart.tools.Trendline && ((valrinex.prochart.tools.Trendline)condition.measurable1).conditionSetOwner == null)
 				{
-					measurableOneMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.selectedLine"));
-					measurableOneMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.selectedLine"));
+					measurableOneMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.selectedLine"));
+					measurableOneMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.selectedLine"));
 					measurableOneMenu.SetVisible(true);
 					measurableOneSubMenu.SetVisible(false);
 					measurableOneField.SetVisible(false);
@@ -844,8 +844,8 @@ namespace valrinex.prochart.ui
 				}
 				if (condition.measurable2 is valrinex.prochart.tools.Trendline && ((valrinex.prochart.tools.Trendline)condition.measurable2).conditionSetOwner == null)
 				{
-					measurableTwoMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.selectedLine"));
-					measurableTwoMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.selectedLine"));
+					measurableTwoMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.selectedLine"));
+					measurableTwoMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.selectedLine"));
 					measurableTwoMenu.SetVisible(true);
 					measurableTwoSubMenu.SetVisible(false);
 					measurableTwoField.SetVisible(false);
@@ -856,7 +856,7 @@ namespace valrinex.prochart.ui
 				// measurable2 must be a MeasurableDate when no line is attached.
 				if (condition.measurable1 is valrinex.prochart.alerts.MeasurableDate)
 				{
-					measurableOneMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentTime"));
+					measurableOneMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentTime"));
 					measurableOneMenu.SetVisible(true);
 					measurableOneSubMenu.SetVisible(false);
 					measurableOneField.SetVisible(false);
@@ -875,9 +875,9 @@ namespace valrinex.prochart.ui
 				if (condition.measurable1 is valrinex.prochart.alerts.MeasurableCurrentBar)
 				{
 					if (condition.measurable2 is valrinex.prochart.alerts.MeasurableChartPattern)
-						measurableOneMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentBarInChartPattern"));
+						measurableOneMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentBarInChartPattern"));
 					else
-						measurableOneMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentBarInCandlePattern"));
+						measurableOneMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentBarInCandlePattern"));
 					measurableOneMenu.SetVisible(true);
 					measurableOneSubMenu.SetVisible(false);
 					measurableTwoMenu.SetVisible(false);
@@ -906,7 +906,7 @@ namespace valrinex.prochart.ui
 					// Null operands, as on a newly added condition, become values at clickVal so
 					// UpdateCondition and saving find two operands.
 					condition.measurable1 = new valrinex.prochart.alerts.MeasurableValue(outer_ConditionSetDialog.clickVal);
-					measurableOneMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.value"));
+					measurableOneMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.value"));
 					measurableOneMenu.SetVisible(true);
 					measurableOneSubMenu.SetVisible(false);
 					measurableOneField.SetVisible(true);
@@ -915,7 +915,7 @@ namespace valrinex.prochart.ui
 				if (condition.measurable2 == null)
 				{
 					condition.measurable2 = new valrinex.prochart.alerts.MeasurableValue(outer_ConditionSetDialog.clickVal);
-					measurableTwoMenu.SetSelectedItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.value"));
+					measurableTwoMenu.SetSelectedItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.value"));
 					measurableTwoMenu.SetVisible(true);
 					measurableTwoSubMenu.SetVisible(false);
 					measurableTwoField.SetVisible(true);
@@ -957,19 +957,19 @@ namespace valrinex.prochart.ui
 					return;
 				if (chartWindow is valrinex.prochart.chart.PriceWindow)
 				{
-					measurableOneMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.price"));
-					measurableOneMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.high"));
-					measurableOneMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.low"));
-					measurableOneMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.open"));
-					measurableTwoMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.price"));
-					measurableTwoMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.high"));
-					measurableTwoMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.low"));
-					measurableTwoMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.open"));
+					measurableOneMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.price"));
+					measurableOneMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.high"));
+					measurableOneMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.low"));
+					measurableOneMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.open"));
+					measurableTwoMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.price"));
+					measurableTwoMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.high"));
+					measurableTwoMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.low"));
+					measurableTwoMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.open"));
 					measurableOneField.SetVisible(false);
 					measurableTwoField.SetVisible(false);
 				}
-				measurableTwoMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.value"));
-				measurableOneMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentTime"));
+				measurableTwoMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.value"));
+				measurableOneMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentTime"));
 				ILOG.J2CsMapping.Collections.IIterator ite = new ILOG.J2CsMapping.Collections.IteratorAdapter(chartWindow.studies.GetEnumerator());
 				while (ite.HasNext())
 				{
@@ -981,7 +981,7 @@ namespace valrinex.prochart.ui
 				{
 					if (outer_ConditionSetDialog.chartPanel.innerChart.priceWindow.patterns.Count > 0)
 					{
-						measurableOneMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentBarInChartPattern"));
+						measurableOneMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentBarInChartPattern"));
 						ILOG.J2CsMapping.Collections.IIterator iter = new ILOG.J2CsMapping.Collections.IteratorAdapter(outer_ConditionSetDialog.chartPanel.innerChart.priceWindow.patterns.GetEnumerator());
 						while (iter.HasNext())
 						{
@@ -990,7 +990,7 @@ namespace valrinex.prochart.ui
 					}
 					if (outer_ConditionSetDialog.chartPanel.innerChart.priceWindow.candlestickPatterns.Count > 0)
 					{
-						measurableOneMenu.AddItem(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentBarInCandlePattern"));
+						measurableOneMenu.AddItem(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentBarInCandlePattern"));
 						ILOG.J2CsMapping.Collections.IIterator iter = new ILOG.J2CsMapping.Collections.IteratorAdapter(outer_ConditionSetDialog.chartPanel.innerChart.priceWindow.candlestickPatterns.GetEnumerator());
 						while (iter.HasNext())
 						{
@@ -1022,7 +1022,7 @@ namespace valrinex.prochart.ui
 					comparisonChooser.SetVisible(true);
 					chartPatternMenu.SetVisible(false);
 					candlePatternMenu.SetVisible(false);
-					if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.value")))
+					if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.value")))
 					{
 						measurableOneField.SetVisible(true);
 					}
@@ -1031,14 +1031,14 @@ namespace valrinex.prochart.ui
 						// Time and pattern choices hide the whole second operand row;
 						// UpdateCondition sees menu two hidden and leaves measurable2 to the first
 						// menu's branch.
-						if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentTime")))
+						if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentTime")))
 						{
 							dateSpinner.SetVisible(true);
 							measurableTwoMenu.SetVisible(false);
 							measurableTwoSubMenu.SetVisible(false);
 							measurableTwoField.SetVisible(false);
 						}
-						else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentBarInChartPattern")))
+						else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentBarInChartPattern")))
 						{
 							dateSpinner.SetVisible(false);
 							measurableTwoMenu.SetVisible(false);
@@ -1047,7 +1047,7 @@ namespace valrinex.prochart.ui
 							comparisonChooser.SetVisible(false);
 							chartPatternMenu.SetVisible(true);
 						}
-						else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentBarInCandlePattern")))
+						else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentBarInCandlePattern")))
 						{
 							dateSpinner.SetVisible(false);
 							measurableTwoMenu.SetVisible(false);
@@ -1065,16 +1065,16 @@ namespace valrinex.prochart.ui
 
 					// For ordinary first operands the second row is shown again with controls that
 					// fit menu two's current choice, undoing a previous time or pattern choice.
-					if (!measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentTime")) && !measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentBarInChartPattern")) && !measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentBarInCandlePattern")))
+					if (!measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentTime")) && !measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentBarInChartPattern")) && !measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentBarInCandlePattern")))
 					{
 						measurableTwoMenu.SetVisible(true);
-						if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.value")))
+						if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.value")))
 						{
 							measurableTwoField.SetVisible(true);
 						}
 						else if (!(measurableTwoMenu.GetSelectedIndex() < offset))
 						{
-							if (!measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.selectedLine")))
+							if (!measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.selectedLine")))
 							{
 								PopulateSubMenu(measurableTwoSubMenu, measurableTwoMenu.GetSelectedItem());
 								measurableTwoSubMenu.SetVisible(true);
@@ -1087,13 +1087,13 @@ namespace valrinex.prochart.ui
 					// A change in menu two only affects its own field and sub menu.
 					measurableTwoField.SetVisible(false);
 					measurableTwoSubMenu.SetVisible(false);
-					if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.value")))
+					if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.value")))
 					{
 						measurableTwoField.SetVisible(true);
 					}
 					else if (!(measurableTwoMenu.GetSelectedIndex() < offset))
 					{
-						if (!measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.selectedLine")))
+						if (!measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.selectedLine")))
 						{
 							PopulateSubMenu(measurableTwoSubMenu, measurableTwoMenu.GetSelectedItem());
 							measurableTwoSubMenu.SetVisible(true);
@@ -1149,23 +1149,23 @@ namespace valrinex.prochart.ui
 				condition.comparisonBar = periodChooser.GetSelectedIndex();
 				if (selectedLine != null && selectedLine is valrinex.prochart.tools.Trendline)
 					((valrinex.prochart.tools.Trendline)selectedLine).RemoveCheckedCondition(condition);
-				if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.price")))
+				if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.price")))
 				{
 					condition.measurable1 = new valrinex.prochart.alerts.MeasurablePrice(chartWindow.GetDataHandler());
 				}
-				else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.high")))
+				else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.high")))
 				{
 					condition.measurable1 = new valrinex.prochart.alerts.MeasurableHigh(chartWindow.GetDataHandler());
 				}
-				else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.low")))
+				else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.low")))
 				{
 					condition.measurable1 = new valrinex.prochart.alerts.MeasurableLow(chartWindow.GetDataHandler());
 				}
-				else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.open")))
+				else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.open")))
 				{
 					condition.measurable1 = new valrinex.prochart.alerts.MeasurableOpen(chartWindow.GetDataHandler());
 				}
-				else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.value")))
+				else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.value")))
 				{
 					// Value text is parsed with the shared locale format first, then with
 					// Double.Parse and NumberFormatProvider, and becomes 0 if both fail, so any
@@ -1208,7 +1208,7 @@ namespace valrinex.prochart.ui
 					// returns early so the second menu branch cannot overwrite it. An attached
 					// vertical line is moved to the date and kept in modifiedLine; any other
 					// selected line is dropped.
-					if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentTime")))
+					if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentTime")))
 					{
 						condition.measurable1 = new valrinex.prochart.alerts.MeasurableDate();
 						System.DateTime? d = (System.DateTime?)dateSpinner.GetValue();
@@ -1230,14 +1230,14 @@ namespace valrinex.prochart.ui
 						condition.measurable2 = new valrinex.prochart.alerts.MeasurableDate(d);
 						return;
 					}
-					else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.selectedLine")))
+					else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.selectedLine")))
 					{
 						// The independent line itself becomes the operand and checks this
 						// condition.
 						condition.measurable1 = selectedLine;
 						((valrinex.prochart.tools.Trendline)selectedLine).AddCheckedCondition(condition);
 					}
-					else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentBarInChartPattern")))
+					else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentBarInChartPattern")))
 					{
 						// Pattern choices fill both operands: measurable1 marks the current bar
 						// and measurable2 wraps the pattern found by the name in the pattern menu.
@@ -1246,7 +1246,7 @@ namespace valrinex.prochart.ui
 						valrinex.prochart.alerts.MeasurableChartPattern cbp = new valrinex.prochart.alerts.MeasurableChartPattern(cp);
 						condition.measurable2 = cbp;
 					}
-					else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.currentBarInCandlePattern")))
+					else if (measurableOneMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.currentBarInCandlePattern")))
 					{
 						condition.measurable1 = new valrinex.prochart.alerts.MeasurableCurrentBar();
 						valrinex.prochart.candlesticks.CandlestickPatternMarker cp = outer_ConditionSetDialog.chartPanel.innerChart.priceWindow.GetCandlePattern((string)candlePatternMenu.GetSelectedItem());
@@ -1290,23 +1290,23 @@ namespace valrinex.prochart.ui
 				// set above.
 				if (measurableTwoMenu.IsVisible())
 				{
-					if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.price")))
+					if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.price")))
 					{
 						condition.measurable2 = new valrinex.prochart.alerts.MeasurablePrice(chartWindow.GetDataHandler());
 					}
-					else if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.high")))
+					else if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.high")))
 					{
 						condition.measurable2 = new valrinex.prochart.alerts.MeasurableHigh(chartWindow.GetDataHandler());
 					}
-					else if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.low")))
+					else if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.low")))
 					{
 						condition.measurable2 = new valrinex.prochart.alerts.MeasurableLow(chartWindow.GetDataHandler());
 					}
-					else if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.open")))
+					else if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.open")))
 					{
 						condition.measurable2 = new valrinex.prochart.alerts.MeasurableOpen(chartWindow.GetDataHandler());
 					}
-					else if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.value")))
+					else if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.value")))
 					{
 						try
 						{
@@ -1337,7 +1337,7 @@ namespace valrinex.prochart.ui
 							}
 						}
 					}
-					else if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.ui.Strings.GetString("ConditionSetDialog.selectedLine")))
+					else if (measurableTwoMenu.GetSelectedItem().Equals(valrinex.prochart.Strings.GetString("ConditionSetDialog.selectedLine")))
 					{
 						condition.measurable2 = selectedLine;
 						((valrinex.prochart.tools.Trendline)selectedLine).AddCheckedCondition(condition);

@@ -31,17 +31,17 @@ namespace valrinex.prochart.ui
 		
 		internal ChartPanel chart = null;
 		
-		internal net.swing.JButton doneButton = new net.swing.JButton(valrinex.prochart.ui.Strings.GetString("IndividualStudyDialog.done"));
+		internal net.swing.JButton doneButton = new net.swing.JButton(valrinex.prochart.Strings.GetString("IndividualStudyDialog.done"));
 		
 		internal net.swing.JButton editButton = new net.swing.JButton("Edit Script");
 		
 		internal net.swing.JLabel noPropertiesAvailableLabel = new net.swing.JLabel();
 		
-		internal System.String noPropertiesAvailableString = valrinex.prochart.ui.Strings.GetString("IndividualStudyDialog.noEditableProperties");
+		internal System.String noPropertiesAvailableString = valrinex.prochart.Strings.GetString("IndividualStudyDialog.noEditableProperties");
 		
 		internal net.swing.JComboBox indicatorChooser = new net.swing.JComboBox();
 		
-		internal net.swing.JLabel indicatorLabel = new net.swing.JLabel(valrinex.prochart.ui.Strings.GetString("IndividualStudyDialog.indicator"));
+		internal net.swing.JLabel indicatorLabel = new net.swing.JLabel(valrinex.prochart.Strings.GetString("IndividualStudyDialog.indicator"));
 		
 		internal MetaIndicatorPanel metaIndicatorEditor = new MetaIndicatorPanel();
 		
@@ -51,7 +51,7 @@ namespace valrinex.prochart.ui
 		/// Display labels for the moving-average types. Index i pairs with maTypeArgs[i], so both
 		/// arrays must keep the same length and order.
 		/// </summary>
-		internal System.String[] maTypes = new System.String[]{valrinex.prochart.ui.Strings.GetString("MovingAverage.simple"), valrinex.prochart.ui.Strings.GetString("MovingAverage.weighted"), valrinex.prochart.ui.Strings.GetString("MovingAverage.exponential"), valrinex.prochart.ui.Strings.GetString("MovingAverage.wilders")};
+		internal System.String[] maTypes = new System.String[]{valrinex.prochart.Strings.GetString("MovingAverage.simple"), valrinex.prochart.Strings.GetString("MovingAverage.weighted"), valrinex.prochart.Strings.GetString("MovingAverage.exponential"), valrinex.prochart.Strings.GetString("MovingAverage.wilders")};
 		
 		/// <summary>
 		/// Codes written into the study command for each maTypes entry. For example, the third
@@ -65,7 +65,7 @@ namespace valrinex.prochart.ui
 		/// Display labels for the price types, paired by index with priceTypeArgs in the same way
 		/// as the moving-average arrays.
 		/// </summary>
-		internal System.String[] priceTypes = new System.String[]{valrinex.prochart.ui.Strings.GetString("PriceType.close"), valrinex.prochart.ui.Strings.GetString("PriceType.open"), valrinex.prochart.ui.Strings.GetString("PriceType.low"), valrinex.prochart.ui.Strings.GetString("PriceType.high"), valrinex.prochart.ui.Strings.GetString("PriceType.hl2"), valrinex.prochart.ui.Strings.GetString("PriceType.hlc3"), valrinex.prochart.ui.Strings.GetString("PriceType.hlc35"), valrinex.prochart.ui.Strings.GetString("PriceType.ohlc4")};
+		internal System.String[] priceTypes = new System.String[]{valrinex.prochart.Strings.GetString("PriceType.close"), valrinex.prochart.Strings.GetString("PriceType.open"), valrinex.prochart.Strings.GetString("PriceType.low"), valrinex.prochart.Strings.GetString("PriceType.high"), valrinex.prochart.Strings.GetString("PriceType.hl2"), valrinex.prochart.Strings.GetString("PriceType.hlc3"), valrinex.prochart.Strings.GetString("PriceType.hlc35"), valrinex.prochart.Strings.GetString("PriceType.ohlc4")};
 		
 		/// <summary>
 		/// The order here is not ascending: the third label maps to PriceType(3) and the fourth to
@@ -98,17 +98,17 @@ namespace valrinex.prochart.ui
 		/// Formats doubles for display and parses user input using Strings.locale. intFormatter
 		/// parses integer fields the same way.
 		/// </summary>
-		private ILOG.J2CsMapping.Text.DummyFormat doubleFormatter = ILOG.J2CsMapping.Text.DummyFormat.GetInstance(valrinex.prochart.ui.Strings.locale);
+		private ILOG.J2CsMapping.Text.DummyFormat doubleFormatter = ILOG.J2CsMapping.Text.DummyFormat.GetInstance(valrinex.prochart.Strings.locale);
 		
-		private ILOG.J2CsMapping.Text.DummyFormat intFormatter = ILOG.J2CsMapping.Text.DummyFormat.GetIntegerInstance(valrinex.prochart.ui.Strings.locale);
+		private ILOG.J2CsMapping.Text.DummyFormat intFormatter = ILOG.J2CsMapping.Text.DummyFormat.GetIntegerInstance(valrinex.prochart.Strings.locale);
 		/// <summary>
 		/// Builds the whole layout once; the per-study content is filled in later by
 		/// SetCurrentStudy. The dialog is modal and opens 150 pixels to the right of the chart's
 		/// on-screen position.
 		/// </summary>
-		public IndividualStudyDialog(ChartPanel chart_0, net.swing.JFrame f):base(f, valrinex.prochart.ui.Strings.GetString("IndividualStudyDialog.studyProperties"), true)
+		public IndividualStudyDialog(ChartPanel chart_0, net.swing.JFrame f):base(f, valrinex.prochart.Strings.GetString("IndividualStudyDialog.studyProperties"), true)
 		{
-			SetDefaultCloseOperation(net.swing.WindowConstants.EXIT_ON_CLOSE);
+			SetDefaultCloseOperation(net.swing.WindowConstants_Constants.EXIT_ON_CLOSE);
 			SetModal(true);
 			this.chart = chart_0;
 			indicatorEditor = new IndicatorEditor(chart_0.innerChart.styleConstants);
@@ -406,7 +406,7 @@ namespace valrinex.prochart.ui
 				fields[k].GetParent().SetVisible(true);
 				if (properties[k] is System.String)
 				{
-					labels[k].SetText(valrinex.prochart.ui.Strings.GetString("IndividualStudyDialog.movingAverageType"));
+					labels[k].SetText(valrinex.prochart.Strings.GetString("IndividualStudyDialog.movingAverageType"));
 					labels[k].SetVisible(true);
 					labels[k].GetParent().Add(maTypeChooser);
 					fields[k].SetVisible(false);
@@ -423,7 +423,7 @@ namespace valrinex.prochart.ui
 						isPriceStudy = ((valrinex.prochart.studies.VolumeStudy) (System.Object) currentStudy).GetDoVolume();
 					if (!isPriceStudy)
 					{
-						labels[k].SetText(valrinex.prochart.ui.Strings.GetString("IndividualStudyDialog.priceType"));
+						labels[k].SetText(valrinex.prochart.Strings.GetString("IndividualStudyDialog.priceType"));
 						labels[k].SetVisible(true);
 						labels[k].GetParent().Add(priceTypeChooser);
 						fields[k].SetVisible(false);
@@ -595,7 +595,7 @@ namespace valrinex.prochart.ui
 			className = className.Substring(className.LastIndexOf('.') + 1);
 			for (int i = 0; i < names.Length; i++)
 			{
-				names[i] = valrinex.prochart.ui.Strings.GetString(className + ".propertyTooltip" + i);
+				names[i] = valrinex.prochart.Strings.GetString(className + ".propertyTooltip" + i);
 			}
 			return names;
 		}
@@ -654,7 +654,7 @@ namespace valrinex.prochart.ui
 		{
 			if (ins0 is System.Nullable<double>)
 			{
-				return valrinex.prochart.ui.CommandProcessor.saveFormatter.Format((double) ((double) ((System.Nullable<double>) ins0)));
+				return valrinex.prochart.CommandProcessor.saveFormatter.Format((double) ((double) ((System.Nullable<double>) ins0)));
 			}
 			else
 				return ins0.ToString();

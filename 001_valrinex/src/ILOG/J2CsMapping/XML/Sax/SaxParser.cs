@@ -149,6 +149,11 @@ namespace ILOG.J2CsMapping.XML.Sax
 			}
 		}
 		
+		public virtual void  Parse(System.String text)
+		{
+			Parse(new System.IO.StringReader(text));
+		}
+		
 		public void  SetFeature(System.String s, bool b)
 		{
 		}

@@ -21,6 +21,7 @@ namespace valrinex.prochart.studies.patterns
     using ILOG.J2CsMapping.Util;
     using net.awt;
     using net.swing;
+    using Rectangle = net.awt.Rectangle;
     using System;
     using System.Collections;
     using System.Globalization;
@@ -264,7 +265,7 @@ namespace valrinex.prochart.studies.patterns
 
             this.AddProperty(this.propertyNames[0], 10);
             this.AddProperty(this.propertyNames[1], 80);
-            this.AddProperty(this.propertyNames[4], new valrinex.prochart.studies.CompleteDataset(1));
+            this.AddProperty(this.propertyNames[4], new valrinex.prochart.studies.patterns.CompleteDataset(1));
         }
 
         /// <summary>
@@ -1629,11 +1630,18 @@ namespace valrinex.prochart.studies.patterns
             internal double scc;
             internal PIP originalPIP = null;
 
+            /// <summary>
+            /// Highest price first; equal prices keep their bar order, since the sort is not
+            /// stable.
+            /// </summary>
             public virtual int CompareTo(object o)
             {
-                if (((ShapeSortPip)o).originalPIP.price > this.originalPIP.price)
+                ShapeSortPip other = (ShapeSortPip)o;
+                if (other.originalPIP.price > this.originalPIP.price)
                     return 1;
-                return 0;
+                if (other.originalPIP.price < this.originalPIP.price)
+                    return -1;
+                return this.originalPIP.location - other.originalPIP.location;
             }
         }
     }

@@ -954,7 +954,7 @@ namespace valrinex.prochart.studies.patterns
     /// optional dashed extensions and a translucent projection box, plus a menu to remove it or
     /// rescan.
     /// </summary>
-    public class PseudoPattern : valrinex.prochart.studies.Annotation, valrinex.prochart.tools.HasPopupMenu, net.awt.events.ActionListener
+    public class PseudoPattern : valrinex.prochart.Annotation, valrinex.prochart.tools.HasPopupMenu, net.awt.events.ActionListener
     {
         internal DateTime? start;
         internal DateTime? end;

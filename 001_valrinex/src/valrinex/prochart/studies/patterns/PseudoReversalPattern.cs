@@ -52,7 +52,7 @@ namespace valrinex.prochart.studies.patterns {
 		internal string patternClass = "HeadAndShoulders";
         internal string definition = "";
 		internal hac.JPopupMenu menu = null;
-		public PseudoReversalPattern(valrinex.prochart.chart.ChartPanel p,string definition):base(0,0,p) {
+		public PseudoReversalPattern(valrinex.prochart.ChartPanel p,string definition):base(0,0,p) {
             this.definition = definition;
             
 

@@ -192,7 +192,7 @@ namespace valrinex.prochart.ui.color
 			public AnonymousClassJComponent(LayoutManager lm, ColorPickerDialog colorPickerDialog)
 			{
                 outer_ColorPickerDialog = colorPickerDialog;
-				this.netControl.paintBackground = true;
+				((net.controls.NetUserControl) this.netControl).paintBackground = true;
 				this.SetPreferredSize(new Dimension(30, 30));
 			}
 		}

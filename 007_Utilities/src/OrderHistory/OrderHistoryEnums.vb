@@ -1,0 +1,44 @@
+Imports System.Xml.Serialization
+
+Namespace OrderHistory
+    ' Enums of the order-history service that no file of the first commit holds; members are the
+    ' names their readers use, a second name for the same status is an alias of equal value.
+
+    <Serializable(), XmlType([Namespace]:="http://currenex.com/webservice/orderhistory")>
+    Public Enum OrderStatus
+        NEW_ORD
+        PartiallyFilled
+        Filled
+        Canceled
+        Rejected
+        Expired
+        <XmlIgnore()> Working = NEW_ORD
+        <XmlIgnore()> PartialFill = PartiallyFilled
+        <XmlIgnore()> CANCELLED = Canceled
+    End Enum
+
+    <Serializable(), XmlType([Namespace]:="http://currenex.com/webservice/orderhistory")>
+    Public Enum LegType
+        Leg1
+        Leg2
+        Leg3OcoFirstLeg
+        Leg3OcoSecondLeg
+    End Enum
+
+    <Serializable(), XmlType([Namespace]:="http://currenex.com/webservice/orderhistory")>
+    Public Enum EventReason
+        none
+    End Enum
+
+    ''' <summary>
+    ''' Same sides as PegType and PegType1, under the order-history namespace.
+    ''' </summary>
+    <Serializable(), XmlType(TypeName:="PegType", [Namespace]:="http://currenex.com/webservice/orderhistory")>
+    Public Enum PegType2
+        BID = 0
+        OFFER = 1
+        MID = 2
+    End Enum
+
+    Public Delegate Sub OrdersHistoryCompletedEventHandler(ByVal sender As Object, ByVal e As OrdersHistoryCompletedEventArgs)
+End Namespace

@@ -1,0 +1,50 @@
+''' <summary>
+''' The program's message box: title, body (with the note txt below it when given) and the buttons
+''' that the MsgBoxStyle asks for. ShowDialog returns the button pressed. item names the setting
+''' that the message is about, and isMoneyManager marks a message shown to a money manager; both
+''' are kept for the caller.
+''' </summary>
+Public Class frmMessage
+    Inherits Form
+
+    Public ReadOnly Item As WhiteLabelSupport.DataBaseItem
+    Public ReadOnly IsMoneyManager As Boolean
+
+    Public Sub New(ByVal title As String, ByVal body As String, ByVal type As MsgBoxStyle,
+                   Optional ByVal txt As String = "",
+                   Optional ByVal item As WhiteLabelSupport.DataBaseItem = WhiteLabelSupport.DataBaseItem.CURRENT_LAYOUT,
+                   Optional ByVal isMoneyManager As Boolean = False)
+        Me.Item = item
+        Me.IsMoneyManager = isMoneyManager
+        Text = title
+        FormBorderStyle = FormBorderStyle.FixedDialog
+        StartPosition = FormStartPosition.CenterScreen
+        MinimizeBox = False
+        MaximizeBox = False
+        AutoSize = True
+        AutoSizeMode = AutoSizeMode.GrowAndShrink
+        Dim layout As New FlowLayoutPanel With {.FlowDirection = FlowDirection.TopDown, .AutoSize = True, .Padding = New Padding(12)}
+        Dim message As String = If(body, String.Empty).Replace("<b>", "").Replace("</b>", "").Replace("<br>", vbNewLine)
+        If Not String.IsNullOrEmpty(txt) Then message &= vbNewLine & vbNewLine & txt
+        layout.Controls.Add(New Label With {.Text = message, .AutoSize = True, .MaximumSize = New Size(420, 0)})
+        Dim buttons As New FlowLayoutPanel With {.FlowDirection = FlowDirection.RightToLeft, .AutoSize = True, .Anchor = AnchorStyles.Right}
+        For Each result As DialogResult In ButtonsFor(type)
+            Dim button As New Button With {.Text = result.ToString(), .DialogResult = result}
+            buttons.Controls.Add(button)
+            If AcceptButton Is Nothing Then AcceptButton = button
+        Next
+        layout.Controls.Add(buttons)
+        Controls.Add(layout)
+    End Sub
+
+    Private Shared Function ButtonsFor(ByVal type As MsgBoxStyle) As DialogResult()
+        Select Case type And &HF
+            Case MsgBoxStyle.OkCancel : Return {DialogResult.Cancel, DialogResult.OK}
+            Case MsgBoxStyle.AbortRetryIgnore : Return {DialogResult.Ignore, DialogResult.Retry, DialogResult.Abort}
+            Case MsgBoxStyle.YesNoCancel : Return {DialogResult.Cancel, DialogResult.No, DialogResult.Yes}
+            Case MsgBoxStyle.YesNo : Return {DialogResult.No, DialogResult.Yes}
+            Case MsgBoxStyle.RetryCancel : Return {DialogResult.Cancel, DialogResult.Retry}
+            Case Else : Return {DialogResult.OK}
+        End Select
+    End Function
+End Class

@@ -1,0 +1,55 @@
+using NUnit.Framework;
+using valrinex.prochart;
+using valrinex.prochart.studies;
+
+namespace ProChart.Tests
+{
+    [TestFixture]
+    public class CommandTests
+    {
+        private static double[] Closes()
+        {
+            double[] v = new double[152];
+            for (int i = 0; i < v.Length; i++)
+                v[i] = 100 + (i % 7);
+            return v;
+        }
+
+        [Test]
+        public void HostStartCommandSetsChartTypeIntervalAndAddsTheStudy()
+        {
+            ChartPanel panel = ChartFixture.Chart(Closes());
+            // The form the chart host sends: title, symbol, style, interval, duration, pre-bars.
+            panel.DoCommand("SCH;EUR/USD;EURUSD;L;5;3;20#BCL;1#STA;0;SimpleMovingAverage;10;0;0");
+
+            Assert.AreEqual(3, panel.innerChart.GetChartType()); // L: line chart
+            Assert.AreEqual(5, panel.dataHandler.GetRequestedInterval());
+            Assert.AreEqual(5, panel.dataHandler.chartInterval);
+            Assert.AreEqual(100, panel.dataHandler.GetDisplayCount());
+            Study sma = panel.innerChart.GetStudy(0);
+            Assert.IsInstanceOf<SimpleMovingAverage>(sma);
+            Assert.AreEqual(10, sma.GetIntegerProperty(sma.GetPropertySet().GetPropertyNames()[0]));
+            Assert.AreEqual(10, sma.GetPreBars());
+        }
+
+        [Test]
+        public void TemplateStringRestoresStudiesAndTheirStyleOnAnotherChart()
+        {
+            ChartPanel first = ChartFixture.Chart(Closes());
+            first.DoCommand("CHS;B#STA;0;SimpleMovingAverage;12;0;0#OSC;1;RSI;9;0;0");
+            ((Indicator)first.innerChart.GetStudy(0).GetIndicators()[0]).SetLineWidth(3);
+            string template = first.GetTemplateString();
+            StringAssert.StartsWith("SCH;title;symbol;B;", template);
+
+            ChartPanel second = ChartFixture.Chart(Closes());
+            second.DoCommand(PChart.ApplyTemplate(template, "SCH;Other;OTHER;C;20;100;52"));
+
+            Assert.AreEqual(2, second.innerChart.GetChartType()); // B: bar chart
+            Study sma = second.innerChart.GetStudy(0);
+            Assert.AreEqual(12, sma.GetIntegerProperty(sma.GetPropertySet().GetPropertyNames()[0]));
+            Assert.AreEqual(3, ((Indicator)sma.GetIndicators()[0]).GetLineWidth());
+            Assert.IsInstanceOf<RSI>(second.innerChart.GetOscillator(1));
+            Assert.AreEqual(template, second.GetTemplateString());
+        }
+    }
+}

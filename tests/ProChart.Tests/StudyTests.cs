@@ -1,0 +1,55 @@
+using System;
+using NUnit.Framework;
+using valrinex.prochart;
+using valrinex.prochart.studies;
+
+namespace ProChart.Tests
+{
+    [TestFixture]
+    public class StudyTests
+    {
+        private static double[] Ramp(int n, double start, double step)
+        {
+            double[] v = new double[n];
+            for (int i = 0; i < n; i++)
+                v[i] = start + i * step;
+            return v;
+        }
+
+        [Test]
+        public void MovingAverageIsComputedOverTheBarsAndThePriceAxisCoversIt()
+        {
+            ChartPanel panel = ChartFixture.Chart(Ramp(152, 100, 1));
+            panel.DoCommand("STA;0;SimpleMovingAverage;5;0;0");
+            Study sma = panel.innerChart.GetStudy(0);
+            Assert.IsInstanceOf<SimpleMovingAverage>(sma);
+
+            Assert.AreEqual(100, panel.dataHandler.GetDisplayCount());
+            sma.Calculate();
+            Indicator line = (Indicator)sma.GetIndicators()[0];
+            // Last bar: closes 247..251, mean 249; first displayed bar (index 52): closes 148..152, mean 150.
+            Assert.AreEqual(249.0, line.displayValues[99], 1e-9);
+            Assert.AreEqual(150.0, line.displayValues[0], 1e-9);
+            Assert.AreEqual(249.0, line.GetMaxValue(null, null), 1e-9);
+
+            // Drawing scales the price axis over the displayed closes (152..251) and the study.
+            panel.innerChart.PaintImage(new net.awt.image.BufferedImage(800, 600, 1), false);
+            valrinex.prochart.chart.Axis y = panel.innerChart.priceWindow.yAxis;
+            Assert.LessOrEqual(y.GetAxisStart(), 150.0);
+            Assert.GreaterOrEqual(y.GetAxisEnd(), 251.0);
+        }
+
+        [Test]
+        public void RsiOfARisingSeriesStaysAtTheTopOfItsAxis()
+        {
+            ChartPanel panel = ChartFixture.Chart(Ramp(152, 100, 1));
+            panel.DoCommand("OSC;1;RSI;14");
+            Oscillator rsi = panel.innerChart.GetOscillator(1);
+            Assert.IsInstanceOf<RSI>(rsi);
+            panel.innerChart.PaintImage(new net.awt.image.BufferedImage(800, 600, 1), false);
+            // RSI runs from 0 to 1: a rising series keeps it at 1, and the axis always shows the 0.3 guide line.
+            Assert.AreEqual(1.0, rsi.GetAxisHigh(), 1e-9);
+            Assert.AreEqual(0.24, rsi.GetAxisLow(), 1e-9);
+        }
+    }
+}

@@ -1,0 +1,88 @@
+Namespace Global.Utilities.Tests
+    ''' <summary>
+    ''' The FIX client against the stand-in trading server: logon, prices, an order and a cancel.
+    ''' </summary>
+    <TestFixture, NonParallelizable>
+    Public Class QuickFixEngineTests
+        Private _engine As QuickFixEngine
+        Private _ticket As String
+        Private ReadOnly _reports As New List(Of ExecutionReport)
+
+        <OneTimeSetUp>
+        Public Sub LogOn()
+            _engine = QuickFixEngine.GetInstance()
+            AddHandler _engine.ReceivedSessionTicketEvent, Sub(ticket) _ticket = ticket
+            AddHandler _engine.ExecutionReportEvent, Sub(er, fromUser, message)
+                                                         SyncLock _reports
+                                                             _reports.Add(er)
+                                                         End SyncLock
+                                                     End Sub
+            _engine.RunningDirectory = AppDomain.CurrentDomain.BaseDirectory
+            _engine.Password = "demo123"
+            _engine.Start("demo", "STANDIN", "127.0.0.1", TestEnvironment.FixPort.ToString(), False, "")
+            TestEnvironment.WaitFor(Function() _ticket IsNot Nothing)
+        End Sub
+
+        Private Function ReportFor(clientOrderId As String, ordStatus As String) As ExecutionReport
+            Dim report As ExecutionReport = Nothing
+            TestEnvironment.WaitFor(Function()
+                                        SyncLock _reports
+                                            report = _reports.FirstOrDefault(Function(r) r.Order IsNot Nothing AndAlso r.Order.ClientOrderId = clientOrderId AndAlso r.Order.OrdStatus = ordStatus)
+                                        End SyncLock
+                                        Return report IsNot Nothing
+                                    End Function)
+            Return report
+        End Function
+
+        <Test>
+        Public Sub LogOnRaisesTheSessionTicket()
+            Assert.That(_ticket, [Is].Not.Empty)
+            Assert.That(_engine.IsLoggedOn, [Is].True)
+        End Sub
+
+        <Test>
+        Public Sub SubscribedPairRaisesMarketData()
+            Dim items As New List(Of MarketDataItem)
+            Dim handler As QuickFixEngine.MarketDataEventEventHandler = Sub(list)
+                                                                            SyncLock items
+                                                                                items.AddRange(list.OfType(Of MarketDataItem))
+                                                                            End SyncLock
+                                                                        End Sub
+            AddHandler _engine.MarketDataEvent, handler
+            _engine.Subscribe("EUR/USD", MarketLevel.TopOfBook)
+            Assert.That(TestEnvironment.WaitFor(Function()
+                                                    SyncLock items
+                                                        Return items.Any(Function(i) i.CurrencyPair = "EUR/USD" AndAlso (i.Bid > 0 OrElse i.Offer > 0))
+                                                    End SyncLock
+                                                End Function), [Is].True)
+            RemoveHandler _engine.MarketDataEvent, handler
+        End Sub
+
+        <Test>
+        Public Sub MarketOrderGoesOutAsNewOrderSingleAndComesBackFilled()
+            Dim factory As New OrderFactory("EUR/USD", "EUR", QuickFixEngineConstants.SideType.Buy, 5, "T")
+            Dim order As QFMarketOrder = factory.GetMarketOrder(100000UL, Nothing, 0)
+            _engine.NewOrder(order)
+
+            Dim message As QuickFix.Message = order.QFMessage
+            Assert.That(message.getHeader().getField(35), [Is].EqualTo("D"))
+            Assert.That(message.getField(QuickFix.Symbol.FIELD), [Is].EqualTo("EUR/USD"))
+            Assert.That(message.getField(QuickFix.Side.FIELD), [Is].EqualTo("1"))
+            Assert.That(message.getField(QuickFix.OrdType.FIELD), [Is].EqualTo("C"))
+            Assert.That(CDbl(message.getField(QuickFix.OrderQty.FIELD)), [Is].EqualTo(100000))
+            Assert.That(ReportFor(order.ClientOrderId, "2"), [Is].Not.Null)
+        End Sub
+
+        <Test>
+        Public Sub CancelledLimitOrderIsReportedCancelled()
+            Dim factory As New OrderFactory("EUR/USD", "EUR", QuickFixEngineConstants.SideType.Buy, 5, "T")
+            Dim order As QFLimitOrder = factory.GetLimitOrder(100000UL, 0.5)
+            _engine.NewOrder(order)
+            Dim accepted As ExecutionReport = ReportFor(order.ClientOrderId, "0")
+            Assert.That(accepted, [Is].Not.Null)
+
+            _engine.CancelOrder(order.ClientOrderId, accepted.Order.CXOrderID)
+            Assert.That(ReportFor(order.ClientOrderId, "4"), [Is].Not.Null)
+        End Sub
+    End Class
+End Namespace

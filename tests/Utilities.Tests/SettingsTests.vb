@@ -1,0 +1,76 @@
+Namespace Global.Utilities.Tests
+    ''' <summary>
+    ''' Settings in the profile database, profile directories, and the web-service client.
+    ''' </summary>
+    <TestFixture, NonParallelizable>
+    Public Class SettingsTests
+        <Test>
+        Public Sub SettingIsStoredReadBackAndOverridden()
+            Assert.That(WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL), [Is].EqualTo("5"))
+
+            WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL) = 7
+            WhiteLabelSupport.InitializeProperties()
+            Assert.That(WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL), [Is].EqualTo(7))
+
+            WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL) = 9
+            WhiteLabelSupport.InitializeProperties()
+            Assert.That(WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL), [Is].EqualTo(9))
+            Assert.That(WhiteLabelSupport.o_dbaccess.GetAllSettings().Count(Function(s) s.name = "NOTIFICATION_INTERVAL"), [Is].EqualTo(1))
+        End Sub
+
+        <Test>
+        Public Sub NewProfileIsLaidOutFromTheInstallerAndFoundAgain()
+            Dim root As String = Path.Combine(TestEnvironment.Folder, "profiles" & Guid.NewGuid().ToString("N"))
+            Dim installer As String = Path.Combine(root, "installer")
+            Directory.CreateDirectory(Path.Combine(installer, LocalStorageService.LAYOUT_DIRECTORY))
+            For Each name In {LocalStorageService.THEME_FILE, LocalStorageService.DATABASE_FILE, LocalStorageService.ICON_FILE, LocalStorageService.LOGO_FILE, Path.Combine(LocalStorageService.LAYOUT_DIRECTORY, "Trading.xml")}
+                File.WriteAllText(Path.Combine(installer, name), name)
+            Next
+
+            Dim storage As New LocalStorageService(TestEnvironment.Context(root))
+            storage.Initialize()
+            storage.SetProfilePathForUser("alice")
+            Assert.That(storage.ProfileDirectory, [Is].Not.EqualTo("default"))
+            Assert.That(File.ReadAllText(storage.DatabasePath), [Is].EqualTo(LocalStorageService.DATABASE_FILE))
+            Assert.That(File.Exists(Path.Combine(storage.LayoutDirectoryPath, "Trading.xml")), [Is].True)
+
+            Dim again As New LocalStorageService(TestEnvironment.Context(root))
+            Assert.That(again.ProfileDirectory, [Is].EqualTo(storage.ProfileDirectory))
+            Assert.That(again.ThemeFilePath, [Is].EqualTo(storage.ThemeFilePath))
+        End Sub
+
+        <Test>
+        Public Sub RetailWrapperLogsInAndGetsTheTradeSummary()
+            RetailWrapper.Mode = RetailWrapper.mode_t.Synchronous
+            RetailWrapper.ServerUrl = TestEnvironment.Web.BaseUrl & "/webservice/request"
+            Dim login As loginResponse = Nothing
+            RetailWrapper.wLogin(New loginRequest With {.userID = "demo", .password = "demo123", .loginType = loginRequestLoginType.userID}, login)
+            Assert.That(login.sessionTicket, [Is].Not.Empty)
+
+            RetailWrapper.wSessionValue = New session With {.userID = "demo", .sessionTicket = login.sessionTicket}
+            Dim summary As tradeSummaryResponse = Nothing
+            RetailWrapper.RequestTradeSummary(New tradeSummaryRequest(), summary)
+            Assert.That(summary.userID, [Is].EqualTo("demo"))
+            Assert.That(summary.nbTradesFound, [Is].EqualTo(If(summary.trade Is Nothing, 0, summary.trade.Length)))
+        End Sub
+
+        <Test>
+        Public Sub EncryptedPasswordLogsIn()
+            Dim encrypted As String = Nothing
+            Dim done As New ManualResetEvent(False)
+            Dim encrypter As New E2EE.E2EEPasswordEncrypter("demo", New E2EE.E2EEWebServiceParameterRetriever(New Uri(TestEnvironment.Web.BaseUrl & "/fxtrades/E2EEServlet")), New E2EE.CurrenexAPIWrapper())
+            encrypter.BeginEncryptPassword("demo123", Sub(value)
+                                                          encrypted = value
+                                                          done.Set()
+                                                      End Sub)
+            Assert.That(done.WaitOne(10000), [Is].True)
+            Assert.That(encrypted, [Is].Not.Empty.And.Not.EqualTo("demo123"))
+
+            RetailWrapper.Mode = RetailWrapper.mode_t.Synchronous
+            RetailWrapper.ServerUrl = TestEnvironment.Web.BaseUrl & "/webservice/request"
+            Dim login As loginResponse = Nothing
+            RetailWrapper.wLogin(New loginRequest With {.userID = "demo", .password = encrypted, .loginType = loginRequestLoginType.userID}, login)
+            Assert.That(login.sessionTicket, [Is].Not.Empty)
+        End Sub
+    End Class
+End Namespace
