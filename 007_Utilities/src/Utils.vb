@@ -34,6 +34,41 @@ Public Class Utils
         INVALID_ALLOCATION_GROUP = -17
         CANT_PROTECT_DISCRETION = -18
         CANT_PROTECT_SLIPPAGE = -19
+        MoneyManagerOrderSizeError = -20
+        OrderAlreadyExecuted = -21
+        UnknownError = -22
+        slippagemoreTHANtrigerrate = -23
+        InvalidIncrement = -24
+        InvalidReferenceRate = -25
+        TriggerRateOutOfRange = -26
+        ' Other names of the members above (same value)
+        NoError = NOTHING_WRONG
+        SUCCESS = NOTHING_WRONG
+        InvalidAmount = INVALID_AMOUNT
+        ERR_MINIMUM_AMOUNT = INVALID_AMOUNT
+        ERR_MINIMUMTRADESIZE = INVALID_AMOUNT
+        InvalidPrice = INVALID_PRICE
+        InvalidRate = INVALID_PRICE
+        InvalidTriggerTakeLoss = INVALID_PRICE_TAKE_LOSS
+        CanTrade = INVALID_TAKE_PROFIT_PRICE
+        triggerpricehighsell = INVALID_PRICE_HIGH
+        PASTEXPIRETIME = INVALID_EXPIRATION
+        WillExecuteImmediately = EXECUTES_IMMEDIATELY
+        WarnExecuteImmediately = EXECUTES_IMMEDIATELY
+        NegativeRate = NEGATIVE_POSSIBLE
+        NegativeRefRate = NEGATIVE_POSSIBLE
+        NegativeTriggerRate = NEGATIVE_POSSIBLE
+        EmptyValue = EMPTY_VALUE
+        EmptyStopRate = EMPTY_VALUE
+        emptysellamount = EMPTY_VALUE
+        emptydatetime = EMPTY_VALUE
+        ERR_NOPRICE = NO_RATE
+        InvertedTriggerTakeProfit = STOP_AND_PROFIT_INVERTED
+        ERR_DEALABLEAMOUNT = AMOUNT_TOO_LOW
+        TriggerTakeProfitEqualLossPrices = TAKE_PROFIT_EQUALS_TAKE_LOSS
+        ERR_MMINVAL = INVALID_ALLOCATION_GROUP
+        DiscretionNotAllowed = CANT_PROTECT_DISCRETION
+        SlippageNotAllowed = CANT_PROTECT_SLIPPAGE
     End Enum
 
     Public Enum OSBitType
@@ -110,12 +145,24 @@ Public Class Utils
         End Set
     End Property
 
+    ''' <summary>
+    ''' The time zone of a Windows id; where the system knows only IANA ids (Mono on Linux), the
+    ''' IANA id of the two zones the trade dates use.
+    ''' </summary>
+    Public Shared Function FindTimeZone(ByVal windowsId As String) As TimeZoneInfo
+        Try
+            Return TimeZoneInfo.FindSystemTimeZoneById(windowsId)
+        Catch ex As TimeZoneNotFoundException
+            Return TimeZoneInfo.FindSystemTimeZoneById(If(windowsId = "New Zealand Standard Time", "Pacific/Auckland", "America/New_York"))
+        End Try
+    End Function
+
     Public Shared Function GetGMTEndOfDayNY() As DateTime
         Dim datetodowload1, versiontoconvert As DateTime
         Dim newyork As TimeZoneInfo
         datetodowload1 = DateTime.Now
         versiontoconvert = New DateTime(datetodowload1.Year, datetodowload1.Month, datetodowload1.Day, 17, 0, 0)
-        newyork = TimeZoneInfo.FindSystemTimeZoneById("Eastern Standard Time")
+        newyork = FindTimeZone("Eastern Standard Time")
         Return TimeZoneInfo.ConvertTimeToUtc(versiontoconvert, newyork)
     End Function
 
@@ -124,7 +171,7 @@ Public Class Utils
         Dim newyork As TimeZoneInfo
         datetodowload1 = DateTime.Now
         versiontoconvert = New DateTime(datetodowload1.Year, datetodowload1.Month, datetodowload1.Day, 7, 0, 0)
-        newyork = TimeZoneInfo.FindSystemTimeZoneById("New Zealand Standard Time")
+        newyork = FindTimeZone("New Zealand Standard Time")
         Return TimeZoneInfo.ConvertTimeToUtc(versiontoconvert, newyork)
     End Function
 
@@ -150,7 +197,7 @@ Public Class Utils
         Dim newyork, TimeZone As TimeZoneInfo
         datetodowload1 = DateTime.Now
         versiontoconvert = New DateTime(datetodowload1.Year, datetodowload1.Month, datetodowload1.Day, 17, 0, 0)
-        newyork = TimeZoneInfo.FindSystemTimeZoneById("Eastern Standard Time")
+        newyork = FindTimeZone("Eastern Standard Time")
         TimeZone = TimeZoneInfo.Local
         Return TimeZoneInfo.ConvertTime(versiontoconvert, newyork, TimeZone)
     End Function
@@ -1283,6 +1330,14 @@ Public Class Utils
             p.Permissions.Editable = False
             _unlocked = False
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Gives a form and its docking manager the white-label palette.
+    ''' </summary>
+    Public Shared Sub ApplyPalette(ByVal form As BaseForm, ByVal dockManager As NDockManager)
+        form.FormPalette = WhiteLabelSupport.Palette
+        dockManager.ApplyPalette(WhiteLabelSupport.Palette)
     End Sub
 
     Public Shared Function AddNullables(ByVal n1 As Double?, ByVal n2 As Double?) As Double?

@@ -1,6 +1,9 @@
 /*
  * General helpers the other parts call as Foundation.Utils: culture-fixed parsing, string and
  * path clean-up, trace output, and facts about the running application and the machine.
+ * It is a Visual Basic module in namespace Foundation.Utils: its members are reached as
+ * Foundation.Utils.X, and a plain Utils in a file that imports both Foundation and Utilities
+ * still means Utilities.Utils.
  */
 using System;
 using System.Diagnostics;
@@ -9,9 +12,10 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 
-namespace Foundation
+namespace Foundation.Utils
 {
-    public static class Utils
+    [Microsoft.VisualBasic.CompilerServices.StandardModule]
+    public static class UtilsModule
     {
         /// <summary>
         /// Numbers and dates from the servers are written in US form, whatever the user's culture.

@@ -7,8 +7,8 @@ Partial Public Class TradeDate
     Sub New(ByVal dateTime As DateTimeOffset, ByVal rolloverGroup As RolloverGroup)
         inputTime = dateTime
         group = rolloverGroup
-        EST = TimeZoneInfo.FindSystemTimeZoneById(EST_KEY)
-        NZST = TimeZoneInfo.FindSystemTimeZoneById(NZST_KEY)
+        EST = Utils.FindTimeZone(EST_KEY)
+        NZST = Utils.FindTimeZone(NZST_KEY)
         SEVEN_AM = New TimeSpan(7, 0, 0)
         FIVE_PM = New TimeSpan(17, 0, 0)
     End Sub
