@@ -15,6 +15,36 @@ Public Enum ModeType
     CloseTrade = 5
     ProtectOrder = 6
     Alert = 7
+    Add = 8
+    AlertActive = 9
+    AlertAlerted = 10
+    Monitor = 11
+    Quote = 12
+    Forex = 13
+    Max = 14
+    None = 15
+    ' Other names of the members above (same value)
+    Cancel = CancelOrder
+    OneClickMode = OneClick
+    Click_Trade = OneClick
+    RealTrading = OneClick
+    OrderModeImmediate = OneClick
+    Trade = Advanced
+    OrderTicketMode = Advanced
+    MarketOrder = Advanced
+    NewOrder = Advanced
+    CreateNew = Advanced
+    OrderModeManual = Advanced
+    Order = AdvancedLimit
+    Update = Modify
+    Close = CloseTrade
+    CloseIt = CloseTrade
+    ClosePosition = CloseTrade
+    LIQUIDATE = CloseTrade
+    ProtectPosition = ProtectOrder
+    PROTECTIONTRADE = ProtectOrder
+    SetupProtectOrder = ProtectOrder
+    KEEP_IN_LOOP = ProtectOrder
 End Enum
 
 ''' <summary>
@@ -25,6 +55,30 @@ Public Enum TradingMode
     NET = 0
     SUPERHEDGE = 1
     VNET = 2
+    Hedge = 3
+    All = 4
+    MosaicToStd = 5
+    Dark = 6
+    Enriched = 7
+    FXDirect = 8
+    OSO = 9
+    OTPB = 10
+    PhysicalDeliver = 11
+    PORTFOLIOTRADING = 12
+    Settlement = 13
+    Simulation = 14
+    TradeEngine = 15
+    CFDisOn = 16
+    CFDisOnAndFlipAllowed = 17
+    NetWorthNetExposure = 18
+    NetWorthGrossExposure = 19
+    ' Other names of the members above (same value)
+    None = NET
+    Netting = NET
+    NettingDefault = NET
+    CurrencyPairAndSingleHedge = SUPERHEDGE
+    Virtual = VNET
+    Hedging = Hedge
 End Enum
 
 ''' <summary>
@@ -34,6 +88,9 @@ End Enum
 Public Enum PositionType
     pShort = 0
     pLong = 1
+    ' Other names of the members above (same value)
+    [Short] = pShort
+    [Long] = pLong
 End Enum
 
 ''' <summary>
@@ -42,6 +99,11 @@ End Enum
 Public Enum MarketLevel
     FullBook = 0
     TopOfBook = 1
+    ' Other names of the members above (same value)
+    Full = FullBook
+    FULL_BOOK = FullBook
+    Deep = FullBook
+    TOB = TopOfBook
 End Enum
 
 ''' <summary>
@@ -52,6 +114,17 @@ Public Enum LotMode
     AmountOnly = 0
     LotsAndAmount = 1
     ReadOnlyLotsAndAmount = 2
+    PipValueMode = 3
+    MillionsThousands = 4
+    ' Other names of the members above (same value)
+    Amount = AmountOnly
+    StandardAmountMode = AmountOnly
+    Normal = AmountOnly
+    Lots = LotsAndAmount
+    Lot = LotsAndAmount
+    LotWithConversion = LotsAndAmount
+    Tiles = LotsAndAmount
+    FractionalLotMode = LotsAndAmount
 End Enum
 
 ''' <summary>
@@ -86,6 +159,16 @@ Public Enum PartyDetailsType
     Commission
     MarginRolloverComplete
     CloseAllComplete
+    AccountSummary
+    Leverage
+    DeleteOrders
+    RemoveMarginCall
+    RemoveStopOutAlert
+    StopOutAlert
+    ' Other names of the members above (same value)
+    Updateuser = AccountUpdate
+    Inactiveuser = MarginAccountDisabled
+    Sellout = SelloutComplete
 End Enum
 
 ''' <summary>
@@ -100,6 +183,15 @@ Public Enum MarginStatus
     MarginSellout
     NotEnoughMargin
     MarginNotSet = - 1000
+    ' Other names of the members above (same value)
+    OK = MarginOK
+    Healthy = MarginOK
+    ALERT = MarginAlert
+    LIQUIDATE = MarginLiquidate
+    LeveragedExposure = MarginLiquidate
+    SELLOUT = MarginSellout
+    OutOfMargin = MarginSellout
+    Red = MarginSellout
 End Enum
 
 ''' <summary>
@@ -111,6 +203,10 @@ Public Enum SymbolType
     RESTING_SELL
     LONG_EXECUTION
     SHORT_EXECUTION
+    ' Other names of the members above (same value)
+    BUY = RESTING_BUY
+    Bid = RESTING_BUY
+    SELL = RESTING_SELL
 End Enum
 
 ''' <summary>
@@ -129,6 +225,9 @@ Public Enum InstrumentType
     Currency
     Metal
     Energy
+    Stock
+    ' Other names of the members above (same value)
+    FOREX = Currency
 End Enum
 
 ''' <summary>
@@ -149,6 +248,22 @@ Public Enum TimeIncrement
     DayIncrement = 8
     RealTime = 16
     Weekly = 32
+    Second = 64
+    Months = 128
+    Years = 256
+    Datapoints = 512
+    ' Other names of the members above (same value)
+    Minute = MinuteIncrement
+    Minutes = MinuteIncrement
+    Hour = HourIncrement
+    Hours = HourIncrement
+    Day = DayIncrement
+    Days = DayIncrement
+    Daily = DayIncrement
+    Week = Weekly
+    Weeks = Weekly
+    Topofbook = RealTime
+    Tick = RealTime
 End Enum
 
 ''' <summary>
@@ -158,6 +273,14 @@ End Enum
 Public Enum TimeFormat
     LocalTime = 1
     GMTTime = 2
+    FULL_DETAILS = 3
+    LongDateTime = 4
+    PresetLengthTimeSpan = 5
+    TIME_DATE = 6
+    ' Other names of the members above (same value)
+    Local = LocalTime
+    GMT = GMTTime
+    UTC = GMTTime
 End Enum
 
 ''' <summary>
@@ -168,6 +291,10 @@ Public Enum NotifyFor
     RejectedOrders
     CancelledOrders
     PartiallyFilledOrders
+    ' Other names of the members above (same value)
+    OrderClosed = FilledOrders
+    OrderCancelled = CancelledOrders
+    OrderPartiallyFilled = PartiallyFilledOrders
 End Enum
 
 
@@ -221,6 +348,13 @@ Public Enum HelpIdDefines
     HID_PlacALimiOrdeWithAnAddeTakeProf = 622922
     HID_PlacingAStopOrderWithAnAddedStop = 622923
     HID_PlacAStopOrdeWithAnAddeTakeProf = 622924
+    ' Other names of the members above (same value)
+    ExecutionCenteral = HID_TelmeTorTraderUserGuide
+    EPlaceOrder = HID_PlacingOrders
+    e6_PlaceAnOrder = HID_UsingTelmeTorTrader
+    e62_TradeTicketFields = HID_WorkingWithOrders
+    e622_TypesOfOrder = HID_PlacingOrders2
+    e6221_MarketOrders = HID_PlacingOrders2Topic
 End Enum
 
 ''' <summary>
@@ -343,6 +477,12 @@ Public Enum JournalEntryType
     Collateral = 5
     <XmlEnum("MM Commission")>
     MMCommission = 6
+    ' Other names of the members above (same value)
+    <XmlIgnore()> Adjust = Adjustment
+    <XmlIgnore()> Rollover = Roll
+    <XmlIgnore()> ActivePositionValueChange = ProfitAndLoss
+    <XmlIgnore()> CommissionAdjust = Commission
+    <XmlIgnore()> MMCommissionAdjust = MMCommission
 End Enum
 
 ''' <summary>
@@ -380,6 +520,8 @@ Public Enum MarginAccountStatus
     Enabled = 0
     LiquidateOnly = 1
     Disabled = 2
+    ' Other names of the members above (same value)
+    <XmlIgnore()> Block = Disabled
 End Enum
 
 ''' <summary>
@@ -582,6 +724,10 @@ Public Enum ResolutionThresholdThresholdType
     LiquidateOnly = 1
     <XmlEnum("Sell Out")>
     SellOut = 2
+    ' Other names of the members above (same value)
+    <XmlIgnore()> alertPercent = MarginAlert
+    <XmlIgnore()> liquidatePercent = LiquidateOnly
+    <XmlIgnore()> selloutPercent = SellOut
 End Enum
 
 ''' <summary>
@@ -852,6 +998,7 @@ Public Enum TradeHowCancelled
     CLEARING = 11
     AGGREGATED = 12
     MONEY_MANAGER_ALLOC = 13
+    partialFillCancel = 14
 End Enum
 
 ''' <summary>
@@ -876,6 +1023,8 @@ Public Enum TradeHowCreated
     CLEARING = 11
     AGGREGATED = 12
     MONEY_MANAGER_ALLOC = 13
+    subUserCopiedTrade = 14
+    tickInfo = 15
 End Enum
 
 <Serializable()>
@@ -888,6 +1037,8 @@ Public Enum TradePositionType
     OPENING = 0
     CLOSING = 1
     CLOSE_OPEN = 2
+    ' Other names of the members above (same value)
+    <XmlIgnore()> CloseOpen = CLOSE_OPEN
 End Enum
 
 <Serializable()>
@@ -915,6 +1066,9 @@ Public Enum TradeStatus
     CANCELLED = 2
     ACTIVE = 3
     OUT_TRADE = 4
+    ' Other names of the members above (same value)
+    <XmlIgnore()> done = ACCEPTED
+    <XmlIgnore()> Executed = ACCEPTED
 End Enum
 
 ''' <summary>
@@ -929,6 +1083,11 @@ Public Enum TradeType
     SW = 2
     LD = 3
     TREAS = 4
+    ' Other names of the members above (same value)
+    <XmlIgnore()> Spot = SP
+    <XmlIgnore()> Execute = [OR]
+    <XmlIgnore()> Swap = SW
+    <XmlIgnore()> Loading = LD
 End Enum
 
 ''' <summary>

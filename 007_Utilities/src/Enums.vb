@@ -11,6 +11,11 @@ Public Enum DisplaySize
     MEDIUM
     LARGE
     EXTRALARGE
+    Quarter
+    ' Other names of the members above (same value)
+    normal = MEDIUM
+    xLarge = EXTRALARGE
+    HUGE = EXTRALARGE
 End Enum
 
 
@@ -27,6 +32,13 @@ Public Enum ChartDataType
     FullBookBid
     FullBookOffer
     UserDefined
+    ' Other names of the members above (same value)
+    BarDateTime = Time
+    NDATE = Time
+    [DATE] = Time
+    STARTDATE = StartTime
+    BuyLevels = FullBookBid
+    SellLevels = FullBookOffer
 End Enum
 Public Enum ConnectionStatusType
     LoggedIn
@@ -35,6 +47,12 @@ Public Enum ConnectionStatusType
     Reconnecting
     Lost
     LostWebService
+    ConnectionError
+    Disconnected
+    NOT_CONNECTED
+    ' Other names of the members above (same value)
+    LoggedOf = LoggedOff
+    ConnectionLost = Lost
 End Enum
 
 Public Delegate Sub CheckBoxClickedHandler(ByVal state As Boolean)
@@ -53,6 +71,14 @@ Public Enum CollateralQtyType
     IBCommission = 16
     MoneyManagerCommission = 17
     Collateral = 18
+    ManualCommissionOrFees = 19
+    ManualRealisedBalanceCommissionsOrFees = 20
+    CompensatedTrade = 21
+    BalanceAdjustmentOrTransfer = 22
+    ManualOutrightCommissionsOrFees = 23
+    ' Other names of the members above (same value)
+    RealisedPL = ProfitLoss
+    Rollover = Roll
 End Enum
 
 Public Enum GraphTime
@@ -64,6 +90,33 @@ Public Enum GraphTime
     HighLow
     Weekly
     All
+    TEN_SEC
+    tenmin
+    tick
+    Second
+    monthly
+    yearly
+    ' Other names of the members above (same value)
+    ONE_MIN = OneMin
+    MINUTE = OneMin
+    min1 = OneMin
+    minutes = OneMin
+    FIVE_MIN = FiveMin
+    FIVE_MINUTE = FiveMin
+    min5 = FiveMin
+    THIRTY_MIN = ThirtyMin
+    min30 = ThirtyMin
+    halfhour = ThirtyMin
+    ONE_HOUR = OneHour
+    HOURLY = OneHour
+    hour = OneHour
+    hours = OneHour
+    ONE_DAY = OneDay
+    DAY = OneDay
+    daily = OneDay
+    HIGH_LOW = HighLow
+    BASE_TIME = HighLow
+    WEEK = Weekly
 End Enum
 
 ''' <summary>
@@ -77,6 +130,12 @@ Public Enum ErrorTypes
     NoData = -3
     Busy = -4
     DataAlreadyDownloaded = -5
+    WEBDOWNLOAD_IN_PROCESS = -6
+    ' Other names of the members above (same value)
+    None = NoError
+    OVERLAP = DataAlreadyDownloaded
+    TOO_FAR_BACK = NotPermitted
+    DOWNLOAD_IN_PROGRESS = Busy
 End Enum
 
 Public Enum EventType
@@ -95,6 +154,36 @@ Public Enum DataUpdateType
     FullBookBidUpdate
     FullBookOfferUpdate
     DownloadFinished
+    [Error]
+    GAPPED_DATA_UPDATE_TYPE
+    REFRESH
+    BIGCHANGE
+    ' Other names of the members above (same value)
+    Bar = LatestBarUpdate
+    CHANGEDBAR = LatestBarUpdate
+    Update = LatestBarUpdate
+    NewBar = NewBarUpdate
+    TopOfBookBid = TopOfBookBidUpdate
+    Bid = TopOfBookBidUpdate
+    BIDS_UPDATE_TYPE = TopOfBookBidUpdate
+    NewBid = TopOfBookBidUpdate
+    OnBid = TopOfBookBidUpdate
+    BidRefresh = TopOfBookBidUpdate
+    TopOfBookAsk = TopOfBookOfferUpdate
+    Offer = TopOfBookOfferUpdate
+    ASKS_UPDATE_TYPE = TopOfBookOfferUpdate
+    NewOffer = TopOfBookOfferUpdate
+    OnOffer = TopOfBookOfferUpdate
+    AskRefresh = TopOfBookOfferUpdate
+    TopOfBook = RealTimeTopOfBook
+    MARKET_PRICES_UPDATE_TYPE = RealTimeTopOfBook
+    MarketData = RealTimeTopOfBook
+    QUOTE = RealTimeTopOfBook
+    Trading = RealTimeTopOfBook
+    QuoteUpdate = RealTimeTopOfBook
+    FullBookBid = FullBookBidUpdate
+    FullBookOffer = FullBookOfferUpdate
+    Ready = DownloadFinished
 End Enum
 
 ''' <summary>
@@ -112,4 +201,13 @@ Public Enum ExpiryType
     FillOrKill
     GoodTillDay
     GoodForMilliseconds
+    ' Other names of the members above (same value)
+    GTC = GoodTillCancel
+    IOC = ImmediateOrCancel
+    GTD = GoodTillDate
+    GTS = GoodForSeconds
+    GoodForSecond = GoodForSeconds
+    Spot = GoodForSeconds
+    DAY = GoodTillDay
+    DayOrder = GoodTillDay
 End Enum

@@ -22,6 +22,8 @@ Public Class MarketDataItem
     Enum MDUPDATEACTION As Integer
         [NEW] = 0
         DELETE = 2
+        ' Other names of the members above (same value)
+        New_ = [NEW]
     End Enum
 
     Public Property Bid() As Decimal

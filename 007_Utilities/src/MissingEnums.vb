@@ -39,6 +39,19 @@ Public Enum ViewType
 End Enum
 
 ''' <summary>
+''' What a chart order edit asks of the trade manager: cancel the order, execute it, modify it, or
+''' redisplay it for confirmation.
+''' </summary>
+Public Enum UpdateType
+    Cancel
+    Execution
+    Modify
+    ConfirmRedisplay
+    DeleteOrder = Cancel
+    Entry = Modify
+End Enum
+
+''' <summary>
 ''' The user types of the retail account list (retailAccountsResponseAccount.userType).
 ''' </summary>
 <Serializable(), XmlType([Namespace]:="http://currenex.com/webservice/retail")>

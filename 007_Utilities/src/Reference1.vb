@@ -184,6 +184,12 @@ Public Enum ExpirationEnum
     GOOD_FOR_SECONDS
     IMMEDIATE_OR_CANCEL
     GOOD_FOR_MILLIS
+    ' Other names of the members above (same value)
+    <XmlIgnore()> GTC = GOOD_TO_CANCEL
+    <XmlIgnore()> GTD = GOOD_TO_TIME
+    <XmlIgnore()> GTS = GOOD_FOR_SECONDS
+    <XmlIgnore()> IOC = IMMEDIATE_OR_CANCEL
+    <XmlIgnore()> SSC = GOOD_FOR_MILLIS
 End Enum
 
 ''' <summary>

@@ -60,6 +60,10 @@ End Enum
 Public Enum CommissionType
     HOUSE_COMMISSION
     MM_COMMISSION
+    maker
+    nonSpecific
+    ' Other names of the members above (same value)
+    <XmlIgnore()> TRADER = HOUSE_COMMISSION
 End Enum
 
 <System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.3038")>  _
@@ -118,6 +122,11 @@ Public Enum CurrencyPairInformationRoundingMethod
     None
     HalfPip
     WholePip
+    ' Other names of the members above (same value)
+    <XmlIgnore()> One = None
+    <XmlIgnore()> Five = HalfPip
+    <XmlIgnore()> FiveOrAbove = HalfPip
+    <XmlIgnore()> truncate = WholePip
 End Enum
 
 ''' <summary>

@@ -987,6 +987,11 @@ Public Class QuickFixEngineConstants
         Buy
         Sell
         Undisclosed = 7           'QBOT Only
+        ' Other names of the members above (same value)
+        SIDE_BUY = Buy
+        sideBUY = Buy
+        SIDE_SELL = Sell
+        Undefined = Unused
     End Enum
 
     ''' <summary>
@@ -996,6 +1001,11 @@ Public Class QuickFixEngineConstants
         House
         Broker
         MoneyManager
+        maker
+        taker
+        nonSpecific
+        Balance
+        Debit
     End Enum
 
     ''' <summary>
@@ -1009,6 +1019,8 @@ Public Class QuickFixEngineConstants
         RolloverComplete = 5
         PositionUpdate = 6
         CommissionUpdate = 7
+        AccountSummary = 8
+        Leverage = 9
     End Enum
 
     ''' <summary>
@@ -1017,6 +1029,15 @@ Public Class QuickFixEngineConstants
     Public Enum ExecutionSide
         Bid = 1
         Offer = 2
+        None = 0
+        ' Other names of the members above (same value)
+        Buy = Bid
+        BUY_SIDE = Bid
+        SellSide = Bid
+        BRS_EXECUTION_SIDE_BID = Bid
+        Sell = Offer
+        SELL_SIDE = Offer
+        BuySide = Offer
     End Enum
 #End Region
 

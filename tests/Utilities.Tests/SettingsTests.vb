@@ -15,7 +15,7 @@ Namespace Global.Utilities.Tests
             WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL) = 9
             WhiteLabelSupport.InitializeProperties()
             Assert.That(WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL), [Is].EqualTo(9))
-            Assert.That(WhiteLabelSupport.o_dbaccess.GetAllSettings().Count(Function(s) s.name = "NOTIFICATION_INTERVAL"), [Is].EqualTo(1))
+            Assert.That(WhiteLabelSupport.o_dbaccess.GetAllSettings().Count(Function(s) s.name = WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL.ToString()), [Is].EqualTo(1))
         End Sub
 
         <Test>

@@ -17,6 +17,25 @@ Namespace OrderHistory
         <XmlIgnore()> CANCELLED = Canceled
     End Enum
 
+    ''' <summary>
+    ''' Order type of an order-history order or leg.
+    ''' </summary>
+    <Serializable(), XmlType([Namespace]:="http://currenex.com/webservice/orderhistory")>
+    Public Enum OrderType
+        MARKET
+        MARKET_SLIPPAGE
+        LIMIT
+        [STOP]
+        STOP_LIMIT
+        TRAILING_STOP
+        IFD
+        IFDOCO
+        OCO
+        <XmlIgnore()> StopLimit = STOP_LIMIT
+        <XmlIgnore()> oco_stop = [STOP]
+        <XmlIgnore()> oco_stoplimit = STOP_LIMIT
+    End Enum
+
     <Serializable(), XmlType([Namespace]:="http://currenex.com/webservice/orderhistory")>
     Public Enum LegType
         Leg1
