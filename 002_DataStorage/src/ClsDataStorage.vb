@@ -681,9 +681,7 @@ Public Class ClsDataStorage
                 high = Math.Round(Val(strArr(4)), digits)
                 close = Math.Round(Val(strArr(5)), digits)
             End If
-            ' The values are passed positionally into AddHistoricData's high, low, open and close
-            ' parameters.
-            AddHistoricData(t_time, low, high, open, close, retdate)
+            AddHistoricData(t_time, high, low, open, close, retdate)
         Next
     End Sub
     ''' <summary>
@@ -1219,7 +1217,7 @@ Public Class ClsDataStorage
         Dim nyt As New DateTime(d.Year, d.Month, d.Day, 17, 0, 0)
         ' "Eastern Standard Time" is the Windows time zone ID and covers both standard and
         ' daylight time.
-        Return TimeZoneInfo.ConvertTime(nyt, TimeZoneInfo.FindSystemTimeZoneById("Eastern Standard Time"), TimeZoneInfo.Utc)
+        Return TimeZoneInfo.ConvertTime(nyt, Utilities.Utils.FindTimeZone("Eastern Standard Time"), TimeZoneInfo.Utc)
     End Function
     ''' <summary>
     ''' Starts the request on a thread-pool thread through the delegate's BeginInvoke and returns

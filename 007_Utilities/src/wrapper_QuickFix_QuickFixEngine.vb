@@ -935,6 +935,22 @@ Public Class QuickFixEngineConstants
 
     ' Order Status values
     ' One day currenex will decided to follow the FIXAdaptor.cpp standard and change to hex
+    ''' <summary>
+    ''' OrdType (40) of an order or container as positionItem tells them apart: a plain limit or
+    ''' stop, a trailing stop, the OCO (limit and stop legs), the IFD (entry and one protecting leg)
+    ''' and the IFD-OCO (entry and an OCO).
+    ''' </summary>
+    Public Class OrderType
+        Public Const Limit As Char = QF_OrderType_Limit
+        Public Const LimitStopLimit As Char = QF_OrderType_LimitWithDiscretion
+        Public Const StopMarket As Char = QF_OrderType_Stop
+        Public Const StopLimit As Char = QF_OrderType_StopLimit
+        Public Const TrailingStop As Char = QF_OrderType_TrailingStop
+        Public Const TrailBeforeOCO As Char = QF_ContainerType_OCO
+        Public Const OCO1 As Char = QF_ContainerType_IFD
+        Public Const OCO2 As Char = QF_ContainerType_IFD_OCO
+    End Class
+
     Public Class OrderStatus
         ''' <summary>
         ''' OrdStatus (tag 39) characters. Canceled, Expired, Filled and Rejected are the final

@@ -521,7 +521,7 @@ Public Class PositionTracker
         If _marginRatio.TryGetValue(curPair, marginRatio) Then ' Fetch the latest margin ratio
             ' In hedging mode only the named position can be offset. Otherwise the net size
             ' across all of the pair's positions is used.
-            If _tradingMode = TradingMode.Hedging Then
+            If _tradingMode = Utilities.TradingMode.Hedging Then
                 openAmt = GetOpenPositionAmount(curPair, positionID)
             Else
                 openAmt = GetOpenPositionAmount(curPair)

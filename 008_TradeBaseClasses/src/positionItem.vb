@@ -94,7 +94,7 @@ Public Class positionItem
         End Get
     End Property
 
-    Public Property PreviousAmount() As Double Implements Views.IPositionView.PreviousAmount
+    Public Property PreviousAmount() As Double
         Get
             Return _previousamount
         End Get
@@ -103,7 +103,7 @@ Public Class positionItem
         End Set
     End Property
 
-    Public Property PreviousVWAP() As Double Implements Views.IPositionView.PreviousVwap
+    Public Property PreviousVWAP() As Double
         Get
             Return _previousvwap
         End Get
@@ -113,10 +113,9 @@ Public Class positionItem
     End Property
 
     ''' <summary>
-    ''' Implements IPositionView.Amount, just as Realized implements Profit, so the interface
-    ''' names differ from these property names.
+    ''' The signed amount held: Size, Amount and NetPosition name the same value.
     ''' </summary>
-    Public Property Size() As Double Implements Views.IPositionView.Amount
+    Public Property Size() As Double Implements Views.IPositionView.Size
         Get
             Return _amount
         End Get
@@ -134,13 +133,34 @@ Public Class positionItem
         End Set
     End Property
 
-    Public Property Realized() As Double Implements Views.IPositionView.Profit
+    Public Property Realized() As Double Implements Views.IPositionView.Realized
         Get
             Return _profit
         End Get
         Set(ByVal value As Double)
             _profit = value
         End Set
+    End Property
+
+    Public ReadOnly Property Amount() As Double
+        Get
+            Return _amount
+        End Get
+    End Property
+
+    Public ReadOnly Property NetPosition() As Double
+        Get
+            Return _amount
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The realized profit in the term currency, the same value as Realized.
+    ''' </summary>
+    Public ReadOnly Property ProfitTerm() As Double
+        Get
+            Return _profit
+        End Get
     End Property
 
     Public Property ProfitHome() As Double
@@ -200,7 +220,7 @@ Public Class positionItem
         End Set
     End Property
 
-    Public Property PositionID() As String
+    Public Property PositionID() As String Implements Views.IPositionView.PositionID
         Get
             Return _positionId
         End Get

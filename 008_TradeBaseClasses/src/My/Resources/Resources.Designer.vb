@@ -39,5 +39,53 @@ Namespace My.Resources
                 resourceCulture = value
             End Set
         End Property
+
+        Friend ReadOnly Property amount() As String
+            Get
+                Return ResourceManager.GetString("amount", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property buy() As String
+            Get
+                Return ResourceManager.GetString("buy", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property currentposition() As String
+            Get
+                Return ResourceManager.GetString("currentposition", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property no() As String
+            Get
+                Return ResourceManager.GetString("no", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property norate() As String
+            Get
+                Return ResourceManager.GetString("norate", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property sell() As String
+            Get
+                Return ResourceManager.GetString("sell", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property unrealizedpl() As String
+            Get
+                Return ResourceManager.GetString("unrealizedpl", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property yes() As String
+            Get
+                Return ResourceManager.GetString("yes", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
