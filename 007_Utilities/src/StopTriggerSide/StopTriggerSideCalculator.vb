@@ -1,6 +1,7 @@
 Imports Foundation
 Namespace StopTriggerSide
 Public NotInheritable Class StopTriggerSideCalculator
+    Implements IStopTriggerSide
 
 #Region "Singleton Implementation"
 
@@ -58,7 +59,7 @@ Public NotInheritable Class StopTriggerSideCalculator
 
 #Region "Public Methods"
 
-    Public Function GetTriggerSide() As QuickFixEngineConstants.ExecutionSide
+    Public Function GetTriggerSide() As QuickFixEngineConstants.ExecutionSide Implements IStopTriggerSide.GetTriggerSide
         Dim userTriggerSide As Nullable(Of QuickFixEngineConstants.ExecutionSide) = _context.UserTriggerSideGetter.GetTriggerSide(_priceSide)
 
         If _context.UserCanChangeTriggerSide AndAlso userTriggerSide.HasValue Then
