@@ -96,7 +96,7 @@ Partial Public Class QuickFixEngine
         message.getGroup(1, numSides)
 
         ' Any side other than BUY, including a missing one, becomes "SELL".
-        tradeObj.Action = CStr(IIf(numSides.getSide.Equals(QuickFix.Side.BUY), "BUY", "SELL"))
+        tradeObj.Action = CStr(IIf(numSides.getSide.getValue.Equals(QuickFix.Side.BUY), "BUY", "SELL"))
         tradeObj.TradeReportId = message.getField(571)
 
         ' Parties are resolved only when the side has exactly two party groups (field 453).

@@ -171,14 +171,15 @@ namespace QuickFix.Tests
             Assert.AreEqual(5, longGaps, "five attempts wait the 10 s back-off");
         }
 
-        const string LoopbackCertificateHash = "88d0bdcb";
+        const string LoopbackCertificateHash = "b65f68d9";
 
         [Test]
         public void SslInitiatorLogsOnThroughTls()
         {
             X509Certificate2 certificate = new X509Certificate2(Path.Combine(TestContext.CurrentContext.TestDirectory, "loopback.pfx"), "");
             // Mono's TLS checks the chain against the user's trusted roots in this folder, one
-            // PEM file per subject hash.
+            // PEM file per subject hash (the OpenSSL hash of this certificate's own subject, which
+            // no other certificate shares).
             string trusted = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ".mono", "new-certs", "Trust");
             string trustFile = Path.Combine(trusted, LoopbackCertificateHash + ".0");
             Directory.CreateDirectory(trusted);
@@ -189,27 +190,26 @@ namespace QuickFix.Tests
             listener.Start();
             int port = ((IPEndPoint)listener.LocalEndpoint).Port;
             string logon = null;
+            // Serves connections until the listener stops; a failed handshake or a dropped
+            // connection only ends that connection, and the initiator tries again.
             Thread server = new Thread(() =>
             {
-                using (TcpClient connection = listener.AcceptTcpClient())
-                using (SslStream tls = new SslStream(connection.GetStream()))
+                for (;;)
                 {
-                    tls.AuthenticateAsServer(certificate, false, SslProtocols.Tls12, false);
-                    logon = ReadMessage(tls);
-                    Message reply = new Message();
-                    Message.Header header = reply.getHeader();
-                    header.setField(new BeginString("FIX.4.4"));
-                    header.setField(new MsgType("A"));
-                    header.setField(new SenderCompID("SERVER"));
-                    header.setField(new TargetCompID("CLIENT"));
-                    header.setField(new IntField(Tags.MsgSeqNum, 1));
-                    header.setField(new SendingTime(DateTime.UtcNow));
-                    reply.setField(new IntField(Tags.EncryptMethod, 0));
-                    reply.setField(new IntField(Tags.HeartBtInt, 30));
-                    reply.setField(new ResetSeqNumFlag(true));
-                    byte[] bytes = Encoding.ASCII.GetBytes(reply.toString());
-                    tls.Write(bytes, 0, bytes.Length);
-                    ReadMessage(tls);
+                    TcpClient connection;
+                    try { connection = listener.AcceptTcpClient(); }
+                    catch (Exception) { return; }
+                    try
+                    {
+                        SslStream tls = new SslStream(connection.GetStream());
+                        tls.AuthenticateAsServer(certificate, false, SslProtocols.Tls12, false);
+                        logon = ReadMessage(tls);
+                        byte[] bytes = Encoding.ASCII.GetBytes(LogonReply().toString());
+                        tls.Write(bytes, 0, bytes.Length);
+                        ReadMessage(tls);
+                    }
+                    catch (Exception) { }
+                    finally { connection.Close(); }
                 }
             });
             server.IsBackground = true;
@@ -217,7 +217,7 @@ namespace QuickFix.Tests
 
             Recorder client = new Recorder();
             SSLThreadedSocketInitiator initiator = new SSLThreadedSocketInitiator(client, new MemoryStoreFactory(),
-                Setup.Settings(true, port), new ScreenLogFactory(true, true, true), new DefaultMessageFactory());
+                Setup.Settings(true, port), null, new DefaultMessageFactory());
             initiator.start();
             try
             {
@@ -231,6 +231,22 @@ namespace QuickFix.Tests
                 listener.Stop();
                 File.Delete(trustFile);
             }
+        }
+
+        static Message LogonReply()
+        {
+            Message reply = new Message();
+            Message.Header header = reply.getHeader();
+            header.setField(new BeginString("FIX.4.4"));
+            header.setField(new MsgType("A"));
+            header.setField(new SenderCompID("SERVER"));
+            header.setField(new TargetCompID("CLIENT"));
+            header.setField(new IntField(Tags.MsgSeqNum, 1));
+            header.setField(new SendingTime(DateTime.UtcNow));
+            reply.setField(new IntField(Tags.EncryptMethod, 0));
+            reply.setField(new IntField(Tags.HeartBtInt, 30));
+            reply.setField(new ResetSeqNumFlag(true));
+            return reply;
         }
 
         /// <summary>
