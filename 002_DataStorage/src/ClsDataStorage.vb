@@ -192,29 +192,29 @@ Public Class ClsDataStorage
             ' bucket; other TimeIncrement values, such as Topofbook, are stored only in the flat
             ' dictionary.
             Select Case incrementType
-                Case TimeIncrement.Minute
+                Case TimeIncrement.MinuteIncrement
                     ' The largest matching base wins: 60 minutes goes to the thirty-minute bucket,
                     ' 15 to the five-minute bucket and 7 to the one-minute bucket; an amount of 0
                     ' also passes the Mod 30 test.
                     If amount Mod 30 = 0 Then
                         m_thirtyMinSeriesStorage.Add(retstr, newSeries)
-                        newSeries.m_downloadInterval = GraphTime.THIRTY_MIN
+                        newSeries.m_downloadInterval = GraphTime.ThirtyMin
                     ElseIf amount Mod 5 = 0 Then
                         m_fiveMinSeriesStorage.Add(retstr, newSeries)
-                        newSeries.m_downloadInterval = GraphTime.FIVE_MIN
+                        newSeries.m_downloadInterval = GraphTime.FiveMin
                     Else
                         m_oneMinSeriesStorage.Add(retstr, newSeries)
-                        newSeries.m_downloadInterval = GraphTime.ONE_MIN
+                        newSeries.m_downloadInterval = GraphTime.OneMin
                     End If
-                Case TimeIncrement.Hour
+                Case TimeIncrement.HourIncrement
                     m_oneHourSeriesStorage.Add(retstr, newSeries)
-                    newSeries.m_downloadInterval = GraphTime.ONE_HOUR
-                Case TimeIncrement.Day
+                    newSeries.m_downloadInterval = GraphTime.OneHour
+                Case TimeIncrement.DayIncrement
                     m_oneDaySeriesStorage.Add(retstr, newSeries)
                     newSeries.m_downloadInterval = GraphTime.ONE_DAY
-                Case TimeIncrement.Week
+                Case TimeIncrement.Weekly
                     m_weeklySeriesStorage.Add(retstr, newSeries)
-                    newSeries.m_downloadInterval = GraphTime.WEEK
+                    newSeries.m_downloadInterval = GraphTime.Weekly
             End Select
         End If
         Return retstr
@@ -235,7 +235,7 @@ Public Class ClsDataStorage
         ' five-minute bars.
         dataStr = "1_" + CStr(type)
         Select Case type
-            Case TimeIncrement.Minute
+            Case TimeIncrement.MinuteIncrement
                 If amount Mod 5 = 0 Then
                     dataStr = "5_" + CStr(type)
                 End If
@@ -269,13 +269,13 @@ Public Class ClsDataStorage
                 rb.Low = low
                 rb.StartDate = currentBarsDate
                 Select Case series.TimeType
-                    Case TimeIncrement.Minute
+                    Case TimeIncrement.MinuteIncrement
                         rb.Ndate = rb.StartDate.AddMinutes(series.DataInterval)
-                    Case TimeIncrement.Hour
+                    Case TimeIncrement.HourIncrement
                         rb.Ndate = rb.StartDate.AddHours(series.DataInterval)
-                    Case TimeIncrement.Day
+                    Case TimeIncrement.DayIncrement
                         rb.Ndate = rb.StartDate.AddDays(series.DataInterval)
-                    Case TimeIncrement.Week
+                    Case TimeIncrement.Weekly
                         ' Week bars are always seven days long, whatever DataInterval holds.
                         rb.Ndate = rb.StartDate.AddDays(7)
                 End Select
@@ -289,7 +289,7 @@ Public Class ClsDataStorage
             ' Day series compare calendar dates only, so a day bar keeps absorbing values until a
             ' value with a later date arrives; the other types compare full times, and a value
             ' exactly at a bar's end starts the next bar.
-            If (currentBarsDate >= rb.Ndate AndAlso series.TimeType <> TimeIncrement.Day) OrElse (currentBarsDate.Date >= rb.Ndate.Date AndAlso series.TimeType = TimeIncrement.Day) Then
+            If (currentBarsDate >= rb.Ndate AndAlso series.TimeType <> TimeIncrement.DayIncrement) OrElse (currentBarsDate.Date >= rb.Ndate.Date AndAlso series.TimeType = TimeIncrement.DayIncrement) Then
                 ' Rolls forward from the old end by whole intervals and creates no empty bars for
                 ' skipped periods; for example, a 15-minute bar ending 10:15 followed by a value
                 ' at 10:50 steps the end to 10:30, 10:45 and then 11:00, giving a bar from 10:45
@@ -298,17 +298,17 @@ Public Class ClsDataStorage
                 rb = New BarData()
                 rb.Ndate = prevDate
                 Select Case series.TimeType
-                    Case TimeIncrement.Minute
+                    Case TimeIncrement.MinuteIncrement
                         While rb.Ndate <= currentBarsDate
                             rb.Ndate = rb.Ndate.AddMinutes(series.DataInterval)
                         End While
                         rb.StartDate = rb.Ndate.AddMinutes(-series.DataInterval)
-                    Case TimeIncrement.Hour
+                    Case TimeIncrement.HourIncrement
                         While rb.Ndate <= currentBarsDate
                             rb.Ndate = rb.Ndate.AddHours(series.DataInterval)
                         End While
                         rb.StartDate = rb.Ndate.AddHours(-series.DataInterval)
-                    Case TimeIncrement.Day
+                    Case TimeIncrement.DayIncrement
                         ' The hour of day and week bar ends is taken from the incoming value, so
                         ' day boundaries follow the hour of the downloaded data.
                         rb.Ndate = New DateTime(rb.Ndate.Year, rb.Ndate.Month, rb.Ndate.Day, currentBarsDate.Hour, rb.Ndate.Minute, rb.Ndate.Second)
@@ -316,7 +316,7 @@ Public Class ClsDataStorage
                             rb.Ndate = rb.Ndate.AddDays(series.DataInterval)
                         End While
                         rb.StartDate = rb.Ndate.AddDays(-series.DataInterval)
-                    Case TimeIncrement.Week
+                    Case TimeIncrement.Weekly
                         rb.Ndate = New DateTime(rb.Ndate.Year, rb.Ndate.Month, rb.Ndate.Day, currentBarsDate.Hour, rb.Ndate.Minute, rb.Ndate.Second)
                         While rb.Ndate.Date <= currentBarsDate.Date
                             rb.Ndate = rb.Ndate.AddDays(7)
@@ -340,7 +340,7 @@ Public Class ClsDataStorage
                 End If
                 ' Day bars also take the latest value's hour into their end date, so the
                 ' dictionary key set when the bar was added can differ from the bar's Ndate.
-                If series.TimeType = TimeIncrement.Day Then
+                If series.TimeType = TimeIncrement.DayIncrement Then
                     rb.Ndate = New DateTime(rb.Ndate.Year, rb.Ndate.Month, rb.Ndate.Day, currentBarsDate.Hour, rb.Ndate.Minute, rb.Ndate.Second)
                 End If
             End If
@@ -358,27 +358,27 @@ Public Class ClsDataStorage
     Private Sub AddHistoricData(ByVal t_time As GraphTime, ByVal high As Double, ByVal low As Double, ByVal open As Double, ByVal close As Double, ByVal ndate As DateTime)
 
         Select Case t_time
-            Case GraphTime.ONE_MIN
+            Case GraphTime.OneMin
                 Dim ienum As Dictionary(Of String, BarSeries).Enumerator = m_oneMinSeriesStorage.GetEnumerator
                 While ienum.MoveNext
                     AddHistoricDataValue(ienum.Current.Value, high, low, open, close, ndate)
                 End While
-            Case GraphTime.FIVE_MIN
+            Case GraphTime.FiveMin
                 Dim ienum As Dictionary(Of String, BarSeries).Enumerator = m_fiveMinSeriesStorage.GetEnumerator
                 While ienum.MoveNext
                     AddHistoricDataValue(ienum.Current.Value, high, low, open, close, ndate)
                 End While
-            Case GraphTime.THIRTY_MIN
+            Case GraphTime.ThirtyMin
                 Dim ienum As Dictionary(Of String, BarSeries).Enumerator = m_thirtyMinSeriesStorage.GetEnumerator
                 While ienum.MoveNext
                     AddHistoricDataValue(ienum.Current.Value, high, low, open, close, ndate)
                 End While
-            Case GraphTime.ONE_HOUR
+            Case GraphTime.OneHour
                 Dim ienum As Dictionary(Of String, BarSeries).Enumerator = m_oneHourSeriesStorage.GetEnumerator
                 While ienum.MoveNext
                     AddHistoricDataValue(ienum.Current.Value, high, low, open, close, ndate)
                 End While
-            Case GraphTime.WEEK
+            Case GraphTime.Weekly
                 Dim ienum As Dictionary(Of String, BarSeries).Enumerator = m_weeklySeriesStorage.GetEnumerator
                 While ienum.MoveNext
                     AddHistoricDataValue(ienum.Current.Value, high, low, open, close, ndate)
@@ -489,7 +489,7 @@ Public Class ClsDataStorage
         ' is added or removed, and its amount is multiplied by _amountMultiplier; otherwise the
         ' item is copied straight into the top of book.
         If MarketDepth = MarketLevel.FullBook Then
-            _topOfBook = AddToFullBook(m, QuickFixEngineConstants.ExecutionSide.SELL_SIDE)
+            _topOfBook = AddToFullBook(m, QuickFixEngineConstants.ExecutionSide.Offer)
             _topOfBook.Amount = _topOfBook.Amount * _amountMultiplier
         Else
             _topOfBook.Amount = m.Amount
@@ -516,7 +516,7 @@ Public Class ClsDataStorage
             _lastBidPrice = CDbl(_topOfBook.Bid)
         End If
         If MarketDepth = MarketLevel.FullBook Then
-            _topOfBook = AddToFullBook(m, QuickFixEngineConstants.ExecutionSide.BUY_SIDE)
+            _topOfBook = AddToFullBook(m, QuickFixEngineConstants.ExecutionSide.Bid)
             _topOfBook.Amount = _topOfBook.Amount * _amountMultiplier
         Else
             _topOfBook.Amount = m.Amount
@@ -592,22 +592,22 @@ Public Class ClsDataStorage
                             rb.Ndate = currBarSeries.m_series.Values(currBarSeries.m_series.Count - 1).Ndate
                             rb.StartDate = rb.Ndate
                             Select Case currBarSeries.TimeType
-                                Case TimeIncrement.Minute
+                                Case TimeIncrement.MinuteIncrement
                                     While rb.Ndate < _lastTickUpdated
                                         rb.StartDate = rb.Ndate
                                         rb.Ndate = rb.Ndate.AddMinutes(currBarSeries.DataInterval)
                                     End While
-                                Case TimeIncrement.Hour
+                                Case TimeIncrement.HourIncrement
                                     While rb.Ndate < _lastTickUpdated
                                         rb.StartDate = rb.Ndate
                                         rb.Ndate = rb.Ndate.AddHours(currBarSeries.DataInterval)
                                     End While
-                                Case TimeIncrement.Day
+                                Case TimeIncrement.DayIncrement
                                     While rb.Ndate < _lastTickUpdated
                                         rb.StartDate = rb.Ndate
                                         rb.Ndate = rb.Ndate.AddDays(currBarSeries.DataInterval)
                                     End While
-                                Case TimeIncrement.Week
+                                Case TimeIncrement.Weekly
                                     While rb.Ndate < _lastTickUpdated
                                         rb.StartDate = rb.Ndate
                                         rb.Ndate = rb.Ndate.AddDays(7)
@@ -722,13 +722,13 @@ Public Class ClsDataStorage
     ''' </summary>
     Public Function GetBid(ByVal index As Integer, ByVal amount As Integer, ByVal incrementType As TimeIncrement) As Double
         Dim retstr As String = CStr(amount) & "_" & CStr(incrementType)
-        If incrementType = TimeIncrement.Topofbook Then
+        If incrementType = TimeIncrement.RealTime Then
             Return CDbl(_topOfBook.Bid)
         End If
     End Function
     Public Function GetOffer(ByVal index As Integer, ByVal amount As Integer, ByVal incrementType As TimeIncrement) As Double
         Dim retstr As String = CStr(amount) & "_" & CStr(incrementType)
-        If incrementType = TimeIncrement.Topofbook Then
+        If incrementType = TimeIncrement.RealTime Then
             Return CDbl(_topOfBook.Offer)
         End If
     End Function
@@ -738,7 +738,7 @@ Public Class ClsDataStorage
     ''' </summary>
     Public Function GetDate(ByVal index As Integer, ByVal amount As Integer, ByVal incrementType As TimeIncrement) As Date
         Dim retstr As String = CStr(amount) & "_" & CStr(incrementType)
-        If incrementType = TimeIncrement.Topofbook Then
+        If incrementType = TimeIncrement.RealTime Then
             Return LastTopOfBookUpdate
         End If
         If m_flatSeriesStorage.ContainsKey(retstr) Then
@@ -750,7 +750,7 @@ Public Class ClsDataStorage
 
     Public Function GetStartDate(ByVal index As Integer, ByVal amount As Integer, ByVal incrementType As TimeIncrement) As Date
         Dim retstr As String = CStr(amount) & "_" & CStr(incrementType)
-        If incrementType = TimeIncrement.Topofbook Then
+        If incrementType = TimeIncrement.RealTime Then
             Return LastTopOfBookUpdate
         End If
         If m_flatSeriesStorage.ContainsKey(retstr) Then
@@ -779,13 +779,13 @@ Public Class ClsDataStorage
         ' The estimate is only a starting point for the walks below; Day uses a span of amount
         ' hours here, and the walk corrects the position.
         Select Case incrementType
-            Case TimeIncrement.Day
+            Case TimeIncrement.DayIncrement
                 totalTimierval = New TimeSpan(amount, 0, 0)
-            Case TimeIncrement.Hour
+            Case TimeIncrement.HourIncrement
                 totalTimierval = New TimeSpan(amount, 0, 0)
-            Case TimeIncrement.Minute
+            Case TimeIncrement.MinuteIncrement
                 totalTimierval = New TimeSpan(0, amount, 0)
-            Case TimeIncrement.Week
+            Case TimeIncrement.Weekly
         End Select
         ' For example, 5-minute bars with the first end at 10:05 and a date of 10:27 give 22
         ' minutes divided by 5, which is 4.4, and CInt rounds that to 4.
@@ -845,25 +845,25 @@ Public Class ClsDataStorage
         Dim testdate As DateTime = Utils.GMTEndOfDayNY
         Dim dthour As Integer = testdate.Hour
         Select Case period
-            Case GraphTime.ONE_MIN
+            Case GraphTime.OneMin
                 If _lastOneMinDownloadDate Is Nothing Then
                     _lastOneMinDownloadDate = New dateRange(TimeFormat.GMT)
                     _lastOneMinDownloadDate.SetRange(endgmt)
                 End If
                 Return _lastOneMinDownloadDate
-            Case GraphTime.FIVE_MIN
+            Case GraphTime.FiveMin
                 If _lastFiveMinDownloadDate Is Nothing Then
                     _lastFiveMinDownloadDate = New dateRange(TimeFormat.GMT)
                     _lastFiveMinDownloadDate.SetRange(endgmt)
                 End If
                 Return _lastFiveMinDownloadDate
-            Case GraphTime.THIRTY_MIN
+            Case GraphTime.ThirtyMin
                 If _lastThirtyMinDownloadDate Is Nothing Then
                     _lastThirtyMinDownloadDate = New dateRange(TimeFormat.GMT)
                     _lastThirtyMinDownloadDate.SetRange(endgmt)
                 End If
                 Return _lastThirtyMinDownloadDate
-            Case GraphTime.ONE_HOUR
+            Case GraphTime.OneHour
                 If _lastOneHourDownloadDate Is Nothing Then
                     _lastOneHourDownloadDate = New dateRange(TimeFormat.GMT)
                     ' The server date plus the end-of-day hour; this can be later than the server
@@ -871,7 +871,7 @@ Public Class ClsDataStorage
                     _lastOneHourDownloadDate.SetRange(endgmt.Date.AddHours(dthour))
                 End If
                 Return _lastOneHourDownloadDate
-            Case GraphTime.WEEK
+            Case GraphTime.Weekly
                 If _lastWeeklyDownloadDate Is Nothing Then
                     _lastWeeklyDownloadDate = New dateRange(TimeFormat.GMT)
                     Dim enddaygmt As DateTime = endgmt.Date.AddHours(dthour)
@@ -931,7 +931,7 @@ Public Class ClsDataStorage
             Dim kvpair As KeyValuePair(Of String, BarSeries) = CType(ienum.Current, KeyValuePair(Of String, BarSeries))
             Dim currBarSeries As BarSeries = kvpair.Value
             Select Case currBarSeries.TimeType
-                Case TimeIncrement.Minute
+                Case TimeIncrement.MinuteIncrement
                     If currBarSeries.m_series.Count = 0 Then
                         Dim rb As New BarData()
                         ' Minute placeholders start at the current server minute and hour
@@ -942,7 +942,7 @@ Public Class ClsDataStorage
                         rb.Ndate = rb.StartDate.AddMinutes(currBarSeries.DataInterval)
                         currBarSeries.m_series.Add(rb.Ndate, rb)
                     End If
-                Case TimeIncrement.Hour
+                Case TimeIncrement.HourIncrement
                     If currBarSeries.m_series.Count = 0 Then
                         Dim rb As New BarData()
                         rb.StartDate = New DateTime(QuickFixEngine.ServerTime.Year, QuickFixEngine.ServerTime.Month, QuickFixEngine.ServerTime.Day, QuickFixEngine.ServerTime.Hour, 0, 0)
@@ -950,7 +950,7 @@ Public Class ClsDataStorage
                         rb.Ndate = rb.StartDate.AddHours(currBarSeries.DataInterval)
                         currBarSeries.m_series.Add(rb.Ndate, rb)
                     End If
-                Case TimeIncrement.Day
+                Case TimeIncrement.DayIncrement
                     If currBarSeries.m_series.Count = 0 Then
                         Dim rb As New BarData()
                         Dim tempdt As DateTime = GetTime(Utils.GMTEndOfDayNY)
@@ -960,7 +960,7 @@ Public Class ClsDataStorage
                         rb.Ndate = rb.StartDate.AddDays(currBarSeries.DataInterval)
                         currBarSeries.m_series.Add(rb.Ndate, rb)
                     End If
-                Case TimeIncrement.Week
+                Case TimeIncrement.Weekly
                     If currBarSeries.m_series.Count = 0 Then
                         Dim rb As New BarData()
                         rb.StartDate = New DateTime(QuickFixEngine.ServerTime.Year, QuickFixEngine.ServerTime.Month, QuickFixEngine.ServerTime.Day, QuickFixEngine.ServerTime.Hour, 0, 0)
@@ -980,23 +980,23 @@ Public Class ClsDataStorage
     Public Overrides Function GetLastDownload(ByVal ser As SeriesType) As dateRange
         Dim dr As New dateRange(TimeFormat.GMT)
         Select Case CType(ser, DataSink).TimeType
-            Case TimeIncrement.Minute
+            Case TimeIncrement.MinuteIncrement
                 ' Integer division picks the feed: 30 to 59 minutes map to thirty-minute data, and
                 ' 5 minutes or more otherwise to five-minute data; for example, 10 minutes gives
                 ' 10 \ 30 = 0 and 10 \ 5 = 2, so five-minute data.
                 If CType(ser, DataSink).DataInterval \ 30 = 1 Then
-                    dr.SetRange(GetTime(LastDownload(GraphTime.THIRTY_MIN).From_date), GetTime(LastDownload(GraphTime.THIRTY_MIN).To_date))
+                    dr.SetRange(GetTime(LastDownload(GraphTime.ThirtyMin).From_date), GetTime(LastDownload(GraphTime.ThirtyMin).To_date))
                 ElseIf CType(ser, DataSink).DataInterval \ 5 >= 1 Then
-                    dr.SetRange(GetTime(LastDownload(GraphTime.FIVE_MIN).From_date), GetTime(LastDownload(GraphTime.FIVE_MIN).To_date))
+                    dr.SetRange(GetTime(LastDownload(GraphTime.FiveMin).From_date), GetTime(LastDownload(GraphTime.FiveMin).To_date))
                 Else
-                    dr.SetRange(GetTime(LastDownload(GraphTime.ONE_MIN).From_date), GetTime(LastDownload(GraphTime.ONE_MIN).To_date))
+                    dr.SetRange(GetTime(LastDownload(GraphTime.OneMin).From_date), GetTime(LastDownload(GraphTime.OneMin).To_date))
                 End If
-            Case TimeIncrement.Hour
-                dr.SetRange(GetTime(LastDownload(GraphTime.ONE_HOUR).From_date), GetTime(LastDownload(GraphTime.ONE_HOUR).To_date))
-            Case TimeIncrement.Day
+            Case TimeIncrement.HourIncrement
+                dr.SetRange(GetTime(LastDownload(GraphTime.OneHour).From_date), GetTime(LastDownload(GraphTime.OneHour).To_date))
+            Case TimeIncrement.DayIncrement
                 dr.SetRange(GetTime(LastDownload(GraphTime.ONE_DAY).From_date), GetTime(LastDownload(GraphTime.ONE_DAY).To_date))
-            Case TimeIncrement.Week
-                dr.SetRange(GetTime(LastDownload(GraphTime.WEEK).From_date), GetTime(LastDownload(GraphTime.WEEK).To_date))
+            Case TimeIncrement.Weekly
+                dr.SetRange(GetTime(LastDownload(GraphTime.Weekly).From_date), GetTime(LastDownload(GraphTime.Weekly).To_date))
         End Select
         Return dr
     End Function
@@ -1049,19 +1049,19 @@ Public Class ClsDataStorage
         Dim req As DataRequest = CType(obj, DataRequest)
         Dim gt As GraphTime = req.type
         Select Case gt
-            Case GraphTime.ONE_MIN
+            Case GraphTime.OneMin
                 DownloadGraphDataEx(req, LastDownload(gt), _downloadingOneMinuteData)
-            Case GraphTime.FIVE_MIN
+            Case GraphTime.FiveMin
                 DownloadGraphDataEx(req, LastDownload(gt), _downloadingFiveMinuteData)
-            Case GraphTime.ONE_HOUR
+            Case GraphTime.OneHour
                 DownloadGraphDataEx(req, LastDownload(gt), _downloadingOneHourData)
             Case GraphTime.ONE_DAY
                 DownloadGraphDataEx(req, LastDownload(gt), _downloadingOneDayData)
-            Case GraphTime.THIRTY_MIN
+            Case GraphTime.ThirtyMin
                 DownloadGraphDataEx(req, LastDownload(gt), _downloadingThirtyMinuteData)
-            Case GraphTime.HIGH_LOW
+            Case GraphTime.HighLow
                 DownloadGraphDataEx(req, _lastHighLowDownloadDate, _downloadingHighLowData)
-            Case GraphTime.WEEK
+            Case GraphTime.Weekly
                 DownloadGraphDataEx(req, LastDownload(gt), _downloadingWeeklyData)
         End Select
     End Sub
@@ -1128,7 +1128,7 @@ Public Class ClsDataStorage
     Public Overrides Function GetDateRangeToDownloadFrom(ByVal type As GraphTime, Optional ByVal numbars As Integer = 200) As dateRange
         Dim retval As New dateRange(TimeFormat.GMT)
         Select Case type
-            Case GraphTime.HIGH_LOW
+            Case GraphTime.HighLow
                 ' High/low data always covers the three days before the seeded high/low date.
                 retval.SetRange(_lastHighLowDownloadDate.From_date.AddDays(-3), _lastHighLowDownloadDate.From_date)
             Case GraphTime.ONE_DAY
@@ -1147,7 +1147,7 @@ Public Class ClsDataStorage
                 Dim maxDateToRetrieve As Double = GetMaximumDaysAllowed(type)
                 Dim firstDate As DateTime = LastDownload(type).From_date.AddDays(maxDateToRetrieve)
                 ' Weekly ranges start on a Sunday, stepping back up to six days.
-                If type = GraphTime.WEEK Then
+                If type = GraphTime.Weekly Then
                     While firstDate.DayOfWeek <> DayOfWeek.Sunday
                         firstDate = firstDate.AddDays(-1)
                     End While
@@ -1166,7 +1166,7 @@ Public Class ClsDataStorage
     Private Shared Sub RoundIntervalToZeroGMT(ByVal type As GraphTime, ByVal range As dateRange)
 
         Select Case type
-            Case GraphTime.FIVE_MIN
+            Case GraphTime.FiveMin
                 ' Five-minute and thirty-minute ranges both align to half hours, for example 10:17
                 ' to 10:00 at the start and 10:17 to 10:30 at the end.
                 While range.From_date.Minute Mod 30 <> 0
@@ -1175,7 +1175,7 @@ Public Class ClsDataStorage
                 While range.To_date.Minute Mod 30 <> 0
                     range.To_date = range.To_date.AddMinutes(1)
                 End While
-            Case GraphTime.ONE_HOUR
+            Case GraphTime.OneHour
                 While range.From_date.Minute Mod 60 <> 0
                     range.From_date = range.From_date.AddMinutes(-1)
                 End While
@@ -1194,7 +1194,7 @@ Public Class ClsDataStorage
                 While range.To_date.Minute Mod 60 <> 0
                     range.To_date = range.To_date.AddMinutes(1)
                 End While
-            Case GraphTime.THIRTY_MIN
+            Case GraphTime.ThirtyMin
                 While range.From_date.Minute Mod 30 <> 0
                     range.From_date = range.From_date.AddMinutes(-1)
                 End While
@@ -1267,15 +1267,15 @@ Public Class ClsDataStorage
         Dim retstr As String = ""
         Dim timespan As String = ""
         Select Case type
-            Case GraphTime.ONE_MIN
+            Case GraphTime.OneMin
                 timespan = "Minute"
-            Case GraphTime.FIVE_MIN
+            Case GraphTime.FiveMin
                 timespan = "5 Minute"
             Case GraphTime.ONE_DAY
                 timespan = "1 Day"
-            Case GraphTime.ONE_HOUR
+            Case GraphTime.OneHour
                 timespan = "1 Hour"
-            Case GraphTime.THIRTY_MIN
+            Case GraphTime.ThirtyMin
                 timespan = "30 Minute"
         End Select
         retstr = _item + " " + timespan + ":" + range.From_date.ToString + "-" + range.To_date.ToString
@@ -1289,31 +1289,31 @@ Public Class ClsDataStorage
         Dim ienum As Dictionary(Of String, BarSeries).Enumerator
         Try
             Select Case t_time
-                Case GraphTime.ONE_MIN
+                Case GraphTime.OneMin
                     ' The enumerator is taken before parsing; parsing adds bars inside the series
                     ' but does not change the dictionary itself, so the enumerator remains valid
                     ' for ResetSeriesStates.
                     ienum = m_oneMinSeriesStorage.GetEnumerator
-                    ParseText(t_data, GraphTime.ONE_MIN)
-                Case GraphTime.FIVE_MIN
+                    ParseText(t_data, GraphTime.OneMin)
+                Case GraphTime.FiveMin
                     ienum = m_fiveMinSeriesStorage.GetEnumerator
-                    ParseText(t_data, GraphTime.FIVE_MIN)
+                    ParseText(t_data, GraphTime.FiveMin)
                 Case GraphTime.ONE_DAY
                     ienum = m_oneDaySeriesStorage.GetEnumerator
                     ParseText(t_data, GraphTime.ONE_DAY)
-                Case GraphTime.ONE_HOUR
+                Case GraphTime.OneHour
                     ienum = m_oneHourSeriesStorage.GetEnumerator
-                    ParseText(t_data, GraphTime.ONE_HOUR)
-                Case GraphTime.THIRTY_MIN
+                    ParseText(t_data, GraphTime.OneHour)
+                Case GraphTime.ThirtyMin
                     ienum = m_thirtyMinSeriesStorage.GetEnumerator
-                    ParseText(t_data, GraphTime.THIRTY_MIN)
+                    ParseText(t_data, GraphTime.ThirtyMin)
                 ' High/low data is parsed as day bars and applied to the day series.
-                Case GraphTime.HIGH_LOW
+                Case GraphTime.HighLow
                     ienum = m_oneDaySeriesStorage.GetEnumerator
                     ParseText(t_data, GraphTime.ONE_DAY)
-                Case GraphTime.WEEK
+                Case GraphTime.Weekly
                     ienum = m_weeklySeriesStorage.GetEnumerator
-                    ParseText(t_data, GraphTime.WEEK)
+                    ParseText(t_data, GraphTime.Weekly)
             End Select
             ' This runs only when parsing did not throw; after an exception the series keep their
             ' saved bar dates.
@@ -1359,7 +1359,7 @@ Public Class ClsDataStorage
     ''' </summary>
     Private Function AddToFullBook(ByVal m As MarketDataItem, ByVal sd As QuickFixEngineConstants.ExecutionSide) As MarketDataItem
         Dim tmpMI As MarketDataItem
-        If sd = QuickFixEngineConstants.ExecutionSide.BUY_SIDE Then
+        If sd = QuickFixEngineConstants.ExecutionSide.Bid Then
             tmpMI = New MarketDataItem()
             tmpMI.Amount = m.Amount
             tmpMI.Bank = m.Bank

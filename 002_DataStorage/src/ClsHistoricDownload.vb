@@ -59,15 +59,15 @@ Public Class ClsHistoricDownload
     ''' </summary>
     Private Shared Function IntervalMinutes(ByVal interval As GraphTime) As Integer
         Select Case interval
-            Case GraphTime.ONE_MIN
+            Case GraphTime.OneMin
                 Return 1
-            Case GraphTime.FIVE_MIN
+            Case GraphTime.FiveMin
                 Return 5
-            Case GraphTime.THIRTY_MIN
+            Case GraphTime.ThirtyMin
                 Return 30
-            Case GraphTime.ONE_HOUR
+            Case GraphTime.OneHour
                 Return 60
-            Case GraphTime.WEEK
+            Case GraphTime.Weekly
                 Return 10080
             Case Else
                 Return 1440

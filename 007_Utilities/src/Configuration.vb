@@ -85,8 +85,7 @@ Public Class Configuration
         doc.XmlResolver = Nothing
         doc.Load(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location), "theme.xml"))
 
-        ' The installer's file keys the item by its first declared name; ToString may give an alias.
-        Dim key As String = GetType(WhiteLabelSupport.ThemeItem).GetFields().First(Function(f) f.IsLiteral AndAlso themeItem.Equals(f.GetValue(Nothing))).Name
+        Dim key As String = themeItem.ToString()
         Dim searchExpression As String
         searchExpression = String.Format("//themes/applicationWL/add[@key='{0}']", key)
 
@@ -109,7 +108,7 @@ Public Class Configuration
             searchExpression = "//" & section
         Else
             doc = ThemeFile
-            If (section.Equals(WhiteLabelSupport.WhitelabelSection.applicationWL.ToString())) OrElse (section.Equals(WhiteLabelSupport.WhitelabelSection.custStatFooterWL.ToString())) OrElse (section.Equals(WhiteLabelSupport.WhitelabelSection.disclaimerWL.ToString())) OrElse (section.Equals("e2eePublicKeyWL")) Then
+            If (section.Equals("applicationWL")) OrElse (section.Equals("custStatFooterWL")) OrElse (section.Equals("disclaimerWL")) OrElse (section.Equals("e2eePublicKeyWL")) Then
                 searchExpression = "//themes/" & section
             Else
                 searchExpression = "//theme[@name='" & themeName & "']/" & section

@@ -253,17 +253,7 @@ Public Enum TimeIncrement
     Years = 256
     Datapoints = 512
     ' Other names of the members above (same value)
-    Minute = MinuteIncrement
-    Minutes = MinuteIncrement
-    Hour = HourIncrement
-    Hours = HourIncrement
-    Day = DayIncrement
-    Days = DayIncrement
     Daily = DayIncrement
-    Week = Weekly
-    Weeks = Weekly
-    Topofbook = RealTime
-    Tick = RealTime
 End Enum
 
 ''' <summary>
@@ -348,13 +338,6 @@ Public Enum HelpIdDefines
     HID_PlacALimiOrdeWithAnAddeTakeProf = 622922
     HID_PlacingAStopOrderWithAnAddedStop = 622923
     HID_PlacAStopOrdeWithAnAddeTakeProf = 622924
-    ' Other names of the members above (same value)
-    ExecutionCenteral = HID_TelmeTorTraderUserGuide
-    EPlaceOrder = HID_PlacingOrders
-    e6_PlaceAnOrder = HID_UsingTelmeTorTrader
-    e62_TradeTicketFields = HID_WorkingWithOrders
-    e622_TypesOfOrder = HID_PlacingOrders2
-    e6221_MarketOrders = HID_PlacingOrders2Topic
 End Enum
 
 ''' <summary>
@@ -481,7 +464,6 @@ Public Enum JournalEntryType
     <XmlIgnore()> Adjust = Adjustment
     <XmlIgnore()> Rollover = Roll
     <XmlIgnore()> ActivePositionValueChange = ProfitAndLoss
-    <XmlIgnore()> CommissionAdjust = Commission
     <XmlIgnore()> MMCommissionAdjust = MMCommission
 End Enum
 
@@ -1066,9 +1048,6 @@ Public Enum TradeStatus
     CANCELLED = 2
     ACTIVE = 3
     OUT_TRADE = 4
-    ' Other names of the members above (same value)
-    <XmlIgnore()> done = ACCEPTED
-    <XmlIgnore()> Executed = ACCEPTED
 End Enum
 
 ''' <summary>
@@ -1084,7 +1063,6 @@ Public Enum TradeType
     LD = 3
     TREAS = 4
     ' Other names of the members above (same value)
-    <XmlIgnore()> Spot = SP
     <XmlIgnore()> Execute = [OR]
     <XmlIgnore()> Swap = SW
     <XmlIgnore()> Loading = LD

@@ -12,10 +12,6 @@ Public Enum DisplaySize
     LARGE
     EXTRALARGE
     Quarter
-    ' Other names of the members above (same value)
-    normal = MEDIUM
-    xLarge = EXTRALARGE
-    HUGE = EXTRALARGE
 End Enum
 
 
@@ -97,26 +93,8 @@ Public Enum GraphTime
     monthly
     yearly
     ' Other names of the members above (same value)
-    ONE_MIN = OneMin
-    MINUTE = OneMin
-    min1 = OneMin
-    minutes = OneMin
-    FIVE_MIN = FiveMin
-    FIVE_MINUTE = FiveMin
     min5 = FiveMin
-    THIRTY_MIN = ThirtyMin
-    min30 = ThirtyMin
-    halfhour = ThirtyMin
-    ONE_HOUR = OneHour
-    HOURLY = OneHour
-    hour = OneHour
-    hours = OneHour
     ONE_DAY = OneDay
-    DAY = OneDay
-    daily = OneDay
-    HIGH_LOW = HighLow
-    BASE_TIME = HighLow
-    WEEK = Weekly
 End Enum
 
 ''' <summary>

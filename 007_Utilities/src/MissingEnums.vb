@@ -48,7 +48,6 @@ Public Enum UpdateType
     Modify
     ConfirmRedisplay
     DeleteOrder = Cancel
-    Entry = Modify
 End Enum
 
 ''' <summary>
@@ -78,7 +77,6 @@ Public Enum UserType
     admin
     bo
     ibrokerclient
-    <XmlIgnore()> Normal = Trading_User
     <XmlIgnore()> TAKER = Trading_User
     <XmlIgnore()> MoneyManager = Portfolio_Bank_User
     <XmlIgnore()> Type_Admin = admin

@@ -185,10 +185,8 @@ Public Enum ExpirationEnum
     IMMEDIATE_OR_CANCEL
     GOOD_FOR_MILLIS
     ' Other names of the members above (same value)
-    <XmlIgnore()> GTC = GOOD_TO_CANCEL
     <XmlIgnore()> GTD = GOOD_TO_TIME
     <XmlIgnore()> GTS = GOOD_FOR_SECONDS
-    <XmlIgnore()> IOC = IMMEDIATE_OR_CANCEL
     <XmlIgnore()> SSC = GOOD_FOR_MILLIS
 End Enum
 

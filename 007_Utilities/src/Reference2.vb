@@ -123,9 +123,6 @@ Public Enum CurrencyPairInformationRoundingMethod
     HalfPip
     WholePip
     ' Other names of the members above (same value)
-    <XmlIgnore()> One = None
-    <XmlIgnore()> Five = HalfPip
-    <XmlIgnore()> FiveOrAbove = HalfPip
     <XmlIgnore()> truncate = WholePip
 End Enum
 

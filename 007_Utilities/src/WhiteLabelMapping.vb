@@ -25,7 +25,7 @@ Public Class WhiteLabelMapping
     ''' </summary>
     Public Sub New(ByVal d As Object)
         mapping = String.Empty
-        section = WhiteLabelSupport.WhitelabelSection.generalWL.ToString()
+        section = "generalWL"
         defaultvalue = d
     End Sub
 End Class

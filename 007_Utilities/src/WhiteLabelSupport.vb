@@ -114,98 +114,6 @@ Public Class WhiteLabelSupport
         TradePanesShowTickets
         BINGOJOBSCRIPTSPATH
         BINGOJOBLOGSPATH
-        ' Other names of the members above (same value, so one stored name)
-        WorkSpaceName = CURRENT_LAYOUT
-        DEFAULTPA = DEFAULT_TRADE_SIZE
-        DefaultAmount = DEFAULT_TRADE_SIZE
-        DEFAULTPA_XAU = DEFAULT_TRADE_SIZE_AU
-        DefaultAmountXAU = DEFAULT_TRADE_SIZE_AU
-        DEFAULTPA_XAG = DEFAULT_TRADE_SIZE_AG
-        DefaultAmountXAG = DEFAULT_TRADE_SIZE_AG
-        DEFAULTQT_1 = DEFAULT_TRADE_AMOUNT1
-        DEFAULTQT_2 = DEFAULT_TRADE_AMOUNT2
-        DEFAULTQT_3 = DEFAULT_TRADE_AMOUNT3
-        DEFAULTQT_XAU_1 = DEFAULT_TRADE_AMOUNT1_AU
-        DEFAULTQT_XAU_2 = DEFAULT_TRADE_AMOUNT2_AU
-        DEFAULTQT_XAU_3 = DEFAULT_TRADE_AMOUNT3_AU
-        DEFAULTQT_XAG_1 = DEFAULT_TRADE_AMOUNT1_AG
-        DEFAULTQT_XAG_2 = DEFAULT_TRADE_AMOUNT2_AG
-        DEFAULTQT_XAG_3 = DEFAULT_TRADE_AMOUNT3_AG
-        TradeMGRTriggerSideBuy = DefaultTriggerSideBuy
-        TradeMGRTriggerSideSell = DefaultTriggerSideSell
-        defaultmaxslippage = MaxSlippageChecked
-        CONFIRMTRADE = ONECLICKCLOSE
-        EXPIRATIONTYPE = DEFAULT_EXPIRATION
-        ALLOWPF = ALLOW_PARTIAL_FILLS
-        DEFLOTDISP = CURRENCY_DISPLAY_SIZE
-        Instrument_size = CURRENCY_DISPLAY_SIZE
-        NUMCHARTOBJECTS = CHART_OBJECTS_TO_DISPLAY
-        INSTRUMENT_GRID = LANGUAGE
-        Instrument_Ccy_Pairs = LANGUAGE
-        Instruments = LANGUAGE
-        UserCreateSeparateProcess = LANGUAGE
-        WhiteLabelLanguage = LANGUAGE
-        LayoutsLocked = LAYOUTS_LOCKED
-        Type_ImmovablePanels = LAYOUTS_LOCKED
-        ShowIconOnDocument = LAYOUTS_LOCKED
-        IPAddress = FIX_STACK
-        DbType = FIX_STACK
-        SCINAActionURL = MARGIN_SERVER
-        proxyipaddressport = MARGIN_SERVER_PROXY
-        WL_ProxyAddress = MARGIN_SERVER_PROXY
-        WL_ProxyUser = PROXYUSER
-        WL_ProxyPassword = PROXYPASSWORD
-        UsePoxy = USE_PROXY_SERVER
-        WL_HasProxy = USE_PROXY_SERVER
-        WhatNotify = NOTIFY_FOR
-        NUMTRADES = NOTIFY_FOR
-        UserID = STREAM_ID
-        UserName = STREAM_ID
-        Port = STREAM_PORT
-        TargetCompId = TARGET_COMP_ID
-        DoNotAutomaticallyClose = NOTIFY_DO_NOT_AUTO_CLOSE
-        DISPLAYNOTIFICATIONTILLTRADED = NOTIFY_DO_NOT_AUTO_CLOSE
-        AutoCloseInterval = NOTIFICATION_INTERVAL
-        NOTIFICATIONDURATION = NOTIFICATION_INTERVAL
-        TradeExecutionSound = SOUND
-        TradeAlertSound = SOUND
-        defaultslippagepips = SLIPPAGE
-        TradeMGRStopLossSlipp = SLIPPAGE
-        WindowSize = ApplicationSize
-        defaulttrailbypips = TrailBy
-        PositionGroupBy = POSITION_GROUPBY
-        PositionsTile = POSITION_GROUPBY
-        EconCalInNewsSummary = ECOCALINNEWS
-        sockscertificate = SSLCertificateID
-        KeyboardShortcuts = KEYBOARDTRADING_ENABLED
-        TradeKeyboard = KEYBOARDTRADING_ENABLED
-        keyboardtrade = KEYBOARDTRADING_MAPPING
-        ConvertedLots = CONVERTED_AMOUNT_TO_LOTS
-        ThemeName = THEME
-        Type_SkinName = THEME
-        Theme_Name = THEME
-        HideIntruments = THEME
-        Background = THEME
-        LanguageMapping = LANGUAGE_MAPPING
-        AUTOLIQUIDATEENABLED = USING_MARGIN
-        MarketSlippageDefaultEnabled = MARKET_SLIPPAGE_CHECKED
-        MarketSlippageEnabled = MARKET_SLIPPAGE_CHECKED
-        MarketSlippagePercentage = MARKET_SLIPPAGE_DEFAULT_AMOUNT
-        GoodTillSeconds = MARKET_SLIPPAGE_GTS
-        MarketSlippageSeconds = MARKET_SLIPPAGE_GTS
-        DefaultSLPips = TAKELOSS_PIPS
-        DefaultTPPips = TAKEPROFIT_PIPS
-        DefaultTPSLMarketRate = PROTECT_RELATIVE_TO_MARKET
-        UseQAOveride = useQAResource
-        QAOveride = qaResource
-        DefaultDiscretion = DEFAULT_DISCRETIONARY_PIPS
-        DefaultDiscretionaryPips = DEFAULT_DISCRETIONARY_PIPS
-        LimitDiscretionDefault = DEFAULT_DISCRETIONARY_PIPS
-        AutoProtectOrderConfigs = AUTO_PROTECT_CONFIGS
-        IsAutoProtectEnabled = AUTO_PROTECT_IS_ENABLED
-        EnableAutoProtect = AUTO_PROTECT_IS_ENABLED
-        IsAutoProtectTakeProfitEnabled = AUTO_PROTECT_IS_TAKE_PROFIT_ENABLED
-        IsAutoProtectStopLossEnabled = AUTO_PROTECT_IS_STOP_LOSS_ENABLED
     End Enum
 
     ''' <summary>
@@ -215,9 +123,6 @@ Public Class WhiteLabelSupport
     Public Enum CustStatFooterSection
         enUS
         jaJP
-        ' Other names of the members above (same value)
-        CustStat = enUS
-        CustStatJaJP = jaJP
     End Enum
 
 
@@ -365,101 +270,6 @@ Public Class WhiteLabelSupport
         SortFullBookByAmount
         TradeTicketPopup
         VIKING_LINKS_SHOW
-        ' Other names of the members above (same value, so one stored name)
-        _WHITELABELCOMMISSION = COMMISSIONS
-        CommissionDetail = COMMISSIONS
-        UseAccountCommission = COMMISSIONS
-        CUSTOMER_STATEMENT = EnableCustomerReport
-        UseAccountRolloverInterest = EnableCSRptRolloverInterestField
-        UseAccountInterest = EnableCSRptCashInterestField
-        UseAccountM2M = EnableCSRptMarkToMarketPLField
-        UseBeginningEquity = EnableCSRptBeginningEquityField
-        ACCOUNT_INFORMATION_REPORT = EnableAccountInfoReport
-        ORDER_HISTORY_REPORT = ENABLE_ORDERHISTORY_REPORT
-        CloseAllToolBar = IS_CLOSE_ALL_POSITIONS_ENABLED
-        STOCK_LIST = Stocks
-        Type_Stocks = Stocks
-        StockSymbols = Stocks
-        PreferredList = Stocks
-        instruments = PERMISSIONED_TO_CHANGE_INSTRUMENTS
-        chart = PERMISSIONED_TO_CHANGE_CHART
-        blotter = PERMISSIONED_TO_CHANGE_BLOTTER
-        themes = PERMISSIONED_TO_CHANGE_THEME
-        GtsSupport = PERMISSIONED_FOR_EXTENDED_EXPIRETYPES
-        IsGTCAllowed = PERMISSIONED_FOR_EXTENDED_EXPIRETYPES
-        application = CHANGE_APPLICATION_PRIVILEGE
-        TrailingStopAllowed = ALLOWTRAILINGSTOP
-        ProSpreadEnabled = ALLOWTRAILINGSTOP
-        eanabled = AllowEffectiveStopRate
-        stoplosseanabled = StopLossSupported
-        DEFAULTCURRENCY = METALS
-        HisturlAddress = PRICE_HISTORY_URL
-        Histurl_User = PRICE_HISTORY_USERNAME
-        Histurl_Pass = PRICE_HISTORY_PASSWORD
-        HasUSDAmountOnTradeDialog = ENABLE_USD_EQUIVALENT_WARNING
-        Alerts = ENABLE_ALERTS
-        NEWSSOURCE = NEWS_SOURCE
-        CALSOURCE = CalendarSource
-        RSSFEED_USER = NEWS_CALENDAR_USERNAME
-        RSSFEED_PASSWORD = NEWS_CALENDAR_PASSWORD
-        DisplayLotSizes = ShowAndEnforceLotSizes
-        EnableHotkeys = ENABLE_HOTKEYS
-        HotKeySupport = ENABLE_HOTKEYS
-        IsPartialFillCheckBoxVisibleByDefault = IS_PARTIAL_FILL_ENABLED
-        PM_PreferenceOrSetting = PERMISSIONED_TO_CHANGE_PARTIAL_FILL_OPTIONS
-        IsLargeOrderTradingMode = LARGE_ORDER_TRADING_MODE
-        StockQuote = ENABLE_STOCK_QUOTES
-        UsingWhiteLabelStocks = ENABLE_STOCK_QUOTES
-        CurrencyList = ShowInstrumentGrid
-        RateTileGridEnabled = ShowInstrumentGrid
-        MAX_DEPTH_SHOWN = MaximumDepthShown
-        SUPPORTEDTRADEAMOUNT = TradeBlockSize
-        TRADE_INC_DEC_AMOUNT = TradeBlockSize
-        DefaultAllocationGroupAllocations = MM_ALLOCATION_SET
-        AllocationGroup1Allocations = MM_ALLOCATION_SET_1
-        AllocationGroup2Allocations = MM_ALLOCATION_SET_2
-        AllocationGroup3Allocations = MM_ALLOCATION_SET_3
-        DefaultAllocationGroupType = MM_ALLOCATION_TYPE
-        AllocationGroup1Type = MM_ALLOCATION_TYPE_1
-        AllocationGroup2Type = MM_ALLOCATION_TYPE_2
-        AllocationGroup3Type = MM_ALLOCATION_TYPE_3
-        DefaultAllocationGroupLotSize = MM_LOTSIZE
-        AllocationGroup1LotSize = MM_LOTSIZE1
-        AllocationGroup2LotSize = MM_LOTSIZE2
-        AllocationGroup3LotSize = MM_LOTSIZE3
-        DefaultAllocationGroupLotSizeGold = MM_LOTSIZE_AU
-        AllocationGroup1LotSizeGold = MM_LOTSIZE_AU1
-        AllocationGroup2LotSizeGold = MM_LOTSIZE_AU2
-        AllocationGroup3LotSizeGold = MM_LOTSIZE_AU3
-        DefaultAllocationGroupLotSizeSilver = MM_LOTSIZE_AG
-        AllocationGroup1LotSizeSilver = MM_LOTSIZE_AG1
-        AllocationGroup2LotSizeSilver = MM_LOTSIZE_AG2
-        AllocationGroup3LotSizeSilver = MM_LOTSIZE_AG3
-        NewPammGroupAllocations = MM_ALLOCATION_SET_PAMM_MANUAL_ENTER
-        NewLammGroupAllocations = MM_ALLOCATION_SET_LAMM_MANUAL_ENTER
-        NewPammGroupType = MM_ALLOCATION_TYPE_PAMM_MANUAL_ENTER
-        NewLammGroupType = MM_ALLOCATION_TYPE_LAMM_MANUAL_ENTER
-        NewLammGroupLotSize = MM_LOTSIZE_MANUAL_ENTER
-        NewLammGroupLotSizeSilver = MM_LOTSIZE_AG_MANUAL_ENTER
-        NewLammGroupLotSizeGold = MM_LOTSIZE_AU_MANUAL_ENTER
-        OneClickOptionSelected = OneClickAllocationGroupName
-        OneClickType = OneClickAllocationGroupName
-        Feature = ENABLE_MARKET_SLIPPAGE
-        HandleMarketSlippage = ENABLE_MARKET_SLIPPAGE
-        HideMarketSlippage = ENABLE_MARKET_SLIPPAGE
-        ShowMarketSlippage = ENABLE_MARKET_SLIPPAGE
-        whiteLabelMarketSlippage = ENABLE_MARKET_SLIPPAGE
-        ShowLimitDiscretion = ENABLE_DISCRETIONARY_ORDERS
-        ConditionalTouchOrderStopLossSide = VIKING_ENABLE_STOP_TRIGGER_SIDE
-        stoplosstriggercurrencyside = VIKING_ENABLE_STOP_TRIGGER_SIDE
-        MaxExpDays = MaximumGTD
-        SESSION_FOLLOWS_NY = USE_TRADEDOWNLOAD_NY
-        ChangePasswordMenu = ALLOW_CHANGE_PASSWORD
-        ShowHelp = VIKING_IS_HELP_ENABLED
-        SlaURI = HUB_AGREEMENT_URL
-        RFS_REFRESH_INTERVAL = CALENDAR_NEWS_POLLING_INTERVAL
-        EnableAutoProtect = PERMISSIONED_TO_USE_AUTO_PROTECT
-        IsAutoCloseAllowed = PERMISSIONED_TO_USE_AUTO_PROTECT
      End Enum
 
 #End Region
@@ -502,18 +312,6 @@ Public Class WhiteLabelSupport
         Ticket
         Trading
         WhitelabelStrings
-        ' Other names of the members above (same value)
-        General = generalWL
-        blotter = blotterWL
-        Theme_and_Colors = blotterWL
-        colors = instrumentsWL
-        Common = instrumentsWL
-        chart = chartWL
-        charting = chartWL
-        application = applicationWL
-        Current = themeWL
-        custStat = custStatFooterWL
-        RES_Disclaimer = disclaimerWL
     End Enum
 
     ''' <summary>
@@ -630,107 +428,6 @@ Public Class WhiteLabelSupport
         NewsCalendarAlterColor1
         NewsCalendarAlterColor2
         UseNickNameLogin
-        ' Other names of the members above (same value)
-        ApplicationName = APPLICATION_NAME
-        Title = APPLICATION_NAME
-        CustStatementLogo = REPORT_HEADER_IMAGE
-        HelpSiteUrl = HELP_FILE_NAME
-        NewsStoryBackgroundImage = NEWS_BACKGROUND_IMAGE
-        ShowPammBalance = MM_ALLOCATE_BY_BALANCE_VISIBLE
-        DefaultLayout = LAYOUT_LIST
-        TextForeColor = THEME_CONTROL_TEXT
-        ErrorForeColor = THEME_ERROR_TEXT
-        invalid = THEME_INVALID_ENTRY
-        chart_backcolor = CHART_BACKGROUND_COLOR
-        chartScrollFromColor = CHART_BACKGROUND_COLOR
-        chart_backcolor2 = CHART_BACKGROUND_COLOR2
-        chartScrollToColor = CHART_BACKGROUND_COLOR2
-        chart_labelcolor = CHART_FOREGROUND_COLOR
-        chartCurrColor = CHART_FOREGROUND_COLOR
-        chart_uptickcolor = CHART_UPTICK_COLOR
-        chartCurrUpColor = CHART_UPTICK_COLOR
-        chart_downtickcolor = CHART_DOWNTICK_COLOR
-        chartCurrDownColor = CHART_DOWNTICK_COLOR
-        chart_gridcolor = CHART_GRID_COLOR
-        chartGridColor = CHART_GRID_COLOR
-        MAXCHARTs = CHART_MAXIMUM_SHOWN
-        BIDASK = INSTRUMENT_ITEM_BIDOFFER_TEXT_COLOR
-        Textcolor = INSTRUMENT_ITEM_TEXT_COLOR
-        currencyItemText = INSTRUMENT_ITEM_TEXT_COLOR
-        GeneralForeground = INSTRUMENT_ITEM_TEXT_COLOR
-        UseThemeInstruments = INSTRUMENT_USE_THEME
-        whiteLabelCustomize = INSTRUMENT_USE_THEME
-        CurrencyBackColorRight = INSTRUMENT_ITEM_TITLEBAR_COLOR_N
-        currencyItemTitleBar = INSTRUMENT_ITEM_TITLEBAR_COLOR_N
-        DefaultInstrumentInActiveBorder = INSTRUMENT_ITEM_TITLEBAR_COLOR_N
-        CurrencyBackColor = INSTRUMENT_ITEM_TITLEBAR_CURR_COLOR_N
-        currencyItemTopRow = INSTRUMENT_ITEM_TITLEBAR_CURR_COLOR_N
-        DefaultInstrumentActiveBorder = INSTRUMENT_ITEM_TITLEBAR_CURR_COLOR_N
-        BidBackColor = INSTRUMENT_ITEM_BIDBUTTON_COLOR_N
-        currencyItemBid = INSTRUMENT_ITEM_BIDBUTTON_COLOR_N
-        DefaultInstrumentBidBackground = INSTRUMENT_ITEM_BIDBUTTON_COLOR_N
-        OfferBackColor = INSTRUMENT_ITEM_OFFERBUTTON_COLOR_N
-        currencyItemOffer = INSTRUMENT_ITEM_OFFERBUTTON_COLOR_N
-        DefaultInstrumentOfferBackground = INSTRUMENT_ITEM_OFFERBUTTON_COLOR_N
-        currencyItemBackgroundEven = INSTRUMENT_ITEM_UNSELECTED_EVENBACKGROUND_COLOR_N
-        currencyItemBackgroundOdd = INSTRUMENT_ITEM_UNSELECTED_ODDBACKGROUND_COLOR_N
-        currencyItemBackgroundActive = INSTRUMENT_ITEM_SELECTED_BACKGROUND_COLOR_N
-        PanelSelectedBackGroundColor = INSTRUMENT_ITEM_SELECTED_BACKGROUND_COLOR_N
-        DefaultInstrumentSelectedBackground = INSTRUMENT_ITEM_SELECTED_BACKGROUND_COLOR_N
-        currencyItemTitleBarAcive = INSTRUMENT_ITEM_SELECTED_TITLEBAR_COLOR_N
-        DefaultInstrumentSelectedTitle = INSTRUMENT_ITEM_SELECTED_TITLEBAR_COLOR_N
-        currencyItemBuy = INSTRUMENT_ITEM_BUYBUTTON_COLOR_N
-        DefaultInstrumentBuyBackground = INSTRUMENT_ITEM_BUYBUTTON_COLOR_N
-        BorderColor = INSTRUMENT_ITEM_BORDER_COLOR_N
-        currencyItemBorder = INSTRUMENT_ITEM_BORDER_COLOR_N
-        currencyItemSell = INSTRUMENT_ITEM_SELLBUTTON_COLOR_N
-        DefaultInstrumentSellBackground = INSTRUMENT_ITEM_SELLBUTTON_COLOR_N
-        currencyItemPositionInfo = INSTRUMENT_ITEM_POSITIONINFO_COLOR_N
-        DefaultInstrumentBGPos = INSTRUMENT_ITEM_POSITIONINFO_COLOR_N
-        buttonBackgroundOneClick = INSTRUMENT_ITEM_ONECLICK_COLOR_N
-        DefaultInstrumentOneClick = INSTRUMENT_ITEM_ONECLICK_COLOR_N
-        UseThemeNews = BLOTTER_USE_THEME
-        BlotterEvenBackColor = BLOTTER_EVENBACKGROUND_COLOR
-        BlotterBackGroundEven = BLOTTER_EVENBACKGROUND_COLOR
-        BlotterBackGroundOdd = BLOTTER_ODDBACKGROUND_COLOR
-        BlotterFontEven = BLOTTER_EVENFOREGROUND_COLOR
-        BlotterFontOdd = BLOTTER_ODDFOREGROUND_COLOR
-        BlotterSelectedBackground = BLOTTER_SELECTED_BACKGROUND_COLOR
-        BlotterSelectedForeground = BLOTTER_SELECTED_FOREGROUND_COLOR
-        LongBackColor = LONG_POSITION_COLOR
-        LongPositionBlotterColor = LONG_POSITION_COLOR
-        LongPositionForeColor = LONG_POSITION_COLOR
-        shortBackColor = SHORT_POSITION_COLOR
-        ShortPositionBlotterColor = SHORT_POSITION_COLOR
-        ShortPositionForeColor = SHORT_POSITION_COLOR
-        profitBackColor = BLOTTER_PROFIT_COLOR
-        PositiveProfitBlotterColor = BLOTTER_PROFIT_COLOR
-        PositiveProfitForeColor = BLOTTER_PROFIT_COLOR
-        lossBackColor = BLOTTER_LOSINGMONEY_COLOR
-        NegativeProfitBlotterColor = BLOTTER_LOSINGMONEY_COLOR
-        NegativeProfitForeColor = BLOTTER_LOSINGMONEY_COLOR
-        MAR_COL_OK_BG = MARGIN_OK_BG
-        MAR_COL_Liq_BG = MARGIN_LIQUIDATE_BG
-        MAR_COL_ALT_BG = MARGIN_ALERT_BG
-        MAR_COL_SEL_BG = MARGIN_SELLOUT_BG
-        MAR_COL_OK_FG = MARGIN_OK_FG
-        MAR_COL_Liq_FG = MARGIN_LIQUIDATE_FG
-        MAR_COL_ALT_FG = MARGIN_ALERT_FG
-        MAR_COL_SEL_FG = MARGIN_SELLOUT_FG
-        WhiteLabelResource = RESOURCE_NAME
-        BretFixUrl = BETA_FIX_URL
-        BretFixUrlTK1 = BETA_FIX_URL_TOK
-        BretFixUrlLD4 = BETA_FIX_URL_LDN
-        BretEndPointsTOK = BETA_MARGIN_TOK_URL
-        BretEndPointsLDN = BETA_MARGIN_LDN_URL
-        DretFixUrlTK1 = DEMO_FIX_URL_TOK
-        DretFixUrlLD4 = DEMO_FIX_URL_LDN
-        DretEndPointsTOK = DEMO_MARGIN_URL_TOK
-        DretEndPointsLDN = DEMO_MARGIN_URL_LDN
-        PretFixUrlTK1 = RETAIL_PROD_FIX_URL_TOK
-        PretFixUrlLD4 = RETAIL_PROD_FIX_URL_LDN
-        PretEndPointsTOK = RETAIL_PROD_MARGIN_URL_TOK
-        PretEndPointsLDN = RETAIL_PROD_MARGIN_URL_LDN
     End Enum
 
 
@@ -1027,8 +724,6 @@ Public Class WhiteLabelSupport
         ' Languages
         whitelabelItems(WhiteLabelItem.SUPPORTED_LANGUAGES.ToString()) = New WhiteLabelMapping("SUPPORTED_LANGUAGES", WhitelabelSection.applicationWL.ToString, "")
         whitelabelItems(WhiteLabelItem.LANGUAGE_MAPPING.ToString()) = New WhiteLabelMapping("LANGUAGE_MAPPING", WhitelabelSection.applicationWL.ToString, "")
-        ' The database item of the same name shares this entry, also when its aliases give it another ToString.
-        whitelabelItems(DataBaseItem.LANGUAGE_MAPPING.ToString()) = whitelabelItems(WhiteLabelItem.LANGUAGE_MAPPING.ToString())
 
         'News
         whitelabelItems(WhiteLabelItem.NewsHoursToKeep.ToString()) = New WhiteLabelMapping(WhiteLabelItem.NewsHoursToKeep.ToString(), WhitelabelSection.applicationWL.ToString, CInt(48))
@@ -1169,14 +864,14 @@ Public Class WhiteLabelSupport
         ' For these items the section argument is the item name rather than a WhitelabelSection.
         ' Accessors that use GetSection therefore read and write an XML element named after the
         ' item itself.
-        whitelabelItems(WhiteLabelItem.VIKING_IS_HELP_ENABLED.ToString()) = New WhiteLabelMapping("VIKING_IS_HELP_ENABLED", "VIKING_IS_HELP_ENABLED", "")
+        whitelabelItems(WhiteLabelItem.VIKING_IS_HELP_ENABLED.ToString()) = New WhiteLabelMapping(WhiteLabelItem.VIKING_IS_HELP_ENABLED.ToString(), WhiteLabelItem.VIKING_IS_HELP_ENABLED.ToString(), "")
         whitelabelItems(WhiteLabelItem.VIKING_HELP_URL.ToString()) = New WhiteLabelMapping(WhiteLabelItem.VIKING_HELP_URL.ToString(), WhiteLabelItem.VIKING_HELP_URL.ToString(), "")
-        whitelabelItems(WhiteLabelItem.ENABLE_DISCRETIONARY_ORDERS.ToString()) = New WhiteLabelMapping("ENABLE_DISCRETIONARY_ORDERS", WhitelabelSection.applicationWL.ToString(), True)
+        whitelabelItems(WhiteLabelItem.ENABLE_DISCRETIONARY_ORDERS.ToString()) = New WhiteLabelMapping(WhiteLabelItem.ENABLE_DISCRETIONARY_ORDERS.ToString(), WhitelabelSection.applicationWL.ToString(), True)
         whitelabelItems(WhiteLabelItem.ENABLE_MARKET_OCO.ToString()) = New WhiteLabelMapping(WhiteLabelItem.ENABLE_MARKET_OCO.ToString(), WhitelabelSection.applicationWL.ToString(), True)
         ' HUB_AGREEMENT_URL defaults to a blank page. CALENDAR_NEWS_POLLING_INTERVAL defaults to
         ' "30000", stored as text that CInt in WhiteLabelInteger converts to 30000.
-        whitelabelItems(WhiteLabelItem.HUB_AGREEMENT_URL.ToString()) = New WhiteLabelMapping("HUB_AGREEMENT_URL", "HUB_AGREEMENT_URL", "about:blank")
-        whitelabelItems(WhiteLabelItem.CALENDAR_NEWS_POLLING_INTERVAL.ToString()) = New WhiteLabelMapping("CALENDAR_NEWS_POLLING_INTERVAL", "CALENDAR_NEWS_POLLING_INTERVAL", "30000")
+        whitelabelItems(WhiteLabelItem.HUB_AGREEMENT_URL.ToString()) = New WhiteLabelMapping(WhiteLabelItem.HUB_AGREEMENT_URL.ToString(), WhiteLabelItem.HUB_AGREEMENT_URL.ToString(), "about:blank")
+        whitelabelItems(WhiteLabelItem.CALENDAR_NEWS_POLLING_INTERVAL.ToString()) = New WhiteLabelMapping(WhiteLabelItem.CALENDAR_NEWS_POLLING_INTERVAL.ToString(), WhiteLabelItem.CALENDAR_NEWS_POLLING_INTERVAL.ToString(), "30000")
         ' This flag is driven by a FIX key with a different name, AUTO_PROTECT_ORDERS_ENABLED. It
         ' defaults to False, although the auto-protect database flags above default to True.
         whitelabelItems(WhiteLabelItem.PERMISSIONED_TO_USE_AUTO_PROTECT.ToString()) = New WhiteLabelMapping("AUTO_PROTECT_ORDERS_ENABLED", WhitelabelSection.applicationWL.ToString(), False)

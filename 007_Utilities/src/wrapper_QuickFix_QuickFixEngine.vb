@@ -1003,11 +1003,6 @@ Public Class QuickFixEngineConstants
         Buy
         Sell
         Undisclosed = 7           'QBOT Only
-        ' Other names of the members above (same value)
-        SIDE_BUY = Buy
-        sideBUY = Buy
-        SIDE_SELL = Sell
-        Undefined = Unused
     End Enum
 
     ''' <summary>
@@ -1047,12 +1042,6 @@ Public Class QuickFixEngineConstants
         Offer = 2
         None = 0
         ' Other names of the members above (same value)
-        Buy = Bid
-        BUY_SIDE = Bid
-        SellSide = Bid
-        BRS_EXECUTION_SIDE_BID = Bid
-        Sell = Offer
-        SELL_SIDE = Offer
         BuySide = Offer
     End Enum
 #End Region

@@ -174,7 +174,7 @@ Public Class FullBookType
         Try
             Dim price As String
 
-            If sd = Utilities.QuickFixEngineConstants.ExecutionSide.Buy Then
+            If sd = Utilities.QuickFixEngineConstants.ExecutionSide.Bid Then
 
                 retrow = _bidTable.Rows.Find(item.EntryId.Trim)
                 If (retrow Is Nothing) Then
@@ -233,9 +233,9 @@ Public Class FullBookType
     ''' </summary>
     Public Sub Add(ByVal item As MarketDataItem, ByVal sd As Utilities.QuickFixEngineConstants.ExecutionSide, ByVal amountMultiplier As ULong)
         Dim exist As Boolean
-        If sd = Utilities.QuickFixEngineConstants.ExecutionSide.Buy Then
+        If sd = Utilities.QuickFixEngineConstants.ExecutionSide.Bid Then
             Dim retrow As DataRow
-            retrow = GetRowInfo(item, Utilities.QuickFixEngineConstants.ExecutionSide.Buy, amountMultiplier, exist)
+            retrow = GetRowInfo(item, Utilities.QuickFixEngineConstants.ExecutionSide.Bid, amountMultiplier, exist)
             If Not exist Then
                 ' The detached row's values are copied in through ItemArray. With the primary
                 ' key set, LoadDataRow appends the row as new, and passing True accepts it so
@@ -247,7 +247,7 @@ Public Class FullBookType
             End If
         Else
             Dim retrow As DataRow
-            retrow = GetRowInfo(item, Utilities.QuickFixEngineConstants.ExecutionSide.Sell, amountMultiplier, exist)
+            retrow = GetRowInfo(item, Utilities.QuickFixEngineConstants.ExecutionSide.Offer, amountMultiplier, exist)
             If Not exist Then
                 _offerTable.BeginLoadData()
                 _offerTable.LoadDataRow(retrow.ItemArray, True)
@@ -273,7 +273,7 @@ Public Class FullBookType
         Dim foundRows() As DataRow
         Dim ret As Boolean = True
 
-        If sd = Utilities.QuickFixEngineConstants.ExecutionSide.Buy Then
+        If sd = Utilities.QuickFixEngineConstants.ExecutionSide.Bid Then
             foundRows = _bidTable.Select(expression)
             If foundRows.Length > 0 Then
                 ' The primary key allows at most one match, so removing the first found row
@@ -307,13 +307,13 @@ Public Class FullBookType
         Dim topView As DataView
         Dim toprate As Decimal = 0
         Dim topqty As Double = 0
-        If sd = Utilities.QuickFixEngineConstants.ExecutionSide.Buy Then
+        If sd = Utilities.QuickFixEngineConstants.ExecutionSide.Bid Then
             t = Utilities.ChartDataType.BuyLevels
         End If
 
         topView = Me.SortedView(t)
 
-        If sd = Utilities.QuickFixEngineConstants.ExecutionSide.Buy Then
+        If sd = Utilities.QuickFixEngineConstants.ExecutionSide.Bid Then
             If topView.Count > 0 Then
                 toprate = CDec(topView(0)(_rateCol))
                 topqty = CDbl(topView(0)(_qtyCol))

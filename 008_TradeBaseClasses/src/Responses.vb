@@ -277,7 +277,7 @@ Public MustInherit Class Displayer
         _seriesHash = New Dictionary(Of String, SeriesType)
 
         _info.interval = 1 'default to 1 day
-        _info.type = TimeIncrement.day
+        _info.type = TimeIncrement.DayIncrement
     End Sub
 
     Public Overridable Sub CreateSeries(ByVal series As SeriesType)
@@ -714,17 +714,17 @@ Public MustInherit Class DataSource
     ''' </summary>
     Public Shared Function GetEarliestDateAllowed(ByRef gt As GraphTime) As Date
         Dim r As Long
-        If gt = Utilities.GraphTime.day Then
+        If gt = Utilities.GraphTime.OneDay Then
             r = 7
-        ElseIf gt = GraphTime.hour Then
+        ElseIf gt = GraphTime.OneHour Then
             r = 30
-        ElseIf gt = GraphTime.halfhour Then
+        ElseIf gt = GraphTime.ThirtyMin Then
             r = 60
         ElseIf gt = GraphTime.tenmin Then
             r = 120
-        ElseIf gt = GraphTime.week Then
+        ElseIf gt = GraphTime.Weekly Then
             r = 12365
-        ElseIf gt = GraphTime.minute Then
+        ElseIf gt = GraphTime.OneMin Then
             r = 2
         ElseIf gt = GraphTime.tick Then
             r = 100000

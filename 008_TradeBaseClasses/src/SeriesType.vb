@@ -104,16 +104,16 @@ Public Class SeriesType
     Public Function DataType() As GraphTime
         Dim retGt As GraphTime
         Select Case TimeType
-            Case TimeIncrement.Minutes
+            Case TimeIncrement.MinuteIncrement
                 If Me.DataInterval \ 30 = 1 Then
-                    Return GraphTime.min30
+                    Return GraphTime.ThirtyMin
                 ElseIf Me.DataInterval \ 5 >= 1 Then
                     Return GraphTime.min5
                 Else
-                    Return GraphTime.min1
+                    Return GraphTime.OneMin
                 End If
-            Case TimeIncrement.Days
-                Return GraphTime.daily
+            Case TimeIncrement.DayIncrement
+                Return GraphTime.OneDay
             Case TimeIncrement.Months
                 Return GraphTime.monthly
             Case TimeIncrement.Years

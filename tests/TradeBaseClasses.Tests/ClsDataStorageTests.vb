@@ -39,29 +39,29 @@ Public Class ClsDataStorageTests
             info.HistoricDownloadUrl = New Uri("http://127.0.0.1:" & port & "/pricehistory")
             info.HistoricDownloadUsername = "user"
             info.HistoricDownloadPassword = "secret"
-            info.AddTimePeriod(5, TimeIncrement.Minute)
-            info.AddTimePeriod(15, TimeIncrement.Minute)
-            info.AddTimePeriod(1, TimeIncrement.Day)
+            info.AddTimePeriod(5, TimeIncrement.MinuteIncrement)
+            info.AddTimePeriod(15, TimeIncrement.MinuteIncrement)
+            info.AddTimePeriod(1, TimeIncrement.DayIncrement)
             QuickFixEngine.ServerTime = Date.UtcNow
             Dim storage As New ClsDataStorage("EUR/USD", 4, MarketLevel.TopOfBook, 1, 4)
 
             Dim done As New ManualResetEvent(False)
             Dim range As New dateRange(TimeFormat.GMT)
             range.SetRange(New Date(2024, 1, 5, 10, 0, 0), New Date(2024, 1, 5, 10, 20, 0))
-            storage.MakeDataRequest(Me, GraphTime.FIVE_MIN, range, Sub(t, s, v) done.Set(), "EUR/USD", True)
+            storage.MakeDataRequest(Me, GraphTime.FiveMin, range, Sub(t, s, v) done.Set(), "EUR/USD", True)
             Assert.IsTrue(done.WaitOne(10000), "no answer to the history request")
             StringAssert.Contains("base=EUR&term=USD&from=202401051000&to=202401051020&interval=5", query)
             Assert.AreEqual("Basic " & Convert.ToBase64String(Encoding.UTF8.GetBytes("user:secret")), auth)
 
             ' Four five-minute bars; the fifteen-minute series joins the first three.
-            Dim fiveMin As New SeriesType("EUR/USD") With {.DataSource = storage, .DataInterval = 5, .TimeType = TimeIncrement.Minute}
+            Dim fiveMin As New SeriesType("EUR/USD") With {.DataSource = storage, .DataInterval = 5, .TimeType = TimeIncrement.MinuteIncrement}
             Assert.AreEqual(4, fiveMin.Count())
             Assert.AreEqual(1.1020, fiveMin.GetData(1, ChartDataType.HIGH))
             Assert.AreEqual(1.1, fiveMin.GetData(1, ChartDataType.LOW))
-            Assert.AreEqual(2, storage.Count(15, TimeIncrement.Minute))
+            Assert.AreEqual(2, storage.Count(15, TimeIncrement.MinuteIncrement))
             Assert.AreEqual(New Double() {1.1, 1.102, 1.098, 1.0985},
-                            {storage.GetOpen(0, 15, TimeIncrement.Minute), storage.GetHigh(0, 15, TimeIncrement.Minute),
-                             storage.GetLow(0, 15, TimeIncrement.Minute), storage.GetClose(0, 15, TimeIncrement.Minute)})
+                            {storage.GetOpen(0, 15, TimeIncrement.MinuteIncrement), storage.GetHigh(0, 15, TimeIncrement.MinuteIncrement),
+                             storage.GetLow(0, 15, TimeIncrement.MinuteIncrement), storage.GetClose(0, 15, TimeIncrement.MinuteIncrement)})
 
             ' A tick inside the last bar updates it; a later one opens a new bar.
             Dim updates As New List(Of DataUpdateType)

@@ -33,7 +33,7 @@ Public Class DataSourceTests
         Dim timer As Timer = CType(GetType(DataSource).GetField("_failTimer", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Timer)
         timer.Change(0, 100)
         Try
-            source.MakeDataRequest(Me, GraphTime.FIVE_MIN, New dateRange(TimeFormat.GMT), Nothing, "EUR/USD")
+            source.MakeDataRequest(Me, GraphTime.FiveMin, New dateRange(TimeFormat.GMT), Nothing, "EUR/USD")
             Assert.AreEqual(1, source.Attempts)
             ' One retry a tick, not all at once.
             Thread.Sleep(500)

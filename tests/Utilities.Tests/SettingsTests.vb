@@ -15,7 +15,20 @@ Namespace Global.Utilities.Tests
             WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL) = 9
             WhiteLabelSupport.InitializeProperties()
             Assert.That(WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL), [Is].EqualTo(9))
-            Assert.That(WhiteLabelSupport.o_dbaccess.GetAllSettings().Count(Function(s) s.name = WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL.ToString()), [Is].EqualTo(1))
+            Assert.That(WhiteLabelSupport.o_dbaccess.GetAllSettings().Count(Function(s) s.name = "NOTIFICATION_INTERVAL"), [Is].EqualTo(1))
+        End Sub
+
+        ''' <summary>
+        ''' Database rows, theme.xml keys, white-label sections and FIX property keys are the members'
+        ''' names (ToString); a second name of the same value would make Mono print either one.
+        ''' </summary>
+        <Test>
+        Public Sub EverySettingIsStoredUnderItsOwnName()
+            For Each settingEnum In {GetType(WhiteLabelSupport.DataBaseItem), GetType(WhiteLabelSupport.WhiteLabelItem), GetType(WhiteLabelSupport.ThemeItem), GetType(WhiteLabelSupport.WhitelabelSection), GetType(WhiteLabelSupport.CustStatFooterSection)}
+                For Each name In [Enum].GetNames(settingEnum)
+                    Assert.That([Enum].Parse(settingEnum, name).ToString(), [Is].EqualTo(name))
+                Next
+            Next
         End Sub
 
         <Test>

@@ -12,9 +12,7 @@ Namespace OrderHistory
         Canceled
         Rejected
         Expired
-        <XmlIgnore()> Working = NEW_ORD
         <XmlIgnore()> PartialFill = PartiallyFilled
-        <XmlIgnore()> CANCELLED = Canceled
     End Enum
 
     ''' <summary>
