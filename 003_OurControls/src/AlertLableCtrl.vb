@@ -5,7 +5,7 @@ Public Class AlertLableCtrl
     ''' Hands out the error icon label, hidden by default, as Object, so callers cast it before
     ''' making it visible.
     ''' </summary>
-    Public ReadOnly Property AlertLabel() As Object
+    Public ReadOnly Property AlertLabel() As Object Implements Views.IAlertable.AlertLabel
         Get
             Return lblError
         End Get
@@ -15,7 +15,7 @@ Public Class AlertLableCtrl
     ''' Reads and writes the warning label's text directly, so its designer default shows until a
     ''' caller sets it.
     ''' </summary>
-    Public Property Warning() As String Implements Views.IAlertable.Warning
+    Public Property Warning() As String
         Get
             Return lblWarning.Text
         End Get

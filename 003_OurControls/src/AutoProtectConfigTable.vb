@@ -89,7 +89,7 @@ Public Class AutoProtectConfigTable
 		MaxSlippagePipsColumn.HeaderText = My.Resources.Resources.autoProtectOrdersMaxSlippagePipsCol
 
 		' Setting True still leaves each column hidden unless its white-label flag allows it.
-		If Not Utils.IsVisualStudioGUIDesignerExecutingThisCode Then
+		If Not Foundation.Utils.IsVisualStudioGUIDesignerExecutingThisCode Then
 			Me.ShowMaxSlippageEnabledColumn = True
 			Me.ShowTriggerSideColumn = True
 		End If
@@ -190,7 +190,7 @@ Public Class AutoProtectConfigTable
 			Return TriggerSideColumn.Visible
 		End Get
 		Set(value As Boolean)
-			Dim shouldTriggerSideColBeVisible As Boolean = WhiteLabelSupport.WhiteLabelBoolean((WhiteLabelSupport.WhiteLabelItem.ConditionalTouchOrderStopLossSide), "")
+			Dim shouldTriggerSideColBeVisible As Boolean = WhiteLabelSupport.WhiteLabelBoolean((WhiteLabelSupport.WhiteLabelItem.VIKING_ENABLE_STOP_TRIGGER_SIDE), "")
 			If value AndAlso shouldTriggerSideColBeVisible Then
 				Me.TriggerSideColumn.Visible = True
 			Else

@@ -569,7 +569,7 @@ Public Class ChartHolder
     End Sub
 
     ''' <summary>
-    ''' Any value not listed, including ChartType.OHLC, falls through to the ohlc text.
+    ''' Any value not listed, including ChartType.Bar, falls through to the ohlc text.
     ''' </summary>
     Public Shared Function GetPriceStyleText(ByVal pricestyle As Integer) As String
         Select Case pricestyle
@@ -577,13 +577,13 @@ Public Class ChartHolder
                 Return My.Resources.candle
             Case ChartType.Dot
                 Return My.Resources.dot
-            Case ChartType.HeikinAshi
+            Case ChartType.HeikenAshi
                 Return My.Resources.heikenashi
             Case ChartType.Histogram
                 Return My.Resources.histogram
             Case ChartType.Invisible
                 Return My.Resources.invisible
-            Case ChartType.KagiChart
+            Case ChartType.Kagi
                 Return My.Resources.kagi
             Case ChartType.Line
                 Return My.Resources.line
@@ -593,7 +593,7 @@ Public Class ChartHolder
                 Return My.Resources.pointfigure
             Case ChartType.Renko
                 Return My.Resources.renko
-            Case ChartType.StepChart
+            Case ChartType.Step
                 Return My.Resources.stepchart
             Case Else
                 Return My.Resources.ohlc
@@ -767,9 +767,9 @@ Public Class ChartHolder
         For Each p As NDockingPanel In panels
             ret = Not p.Permissions.AllowDock
             If allow Then
-                Utils.UnlockPanel(p)
+                Utilities.Utils.UnlockPanel(p)
             Else
-                Utils.LockPanel(p)
+                Utilities.Utils.LockPanel(p)
             End If
         Next
         Return ret
@@ -1203,13 +1203,13 @@ Public Class ChartHolder
         ' AddItem takes a String tag, so each CursorStyle is stored as its numeric text.
         AddItem(_pointerCommands, _pointersContextMenu, My.Resources.crosshair, CursorStyle.CrossHair, ehT, ehC)
         AddItem(_pointerCommands, _pointersContextMenu, My.Resources.horizontal, CursorStyle.Horizontal, ehT, ehC)
-        AddItem(_pointerCommands, _pointersContextMenu, My.Resources.arrow, CursorStyle.NOCURSOR, ehT, ehC)
+        AddItem(_pointerCommands, _pointersContextMenu, My.Resources.arrow, CursorStyle.None, ehT, ehC)
         ' Index 2 is the third entry added, NOCURSOR. It starts checked both on the toolbar and,
         ' found by its Name, in the context menu, before the last two entries are appended.
         _cmdCrossHairSelected = _pointerCommands.Commands(2)
         _cmdCrossHairSelected.Checked = True
         CType(_pointersContextMenu.DropDownItems(My.Resources.arrow), ToolStripMenuItem).Checked = True
-        AddItem(_pointerCommands, _pointersContextMenu, My.Resources.sliderule, CursorStyle.SliderLine, ehT, ehC)
+        AddItem(_pointerCommands, _pointersContextMenu, My.Resources.sliderule, CursorStyle.SlideRule, ehT, ehC)
         AddItem(_pointerCommands, _pointersContextMenu, My.Resources.vertical, CursorStyle.Vertical, ehT, ehC)
     End Sub
 
@@ -1437,7 +1437,7 @@ Public Class ChartHolder
 
         Dim ct As ChartType
         For Each ct In [Enum].GetValues(GetType(ChartType))
-            If ct = ChartType.OHLC Then
+            If ct = ChartType.Bar Then
                 AddItem(_priceStyleCommands, _priceStyleContextMenu, "OHLC", CInt(ct), ehT, ehC)
             Else
                 AddItem(_priceStyleCommands, _priceStyleContextMenu, ct.ToString(), CInt(ct), ehT, ehC)
@@ -1684,20 +1684,20 @@ Public Class ChartHolder
 
         Dim ct As ChartType
         Select Case ChType
-            Case ChartType.OHLC
-                ct = ChartType.OHLC
+            Case ChartType.Bar
+                ct = ChartType.Bar
             Case ChartType.Candle
                 ct = ChartType.Candle
             Case ChartType.Dot
                 ct = ChartType.Dot
-            Case ChartType.HeikinAshi
-                ct = ChartType.HeikinAshi
+            Case ChartType.HeikenAshi
+                ct = ChartType.HeikenAshi
             Case ChartType.Histogram
                 ct = ChartType.Histogram
             Case ChartType.Invisible
                 ct = ChartType.Invisible
-            Case ChartType.KagiChart
-                ct = ChartType.KagiChart
+            Case ChartType.Kagi
+                ct = ChartType.Kagi
             Case ChartType.Line
                 ct = ChartType.Line
             Case ChartType.LineBreak
@@ -1706,8 +1706,8 @@ Public Class ChartHolder
                 ct = ChartType.PointFigure
             Case ChartType.Renko
                 ct = ChartType.Renko
-            Case ChartType.StepChart
-                ct = ChartType.StepChart
+            Case ChartType.Step
+                ct = ChartType.Step
         End Select
         _activeChart.ChartType = ct
     End Sub

@@ -128,18 +128,18 @@ Public Class DateToIntervalCtrl
     Public Shared Function CalculateBarsInTimeInterval(ByRef ser As SeriesType, ByVal startDate As Date) As Integer
         Dim ts As TimeSpan = Date.Now - startDate
         Dim i As Integer = 0
-        Dim minutes As Integer = Utils.MinutesFromDate(startDate)
+        Dim minutes As Integer = Utilities.Utils.MinutesFromDate(startDate)
 
         Select Case ser.DataType
-            Case Utilities.GraphTime.minutes
+            Case Utilities.GraphTime.OneMin
                 i = minutes
             Case Utilities.GraphTime.fivemin
                 i = minutes \ 5
-            Case Utilities.GraphTime.hours
+            Case Utilities.GraphTime.OneHour
                 i = ts.Hours + (ts.Days * 24)
             Case Utilities.GraphTime.thirtymin
                 i = minutes \ 30
-            Case Utilities.GraphTime.daily
+            Case Utilities.GraphTime.OneDay
                 i = ts.Days
         End Select
         Return i
@@ -152,15 +152,15 @@ Public Class DateToIntervalCtrl
     Public Shared Function CalculateDateFromIntervals(ByRef ser As SeriesType, ByVal numberOfBars As Integer) As Date
         Dim now As Date = Date.Now
         Select Case ser.DataType
-            Case Utilities.GraphTime.minutes
+            Case Utilities.GraphTime.OneMin
                 now = now.AddMinutes(0 - numberOfBars)
             Case Utilities.GraphTime.fivemin
                 now = now.AddMinutes((0 - numberOfBars) * 5)
-            Case Utilities.GraphTime.hours
+            Case Utilities.GraphTime.OneHour
                 now = now.AddHours((0 - numberOfBars) * 1)
             Case Utilities.GraphTime.thirtymin
                 now = now.AddMinutes((0 - numberOfBars) * 30)
-            Case Utilities.GraphTime.daily
+            Case Utilities.GraphTime.OneDay
                 now = now.AddDays((0 - numberOfBars) * 1)
         End Select
         Return now
@@ -169,7 +169,7 @@ Public Class DateToIntervalCtrl
     Public Sub SetHistoricDate(ByVal change As Integer)
         Dim ser As New SeriesType(Nothing)
         ser.DataInterval = Interval
-        ser.TimeType = Utils.GetIntervalType(TimeType)
+        ser.TimeType = Utilities.Utils.GetIntervalType(TimeType)
         Me._ignoreEvent = True
         If change = DateToIntervalCtrl.NewInterval Then
             dtpStartDate.Value = CalculateDateFromIntervals(ser, CInt(nudHistoricIntervals.Value))
@@ -177,7 +177,7 @@ Public Class DateToIntervalCtrl
             nudHistoricIntervals.Value = CalculateBarsInTimeInterval(ser, dtpStartDate.Value)
         End If
         ' The hidden minutes counter is refreshed after the picker holds its final date.
-        nudMinutesFromNow.Value = Utils.MinutesFromDate(dtpStartDate.Value)
+        nudMinutesFromNow.Value = Utilities.Utils.MinutesFromDate(dtpStartDate.Value)
         Me._ignoreEvent = False
     End Sub
 
@@ -215,7 +215,7 @@ Public Class DateToIntervalCtrl
         dtpStartDate.MinDate = minDate
         dtpStartDate.Value = minDate
         nudHistoricIntervals.Maximum = CalculateBarsInTimeInterval(ser, dtpStartDate.Value)
-        daysToDL = Utils.GetDaysToDownload(Now.ToUniversalTime, ser.DataType, dataPoints)
+        daysToDL = Utilities.Utils.GetDaysToDownload(Now.ToUniversalTime, ser.DataType, dataPoints)
         dtpStartDate.Value = Now.AddDays(daysToDL)
 
         nudHistoricIntervals.Value = CalculateBarsInTimeInterval(ser, dtpStartDate.Value)

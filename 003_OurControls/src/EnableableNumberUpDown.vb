@@ -135,11 +135,11 @@ Public Class EnableableNumberUpDown
     ''' <summary>
     ''' Shows the icon at the position last set by LabelPosition.
     ''' </summary>
-    Public Sub Warn() Implements IAlertable.Warn
+    Public Sub Warn()
         lblWarning.Visible = True
     End Sub
 
-    Public Sub Unwarn() Implements IAlertable.Unwarn
+    Public Sub Unwarn()
         lblWarning.Visible = False
     End Sub
 

@@ -63,7 +63,7 @@ Public Class ExpirationCtrl
 #End Region
 
 #Region "Properties"
-    Public Property Mode() As ModeType Implements Views.IExpirationView.Mode
+    Public Property Mode() As ModeType
         Get
             Return _mode
         End Get
@@ -75,7 +75,7 @@ Public Class ExpirationCtrl
         End Set
     End Property
 
-    Public Property UserValidatedExpDate() As Boolean Implements IExpirationView.UserValidatedExpDate
+    Public Property UserValidatedExpDate() As Boolean
         Get
             Return _userValidatedExpDate
         End Get
@@ -99,7 +99,7 @@ Public Class ExpirationCtrl
         End Set
     End Property
 
-    Public Property DateModifyable() As Boolean Implements IExpirationView.DateModifyable
+    Public Property DateModifyable() As Boolean
         Get
             Return _dateModifyable
         End Get
@@ -108,7 +108,7 @@ Public Class ExpirationCtrl
         End Set
     End Property
 
-    Public Property DateExpires() As System.DateTime Implements IExpirationView.DateExpires
+    Public Property ExpirationDate() As System.DateTime Implements IExpirationView.DateExpires
         Get
             Return DateTimePicker.Value
         End Get
@@ -127,7 +127,7 @@ Public Class ExpirationCtrl
         End Set
     End Property
 
-    Public Property SecondsExpires() As System.UInt32 Implements IExpirationView.SecondsExpires
+    Public Property ExpirationSeconds() As System.UInt32 Implements IExpirationView.SecondsExpires
         Get
             Return _seconds
         End Get
@@ -136,7 +136,7 @@ Public Class ExpirationCtrl
         End Set
     End Property
 
-    Public Property Type() As ExpiryType Implements IExpirationView.Type
+    Public Property ExpirationType() As ExpiryType Implements IExpirationView.Type
         Get
             Return _expiration
         End Get
@@ -160,7 +160,7 @@ Public Class ExpirationCtrl
         End Get
     End Property
 
-    Public Property Currency() As String Implements IExpirationView.Currency
+    Public Property Currency() As String
         Get
             Return _currency
         End Get
@@ -183,7 +183,7 @@ Public Class ExpirationCtrl
         If _mode = ModeType.Update Then
             ' In Update mode only a GTD date stays editable; the type and partial-fill rows are
             ' locked, and any other type locks the whole control.
-            If Type = ExpiryType.GTD Then
+            If ExpirationType = ExpiryType.GTD Then
                 Me.Enabled = True
                 tableExpirationDateTime.Enabled = True
                 tabelDuration.Enabled = False
@@ -212,19 +212,19 @@ Public Class ExpirationCtrl
     Private Function GetExpirationTime() As String
         ' Cut-off hour for this pair on the picked weekday, e.g. a return of 22 gives "22:00 "
         ' followed by the expiredatestrgtd resource.
-        Dim hour As Integer = Utils.FivePMInGMT(_currency, DateTimePicker.Value.DayOfWeek)
+        Dim hour As Integer = Utilities.Utils.FivePMInGMT(_currency, DateTimePicker.Value.DayOfWeek)
         Dim hourUSDJPY As Integer
 
         ' Monday stands in for the whole Monday-to-Thursday span.
-        Dim gmtSunToThursday As String = Utils.FivePMInGMT(_currency, DayOfWeek.Monday) & ":00 " & My.Resources.expiredatestrgtd
+        Dim gmtSunToThursday As String = Utilities.Utils.FivePMInGMT(_currency, DayOfWeek.Monday) & ":00 " & My.Resources.expiredatestrgtd
         ' The Friday part is always worked out with EUR/USD for the picked weekday, whatever pair
         ' is set.
-        hourUSDJPY = Utils.FivePMInGMT("EUR/USD", DateTimePicker.Value.DayOfWeek)
+        hourUSDJPY = Utilities.Utils.FivePMInGMT("EUR/USD", DateTimePicker.Value.DayOfWeek)
         Dim text As String = hour & ":00 " & My.Resources.expiredatestrgtd '" 17:00 ET"
         Dim usPartial As String = hourUSDJPY & ":00 " & My.Resources.expiredatestrgtd
         ' For such currencies the single-hour text is replaced by a two-part Monday-to-Thursday
         ' and Friday text.
-        If Utils.IsAKiwiCurrency(_currency) Then            
+        If Utilities.Utils.IsAKiwiCurrency(_currency) Then            
             text = " " & My.Resources.mondaythroughthursday & ": " & gmtSunToThursday & ", " & My.Resources.friday & ": " & usPartial
         End If
         Return text
@@ -265,7 +265,7 @@ Public Class ExpirationCtrl
             Else
                 DateTimePicker.MinDate = Date.Now
             End If
-            Dim maxDays As Integer = WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.WhiteLabelItem.MaxExpDays, "")
+            Dim maxDays As Integer = WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.WhiteLabelItem.MaximumGTD, "")
             ' For example, a minimum of Wednesday 00:00 and a MaxExpDays of 30 allows dates up to
             ' 30 days after that Wednesday.
             DateTimePicker.MaxDate = DateTimePicker.MinDate.AddDays(maxDays)
@@ -280,7 +280,7 @@ Public Class ExpirationCtrl
             Dim height As Integer = 0
             Dim width As Integer = 0
             Dim length As Integer = 0 
-            Utils.MeasureText(lblGTDExpireTime.Text, lblGTDExpireTime.Font, width, height, buffer)
+            Utilities.Utils.MeasureText(lblGTDExpireTime.Text, lblGTDExpireTime.Font, width, height, buffer)
             Dim moveLblExp As Integer = width - 50
             ' The label moves left by its measured width minus 50, only when that is positive and
             ' only once; a width of 80 moves it 30 pixels.
@@ -445,7 +445,7 @@ Public Class ExpirationCtrl
         cmbExipration.Items.Add(BaseOrderType.GTC)
         cmbExipration.Items.Add(BaseOrderType.GTD)
         cmbExipration.Items.Add(BaseOrderType.DAY)
-        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.GtsSupport, "") Then
+        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.PERMISSIONED_FOR_EXTENDED_EXPIRETYPES, "") Then
             _extendedTypes = True
             cmbExipration.Items.Add(BaseOrderType.GTS)
             cmbExipration.Items.Add(BaseOrderType.IOC)

@@ -11,7 +11,7 @@ Public Class FixedTextLabel
     Public Sub New(ByVal p As ChartPanel)
         ' A zero price and time are passed because the label is positioned from the chart
         ' window, not from an anchor.
-        MyBase.New(p, String.Empty, 0, 0, Utilities.QuickFixEngineConstants.SideType.Undefined)
+        MyBase.New(p, String.Empty, 0, 0, Utilities.QuickFixEngineConstants.SideType.Unused)
     End Sub
 
     ''' <summary>

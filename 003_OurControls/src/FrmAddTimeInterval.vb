@@ -71,11 +71,11 @@ Public Class FrmAddTimeInterval
     ''' </summary>
     Private Function GetIncrement(ByVal cbx As ComboBox) As Utilities.TimeIncrement
         If CType(cbx.SelectedItem, String) = My.Resources.Resources.minutes Then
-            Return Utilities.TimeIncrement.minute
+            Return Utilities.TimeIncrement.MinuteIncrement
         ElseIf CType(cbx.SelectedItem, String) = My.Resources.Resources.hours Then
-            Return Utilities.TimeIncrement.hour
+            Return Utilities.TimeIncrement.HourIncrement
         ElseIf CType(cbx.SelectedItem, String) = My.Resources.Resources.days Then
-            Return Utilities.TimeIncrement.day
+            Return Utilities.TimeIncrement.DayIncrement
         End If
     End Function
 

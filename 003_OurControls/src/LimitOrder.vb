@@ -14,7 +14,7 @@ Imports net.awt.events
 ''' RemoveFromChartPanel.
 ''' </summary>
 Public Class LimitOrder
-    Inherits Pickable
+    Implements Pickable
     Implements MouseActionProcessor, HasDialog, HasPopupMenu
 
     '   limit order
@@ -71,7 +71,7 @@ Public Class LimitOrder
     Friend priceFormat As DummyFormat = Nothing
     Private _tob As Utilities.MarketDataItem
 
-    Public Sub SetChartPanel(ByVal panel As ChartPanel)
+    Public Sub SetChartPanel(ByVal panel As ChartPanel) Implements MouseActionProcessor.SetChartPanel
         Me.panel = panel
         chart = panel.innerChart
     End Sub
@@ -140,11 +140,11 @@ Public Class LimitOrder
 
     End Sub
 
-    Public Function IsDrawTool() As Boolean
+    Public Function IsDrawTool() As Boolean Implements MouseActionProcessor.IsDrawTool
         Return False
     End Function
 
-    Public Sub SetWindow(ByVal id As Integer)
+    Public Sub SetWindow(ByVal id As Integer) Implements Pickable.SetWindow
     End Sub
 
     ''' <summary>
@@ -152,7 +152,7 @@ Public Class LimitOrder
     ''' from the bottom, so its value is subtracted from GetMaxY: with GetMaxY 400 and a
     ''' transformed y of 150, the line sits on row 250.
     ''' </summary>
-    Public Sub Draw(ByVal g1 As net.awt.Graphics)
+    Public Sub Draw(ByVal g1 As net.awt.Graphics) Implements Pickable.Draw
 
         'declarations
         Dim g As Graphics2D
@@ -179,7 +179,7 @@ Public Class LimitOrder
         Dim x1 As Double = chart.priceWindow.plotarea.GetLlX * panel.GetSize.width
         Dim x2 As Double = chart.priceWindow.plotarea.GetUrX * panel.GetSize.width
 
-        If _s = Utilities.QuickFixEngineConstants.SideType.sideBUY Then
+        If _s = Utilities.QuickFixEngineConstants.SideType.Buy Then
             g.SetColor(panel.styleConstants.upColor)
         Else
             g.SetColor(panel.styleConstants.downColor)
@@ -230,7 +230,7 @@ Public Class LimitOrder
 
     End Sub
 
-    Public Sub Highlight(ByVal g As net.awt.Graphics)
+    Public Sub Highlight(ByVal g As net.awt.Graphics) Implements Pickable.Highlight
         ChartPanel.DrawMarker(g, New net.awt.Point(handleLeft, handleTop))
         ChartPanel.DrawMarker(g, New net.awt.Point(handleRight, handleTop))
         ChartPanel.DrawMarker(g, New net.awt.Point(handleLeft, handleBottom))
@@ -278,7 +278,7 @@ Public Class LimitOrder
     ''' Both bounds are exclusive, so with handleTop 96 and handleBottom 105 only rows 97 to 104
     ''' hit. The x coordinate is ignored.
     ''' </summary>
-    Public Overloads Function Contains(ByVal p As net.awt.Point) As Boolean
+    Public Overloads Function Contains(ByVal p As net.awt.Point) As Boolean Implements Pickable.Contains
         If p.y > handleTop AndAlso p.y < handleBottom Then
             Return True
         End If
@@ -298,7 +298,7 @@ Public Class LimitOrder
     ''' Also switches the panel cursor to HSplit. priceFormat is created on the first call. The
     ''' returned text shows the rounded Rate.
     ''' </summary>
-    Public Function GetDescription() As String Implements valrinex.prochart.tools.Tool.GetDescription
+    Public Function GetDescription() As String Implements Pickable.GetDescription
         panel.SetCursor(New net.awt.Cursor(Windows.Forms.Cursors.HSplit, 1))
         If priceFormat Is Nothing Then
             priceFormat = DummyFormat.GetInstance(valrinex.prochart.Strings.locale)
@@ -392,7 +392,7 @@ Public Class LimitOrder
     ''' Passes Entry straight to the delegate, with no prompt.
     ''' </summary>
     Private Sub ModifyOrderToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        _modifyOrder.DynamicInvoke(Me, Utilities.UpdateType.Entry)
+        _modifyOrder.DynamicInvoke(Me, Utilities.UpdateType.Modify)
     End Sub
 
     Private _oid As String

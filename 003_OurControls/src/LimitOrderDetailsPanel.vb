@@ -33,8 +33,8 @@ Public Class LimitOrderDetailsPanel
     ''' protection and rate controls the same increment and decimal count.
     ''' </summary>
     Public Sub InitializeData(ByVal increment As Decimal, ByVal numberOfDecimals As Integer, ByVal permissionedForAutoProtect As Boolean)
-        Me.IsDiscretionEnabled = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ShowLimitDiscretion, WhiteLabelSupport.WhitelabelSection.TradePanel, True)
-        Me.discretionControl.Value = WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.LimitDiscretionDefault)
+        Me.IsDiscretionEnabled = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ENABLE_DISCRETIONARY_ORDERS, WhiteLabelSupport.WhitelabelSection.TradePanel, True)
+        Me.discretionControl.Value = WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.DEFAULT_DISCRETIONARY_PIPS)
         Me.discretionControl.Description = My.Resources.discretionpips
         Me.discretionControl.DecimalPlaces = 1
         Me.lblLimitPrice.Text = My.Resources.rateLimitTab

@@ -28,7 +28,7 @@ Public Class Line
     Private ReadOnly _pt As PositionType
 
     Public Sub New(ByVal p As ChartPanel, ByVal note As String, ByVal price As Double, ByVal [when] As Long, ByVal pt As PositionType, ByVal size As UInt64, ByVal positionId As String, ByVal modifyOrderPosition As [Delegate])
-        MyBase.New(p, note, price, [when], SideType.Undefined)
+        MyBase.New(p, note, price, [when], SideType.Unused)
         Me.price = price
         Me.note = note
         Me._size = size

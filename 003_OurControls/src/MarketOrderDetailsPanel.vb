@@ -77,7 +77,7 @@ Public Class MarketOrderDetailsPanel
       End Set
    End Property
 
-   Public ReadOnly Property ProtectionControl() As ProtectionControl Implements Views.IMarketOrderView.ProtectionControl
+   Public ReadOnly Property ProtectionControl() As ProtectionControl
       Get
          Return ProtectionControl1
       End Get
@@ -86,7 +86,7 @@ Public Class MarketOrderDetailsPanel
    ''' <summary>
    ''' The slippage control itself is the target for slippage alerts.
    ''' </summary>
-   Public ReadOnly Property SlippageAlertable() As Views.IAlertable Implements Views.IMarketOrderView.SlippageAlertable
+   Public ReadOnly Property SlippageAlertable() As Views.IAlertable
       Get
          Return MarketSlippageCtrl1
       End Get
@@ -126,7 +126,7 @@ Public Class MarketOrderDetailsPanel
    ' To prevent the one-click buttons from taking that many RTS queries each time the orders dialog is launched, the one-click amounts are stored
    ' in local member variables in this control when the dialog is first launched.  Then the buttons text are set using these values every
    ' time the dialog is launched thereafter.
-   Public Sub InitializeOneClickAssignments(ByVal oneClickAmounts As List(Of Integer), ByVal oneClickCodes As List(Of String)) Implements IMarketOrderView.InitializeOneClickAssignments
+   Public Sub InitializeOneClickAssignments(ByVal oneClickAmounts As List(Of Integer), ByVal oneClickCodes As List(Of String))
 
       ' Both lists must hold exactly three items, one per button; otherwise it throws before the
       ' stored list is replaced.
@@ -146,7 +146,7 @@ Public Class MarketOrderDetailsPanel
    ''' Expects at least three amounts and an existing list; each button keeps its code and only its
    ''' amount changes.
    ''' </summary>
-   Public Sub ResetOneClickAmounts(ByVal oneClickAmounts As List(Of Integer)) Implements IMarketOrderView.ResetOneClickAmounts
+   Public Sub ResetOneClickAmounts(ByVal oneClickAmounts As List(Of Integer))
 
       Dim oneClickEventsNew As New List(Of OneClickEventArgs)
       For i As Integer = 0 To 2
@@ -162,7 +162,7 @@ Public Class MarketOrderDetailsPanel
 
    End Sub
 
-   Public Sub Localize(ByVal oneClickText As String, ByVal side As QuickFixEngineConstants.SideType) Implements Views.IMarketOrderView.Localize
+   Public Sub Localize(ByVal oneClickText As String, ByVal side As QuickFixEngineConstants.SideType)
 
       ' Stored so that a later ResetOneClickAmounts can redo the captions.
       Me.side = side
@@ -191,7 +191,7 @@ Public Class MarketOrderDetailsPanel
 
    End Sub
 
-   Public Sub RegisterWarningLabels(ByVal wlm As WarningLabelManager) Implements IMarketOrderView.RegisterWarningLabels
+   Public Sub RegisterWarningLabels(ByVal wlm As WarningLabelManager)
       wlm.RegisterWarningLabel(Me.lblWarningMarket)
    End Sub
 
@@ -243,7 +243,7 @@ Public Class MarketOrderDetailsPanel
 
    End Sub
 
-   Public Sub SetPrices(ByVal priceHelper As PriceHelper, ByVal takeProfitRate As Decimal, ByVal stopLossRate As Decimal) Implements Views.IMarketOrderView.SetPrices
+   Public Sub SetPrices(ByVal priceHelper As PriceHelper, ByVal takeProfitRate As Decimal, ByVal stopLossRate As Decimal)
       ' The reference rate comes from the same helper, so both protection rates are set against
       ' it.
       Me.ProtectionControl1.SetPrices(priceHelper, priceHelper.GetReferenceRate, takeProfitRate, stopLossRate)

@@ -105,20 +105,20 @@ Public Class MarketSlippageCtrl
             Exit Sub
         End If
 
-        nudGTS.Value = WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.GoodTillSeconds)
-        nudMarketSlippage.Value = WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.MarketSlippagePercentage)
+        nudGTS.Value = WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.MARKET_SLIPPAGE_GTS)
+        nudMarketSlippage.Value = WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.MARKET_SLIPPAGE_DEFAULT_AMOUNT)
         ' A change here fires CheckedChanged, so the inputs are enabled and CheckChangeEvent is
         ' raised before _loaded is set.
-        NCheckBoxMarketSlippage.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.MarketSlippageDefaultEnabled)
+        NCheckBoxMarketSlippage.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.MARKET_SLIPPAGE_CHECKED)
         InitializeStaticData()
         _loaded = True
     End Sub
 
     Public Sub ApplyChanges()
         If _loaded Then
-            WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.GoodTillSeconds) = nudGTS.Value
-            WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.MarketSlippagePercentage) = nudMarketSlippage.Value
-            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.MarketSlippageDefaultEnabled) = NCheckBoxMarketSlippage.Checked
+            WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.MARKET_SLIPPAGE_GTS) = nudGTS.Value
+            WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.MARKET_SLIPPAGE_DEFAULT_AMOUNT) = nudMarketSlippage.Value
+            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.MARKET_SLIPPAGE_CHECKED) = NCheckBoxMarketSlippage.Checked
         End If
     End Sub
 

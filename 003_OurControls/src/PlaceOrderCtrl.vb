@@ -26,7 +26,7 @@ Public Class PlaceOrderCtrl
     ''' Setting this to False calls Enable(True), which still leaves the button disabled while
     ''' errors remain.
     ''' </summary>
-    Public Property ForceDisable() As Boolean
+    Public Property ForceDisable() As Boolean Implements IFormFooterView.ForceDisable
         Set(ByVal value As Boolean)
             _forceDisable = value
             Enable(Not value)
@@ -36,7 +36,7 @@ Public Class PlaceOrderCtrl
         End Get
     End Property
 
-    Public Property AllocationGroupsVisible As Boolean
+    Public Property AllocationGroupsVisible As Boolean Implements IFormFooterView.AllocationGroupsVisible
         Set(value As Boolean)
             tblAllocationGroups.Visible = value
         End Set
@@ -68,7 +68,7 @@ Public Class PlaceOrderCtrl
     ''' Only a value already in the combo's item list is selected; any other value leaves the
     ''' selection unchanged.
     ''' </summary>
-    Public Property AllocationGroup As String
+    Public Property AllocationGroup As String Implements IFormFooterView.AllocationGroup
         Get
             Return Me.ncmbAllocationGroup.Text
         End Get
@@ -86,13 +86,13 @@ Public Class PlaceOrderCtrl
     ''' The button is enabled only when the caller passes True, no errors are counted and
     ''' ForceDisable is off. Every path that changes _totalErrors goes back through here.
     ''' </summary>
-    Public Sub Enable(ByVal e As Boolean)
+    Public Sub Enable(ByVal e As Boolean) Implements IFormFooterView.Enable
 
         Me.btnPlaceOrder.Enabled = e And _totalErrors = 0 And _forceDisable = False
 
     End Sub
 
-    Public Sub AddAllocationGroups()
+    Public Sub AddAllocationGroups() Implements IFormFooterView.AddAllocationGroups
         Utils.AddAllocationGroups(ncmbAllocationGroup)
         Utils.AddComboBoxOptionsForOrderForm(ncmbAllocationGroup)
     End Sub
@@ -191,7 +191,7 @@ Public Class PlaceOrderCtrl
     ''' Returns True only when a line was added or its text changed. The same text on a line already
     ''' shown changes nothing, so an error is not counted twice.
     ''' </summary>
-    Public Function AddWarning(ByVal ec As Utils.ErrorCode, ByVal txt As String, ByVal alertable As IAlertable) As Boolean
+    Public Function AddWarning(ByVal ec As Utils.ErrorCode, ByVal txt As String, ByVal alertable As IAlertable) As Boolean Implements IFormFooterView.AddWarning
         Dim lblId As Integer = GetLabelId(alertable)
         Dim addedOrModifiedWarning As Boolean = False
         Dim warnlabel As Nevron.UI.WinForm.Controls.NRichTextLabel = GetLabelForId(lblId)
@@ -245,7 +245,7 @@ Public Class PlaceOrderCtrl
     ''' <summary>
     ''' Returns False and changes nothing if the control holds no line.
     ''' </summary>
-    Public Function RemoveWarning(ByVal ctrl As IAlertable) As Boolean
+    Public Function RemoveWarning(ByVal ctrl As IAlertable) As Boolean Implements IFormFooterView.RemoveWarning
         If _controlsToWarningMappings.ContainsKey(ctrl) Then
             Dim labelId As Integer = _controlsToWarningMappings(ctrl)
             _controlsToWarningMappings.Remove(ctrl)
@@ -275,7 +275,7 @@ Public Class PlaceOrderCtrl
 
     End Function
 
-    Public Event CancelClickedEvent As Views.CancelClickedEventHandler Implements Views.IFormFooterView.CancelClicked
+    Public Event CancelClickedEvent As Views.CancelClickedEventHandler Implements Views.IFormFooterView.CancelClickedEvent
 
     Private Sub btnCancelOrder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancelOrder.Click
         RaiseEvent CancelClickedEvent()
@@ -324,13 +324,13 @@ Public Class PlaceOrderCtrl
     End Sub
 
 
-    Public Event PlaceOrderClickedEvent As Views.PlaceOrderClickedEventHandler Implements IFormFooterView.PlaceOrderClicked
+    Public Event PlaceOrderClickedEvent As Views.PlaceOrderClickedEventHandler Implements IFormFooterView.PlaceOrderClickedEvent
 
     ''' <summary>
     ''' Explicit Object-typed implementation for the interface, backed by the same popup as
     ''' PopupHostedControl.
     ''' </summary>
-    Private Property IFormFooterView_PopupHostedControl As Object Implements IFormFooterView.PopupHostedControl
+    Public Property PopupHostedControl1 As Object Implements IFormFooterView.PopupHostedControl
         Get
             Return Me.NPopup1.HostedControl
         End Get
@@ -382,6 +382,6 @@ Public Class PlaceOrderCtrl
     Private Sub AllocationGroupChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         RaiseEvent AllocationGroupChangedEvent(Me.ncmbAllocationGroup.SelectedItem)
     End Sub
-    Public Event AllocationGroupChangedEvent As Views.AllocationGroupChangedEventHandler Implements Views.IFormFooterView.AllocationGroupChanged
+    Public Event AllocationGroupChangedEvent As Views.AllocationGroupChangedEventHandler Implements Views.IFormFooterView.AllocationGroupChangedEvent
 
 End Class

@@ -18,7 +18,7 @@ Public Class PriceControl
             Pricer.Increment = increment
         End If
     End Sub
-    Public ReadOnly Property Pricer() As NNumericUpDown Implements Views.AlertablePriceControlView.Pricer
+    Public ReadOnly Property Pricer() As NNumericUpDown
         Get
             Return NNumericUpDown1
         End Get
@@ -30,7 +30,7 @@ Public Class PriceControl
             Return lblWarning
         End Get
     End Property
-    Public Property IsLabelReSizeable() As Boolean Implements Views.AlertablePriceControlView.IsLabelReSizeable
+    Public Property IsLabelReSizeable() As Boolean
         Get
             Return lblWarning.AutoSize
         End Get
@@ -82,7 +82,7 @@ Public Class PriceControl
     ''' Only the spinner is enabled or disabled here; the warning label and the control itself are
     ''' left as they are.
     ''' </summary>
-    Property Enabled() As Boolean Implements Views.AlertablePriceControlView.Enabled
+    Property IsEnabled() As Boolean Implements Views.AlertablePriceControlView.Enabled
         Get
             Return NNumericUpDown1.Enabled
         End Get

@@ -114,10 +114,10 @@ Public Class StopLossCtrl
         ' The stored default slippage is clamped to the spinner maximum before it is assigned, so
         ' the Value assignment stays within range. The clamped figure is also written back to the
         ' same white-label setting.
-        If Utilities.WhiteLabelSupport.WhiteLabelDouble(Utilities.WhiteLabelSupport.DataBaseItem.defaultslippagepips) > Me.nudMaxSlippage.Maximum Then
-            Utilities.WhiteLabelSupport.WhiteLabelDouble(Utilities.WhiteLabelSupport.DataBaseItem.defaultslippagepips) = Me.nudMaxSlippage.Maximum
+        If Utilities.WhiteLabelSupport.WhiteLabelDouble(Utilities.WhiteLabelSupport.DataBaseItem.SLIPPAGE) > Me.nudMaxSlippage.Maximum Then
+            Utilities.WhiteLabelSupport.WhiteLabelDouble(Utilities.WhiteLabelSupport.DataBaseItem.SLIPPAGE) = Me.nudMaxSlippage.Maximum
         End If
-        Me.nudMaxSlippage.Value = CDec(Utilities.WhiteLabelSupport.WhiteLabelDouble(Utilities.WhiteLabelSupport.DataBaseItem.defaultslippagepips))
+        Me.nudMaxSlippage.Value = CDec(Utilities.WhiteLabelSupport.WhiteLabelDouble(Utilities.WhiteLabelSupport.DataBaseItem.SLIPPAGE))
 
         ' Both spinners share the Utils key filter; nudMaxSlippage also has its own handler below,
         ' which rejects the minus sign.
@@ -179,7 +179,7 @@ Public Class StopLossCtrl
     ''' while an existing order is being edited; the trigger and slippage spinners stay editable.
     ''' The combo is left alone while _stopType is sINT.
     ''' </summary>
-    Public WriteOnly Property ModifyMode() As Boolean Implements Views.IStopLossView.ModifyMode
+    Public WriteOnly Property ModifyMode() As Boolean
         Set(ByVal Value As Boolean)
             _inModifyMode = Value
             Me.ckbxEffectiveStopRate.Enabled = Not Value
@@ -219,7 +219,7 @@ Public Class StopLossCtrl
     ''' <summary>
     ''' Exposes the trigger spinner so that ValidatePrice and callers can highlight it.
     ''' </summary>
-    Public ReadOnly Property TriggerCtrl() As Nevron.UI.WinForm.Controls.NNumericUpDown Implements Views.IStopLossView.TriggerCtrl
+    Public ReadOnly Property TriggerCtrl() As Nevron.UI.WinForm.Controls.NNumericUpDown
         Get
             Return nudTrigger
         End Get
@@ -286,7 +286,7 @@ Public Class StopLossCtrl
     ''' unchecks the box, which fires CheckedChanged; any other value sets the spinner without
     ''' checking the box.
     ''' </summary>
-    Public Property Slippage() As Decimal Implements Views.IStopLossView.MaxSlippage
+    Public Property Slippage() As Decimal Implements Views.IStopLossView.Slippage
         Get
             If (StopType = Utilities.stopT.stoplimitmarket Or StopType = Utilities.stopT.stoplossmarket) OrElse (StopType = Utilities.stopT.stopValue AndAlso ckbxMaxSlippage.Checked) Then
                 Return nudMaxSlippage.Value
@@ -308,7 +308,7 @@ Public Class StopLossCtrl
     ''' the getter asks _ph for a limit price from the side, the absolute trigger and the slippage
     ''' pips. For stopValue it returns the slippage pips or UNSET_VALUE, and for other types 0.
     ''' </summary>
-    Default Public Property LimitRate(ByVal s As Utilities.QuickFixEngineConstants.SideType) As Decimal Implements Views.IStopLossView.LimitRate
+    Default Public Property LimitRate(ByVal s As Utilities.QuickFixEngineConstants.SideType) As Decimal
         Get
             If _stopType = Utilities.stopT.stoplimitmarket Or _stopType = Utilities.stopT.stoplossmarket Then
                 Dim ud1 As Decimal = CDec(_ph.GetStopLimitPrice(s, Triggerrate, nudMaxSlippage.Value))
@@ -333,7 +333,7 @@ Public Class StopLossCtrl
     ''' <summary>
     ''' Reports the checkbox alone, whatever the current stop type.
     ''' </summary>
-    Public Function MaxSlippageSpecified() As Boolean Implements Views.IStopLossView.MaxSlippageSpecified
+    Public Function MaxSlippageSpecified() As Boolean
         Return ckbxMaxSlippage.Checked
     End Function
 
@@ -342,7 +342,7 @@ Public Class StopLossCtrl
     ''' update or event follows. stoplossorlimit turns stopValue into stoplimitmarket, stopValue
     ''' turns either market type into stopValue, and other values leave the type unchanged.
     ''' </summary>
-    Public Property AllowedOrders() As Utilities.stopT Implements Views.IStopLossView.AllowedOrders
+    Public Property AllowedOrders() As Utilities.stopT
         Get
             Return _mode
         End Get
@@ -400,7 +400,7 @@ Public Class StopLossCtrl
     ''' checks that rate.
     ''' </summary>
     Private _effectiveStopRatePermission As Boolean = False
-    Public Property EffectiveStopRateEnabled() As Boolean Implements Views.IStopLossView.EffectiveStopRateEnabled
+    Public Property EffectiveStopRateEnabled() As Boolean
         Get
             Return _effectiveStopRatePermission
         End Get
@@ -410,7 +410,7 @@ Public Class StopLossCtrl
     End Property
 
     Private isStopLossSupported As Boolean
-    Public Property StopLossSupported() As Boolean Implements Views.IStopLossView.StopLossSupported
+    Public Property StopLossSupported() As Boolean
         Get
             Return isStopLossSupported
         End Get
@@ -423,7 +423,7 @@ Public Class StopLossCtrl
             ckbxMaxSlippage.Enabled = Value
 
             If Value Then
-                ckbxMaxSlippage.Checked = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.DataBaseItem.defaultmaxslippage)
+                ckbxMaxSlippage.Checked = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.DataBaseItem.MaxSlippageChecked)
             Else
                 ckbxMaxSlippage.Checked = True
             End If
@@ -445,7 +445,7 @@ Public Class StopLossCtrl
     ''' <summary>
     ''' The StopType setter changes the text and visibility of this label.
     ''' </summary>
-    Public ReadOnly Property WarningLabel() As System.Windows.Forms.Label Implements Views.IStopLossView.WarningLabel
+    Public ReadOnly Property WarningLabel() As System.Windows.Forms.Label
         Get
             Return lblWarning
         End Get
@@ -457,14 +457,14 @@ Public Class StopLossCtrl
     ''' side-visibility lookup is passed an empty second argument, while the other two lookups use
     ''' someString.
     ''' </summary>
-    Public Sub Initialize(ByVal ph As Utilities.PriceHelper, ByVal someString As String) Implements Views.IStopLossView.Initialize
+    Public Sub Initialize(ByVal ph As Utilities.PriceHelper, ByVal someString As String)
         _ph = ph
 
-        Me.TriggerOnVisible = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.stoplosstriggercurrencyside, "")
+        Me.TriggerOnVisible = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.VIKING_ENABLE_STOP_TRIGGER_SIDE, "")
 
-        Me.StopLossSupported = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.stoplosseanabled, someString)
+        Me.StopLossSupported = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.StopLossSupported, someString)
 
-        Me.EffectiveStopRateEnabled = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.eanabled, someString)
+        Me.EffectiveStopRateEnabled = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.AllowEffectiveStopRate, someString)
 
         SetInitStopType()
 
@@ -483,7 +483,7 @@ Public Class StopLossCtrl
             Exit Sub
         End If
 
-        If Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.DataBaseItem.defaultmaxslippage) Then
+        If Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.DataBaseItem.MaxSlippageChecked) Then
             StopType = Utilities.stopT.stoplimitmarket 'Buy stop limit Or sell stop limit
         ElseIf StopLossSupported Then
             StopType = Utilities.stopT.stoplossmarket
@@ -499,10 +499,10 @@ Public Class StopLossCtrl
     ''' </summary>
     Private Sub ConfigureSlippage()
         If _ph IsNot Nothing Then
-            If _ph.RoundingMethod = Utilities.CurrencyPairInformationRoundingMethod.Five Then
+            If _ph.RoundingMethod = Utilities.CurrencyPairInformationRoundingMethod.HalfPip Then
                 nudMaxSlippage.Increment = CType(0.5, Decimal)
                 nudMaxSlippage.DecimalPlaces = 1
-            ElseIf _ph.RoundingMethod = Utilities.CurrencyPairInformationRoundingMethod.One Then
+            ElseIf _ph.RoundingMethod = Utilities.CurrencyPairInformationRoundingMethod.None Then
                 nudMaxSlippage.Increment = CType(0.1, Decimal)
                 nudMaxSlippage.DecimalPlaces = 1
             Else
@@ -585,10 +585,10 @@ Public Class StopLossCtrl
             ' one decimal below.
             nudTrigger.DecimalPlaces = 0
 
-            If _ph.RoundingMethod = Utilities.CurrencyPairInformationRoundingMethod.Five Then
+            If _ph.RoundingMethod = Utilities.CurrencyPairInformationRoundingMethod.HalfPip Then
                 nudTrigger.Increment = CType(0.5, Decimal)
                 nudTrigger.DecimalPlaces = 1
-            ElseIf _ph.RoundingMethod = Utilities.CurrencyPairInformationRoundingMethod.One Then
+            ElseIf _ph.RoundingMethod = Utilities.CurrencyPairInformationRoundingMethod.None Then
                 nudTrigger.Increment = CType(0.1, Decimal)
                 nudTrigger.DecimalPlaces = 1
             Else
@@ -597,7 +597,7 @@ Public Class StopLossCtrl
 
             ' The stored default trail distance replaces whatever the spinner showed, each time
             ' stopValue is configured.
-            nudTrigger.Value = CType(Utilities.WhiteLabelSupport.WhiteLabelDouble(Utilities.WhiteLabelSupport.DataBaseItem.defaulttrailbypips), Decimal)
+            nudTrigger.Value = CType(Utilities.WhiteLabelSupport.WhiteLabelDouble(Utilities.WhiteLabelSupport.DataBaseItem.TrailBy), Decimal)
 
             ' The effective stop rate is an absolute price, so it takes the pair's precision and
             ' increment, not the pip settings.
@@ -669,7 +669,7 @@ Public Class StopLossCtrl
             _lastTriggerRate = CDbl(Utilities.Utils.ControlValue(nudTrigger))
         Else
             If _currentOrderType = Utilities.stopT.stopValue Then
-                Utilities.WhiteLabelSupport.WhiteLabelInteger(Utilities.WhiteLabelSupport.DataBaseItem.defaulttrailbypips) = CInt(Utilities.Utils.ControlValue(nudTrigger))
+                Utilities.WhiteLabelSupport.WhiteLabelInteger(Utilities.WhiteLabelSupport.DataBaseItem.TrailBy) = CInt(Utilities.Utils.ControlValue(nudTrigger))
             End If
         End If
 
@@ -705,7 +705,7 @@ Public Class StopLossCtrl
     ''' <summary>
     ''' Runs the shared validator over all three spinners, then once more over the last edited one.
     ''' </summary>
-    Public Sub ValidateControl() Implements Views.IStopLossView.ValidateControl
+    Public Sub ValidateControl() Implements Views.IAlertable.ValidateControl
         Utilities.Utils.ValidateControl(nudEffectiveStopRate)
         Utilities.Utils.ValidateControl(nudTrigger)
         Utilities.Utils.ValidateControl(nudMaxSlippage)
@@ -859,7 +859,7 @@ Public Class StopLossCtrl
         ' Outside modify mode every toggle becomes the new stored default that SetInitStopType and
         ' StopLossSupported read.
         If Not _inModifyMode Then
-            Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.DataBaseItem.defaultmaxslippage) = ckbxMaxSlippage.Checked
+            Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.DataBaseItem.MaxSlippageChecked) = ckbxMaxSlippage.Checked
         End If
 
         ' For trailing orders a toggle only raises the event. For the market types checking

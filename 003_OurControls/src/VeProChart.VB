@@ -159,12 +159,12 @@ Public Class veProChart
 #End Region
 
     Public Sub InitColors()
-        ChartBackColor = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chart_backcolor, WhiteLabelSupport.WhitelabelSection.charting, 0))
-        ChartBackColor2 = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chart_backcolor2, WhiteLabelSupport.WhitelabelSection.charting, ChartBackColor.netColor.ToArgb()))
-        ChartForeColor = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chart_labelcolor, WhiteLabelSupport.WhitelabelSection.charting, 0))
-        ChartDownTickColor = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chart_downtickcolor, WhiteLabelSupport.WhitelabelSection.charting, 0))
-        ChartUpTickColor = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chart_uptickcolor, WhiteLabelSupport.WhitelabelSection.charting, 0))
-        GridColor = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chart_gridcolor, WhiteLabelSupport.WhitelabelSection.charting, 0))
+        ChartBackColor = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_BACKGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.chartWL, 0))
+        ChartBackColor2 = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_BACKGROUND_COLOR2, WhiteLabelSupport.WhitelabelSection.chartWL, ChartBackColor.netColor.ToArgb()))
+        ChartForeColor = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_FOREGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.chartWL, 0))
+        ChartDownTickColor = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_DOWNTICK_COLOR, WhiteLabelSupport.WhitelabelSection.chartWL, 0))
+        ChartUpTickColor = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_UPTICK_COLOR, WhiteLabelSupport.WhitelabelSection.chartWL, 0))
+        GridColor = New net.awt.Color(WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_GRID_COLOR, WhiteLabelSupport.WhitelabelSection.chartWL, 0))
         RedrawChart()
     End Sub
 
@@ -226,6 +226,7 @@ Public Class veProChart
             If (Not [String].IsNullOrEmpty(template)) Then
 
                 chartApplicationPanel1.ApplyTemplate(template)
+                RaiseEvent TemplateLoadedEvent()
 
             End If
 

@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 ''' and new rates, re-checks the new rate against each market update, and closes with OK or Cancel
 ''' when PlaceOrderCtrl1 raises its events.
 ''' </summary>
-Public Class frmConfirm : Inherits BaseForm : Implements IAlertable
+Public Class frmConfirm : Inherits BaseForm : Implements IAlertable, IDataSink
 
 #Region "Members and Properties"
 
@@ -113,7 +113,7 @@ Public Class frmConfirm : Inherits BaseForm : Implements IAlertable
         End Get
     End Property
 
-    Public Sub ValidateControl()
+    Public Sub ValidateControl() Implements IAlertable.ValidateControl
 
     End Sub
 

@@ -53,7 +53,7 @@ Partial Public Class lotCtrl
   ''' </summary>
   Private _enforceMinimum As Boolean
 
-  Public Property LotDisplayMode() As LotMode
+  Public Property ShowLots() As LotMode Implements ILotCtrlView.LotDisplayMode
     Get
       Return _showlots
     End Get
@@ -101,19 +101,19 @@ Partial Public Class lotCtrl
     End Get
   End Property
 
-  ReadOnly Property LotCtrl() As NNumericUpDown Implements ILotCtrlView.LotCtrl
+  ReadOnly Property LotCtrl() As NNumericUpDown
     Get
       Return nudLot
     End Get
   End Property
 
-  ReadOnly Property AmountCtrl() As NNumericUpDown Implements ILotCtrlView.AmountCtrl
+  ReadOnly Property AmountCtrl() As NNumericUpDown
     Get
       Return nudAmount
     End Get
   End Property
 
-  Public Sub ValidateControl()
+  Public Sub ValidateControl() Implements IAlertable.ValidateControl
     If _showlots = LotMode.FractionalLotMode Then
       Utils.ValidateControl(nudLot)
     Else
@@ -130,7 +130,7 @@ Partial Public Class lotCtrl
     End Set
   End Property
 
-  Property MinimumLots() As ULong Implements ILotCtrlView.MinimumLots
+  Property MinimumLots() As ULong
     Get
       ' Derived from the stored minimum amount. For example, a 200,000 minimum with a block size
       ' of 100,000 gives 2 lots.
@@ -163,7 +163,7 @@ Partial Public Class lotCtrl
     End Set
   End Property
 
-  Public Property EnforceMinimum As Boolean
+  Public Property EnforceMinimum As Boolean Implements ILotCtrlView.EnforceMinimum
     Get
       Return _enforceMinimum
     End Get
@@ -310,7 +310,7 @@ Partial Public Class lotCtrl
     End Set
   End Property
 
-  Property Value() As ULong
+  Property Value() As ULong Implements ILotCtrlView.Value
     Get
       If (IO.Path.GetFileName(Diagnostics.Process.GetCurrentProcess.MainModule.FileName).ToLower() <> "devenv.exe") Then
         Return If(_showlots = LotMode.FractionalLotMode, Lots, Amount)
@@ -379,7 +379,7 @@ returnerror:
   ''' <param name="amt"></param>
   ''' <returns></returns>
   ''' <remarks></remarks>
-  Public Function ValidateAmount(ByVal amt As Decimal) As Boolean Implements ILotCtrlView.ValidateAmount
+  Public Function ValidateAmount(ByVal amt As Decimal) As Boolean
     ' Both bounds are inclusive and are compared in amount units.
     If amt < MinimumAmount OrElse amt > Maximum Then
       Return False
@@ -392,7 +392,7 @@ returnerror:
   '''check minimum amount ,if min amount is not defined, return true (useful in sample)
   ''' </summary>
   ''' <returns></returns>
-  Public Function ValidateAmount() As Boolean Implements ILotCtrlView.ValidateAmount
+  Public Function ValidateAmount() As Boolean
     ' If the ceiling is below the minimum, no value could meet the minimum, so the check passes.
     If nudAmount.Maximum < _minimumAmount Then
       Return True
@@ -564,7 +564,7 @@ returnerror:
     End If
   End Sub
 
-  Sub Disable() Implements ILotCtrlView.Disable
+  Sub Disable()
     nudAmount.Enabled = False
     lblAmount.Enabled = False
     nudLot.Enabled = False

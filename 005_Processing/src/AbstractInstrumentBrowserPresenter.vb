@@ -89,7 +89,7 @@ Public MustInherit Class AbstractInstrumentBrowserPresenter
     Private Sub AttributesChanged(ByVal attr As String)
         ' Only a change to the Instruments attribute refreshes the view's language; other
         ' attributes are ignored.
-        If attr.Equals(WhiteLabelSupport.DataBaseItem.Instruments.ToString) Then
+        If attr.Equals(WhiteLabelSupport.DataBaseItem.LANGUAGE.ToString) Then
             View.ChangeLanguage()
         End If
     End Sub

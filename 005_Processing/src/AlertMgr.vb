@@ -70,7 +70,20 @@ Public Class AlertMgr
 #End Region
 
 #Region "Public Methods"
+	''' <summary>
+	''' Files an alert built from its own conditions under both sides of each of its currencies, so
+	''' that a tick on any of them evaluates it.
+	''' </summary>
 	Public Sub AddAlert(ByRef alert As Alert)
+		For Each ccy As String In alert.Currencies
+			ClsGlobalConfig.InstrumentModelManager.Subscribe(ccy, _onDataDel)
+			For Each side As String In New String() {"BUY", "SELL"}
+				Dim p_strHashName As String = Processing.AlertMgr.GetHashName(ccy, side)
+				If Not _alerts.ContainsKey(p_strHashName) Then _alerts.Add(p_strHashName, New Hashtable)
+				_alerts(p_strHashName)(alert.Name) = alert
+			Next
+		Next
+		RaiseEvent AlertAdded(alert)
 	End Sub
 
 	''' <summary>
@@ -89,7 +102,7 @@ Public Class AlertMgr
 	End Sub
 
 	Private Function GetAlertForm(Optional ByVal a As Alert = Nothing) As frmAlertSimple
-		Dim alertForm As New Views.frmAlertSimple
+		Dim alertForm As New frmAlertSimple
 		If Not a Is Nothing Then
 			alertForm.Alert = a
 			If a.Status = Alert.StatusType.Alerted Then

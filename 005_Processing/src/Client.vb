@@ -549,7 +549,7 @@ Public MustInherit Class Client : Implements IClient
                 For Each t As Trade In response.trade
                     ' Both fully done trades and trades cancelled after a partial fill are
                     ' recorded.
-                    If t.status = TradeStatus.done OrElse t.howCancelled = TradeHowCancelled.partialFillCancel Then
+                    If t.status = TradeStatus.ACCEPTED OrElse t.howCancelled = TradeHowCancelled.partialFillCancel Then
                         _doneTrades.Add(t)
                         Dim userid As String = Session.userID
                         If t.howCreated = TradeHowCreated.subUserCopiedTrade Then 'need to change the user id to where the trade was copied to
@@ -572,7 +572,7 @@ Public MustInherit Class Client : Implements IClient
             req.requestPeriod.beginSpecified = True
             req.requestPeriod.endSpecified = True
 
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.CommissionDetail, ClsGlobalConfig.ClientManager.GetPropertiesKey) Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.COMMISSIONS, ClsGlobalConfig.ClientManager.GetPropertiesKey) Then
                 'request the commission information
                 RemoveHandler ClsGlobalConfig.Connection.ReceivedMMCommissionReport, AddressOf OnCommissionRequestCompleted
                 AddHandler ClsGlobalConfig.Connection.ReceivedMMCommissionReport, AddressOf OnCommissionRequestCompleted

@@ -769,7 +769,7 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
     ''' The query is deferred, so each id is looked up in ManagedClients only when the result is
     ''' enumerated.
     ''' </summary>
-    Private Shared Function GetSelectedUsers(ByVal selectedUsersList As HashSet(Of String)) As IEnumerable(Of Views.IClient)
+    Private Shared Function GetSelectedUsers(ByVal selectedUsersList As HashSet(Of String)) As IEnumerable(Of IClient)
         Dim selectedClients = From user In selectedUsersList Select _
             ClsGlobalConfig.ClientManager.ActiveClient.ManagedClients(user)
         Return selectedClients
@@ -983,7 +983,7 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
         RecalculateAllAllocations()
     End Sub
 
-    Public Sub Dispose()
+    Public Sub Dispose() Implements Views.IPresenter.Dispose
         RemoveHandler ClsGlobalConfig.ClientManager.UpdateUserEvent, AddressOf ProcessUserStatusChangedEvent
         ' Only these two subscriptions are undone here.
         ClsGlobalConfig.AccountInfoModel.UnRegisterForBalanceChanged(Me)

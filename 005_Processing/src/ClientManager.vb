@@ -614,13 +614,13 @@ Public Class ClientManager
 
             'When logging in the properties will be reset as well. At this point use the branding properties as has been set as it was logging in. Branding properties take presedence
             'after the user logged in 
-            If (ClsGlobalConfig.LotDisplayMode = LotMode.LotWithConversion AndAlso WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.ConvertedLots) = False) Then
+            If (ClsGlobalConfig.LotDisplayMode = LotMode.LotWithConversion AndAlso WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.CONVERTED_AMOUNT_TO_LOTS) = False) Then
                 ' Default amounts are divided by their trade increments once. Setting
                 ' ConvertedLots afterwards stops a later batch or login from dividing them again.
-                ConvertDefaultAmountsToLots(WhiteLabelSupport.DataBaseItem.DefaultAmount, Utils.TradeAmountIncrement())
-                ConvertDefaultAmountsToLots(WhiteLabelSupport.DataBaseItem.DefaultAmountXAG, Utils.TradeAmountIncrement("XAG"))
-                ConvertDefaultAmountsToLots(WhiteLabelSupport.DataBaseItem.DefaultAmountXAU, Utils.TradeAmountIncrement("XAU"))
-                WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.ConvertedLots) = True
+                ConvertDefaultAmountsToLots(WhiteLabelSupport.DataBaseItem.DEFAULT_TRADE_SIZE, Utils.TradeAmountIncrement(""))
+                ConvertDefaultAmountsToLots(WhiteLabelSupport.DataBaseItem.DEFAULT_TRADE_SIZE_AG, Utils.TradeAmountIncrement("XAG"))
+                ConvertDefaultAmountsToLots(WhiteLabelSupport.DataBaseItem.DEFAULT_TRADE_SIZE_AU, Utils.TradeAmountIncrement("XAU"))
+                WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.CONVERTED_AMOUNT_TO_LOTS) = True
             End If
 
 
@@ -631,8 +631,8 @@ Public Class ClientManager
         ' Removing the handler before adding it keeps a single subscription, so repeated calls do
         ' not stack duplicate handlers. RemoveHandler does nothing when the handler is not
         ' attached.
-        RemoveHandler RetailWrapper.wGetHubMinAmounts, AddressOf OnMinTradeRequestCompleted
-        AddHandler RetailWrapper.wGetHubMinAmounts, AddressOf OnMinTradeRequestCompleted
+        RemoveHandler RetailWrapper.wGetHubMinAmountsEvent, AddressOf OnMinTradeRequestCompleted
+        AddHandler RetailWrapper.wGetHubMinAmountsEvent, AddressOf OnMinTradeRequestCompleted
         ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.getHubMinAmounts, Nothing)
     End Sub
 
@@ -1046,6 +1046,10 @@ Public Class ClientManager
 
     Public Sub RaiseEventNewUserLoggedOn()
         RaiseEvent NewUserLoggedOnEvent()
+    End Sub
+
+    Public Sub RemoveUserAddedLoggedOnEvent(ByVal handler As NewUserLoggedOnEventEventHandler)
+        RemoveHandler NewUserLoggedOnEvent, handler
     End Sub
 
     Private Sub MoneyManagerClientselectorLogin()

@@ -56,14 +56,14 @@ Partial Public Class ClsDisplayGridManager
         ClsGlobalConfig.ClientManager.ActiveClient.RetrieveAllPositions()
 
         ' Stores the chosen grouping in the white-label settings store.
-        WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.PositionGroupBy) = _PositionGroupBy
+        WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.POSITION_GROUPBY) = _PositionGroupBy
     End Sub
 
     ''' <summary>
     ''' Refreshes the VWAP line for the active client only, then enables or disables the node's
     ''' close and protect buttons from the position's amount and current prices.
     ''' </summary>
-    Public Sub UpdatePositionAmountDisplays(ByVal posItem As positionItem, ByVal user As Client) Implements IPresenter.UpdatePositionAmountDisplays
+    Public Sub UpdatePositionAmountDisplays(ByVal posItem As positionItem, ByVal user As Client)
 
         'view the unrealized term column while the client is still active
         If ClsGlobalConfig.ClientManager.ActiveClient Is user Then
@@ -105,13 +105,13 @@ Partial Public Class ClsDisplayGridManager
     ''' Adds, updates or removes the position grid node for one position. The key used depends
     ''' on the trading mode, the grouping and whether the app runs in money-manager mode.
     ''' </summary>
-    Public Sub UpdatePositionsDisplay(ByRef item As positionItem, ByVal user As Client) Implements IPresenter.UpdatePositionsDisplay
+    Public Sub UpdatePositionsDisplay(ByRef item As positionItem, ByVal user As Client)
 
         Try
             ' Example: in virtual mode the key is the PositionId. Otherwise it is the currency
             ' when grouped by pair, or the user's userID when grouped by user. IIf evaluates
             ' all branches, so item and user must both be non-null.
-            Dim searchToken As String = IIf(ClsGlobalConfig.ClientManager.ActiveClient.TradingMode = TradingMode.Virtual, _
+            Dim searchToken As String = IIf(ClsGlobalConfig.ClientManager.ActiveClient.TradingMode = Utilities.TradingMode.Virtual, _
                                             item.PositionId, _
                                             IIf(_PositionGroupBy = PositionGroupBy.CurrencyPair, _
                                                 item.Currency, _
@@ -119,7 +119,7 @@ Partial Public Class ClsDisplayGridManager
             ' A virtual position with zero amount is closed. It is copied into the
             ' closed-position table first and then its node is removed, so its realized values
             ' survive removal.
-            If item.Amount = 0 AndAlso ClsGlobalConfig.ClientManager.ActiveClient.TradingMode = TradingMode.Virtual Then
+            If item.Amount = 0 AndAlso ClsGlobalConfig.ClientManager.ActiveClient.TradingMode = Utilities.TradingMode.Virtual Then
                 'we remove all virtual closeditems
                 UpdateClosedPositionsDisplay(item)
                 Dim virtualnode As HierarchicalGridNode = GetNode(_positionGrid.Nodes, _positionGrid.Columns(_ID & _positionGrid.Name).Index, searchToken)
@@ -213,7 +213,7 @@ Partial Public Class ClsDisplayGridManager
                         userNode = New HierarchicalGridNode
                         _positionGrid.Nodes.Add(userNode)
                         'need to add user node with user info because grid is not grouped by user as in moneymanger
-                        userNode.Cells(_ID & _positionGrid.Name).Value = IIf(ClsGlobalConfig.ClientManager.ActiveClient.TradingMode = TradingMode.Virtual, _
+                        userNode.Cells(_ID & _positionGrid.Name).Value = IIf(ClsGlobalConfig.ClientManager.ActiveClient.TradingMode = Utilities.TradingMode.Virtual, _
                                                                         item.PositionId, _
                                                                         item.Currency)
 

@@ -32,7 +32,7 @@ Partial Public Class ClsDisplayGridManager
     ''' </summary>
     ''' <param name="panel">The panel.</param>
     ''' <param name="usersgrid">The _usersgrid.</param>
-    Public Sub BuildUsersDisplay(ByVal panel As NDockingPanel, ByRef usersgrid As NDataGridView) Implements [IPresenter].BuildUsersDisplay
+    Public Sub BuildUsersDisplay(ByVal panel As NDockingPanel, ByRef usersgrid As NDataGridView)
         Try
             _usersGrid = usersgrid
             HideFromContextMenu(_usersGrid)
@@ -115,7 +115,7 @@ Partial Public Class ClsDisplayGridManager
         Utils.LogTableErrors(_usersTable)
     End Sub
 
-    Public Sub LoadUsers(ByVal accts As Dictionary(Of String, Views.IClient)) Implements [IPresenter].LoadUsers
+    Public Sub LoadUsers(ByVal accts As Dictionary(Of String, IClient))
         Try
             ' Each IClient is cast to Client. A value of another type throws, and the catch logs
             ' it and skips that and all later accounts.

@@ -38,8 +38,7 @@ Public Class ClsGlobalConfig
     Public Shared Property CurrentLayoutId As Integer = 1
 
     ''' <summary>
-    ''' Filled lazily by TradeDisplayManager and GridManager. ClearAllObjects resets only the trade
-    ''' display manager here, not the grid manager.
+    ''' Filled lazily by TradeDisplayManager and GridManager. ClearAllObjects resets both.
     ''' </summary>
     Shared _clsTradeDisplayManager As ClsTradeDisplayManager
     Shared _clsDisplayGridManager As ClsDisplayGridManager
@@ -185,27 +184,27 @@ Public Class ClsGlobalConfig
         ' tested first. Any num other than 1 or 2, such as 0 or 4, selects slot 3.
         If ccy.Contains("XAU") Then
             If num = 1 Then
-                result = DataBaseItem.DEFAULTQT_XAU_1
+                result = DataBaseItem.DEFAULT_TRADE_AMOUNT1_AU
             ElseIf num = 2 Then
-                result = DataBaseItem.DEFAULTQT_XAU_2
+                result = DataBaseItem.DEFAULT_TRADE_AMOUNT2_AU
             Else
-                result = DataBaseItem.DEFAULTQT_XAU_3
+                result = DataBaseItem.DEFAULT_TRADE_AMOUNT3_AU
             End If
         ElseIf ccy.Contains("XAG") Then
             If num = 1 Then
-                result = DataBaseItem.DEFAULTQT_XAG_1
+                result = DataBaseItem.DEFAULT_TRADE_AMOUNT1_AG
             ElseIf num = 2 Then
-                result = DataBaseItem.DEFAULTQT_XAG_2
+                result = DataBaseItem.DEFAULT_TRADE_AMOUNT2_AG
             Else
-                result = DataBaseItem.DEFAULTQT_XAG_3
+                result = DataBaseItem.DEFAULT_TRADE_AMOUNT3_AG
             End If
         Else
             If num = 1 Then
-                result = DataBaseItem.DEFAULTQT_1
+                result = DataBaseItem.DEFAULT_TRADE_AMOUNT1
             ElseIf num = 2 Then
-                result = DataBaseItem.DEFAULTQT_2
+                result = DataBaseItem.DEFAULT_TRADE_AMOUNT2
             Else
-                result = DataBaseItem.DEFAULTQT_3
+                result = DataBaseItem.DEFAULT_TRADE_AMOUNT3
             End If
         End If
         Return result
@@ -216,11 +215,11 @@ Public Class ClsGlobalConfig
         ' Exact comparison: only the bare metal code selects a metal item. A pair such as "XAUUSD"
         ' falls through to DEFAULTPA, even though the quick-trade lookup would treat it as gold.
         If ccy = "XAU" Then
-            result = DataBaseItem.DEFAULTPA_XAU
+            result = DataBaseItem.DEFAULT_TRADE_SIZE_AU
         ElseIf ccy = "XAG" Then
-            result = DataBaseItem.DEFAULTPA_XAG
+            result = DataBaseItem.DEFAULT_TRADE_SIZE_AG
         Else
-            result = DataBaseItem.DEFAULTPA
+            result = DataBaseItem.DEFAULT_TRADE_SIZE
         End If
 
         Return result
@@ -228,10 +227,10 @@ Public Class ClsGlobalConfig
 
     Public Shared Property DefaultCurrencySize() As String
         Get
-            Return WhiteLabelString(DataBaseItem.DEFLOTDISP)
+            Return WhiteLabelString(DataBaseItem.CURRENCY_DISPLAY_SIZE)
         End Get
         Set(ByVal value As String)
-            WhiteLabelString(DataBaseItem.DEFLOTDISP) = value
+            WhiteLabelString(DataBaseItem.CURRENCY_DISPLAY_SIZE) = value
         End Set
     End Property
 
@@ -262,12 +261,17 @@ Public Class ClsGlobalConfig
         End Set
     End Property
 
+    ''' <summary>
+    ''' The longest time, in seconds, that a trade notification may stay open.
+    ''' </summary>
+    Public Const MaxPositiveNotificationInterval As Integer = Integer.MaxValue
+
     Public Shared Property ChartObjectsToDisplay() As UInteger
         Get
-            Return WhiteLabelUInteger(DataBaseItem.NUMCHARTOBJECTS)
+            Return WhiteLabelUInteger(DataBaseItem.CHART_OBJECTS_TO_DISPLAY)
         End Get
         Set(ByVal value As UInteger)
-            WhiteLabelUInteger(DataBaseItem.NUMCHARTOBJECTS) = value
+            WhiteLabelUInteger(DataBaseItem.CHART_OBJECTS_TO_DISPLAY) = value
         End Set
     End Property
 
@@ -343,8 +347,6 @@ Public Class ClsGlobalConfig
             If _clsDisplayGridManager Is Nothing Then
                 ' Reading TradeDisplayManager here creates it first if needed, so the grid manager
                 ' is bound to whichever trade display manager exists at that moment.
-                ' ClearAllObjects does not reset this grid manager. After that call, the grid
-                ' keeps the earlier instance while TradeDisplayManager hands out a new one.
                 _clsDisplayGridManager = New ClsDisplayGridManager(TradeDisplayManager)
             End If
             Return _clsDisplayGridManager
@@ -388,9 +390,9 @@ Public Class ClsGlobalConfig
         ' Auto-protection is on only when the white label allows auto-close and the stored switch
         ' is also on. The take-profit and stop-loss flags are read from storage without any
         ' white-label check.
-        manager.IsEnabled = WhiteLabelBoolean(WhiteLabelItem.IsAutoCloseAllowed) AndAlso WhiteLabelBoolean(DataBaseItem.IsAutoProtectEnabled)
-        manager.IsTakeProfitEnabled = WhiteLabelBoolean(DataBaseItem.IsAutoProtectTakeProfitEnabled)
-        manager.IsStopLossEnabled = WhiteLabelBoolean(DataBaseItem.IsAutoProtectStopLossEnabled)
+        manager.IsEnabled = WhiteLabelBoolean(WhiteLabelItem.PERMISSIONED_TO_USE_AUTO_PROTECT) AndAlso WhiteLabelBoolean(DataBaseItem.AUTO_PROTECT_IS_ENABLED)
+        manager.IsTakeProfitEnabled = WhiteLabelBoolean(DataBaseItem.AUTO_PROTECT_IS_TAKE_PROFIT_ENABLED)
+        manager.IsStopLossEnabled = WhiteLabelBoolean(DataBaseItem.AUTO_PROTECT_IS_STOP_LOSS_ENABLED)
 
         Return manager
     End Function
@@ -402,9 +404,9 @@ Public Class ClsGlobalConfig
         ' auto-close and nothing changed IsEnabled since loading, this stores False over the
         ' previous stored switch.
         SaveAutoProtectConfigsToDb(AutoProtectionConfigManager.GetAllConfigs())
-        WhiteLabelBoolean(DataBaseItem.IsAutoProtectEnabled) = AutoProtectionConfigManager.IsEnabled
-        WhiteLabelBoolean(DataBaseItem.IsAutoProtectTakeProfitEnabled) = AutoProtectionConfigManager.IsTakeProfitEnabled
-        WhiteLabelBoolean(DataBaseItem.IsAutoProtectStopLossEnabled) = AutoProtectionConfigManager.IsStopLossEnabled
+        WhiteLabelBoolean(DataBaseItem.AUTO_PROTECT_IS_ENABLED) = AutoProtectionConfigManager.IsEnabled
+        WhiteLabelBoolean(DataBaseItem.AUTO_PROTECT_IS_TAKE_PROFIT_ENABLED) = AutoProtectionConfigManager.IsTakeProfitEnabled
+        WhiteLabelBoolean(DataBaseItem.AUTO_PROTECT_IS_STOP_LOSS_ENABLED) = AutoProtectionConfigManager.IsStopLossEnabled
     End Sub
 
     ''' <summary>
@@ -418,7 +420,7 @@ Public Class ClsGlobalConfig
         ' All configs live in one encrypted stored string split on SEP: "a" gives one piece and
         ' "a;b" gives two. Each piece is parsed with the manager's getters and then restricted by
         ' ApplyPermissionsToConfig, lazily, as the caller enumerates.
-        Dim allConfigStrings As String() = WhiteLabelStringAESEncrypt(DataBaseItem.AutoProtectOrderConfigs).Split(SEP)
+        Dim allConfigStrings As String() = WhiteLabelStringAESEncrypt(DataBaseItem.AUTO_PROTECT_CONFIGS).Split(SEP)
         Return allConfigStrings.Select(Function(configString) ApplyPermissionsToConfig(
                                 AutoProtectionConfig.CreateFromSaveString(configString, takeProfitPips, stopLossPips)))
 
@@ -454,7 +456,7 @@ Public Class ClsGlobalConfig
         ' sequence stores an empty string.
         Dim configString As String = String.Join(SEP,
                                             configs.Select(Function(config) config.GenerateSaveString()).ToArray())
-        WhiteLabelStringAESEncrypt(DataBaseItem.AutoProtectOrderConfigs) = configString
+        WhiteLabelStringAESEncrypt(DataBaseItem.AUTO_PROTECT_CONFIGS) = configString
     End Sub
 
     Public Shared Property MarginUrl As String
@@ -570,10 +572,10 @@ Public Class ClsGlobalConfig
 
     Public Shared Property OneClickClose As Boolean
         Get
-            Return WhiteLabelBoolean(DataBaseItem.CONFIRMTRADE)
+            Return WhiteLabelBoolean(DataBaseItem.ONECLICKCLOSE)
         End Get
         Set(ByVal value As Boolean)
-            WhiteLabelBoolean(DataBaseItem.CONFIRMTRADE) = value
+            WhiteLabelBoolean(DataBaseItem.ONECLICKCLOSE) = value
         End Set
     End Property
 
@@ -592,26 +594,26 @@ Public Class ClsGlobalConfig
 
     Public Shared Property DefaultExpirationType As String
         Get
-            Return WhiteLabelString(DataBaseItem.EXPIRATIONTYPE)
+            Return WhiteLabelString(DataBaseItem.DEFAULT_EXPIRATION)
         End Get
         Set(ByVal value As String)
-            WhiteLabelString(DataBaseItem.EXPIRATIONTYPE) = value
+            WhiteLabelString(DataBaseItem.DEFAULT_EXPIRATION) = value
         End Set
     End Property
 
     Public Shared Property DefaultExpirationSeconds As UInteger
         Get
-            Return WhiteLabelUInteger(DataBaseItem.GOODTILLSECONDS)
+            Return WhiteLabelUInteger(DataBaseItem.MARKET_SLIPPAGE_GTS)
         End Get
         Set(ByVal value As UInteger)
-            WhiteLabelUInteger(DataBaseItem.GOODTILLSECONDS) = value
+            WhiteLabelUInteger(DataBaseItem.MARKET_SLIPPAGE_GTS) = value
         End Set
     End Property
 
     Public Shared Property PartialFillsSelectedSetting As Boolean
         Get
             ' Large-order mode forces partial fills off, whatever the setter stored.
-            If WhiteLabelBoolean(WhiteLabelItem.IsLargeOrderTradingMode) Then
+            If WhiteLabelBoolean(WhiteLabelItem.LARGE_ORDER_TRADING_MODE) Then
                 Return False
             Else
                 ' The stored ALLOWPF value is used only when three things hold: the check box is
@@ -619,17 +621,17 @@ Public Class ClsGlobalConfig
                 ' storage. Otherwise the default-visibility flag itself is returned. For example,
                 ' visible True with PM_PreferenceOrSetting False gives True even if ALLOWPF was
                 ' stored as False.
-                If WhiteLabelBoolean(WhiteLabelItem.IsPartialFillCheckBoxVisibleByDefault) _
-                AndAlso WhiteLabelBoolean(WhiteLabelItem.PM_PreferenceOrSetting) _
-                AndAlso DbData.dbAccess.SettingExistsInDB(DataBaseItem.ALLOWPF.ToString) Then
-                    Return WhiteLabelBoolean(DataBaseItem.ALLOWPF)
+                If WhiteLabelBoolean(WhiteLabelItem.IS_PARTIAL_FILL_ENABLED) _
+                AndAlso WhiteLabelBoolean(WhiteLabelItem.PERMISSIONED_TO_CHANGE_PARTIAL_FILL_OPTIONS) _
+                AndAlso DbData.dbAccess.SettingExistsInDB(DataBaseItem.ALLOW_PARTIAL_FILLS.ToString) Then
+                    Return WhiteLabelBoolean(DataBaseItem.ALLOW_PARTIAL_FILLS)
                 Else
-                    Return WhiteLabelBoolean(WhiteLabelItem.IsPartialFillCheckBoxVisibleByDefault)
+                    Return WhiteLabelBoolean(WhiteLabelItem.IS_PARTIAL_FILL_ENABLED)
                 End If
             End If
         End Get
         Set(ByVal value As Boolean)
-            WhiteLabelBoolean(DataBaseItem.ALLOWPF) = value
+            WhiteLabelBoolean(DataBaseItem.ALLOW_PARTIAL_FILLS) = value
         End Set
     End Property
 
@@ -706,7 +708,7 @@ Public Class ClsGlobalConfig
             _clsTradeManager = New ClsTradeManager()
 
         Catch ex As Exception
-            Utilities.Utils.Msgbox("Initialization Error(" & ex.Message & ")")
+            Utilities.Utils.Msgbox("Initialization Error(" & ex.Message & ")", MsgBoxStyle.OkOnly)
             logger.AddLine(logger.MessageType.E_Error, "Exception in clsGlobalConfig/LoadDisplayedCurrencies: " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
@@ -733,7 +735,7 @@ Public Class ClsGlobalConfig
 
     Public Shared Function IsUsingMargin() As Boolean
         ' Margin use follows the auto-liquidation setting alone.
-        If WhiteLabelBoolean(DataBaseItem.AUTOLIQUIDATEENABLED) Then
+        If WhiteLabelBoolean(DataBaseItem.USING_MARGIN) Then
             Return True
         End If
 
@@ -744,20 +746,20 @@ Public Class ClsGlobalConfig
         ' Reads per-user white-label and stored settings into shared state. Only the news and
         ' calendar parsing is guarded, so an exception elsewhere stops the method, and later steps
         ' are skipped with earlier ones already applied.
-        _enableAlerts = WhiteLabelBoolean(WhiteLabelItem.Alerts, "")
+        _enableAlerts = WhiteLabelBoolean(WhiteLabelItem.ENABLE_ALERTS, "")
 
-        If Not WhiteLabelBoolean(WhiteLabelItem.IsGTCAllowed, "") Then
+        If Not WhiteLabelBoolean(WhiteLabelItem.PERMISSIONED_FOR_EXTENDED_EXPIRETYPES, "") Then
             If DefaultExpirationType = "IOC" Or DefaultExpirationType = "GTS" Then
                 DefaultExpirationType = "GTC"
             End If
         End If
 
         'set up market depth
-        Utilities.Utils.MaximumDepthShown = WhiteLabelInteger(WhiteLabelItem.MAX_DEPTH_SHOWN)
+        Utilities.Utils.MaximumDepthShown = WhiteLabelInteger(WhiteLabelItem.MaximumDepthShown)
 
         ' Large-order mode needs a visible depth, so a configured 0 is logged and replaced by 4.
         ' The depth check below then selects Deep.
-        If WhiteLabelBoolean(WhiteLabelItem.IsLargeOrderTradingMode) AndAlso Utilities.Utils.MaximumDepthShown = 0 Then
+        If WhiteLabelBoolean(WhiteLabelItem.LARGE_ORDER_TRADING_MODE) AndAlso Utilities.Utils.MaximumDepthShown = 0 Then
             logger.AddLine(logger.MessageType.E_Error,
                            "MAX_DEPTH_SHOWN was 0, but this is incompatible with large order trading mode. Using default of 4.")
             Utilities.Utils.MaximumDepthShown = 4
@@ -773,25 +775,25 @@ Public Class ClsGlobalConfig
         ' orange, yellow and red for the OK, liquidate, alert and sell-out backgrounds, and black
         ' for all four foregrounds.
         Dim mcolor As Integer = System.Drawing.Color.Green.ToArgb
-        Utilities.Utils.MarginOKColorBG = WhiteLabelColor(ThemeItem.MAR_COL_OK_BG, WhitelabelSection.Theme, mcolor)
+        Utilities.Utils.MarginOKColorBG = WhiteLabelColor(ThemeItem.MARGIN_OK_BG, WhitelabelSection.Theme, mcolor)
         mcolor = System.Drawing.Color.Orange.ToArgb
-        Utilities.Utils.MarginLiquidateColorBG = WhiteLabelColor(ThemeItem.MAR_COL_Liq_BG, WhitelabelSection.Theme, mcolor)
+        Utilities.Utils.MarginLiquidateColorBG = WhiteLabelColor(ThemeItem.MARGIN_LIQUIDATE_BG, WhitelabelSection.Theme, mcolor)
         mcolor = System.Drawing.Color.Yellow.ToArgb
-        Utilities.Utils.MarginAlertColorBG = WhiteLabelColor(ThemeItem.MAR_COL_ALT_BG, WhitelabelSection.Theme, mcolor)
+        Utilities.Utils.MarginAlertColorBG = WhiteLabelColor(ThemeItem.MARGIN_ALERT_BG, WhitelabelSection.Theme, mcolor)
         mcolor = System.Drawing.Color.Red.ToArgb
-        Utilities.Utils.MarginSelloutColorBG = WhiteLabelColor(ThemeItem.MAR_COL_SEL_BG, WhitelabelSection.Theme, mcolor)
+        Utilities.Utils.MarginSelloutColorBG = WhiteLabelColor(ThemeItem.MARGIN_SELLOUT_BG, WhitelabelSection.Theme, mcolor)
 
 
         mcolor = System.Drawing.Color.Black.ToArgb
-        Utilities.Utils.MarginOKColorFG = WhiteLabelColor(ThemeItem.MAR_COL_OK_FG, WhitelabelSection.Theme, mcolor)
-        Utilities.Utils.MarginLiquidateColorFG = WhiteLabelColor(ThemeItem.MAR_COL_Liq_FG, WhitelabelSection.Theme, mcolor)
-        Utilities.Utils.MarginAlertColorFG = WhiteLabelColor(ThemeItem.MAR_COL_ALT_FG, WhitelabelSection.Theme, mcolor)
-        Utilities.Utils.MarginSelloutColorFG = WhiteLabelColor(ThemeItem.MAR_COL_SEL_FG, WhitelabelSection.Theme, mcolor)
+        Utilities.Utils.MarginOKColorFG = WhiteLabelColor(ThemeItem.MARGIN_OK_FG, WhitelabelSection.Theme, mcolor)
+        Utilities.Utils.MarginLiquidateColorFG = WhiteLabelColor(ThemeItem.MARGIN_LIQUIDATE_FG, WhitelabelSection.Theme, mcolor)
+        Utilities.Utils.MarginAlertColorFG = WhiteLabelColor(ThemeItem.MARGIN_ALERT_FG, WhitelabelSection.Theme, mcolor)
+        Utilities.Utils.MarginSelloutColorFG = WhiteLabelColor(ThemeItem.MARGIN_SELLOUT_FG, WhitelabelSection.Theme, mcolor)
 
         ' The comma-separated list is added entry by entry to InstrumentModelManager.Metals
         ' without trimming, so "XAU, XAG" adds " XAG" with its leading space. Nothing here clears
         ' Metals before adding.
-        Dim metals As String = WhiteLabelString(WhiteLabelItem.DEFAULTCURRENCY)
+        Dim metals As String = WhiteLabelString(WhiteLabelItem.METALS)
         Dim ccys() As String = metals.Split(CChar(","))
         For Each ccy As String In ccys
             InstrumentModelManager.Metals.Add(CObj(ccy))
@@ -800,26 +802,26 @@ Public Class ClsGlobalConfig
 
         ' Increments come from the white label for this username; see SetTradeAmountIncrement for
         ' the text format.
-        SetTradeAmountIncrement(WhiteLabelString(WhiteLabelItem.SUPPORTEDTRADEAMOUNT, username))
+        SetTradeAmountIncrement(WhiteLabelString(WhiteLabelItem.TradeBlockSize, username))
 
         Dim notify As New NotifyInfo()
 
         ' "Display until traded" replaces the configured notification duration with a fixed large
         ' value.
-        If WhiteLabelBoolean(DataBaseItem.DISPLAYNOTIFICATIONTILLTRADED) Then
+        If WhiteLabelBoolean(DataBaseItem.NOTIFY_DO_NOT_AUTO_CLOSE) Then
             notify.keepAroundFor = 500000000UL
         Else
-            notify.keepAroundFor = WhiteLabelUInteger(DataBaseItem.NOTIFICATIONDURATION)
+            notify.keepAroundFor = WhiteLabelUInteger(DataBaseItem.NOTIFICATION_INTERVAL)
         End If
-        notify.value = WhiteLabelUInteger(DataBaseItem.NUMTRADES)
+        notify.value = WhiteLabelUInteger(DataBaseItem.NOTIFY_FOR)
         NotificationInfo = notify
 
-        DataStorage.ClsHistoricInfo.Instance.HistoricDownloadUsername = WhiteLabelString(WhiteLabelItem.Histurl_User)
-        DataStorage.ClsHistoricInfo.Instance.HistoricDownloadPassword = WhiteLabelString(WhiteLabelItem.Histurl_Pass)
+        DataStorage.ClsHistoricInfo.Instance.HistoricDownloadUsername = WhiteLabelString(WhiteLabelItem.PRICE_HISTORY_USERNAME)
+        DataStorage.ClsHistoricInfo.Instance.HistoricDownloadPassword = WhiteLabelString(WhiteLabelItem.PRICE_HISTORY_PASSWORD)
         ' The Uri constructor throws on an empty or malformed address, and this line is outside
         ' any Try. Such an address stops the method here, so the chart, news, calendar, path and
         ' keyboard settings below are not applied.
-        DataStorage.ClsHistoricInfo.Instance.HistoricDownloadUrl = New Uri(WhiteLabelString(WhiteLabelItem.HisturlAddress))
+        DataStorage.ClsHistoricInfo.Instance.HistoricDownloadUrl = New Uri(WhiteLabelString(WhiteLabelItem.PRICE_HISTORY_URL))
 
         ' ChartObjectsToDisplay both registers the graphable types and seeds
         ' PreviouslyDrawnObjects, so the two start equal.
@@ -829,8 +831,8 @@ Public Class ClsGlobalConfig
 
         ' Each source setting is split on ";" into entries, and each entry is split again into
         ' fields by Foundation.Utils.Split. The first field becomes the dictionary key.
-        Dim cal() As String = Foundation.Utils.Split(WhiteLabelString(WhiteLabelItem.CALSOURCE), ";"c)
-        Dim news() As String = Foundation.Utils.Split(WhiteLabelString(WhiteLabelItem.NEWSSOURCE), ";"c)
+        Dim cal() As String = Foundation.Utils.Split(WhiteLabelString(WhiteLabelItem.CalendarSource), ";"c)
+        Dim news() As String = Foundation.Utils.Split(WhiteLabelString(WhiteLabelItem.NEWS_SOURCE), ";"c)
 
         ' One malformed entry aborts this whole loop: entries parsed before it are kept and the
         ' rest are skipped. Calendar parsing has its own Try, so it still runs.
@@ -869,8 +871,8 @@ Public Class ClsGlobalConfig
 
         ' Both flags need a non-empty source and margin use. When UsingMargin is False, both stay
         ' off even with sources configured.
-        _calendarenabled = (Not String.IsNullOrEmpty(WhiteLabelString(WhiteLabelItem.CALSOURCE))) AndAlso UsingMargin
-        _newsenabled = (Not String.IsNullOrEmpty(WhiteLabelString(WhiteLabelItem.NEWSSOURCE))) AndAlso UsingMargin
+        _calendarenabled = (Not String.IsNullOrEmpty(WhiteLabelString(WhiteLabelItem.CalendarSource))) AndAlso UsingMargin
+        _newsenabled = (Not String.IsNullOrEmpty(WhiteLabelString(WhiteLabelItem.NEWS_SOURCE))) AndAlso UsingMargin
         Dim _bingoJobScriptsPath = WhiteLabelString(WhiteLabelItem.BingoJobScriptsPath, "")
 
         ' Copies the white-label job script and log paths into stored settings under the matching
@@ -939,14 +941,15 @@ Public Class ClsGlobalConfig
     End Function
 
     ''' <summary>
-    ''' Only two cached instances are dropped. The connection, trade manager, grid manager, models
-    ''' and parsed news and calendar lists stay as they are.
+    ''' Only the display managers and the instrument model manager are dropped. The connection,
+    ''' trade manager, models and parsed news and calendar lists stay as they are.
     ''' </summary>
     Public Shared Sub ClearAllObjects() 'used to wipe clean the state of the application,
         '' used for logging out and logging in at the same time 
 
         '' clear tradedisplaymanager
         _clsTradeDisplayManager = Nothing
+        _clsDisplayGridManager = Nothing
 
         '' clear instrumentmodelmanager
         _instrumentModelManager = Nothing
@@ -1050,7 +1053,7 @@ Public Class ClsGlobalConfig
         Get
             ' Read per client through the active client's properties key: True gives Lots,
             ' anything else gives Amount.
-            Return If(WhiteLabelBoolean(WhiteLabelItem.DisplayLotSizes, ClientManager.GetPropertiesKey), LotMode.Lots, LotMode.Amount)
+            Return If(WhiteLabelBoolean(WhiteLabelItem.ShowAndEnforceLotSizes, ClientManager.GetPropertiesKey), LotMode.Lots, LotMode.Amount)
         End Get
     End Property
 
@@ -1070,9 +1073,8 @@ Public Class ClsGlobalConfig
             End If
         End Get
         Set(ByVal value As IHelpFormView)
-            ' Assigning any value, even a new form, only clears the cache; the next read creates a
-            ' fresh view through ViewFactory.
-            _helpForm = Nothing
+            ' Nothing clears the cache, so the next read creates a fresh view through ViewFactory.
+            _helpForm = value
         End Set
     End Property
 

@@ -93,9 +93,9 @@ Private _extraItems As New Hashtable
 ''' Background reapplies the look and feel. Any other attribute is ignored.
 ''' </summary>
 Private Sub AttributesChanged(ByVal attr As String)
-If attr.Equals(WhiteLabelSupport.DataBaseItem.UserCreateSeparateProcess.ToString) Then
+If attr.Equals(WhiteLabelSupport.DataBaseItem.LANGUAGE.ToString) Then
 ChangeLanguage()
-ElseIf attr.Equals(WhiteLabelSupport.DataBaseItem.Background.ToString) Then
+ElseIf attr.Equals(WhiteLabelSupport.DataBaseItem.THEME.ToString) Then
 ThemeChanged()
 End If
 End Sub
@@ -398,7 +398,7 @@ End Function
 Public Overrides Sub PopulateChartContextMenu(ByRef cms As ContextMenuStrip)
 Dim allSeries As List(Of Displayer) = clsGlobalConfig.ChartContainer.Charts
 cms.Items.Clear()
-Dim value As Integer = WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.ThemeItem.MAXCHARTs, WhiteLabelSupport.WhitelabelSection.Grid, 0)
+Dim value As Integer = WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.ThemeItem.CHART_MAXIMUM_SHOWN, WhiteLabelSupport.WhitelabelSection.Grid, 0)
 If allSeries.Count < value Then
 cms.Items.Add(ChartToNew)
 End If
@@ -677,7 +677,7 @@ End Function
         ' Limit orders are placed at the limit price, while stop and stop-limit orders use the
         ' stop price; other order types keep the default price.
         Select Case order.OrderType
-            Case LimitOrder
+            Case BaseOrderType.LimitOrder
                 ag.Price = order.LimitPrice
             Case StopOrder, StopLimitOrder
                 ag.Price = order.StopPrice

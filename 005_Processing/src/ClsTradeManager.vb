@@ -60,7 +60,7 @@ Public Class ClsTradeManager
 
         'If this order is already filled or cancelled, let the user know and exit.  If it is partially filled, let the user know the risks and exit.
         If Not (bo.OrdStatus = "0" Or bo.OrdStatus = "5") Then
-            Utils.Msgbox(My.Resources.partiallyfilledcantreplace, , My.Resources.ordercancelreplacerejected)
+            Utils.Msgbox(My.Resources.partiallyfilledcantreplace, MsgBoxStyle.OkOnly, My.Resources.ordercancelreplacerejected)
             Return False
         End If
 
@@ -205,7 +205,7 @@ Public Class ClsTradeManager
     ''' once and plays on another thread.
     ''' </summary>
     Private Sub TradeAlert()
-        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.TradeAlertSound) Then
+        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.SOUND) Then
             Me._soundPlayer.Play()
         End If
     End Sub
@@ -362,7 +362,7 @@ Public Class ClsTradeManager
             'If this order is already filled or cancelled, let the user know and exit.  If it is partially filled, let the user know the risks and exit.
             If bo.OrdStatus = "1" OrElse _
                 bo.OrdStatus = "2" Then
-                Utils.Msgbox(My.Resources.partiallyfilledcantreplace, , My.Resources.ordercancelreplacerejected)
+                Utils.Msgbox(My.Resources.partiallyfilledcantreplace, MsgBoxStyle.OkOnly, My.Resources.ordercancelreplacerejected)
                 Return Nothing
             End If
 

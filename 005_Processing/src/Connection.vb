@@ -83,7 +83,7 @@ Public Class Connection
             Return _abort
         End Get
         Set(ByVal Value As Boolean)
-            _abort = True
+            _abort = Value
             If Value AndAlso UsingThreads() Then _requester.Abort = True
         End Set
     End Property
@@ -387,6 +387,8 @@ Public Class Connection
             End If
 
 
+            If UsingMargin Then StartPollingMargin()
+
             RaiseEvent SessionsLoggedInEvent()
         End If
 
@@ -493,7 +495,7 @@ Public Class Connection
         Dim socks = String.Empty
 
         If Me.UseSSL Then
-            socks = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.sockscertificate, Nothing)
+            socks = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.SSLCertificateID, Nothing)
         End If
 
         ClsGlobalConfig.QuickFixEngine.Start(Session.userID, ClsGlobalConfig.TargetCompId, Me.Server, Me.StreamPort, Me.UseSSL, socks, Me._proxyinfo, Me.oneTimePassword, "")
@@ -775,9 +777,10 @@ Public Class Connection
     ''' <remarks></remarks>
     Sub OnLogOnCompleted(ByVal sessionTicket As String)
         ' A successful login ends any re-login cycle first, which also resets
-        ' LoginRequestCount to 0. The engine is started only when it is not already logged on,
+        ' LoginRequestCount to 0, and polls the margin account again. The engine is started only when it is not already logged on,
         ' because a re-login can succeed while FIX is still connected.
         StopReloginMargin()
+        StartPollingMargin()
 
         Session.sessionTicket = sessionTicket
 
@@ -870,6 +873,7 @@ Public Class Connection
             Dim rsp As String = Nothing
 
             finfo.userID = ClsGlobalConfig.ClientManager.ActiveClient.Session.userID
+            RetailWrapper.wLogout(finfo, rsp)
 
             If rsp IsNot Nothing Then
                 OnLogoutCompleted()
@@ -931,7 +935,7 @@ Public Class Connection
         StartFixEngine()                            ' get the fix requests started. Delegate action.  Fix logon events initiate app.
 
         ClientManager.SetMinimumTradeAmounts()
-        ClsGlobalConfig.SetTradeAmountIncrement(WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.TRADE_INC_DEC_AMOUNT, ""))
+        ClsGlobalConfig.SetTradeAmountIncrement(WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.TradeBlockSize, ""))
         InitApp()
     End Sub
 
@@ -1556,8 +1560,8 @@ Public Class Connection
         If Not String.IsNullOrEmpty(url) Then
             Dim request As WebRequest = WebRequest.Create(url)
 
-            Dim dbWhitelabelUser As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.RSSFEED_USER, "")
-            Dim dbWhitelabelPassword As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.RSSFEED_PASSWORD, "")
+            Dim dbWhitelabelUser As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.NEWS_CALENDAR_USERNAME, "")
+            Dim dbWhitelabelPassword As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.NEWS_CALENDAR_PASSWORD, "")
 
             If IsVikingNewsServerUrl(url) AndAlso Not String.IsNullOrEmpty(dbWhitelabelUser) AndAlso Not String.IsNullOrEmpty(dbWhitelabelPassword) Then
                 request.Credentials = CreateTelmeTorDotComCredentialCache(url, dbWhitelabelUser, dbWhitelabelPassword)
@@ -1965,7 +1969,7 @@ Public Class Connection
     Private Sub MakeStockQuoteRequest()
         Try
             Const COMMA As String = ","
-            Dim stocklist As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.STOCK_LIST, "")
+            Dim stocklist As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.Stocks, "")
             Dim command As String = "http://download.finance.yahoo.com/d/quotes.csv?s=%22+" & stocklist & "+%22&d=t" & _
                                     "&f=sl1d1t1c1ohgvj1pp2wern"
 
@@ -2033,7 +2037,7 @@ Public Class Connection
         AddHandler RetailWrapper.wTradeSummaryFollowNyCompletedEvent, AddressOf OnTradeSummaryFollowNyCompleted
 
         Dim tsr As tradeSummaryResponse = Nothing
-        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.SESSION_FOLLOWS_NY, "") Then
+        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.USE_TRADEDOWNLOAD_NY, "") Then
             RetailWrapper.RequestFollowNYTradeSummary(args, tsr)
         Else
             RetailWrapper.RequestTradeSummary(args, tsr)
@@ -2353,7 +2357,7 @@ Public Class Connection
                     RaiseEvent ReceivedHubInfoEvent(Me._hubName)
 
                     ' wait for all received, not only the first.
-                    If result(0).userType = UserType.Normal Then
+                    If result(0).userType = UserType.Trading_User Then
                         ' make the call on the other end of the pairing, to get the user data
                         StartApp()
                     Else
@@ -2560,6 +2564,21 @@ Public Class Connection
     ''' connection.
     ''' </summary>
     Private Const MaxWEBREQUESTSBeforeTimeout As Integer = 4
+    Private Const MarginPollInterval As Integer = 30000
+
+    ''' <summary>
+    ''' Polls the margin account every MarginPollInterval: each tick queues an account-info
+    ''' request for the session user. Only one timer is ever running.
+    ''' </summary>
+    Public Sub StartPollingMargin()
+        If Me._marginTimer Is Nothing Then
+            Me._marginTimer = New Threading.Timer(AddressOf OnMarginTimer, Nothing, MarginPollInterval, MarginPollInterval)
+        End If
+    End Sub
+
+    Private Sub OnMarginTimer(ByVal state As Object)
+        OnHubInformationCompleted()
+    End Sub
 
     ''' <summary>
     ''' Change(-1, -1) stops further callbacks before the reference is dropped. Stopping also

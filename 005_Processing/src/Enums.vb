@@ -1,6 +1,7 @@
 Public Enum AlertType
     CURRENCY
     NEWS
+    FXAlert = CURRENCY
 End Enum
 
 ''' <summary>
@@ -10,9 +11,14 @@ Public Enum UserModeType
     Normal = 0
     MoneyManager = 1
     ClientSelector = 2
+    Admin = 3
+    Type_WebTrader = 4
+    INVESTOR = Normal
+    MULTIMANAGER = ClientSelector
 End Enum
 
 Public Enum PositionGroupBy
     User = 1
     CurrencyPair = 2
+    Pair = CurrencyPair
 End Enum

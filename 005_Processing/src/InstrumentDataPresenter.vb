@@ -156,7 +156,7 @@ Public Class InstrumentDataPresenter
     Private Sub AttributesChanged(ByVal attr As String)
         ' Only a change to the white-label language attribute relabels the view; other
         ' attributes are ignored.
-        If attr.Equals(WhiteLabelSupport.DataBaseItem.WhiteLabelLanguage.ToString()) Then
+        If attr.Equals(WhiteLabelSupport.DataBaseItem.LANGUAGE.ToString()) Then
             _view.ChangeLanguage()
         End If
     End Sub

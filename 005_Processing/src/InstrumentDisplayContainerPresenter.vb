@@ -208,7 +208,7 @@ Public Class InstrumentDisplayContainerPresenter : Implements IPresenter
     ''' the size chosen last.
     ''' </summary>
     Public Sub ChangeSize(ByVal size As DisplaySize)
-        WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.Instrument_size) = size.ToString
+        WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.CURRENCY_DISPLAY_SIZE) = size.ToString
         _view.Size = size
     End Sub
 
@@ -306,9 +306,9 @@ Public Class InstrumentDisplayContainerPresenter : Implements IPresenter
     ''' the language and theme changes refresh the theme; any other name is ignored.
     ''' </summary>
     Private Sub AttributesChanged(ByVal attr As String)
-        If attr.Equals(WhiteLabelSupport.DataBaseItem.Instrument_Ccy_Pairs.ToString) Then
+        If attr.Equals(WhiteLabelSupport.DataBaseItem.LANGUAGE.ToString) Then
             _view.LanguageChanged()
-        ElseIf attr.Equals(WhiteLabelSupport.DataBaseItem.Theme_Name.ToString) Then
+        ElseIf attr.Equals(WhiteLabelSupport.DataBaseItem.THEME.ToString) Then
             _view.ThemeChanged()
         End If
     End Sub
@@ -328,7 +328,7 @@ Public Class InstrumentDisplayContainerPresenter : Implements IPresenter
         Dim Tile As IInstrumentDisplayView = DirectCast(ClsGlobalConfig.ViewFactory.CreateView(Utils.CURRENCYCTRL, New ArrayList(InValues)), IInstrumentDisplayView)
         Tile.OneClickMode = ClsGlobalConfig.TradeMode = ModeType.Click_Trade
         ' user defined display size.  TradeControl Layout user defins the size of this control.
-        DefaultSize = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.Instrument_size)
+        DefaultSize = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.CURRENCY_DISPLAY_SIZE)
         ' Enum.Parse throws if the stored size string is not a DisplaySize name. Names written by
         ' ChangeSize always parse.
         Tile.MySize = [Enum].Parse(GetType(DisplaySize), DefaultSize)

@@ -14,7 +14,7 @@ Imports System.Windows.Forms
 ''' until Dispose removes them.
 ''' </summary>
 Public Class InstrumentDisplayPresenter
-    Implements IPresenter
+    Implements IInstrumentDisplayPresenter
 
     ''' <summary>
     ''' Each right-click replaces this with a new strip. ContextMenuClicked closes whichever strip
@@ -45,7 +45,7 @@ Public Class InstrumentDisplayPresenter
     Private _marketslippageEnabled As Boolean
 
 
-    Public Sub OfferClicked(ByVal e As System.EventArgs) Implements IPresenter.OfferClicked
+    Public Sub OfferClicked(ByVal e As System.EventArgs) Implements IInstrumentDisplayPresenter.OfferClicked
         ' A right-click opens the tile menu instead of a trade.
         If ShowContextMenu(e) Then Exit Sub
         Dim ofrinfo As New FormInfo
@@ -70,7 +70,7 @@ Public Class InstrumentDisplayPresenter
 
 
     End Sub
-    Public Sub BidClicked(ByVal e As System.EventArgs) Implements IPresenter.BidClicked
+    Public Sub BidClicked(ByVal e As System.EventArgs) Implements IInstrumentDisplayPresenter.BidClicked
         ' Mirrors OfferClicked: clicking the bid price opens a sell form at the bid.
         If ShowContextMenu(e) Then Exit Sub
         Dim bidinfo As New FormInfo
@@ -89,7 +89,7 @@ Public Class InstrumentDisplayPresenter
             orderfrm.MarketSlippageEnabled = _marketslippageEnabled
         End If
     End Sub
-    Public Sub BuyClicked(ByVal e As System.EventArgs) Implements IPresenter.BuyClicked
+    Public Sub BuyClicked(ByVal e As System.EventArgs) Implements IInstrumentDisplayPresenter.BuyClicked
         ' Acts only when the instrument allows trading and the event is a left or other non-right
         ' mouse click. Any other event type is ignored silently.
         If _instrumentModel.AllowTrades AndAlso e.GetType() Is GetType(MouseEventArgs) AndAlso Not ShowContextMenu(e) Then
@@ -126,7 +126,7 @@ Public Class InstrumentDisplayPresenter
             End Try
         End If
     End Sub
-    Public Sub SellClicked(ByVal e As System.EventArgs) Implements IPresenter.SellClicked
+    Public Sub SellClicked(ByVal e As System.EventArgs) Implements IInstrumentDisplayPresenter.SellClicked
         ' Same gating as BuyClicked: trading allowed, mouse event, not a right-click.
         If _instrumentModel.AllowTrades AndAlso e.GetType() Is GetType(MouseEventArgs) AndAlso Not ShowContextMenu(e) Then
 
@@ -251,7 +251,7 @@ Public Class InstrumentDisplayPresenter
         ' attempt is refused with an error and the flag is cleared. The next click proceeds.
         If (_view.AmountChangedToHubMin) Then
             _view.AmountChangedToHubMin = False
-            ErrorMsg(ErrorCode.ERR_DEALABLEAMOUNT)
+            ErrorMsg(ErrorCode.ERR_DEALABLEAMOUNT, Nothing)
             Return Nothing
         End If
         If formInfo.TradeMode = ModeType.OneClick Then
@@ -265,7 +265,7 @@ Public Class InstrumentDisplayPresenter
                 ' refused if any user in that group is invalid.
                 If ClsGlobalConfig.ClientManager.ActiveClient.UserType = UserType.MoneyManager AndAlso
                   MoneyManagerService.Instance.AreAllUsersInGroupValid(ClsGlobalConfig.OneClickAllocationGroup) = False Then
-                    ErrorMsg(ErrorCode.ERR_MMINVAL)
+                    ErrorMsg(ErrorCode.ERR_MMINVAL, Nothing)
                     Return Nothing
                 End If
 
@@ -276,12 +276,12 @@ Public Class InstrumentDisplayPresenter
                     ' A zero price on the side being hit means no quote, so no order is sent. Buys
                     ' use the offer and sells use the bid.
                     If pos = QuickFixEngineConstants.SideType.BUY AndAlso _view.Offer = 0 Then
-                        ErrorMsg(ErrorCode.ERR_NOPRICE)
+                        ErrorMsg(ErrorCode.ERR_NOPRICE, Nothing)
 
                         Return Nothing
                     End If
                     If pos = QuickFixEngineConstants.SideType.SELL AndAlso _view.Bid = 0 Then
-                        ErrorMsg(ErrorCode.ERR_NOPRICE)
+                        ErrorMsg(ErrorCode.ERR_NOPRICE, Nothing)
 
                         Return Nothing
                     End If
@@ -307,7 +307,7 @@ Public Class InstrumentDisplayPresenter
         End If
         Return retvalue
     End Function
-    Public Sub ViewCloseButtonClicked(ByVal tile As IInstrumentDisplayView) Implements IPresenter.ViewCloseButtonClicked
+    Public Sub ViewCloseButtonClicked(ByVal tile As IInstrumentDisplayView) Implements IInstrumentDisplayPresenter.ViewCloseButtonClicked
         ClsGlobalConfig.InstrumentContainerPresenter.ViewCloseButtonClicked(tile)
     End Sub
 
@@ -328,7 +328,7 @@ Public Class InstrumentDisplayPresenter
 
 
         Dim contra As String = Utils.BaseCurrency(currency)
-        Dim trade As New OrderFactory(currency, contra, side)
+        Dim trade As New OrderFactory(currency, contra, side, 0, String.Empty)
 
 
         ' The caller's expiry is applied first. The slippage check below can override its time
@@ -339,7 +339,7 @@ Public Class InstrumentDisplayPresenter
             ' When a slippage value exists, the lifetime becomes the white-label slippage seconds.
             ' For example, a setting of 3 gives a 3-second span in place of the one-second
             ' default.
-            trade.ExpirationTimeSpan = TimeSpan.FromSeconds(WhiteLabelUInteger(DataBaseItem.MarketSlippageSeconds))
+            trade.ExpirationTimeSpan = TimeSpan.FromSeconds(WhiteLabelUInteger(DataBaseItem.MARKET_SLIPPAGE_GTS))
         End If
         Dim ccy As TradeBaseClasses.CurrencyItem = ClsGlobalConfig.InstrumentModelManager.GetCurrency(currency)
         Dim rate As Decimal
@@ -420,7 +420,7 @@ Public Class InstrumentDisplayPresenter
                                      ClsGlobalConfig.ClientManager.ActiveClient.UserDetails.userID)
     End Function
 
-    Public Sub ItemSelected(ByVal mev As System.Windows.Forms.MouseEventArgs) Implements IPresenter.ItemSelected
+    Public Sub ItemSelected(ByVal mev As System.Windows.Forms.MouseEventArgs) Implements IInstrumentDisplayPresenter.ItemSelected
         ' A left click makes this pair the active instrument with no particular section. A
         ' right-click opens the menu instead.
         If Not ShowContextMenu(mev) Then
@@ -458,8 +458,8 @@ Public Class InstrumentDisplayPresenter
     ''' notifications and at the end of construction.
     ''' </summary>
     Private Sub MarketSlippageChanged()
-        _view.MarketSlippageEnabled = WhiteLabelBoolean(DataBaseItem.MarketSlippageEnabled)
-        _view.MarketSlippage = WhiteLabelDouble(DataBaseItem.MarketSlippageSeconds)
+        _view.MarketSlippageEnabled = WhiteLabelBoolean(DataBaseItem.MARKET_SLIPPAGE_CHECKED)
+        _view.MarketSlippage = WhiteLabelDouble(DataBaseItem.MARKET_SLIPPAGE_GTS)
 
     End Sub
     Private Sub SetTradeAmount(ByVal amt As UInt64)
@@ -494,8 +494,8 @@ Public Class InstrumentDisplayPresenter
         Dim ourAmount As UInt64 = ClsGlobalConfig.DefaultTradeAmount(Utils.BaseCurrency(_view.CurrencyPair))
 
         _view.TradeAmount = ourAmount
-        _view.MarketSlippage = WhiteLabelDouble(DataBaseItem.MarketSlippageSeconds)
-        _view.MarketSlippageEnabled = WhiteLabelBoolean(WhiteLabelItem.Feature, "MarketSlippageEnabled")
+        _view.MarketSlippage = WhiteLabelDouble(DataBaseItem.MARKET_SLIPPAGE_GTS)
+        _view.MarketSlippageEnabled = WhiteLabelBoolean(WhiteLabelItem.ENABLE_MARKET_SLIPPAGE, "MarketSlippageEnabled")
         ' Shows the existing position for this pair if the tracker has one, and clears it
         ' otherwise. Later changes arrive through PositionChangedEvent.
         If ClsGlobalConfig.ClientManager.ActiveClient.PositionTracker.Positions.ContainsKey(_view.CurrencyPair) Then

@@ -217,13 +217,13 @@ Public Class InstrumentModel
 
         _loggedOn = True
 
-        _isInstrumentGridEnabled = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.RateTileGridEnabled, "")
+        _isInstrumentGridEnabled = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ShowInstrumentGrid, "")
 
         ' Make a data request to pull in the needed historical data
         _onDataDel = AddressOf OnData
         ' The BASE_TIME history reply comes back through _onDataDel to OnData, which then
         ' refreshes High and Low. Registration for live prices follows on the next lines.
-        _dataStorage.MakeDataRequest(_dataStorage, GraphTime.BASE_TIME, Nothing, _onDataDel, currency, False, WebRequests.HistoricalData)
+        _dataStorage.MakeDataRequest(_dataStorage, GraphTime.HighLow, CType(Nothing, dateRange), _onDataDel, currency, False, WebRequests.HistoricalData)
         _realtimeupdateDel = AddressOf RealTimeUpdater
         _dataStorage.RegisterForData(Me, _realtimeupdateDel, DataUpdateType.MARKET_PRICES_UPDATE_TYPE)
     End Sub
@@ -252,7 +252,7 @@ Public Class InstrumentModel
         req = state
         If req.errCode = 0 Then
             Select Case req.type
-                Case GraphTime.BASE_TIME
+                Case GraphTime.HighLow
                     GetHighLowFromPriceHistory()
                 Case Else
                     HandlGappedData(state)
@@ -275,13 +275,13 @@ Public Class InstrumentModel
         For Each ctrl As Displayer In ClsGlobalConfig.ChartContainer.Charts
 
             If ctrl.Name = Currency Then
-                If (ctrl.TimeType = TimeIncrement.Minutes AndAlso _
+                If (ctrl.TimeType = TimeIncrement.MinuteIncrement AndAlso _
                     (reqGraphTime = GraphTime.TEN_SEC OrElse _
-                    reqGraphTime = GraphTime.MINUTE OrElse _
-                    reqGraphTime = GraphTime.FIVE_MINUTE)) OrElse _
-                    (ctrl.TimeType = TimeIncrement.Hours AndAlso reqGraphTime = GraphTime.HOURLY) OrElse _
-                    (ctrl.TimeType = TimeIncrement.Days AndAlso reqGraphTime = GraphTime.DAY) OrElse _
-                    (ctrl.TimeType = TimeIncrement.Weeks AndAlso reqGraphTime = GraphTime.WEEK) Then
+                    reqGraphTime = GraphTime.OneMin OrElse _
+                    reqGraphTime = GraphTime.FiveMin)) OrElse _
+                    (ctrl.TimeType = TimeIncrement.HourIncrement AndAlso reqGraphTime = GraphTime.OneHour) OrElse _
+                    (ctrl.TimeType = TimeIncrement.DayIncrement AndAlso reqGraphTime = GraphTime.OneDay) OrElse _
+                    (ctrl.TimeType = TimeIncrement.Weekly AndAlso reqGraphTime = GraphTime.Weekly) Then
                     CandleDel = ctrl.DrawDelegate()
                     CandleDel.Invoke(DataUpdateType.GAPPED_DATA_UPDATE_TYPE, state, Nothing)
                 End If
@@ -331,7 +331,7 @@ Public Class InstrumentModel
         'Get the best bid
         While iter.MoveNext()
             Dim mdi As MarketDataItem = iter.Value
-            If sd = QuickFixEngineConstants.ExecutionSide.Sell Then
+            If sd = QuickFixEngineConstants.ExecutionSide.Offer Then
                 iTemp = Convert.ToDouble(mdi.Bid)
                 If iTemp >= bestBid Then
                     ' Because >= is used, a tie on the best bid keeps the last matching entry
@@ -351,7 +351,7 @@ Public Class InstrumentModel
         iter = fb.GetEnumerator()
         While iter.MoveNext()
             Dim mdi As MarketDataItem = iter.Value
-            If sd = QuickFixEngineConstants.ExecutionSide.Sell Then
+            If sd = QuickFixEngineConstants.ExecutionSide.Offer Then
                 iTemp = Convert.ToDouble(mdi.Bid)
                 If iTemp = bestBid Then
                     newAmt += mdi.Amount
@@ -378,7 +378,7 @@ Public Class InstrumentModel
     Private Sub GetHighLowFromPriceHistory()
         If _daySeries Is Nothing Then
             _daySeries = New SeriesType(m_currency, Nothing)
-            DirectCast(_daySeries, DataSink).TimeType = TimeIncrement.Days
+            DirectCast(_daySeries, DataSink).TimeType = TimeIncrement.DayIncrement
             DirectCast(_daySeries, DataSink).DataInterval = 1
             ClsGlobalConfig.TradeDisplayManager.GetSeries(_daySeries, False)
         End If
@@ -487,7 +487,7 @@ Public Class InstrumentModel
             If Not info Is Nothing Then
                 If r = CurrencyPairInformationRoundingMethod.None Then
                     nPlaces = PipLocation() + 1
-                ElseIf r = CurrencyPairInformationRoundingMethod.FiveOrAbove Then
+                ElseIf r = CurrencyPairInformationRoundingMethod.HalfPip Then
                     nPlaces = PipLocation() + 1
                 End If
 
@@ -697,25 +697,25 @@ Public Class InstrumentModel
         diff = dRng.To_date - dRng.From_date
 
         ' Gotta get the equivalent in a few cases
-        If diff.TotalMinutes > 1 AndAlso NeedData(1, TimeIncrement.Minutes) Then
+        If diff.TotalMinutes > 1 AndAlso NeedData(1, TimeIncrement.MinuteIncrement) Then
             _dataStorage.MakeDataRequest(Me, GraphTime.TEN_SEC, dRng, del, Currency, Utils.GAP_REQUEST, WebRequests.HistoricalData)
         End If
-        If diff.TotalMinutes > 5 AndAlso NeedData(5, TimeIncrement.Minutes) Then
-            _dataStorage.MakeDataRequest(Me, GraphTime.MINUTE, dRng, del, Currency, Utils.GAP_REQUEST, WebRequests.HistoricalData)
+        If diff.TotalMinutes > 5 AndAlso NeedData(5, TimeIncrement.MinuteIncrement) Then
+            _dataStorage.MakeDataRequest(Me, GraphTime.OneMin, dRng, del, Currency, Utils.GAP_REQUEST, WebRequests.HistoricalData)
         End If
 
-        If diff.TotalMinutes > 30 AndAlso NeedData(30, TimeIncrement.Minutes) Then
-            _dataStorage.MakeDataRequest(Me, GraphTime.FIVE_MINUTE, dRng, del, Currency, Utils.GAP_REQUEST, WebRequests.HistoricalData)
+        If diff.TotalMinutes > 30 AndAlso NeedData(30, TimeIncrement.MinuteIncrement) Then
+            _dataStorage.MakeDataRequest(Me, GraphTime.FiveMin, dRng, del, Currency, Utils.GAP_REQUEST, WebRequests.HistoricalData)
         End If
 
-        If diff.TotalMinutes > 60 AndAlso NeedData(1, TimeIncrement.Hours) Then
-            _dataStorage.MakeDataRequest(Me, GraphTime.HOURLY, dRng, del, Currency, Utils.GAP_REQUEST, WebRequests.HistoricalData)
+        If diff.TotalMinutes > 60 AndAlso NeedData(1, TimeIncrement.HourIncrement) Then
+            _dataStorage.MakeDataRequest(Me, GraphTime.OneHour, dRng, del, Currency, Utils.GAP_REQUEST, WebRequests.HistoricalData)
         End If
 
         ' Example: a 90-minute gap sends the TEN_SEC, MINUTE, FIVE_MINUTE and HOURLY requests
         ' but not DAY, which needs more than 1440 minutes.
-        If diff.TotalMinutes > 1440 AndAlso NeedData(1, TimeIncrement.Days) Then
-            _dataStorage.MakeDataRequest(Me, GraphTime.DAY, dRng, del, Currency, Utils.GAP_REQUEST, WebRequests.HistoricalData)
+        If diff.TotalMinutes > 1440 AndAlso NeedData(1, TimeIncrement.DayIncrement) Then
+            _dataStorage.MakeDataRequest(Me, GraphTime.OneDay, dRng, del, Currency, Utils.GAP_REQUEST, WebRequests.HistoricalData)
         End If
     End Sub
 

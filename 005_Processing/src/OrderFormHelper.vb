@@ -223,10 +223,10 @@ Public Class OrderFormHelper
     ''' disables placing but still allows switching to sell.
     ''' </summary>
     Public Sub InitializeButtons()
-        If Side = QuickFixEngineConstants.SideType.SIDE_BUY Then
+        If Side = QuickFixEngineConstants.SideType.Buy Then
             _footerView.Enable(_instrumentModel.Offer <> 0)
             _headerView.EnableChangeSideButton(_instrumentModel.Bid <> 0)
-        ElseIf Side = QuickFixEngineConstants.SideType.SIDE_SELL Then
+        ElseIf Side = QuickFixEngineConstants.SideType.Sell Then
             _footerView.Enable(_instrumentModel.Bid <> 0)
             _headerView.EnableChangeSideButton(_instrumentModel.Offer <> 0)
         End If
@@ -294,7 +294,7 @@ Public Class OrderFormHelper
         slctrl.Initialize(Pricehelper, ClsGlobalConfig.ClientManager.GetPropertiesKey())
     End Sub
 
-    Public Sub RegisterWarningLabel(lbl As System.Windows.Forms.Label)
+    Public Sub RegisterWarningLabel(lbl As System.Windows.Forms.Label) Implements ThemeListeners.WarningLabelManager.RegisterWarningLabel
 
         _warningLabels.Add(lbl)
 
@@ -304,7 +304,7 @@ Public Class OrderFormHelper
     ''' Fetches the new color
     ''' </summary>
     ''' <remarks></remarks>
-    Public Sub ThemeChanged() Implements ThemeListeners.WarningLabelManager.ThemeChanged
+    Public Sub ThemeChanged()
         ' Red's ARGB value goes to WhiteLabelColor together with the FormWarning theme item
         ' for every registered label, and the result becomes that label's colour.
         Dim newColor As Integer = Color.Red.ToArgb()
@@ -445,7 +445,7 @@ Public Class OrderFormHelper
         Dim qamount As ULong
         Dim formattedAmount As String
         Dim buysell As String
-        If helper.Header.Side = QuickFixEngineConstants.SideType.SIDE_BUY Then
+        If helper.Header.Side = QuickFixEngineConstants.SideType.Buy Then
             buysell = My.Resources.Resources.buy
         Else
             buysell = My.Resources.Resources.sell
@@ -504,7 +504,7 @@ Public Class OrderFormHelper
         ' Reads the live currency item for the header's pair rather than _instrumentModel.
         Dim trp As CurrencyItem = ClsGlobalConfig.InstrumentModelManager.GetCurrency(_headerView.CurrencyPair)
         ' A trigger on the bid side returns the bid. Any other trigger side returns the offer.
-        If sl.TriggerOn = QuickFixEngineConstants.ExecutionSide.BRS_EXECUTION_SIDE_BID Then
+        If sl.TriggerOn = QuickFixEngineConstants.ExecutionSide.Bid Then
             Return trp.Bid()
         Else
             Return trp.Offer()
@@ -514,7 +514,7 @@ Public Class OrderFormHelper
     Public Function GetOppositeTobRate(ByVal sd As QuickFixEngineConstants.SideType) As Double
         Dim trp As CurrencyItem = ClsGlobalConfig.InstrumentModelManager.GetCurrency(_headerView.CurrencyPair)
         ' Sell returns the bid. Buy, or any other side, returns the offer.
-        If sd = QuickFixEngineConstants.SideType.SIDE_SELL Then
+        If sd = QuickFixEngineConstants.SideType.Sell Then
             Return trp.Bid()
         Else
             Return trp.Offer()
@@ -547,8 +547,8 @@ Public Class OrderFormHelper
     Private Sub SetBidOfferPrice(ByVal type As DataUpdateType)
         ' The form is disabled while the price this side would trade on is zero. This is the
         ' same rule InitializeButtons applies to the place button.
-        If (Side() = QuickFixEngineConstants.SideType.SIDE_BUY AndAlso _instrumentModel.Offer = 0) OrElse _
-            (Side() = QuickFixEngineConstants.SideType.SIDE_SELL AndAlso _instrumentModel.Bid = 0) Then
+        If (Side() = QuickFixEngineConstants.SideType.Buy AndAlso _instrumentModel.Offer = 0) OrElse _
+            (Side() = QuickFixEngineConstants.SideType.Sell AndAlso _instrumentModel.Bid = 0) Then
             'this input has been disabled
             _myInterface.EnableForm(False)
         Else
@@ -659,7 +659,7 @@ Public Class OrderFormHelper
         If (tprate = takeloss.TriggerRate()) Then
             msg = My.Resources.Resources.TakeProfitEqualsStopLossPrice
             ec = Utils.ErrorCode.TriggerTakeProfitEqualLossPrices
-        ElseIf sd = QuickFixEngineConstants.SideType.SIDE_BUY Then
+        ElseIf sd = QuickFixEngineConstants.SideType.Buy Then
             If tprate > takeloss.TriggerRate() Then
                 msg = My.Resources.Resources.stopandprofitinverted
                 ec = Utils.ErrorCode.InvertedTriggerTakeProfit
@@ -733,7 +733,7 @@ Public Class OrderFormHelper
         ' A buy limit at or above the rate, or a sell limit at or below it, is flagged, and
         ' equality counts. Example: buy with rate 1.1000 and limit 1.1005 is flagged; sell
         ' with limit 1.1000 at rate 1.1000 is flagged too.
-        If sd = QuickFixEngineConstants.SideType.SIDE_BUY Then
+        If sd = QuickFixEngineConstants.SideType.Buy Then
             If cv >= rate Then
                 limitControl.HighlightPriceControl()
                 ' disallowTrade turns the immediate-execution warning into the CanTrade error.

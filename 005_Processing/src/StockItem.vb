@@ -128,7 +128,7 @@ Public Class StockItem
             _cms.Items.Clear()
             'The context menu must contain the toolbar buttons.
             _cms.Items.Add(My.Resources.Resources.addsymbol) 'The add symbol button appears always
-            Dim symbols As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.PreferredList, WhiteLabelSupport.WhitelabelSection.Stocks) 'The string that contains the preffered symbols
+            Dim symbols As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.Stocks, WhiteLabelSupport.WhitelabelSection.Stocks) 'The string that contains the preffered symbols
             ' The delete item is offered only when the preferred-symbol string is not empty.
             If symbols.Length > 0 Then
                 _cms.Items.Add(My.Resources.Resources.deletesymbol) 'The delete symbol button may appear
@@ -158,7 +158,7 @@ Public Class StockItem
             End If
         Else
             If e.ClickedItem.Text = My.Resources.Resources.deletesymbol Then
-                Dim symbols As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.PreferredList, WhiteLabelSupport.WhitelabelSection.Stocks) 'The string that contains the preffered symbols
+                Dim symbols As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.Stocks, WhiteLabelSupport.WhitelabelSection.Stocks) 'The string that contains the preffered symbols
 
                 ' The symbol is cut together with the one separator character before it; e.g.
                 ' in "AAA;BBB" BBB is at index 4, so 4 characters are removed from index 3,
@@ -173,7 +173,7 @@ Public Class StockItem
                     ' The shortened list is written back before the item is dropped from the
                     ' manager, and the event is raised only if the symbol was found in the
                     ' list.
-                    WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.PreferredList, WhiteLabelSupport.WhitelabelSection.Stocks) = symbols
+                    WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.Stocks, WhiteLabelSupport.WhitelabelSection.Stocks) = symbols
                     ClsGlobalConfig.StockItemMgr.RemoveStockItem(_symbol)
                     RaiseEvent StockSymbolsModified()
                 End If

@@ -55,7 +55,7 @@ Partial Public Class ClsDisplayGridManager
         End If
 
         ' The white label flag is read with the properties key of the client manager.
-        Dim ownhouse As Boolean = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem._WHITELABELCOMMISSION, ClsGlobalConfig.ClientManager.GetPropertiesKey())
+        Dim ownhouse As Boolean = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.COMMISSIONS, ClsGlobalConfig.ClientManager.GetPropertiesKey())
 
         ' When the flag is false, both commission columns of the done grid are hidden. This can
         ' repeat a hide already done above for bo users.

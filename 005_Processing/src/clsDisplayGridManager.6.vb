@@ -275,12 +275,12 @@ Partial Public Class ClsDisplayGridManager
     Private Shared Sub HandleClosePosition(ByVal curStorage As InstrumentModel, ByVal sd As SideType, ByVal amt As ULong, ByVal positionId As String, Optional ByVal allocations As String = "")
         Try
             If (ClsGlobalConfig.TradeMode = ModeType.OneClick AndAlso ClsGlobalConfig.OneClickClose) OrElse ClsGlobalConfig.Mode = UserModeType.MoneyManager Then
-                If ClsTradeManager.AllowTradeAfterWarn(curStorage.Currency) Then
+                If ClsTradeManager.AllowTradeAfterWarn(curStorage.Currency, True) Then
                     ' A price of zero with a one-second good-for-second expiry makes this an
                     ' immediate market order; partial fills are accepted below.
                     Dim orderFactory As New OrderFactory(curStorage.Currency, Utils.BaseCurrency(curStorage.Currency), sd, 0, "OC")
                     orderFactory.SetExpiration(ExpiryType.GoodForSecond, DateTime.MinValue, TimeSpan.FromSeconds(1))
-                    Dim mo = orderFactory.GetMarketOrder(amt)
+                    Dim mo = orderFactory.GetMarketOrder(amt, Nothing, 0)
 
                     mo.AllowPartialFills = True
                     ' In OSO trading mode the order is tied to the closed position through its
@@ -490,7 +490,7 @@ Partial Public Class ClsDisplayGridManager
     ''' from the grid raises an exception that is logged, and the columns after it stay as they
     ''' were.
     ''' </summary>
-    Public Sub InitializeColumnsDataBase(ByVal grid As NDataGridView, Optional ByVal displayIndicies As Integer() = Nothing) Implements IPresenter.InitializeColumnsDatabase
+    Public Sub InitializeColumnsDataBase(ByVal grid As NDataGridView, Optional ByVal displayIndicies As Integer() = Nothing)
 
         Try
             Dim columns = DbData.dbAccess.GetInstance().GetDisplayIndices(grid.Name)

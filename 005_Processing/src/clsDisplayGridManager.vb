@@ -197,7 +197,7 @@ Partial Public Class ClsDisplayGridManager
     ''' telling each view, and any other attribute name is ignored. A Nothing attr would throw on
     ''' Equals.
     ''' </summary>
-    Private Sub AttributesChanged(ByVal attr As String) Implements Views.IPresenter.AttributeChanged
+    Private Sub AttributesChanged(ByVal attr As String)
         If attr.Equals(Utilities.WhiteLabelSupport.DataBaseItem.Language.ToString) Then
             ChangeLanguage()
             For Each gv As Views.IGridView In _gridviews
@@ -343,10 +343,10 @@ Partial Public Class ClsDisplayGridManager
         Utils.SetGridColors(_leverageGrid)
         Utils.SetGridColors(_summaryGrid)
         Utils.SetGridColors(_rssGrid)
-        _longPositionBlotterColor = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.LongPositionBlotterColor, WhiteLabelSupport.WhitelabelSection.Theme_and_Colors, 0)
-        _shortPositionBlotterColor = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.ShortPositionBlotterColor, WhiteLabelSupport.WhitelabelSection.Theme_and_Colors, 0)
-        _negativeProfitBlotterColor = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.NegativeProfitBlotterColor, WhiteLabelSupport.WhitelabelSection.Theme_and_Colors, 0)
-        _positiveProfitBlotterColor = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.PositiveProfitBlotterColor, WhiteLabelSupport.WhitelabelSection.Theme_and_Colors, 0)
+        _longPositionBlotterColor = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.LONG_POSITION_COLOR, WhiteLabelSupport.WhitelabelSection.blotterWL, 0)
+        _shortPositionBlotterColor = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.SHORT_POSITION_COLOR, WhiteLabelSupport.WhitelabelSection.blotterWL, 0)
+        _negativeProfitBlotterColor = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.BLOTTER_LOSINGMONEY_COLOR, WhiteLabelSupport.WhitelabelSection.blotterWL, 0)
+        _positiveProfitBlotterColor = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.BLOTTER_PROFIT_COLOR, WhiteLabelSupport.WhitelabelSection.blotterWL, 0)
         UpdatePositionRowStyle()
         ChangeOrderGridStyle()
         Dim row As DataGridViewRow
@@ -419,6 +419,13 @@ Partial Public Class ClsDisplayGridManager
         Next
 
     End Sub
+    ''' <summary>
+    ''' The work of _sortPositionGridTask: reapplies the position grid's sort.
+    ''' </summary>
+    Private Sub Task()
+        SortGrid(_positionGrid)
+    End Sub
+
     ''' <summary>
     ''' This has no Handles clause, so it runs only where it is attached with AddHandler. It
     ''' reformats every account row because sorting reorders them.

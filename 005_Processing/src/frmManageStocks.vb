@@ -50,7 +50,7 @@ Public Class frmManageStocks
 
 
     Private Sub frmManageStocks_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim str As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.StockSymbols, WhiteLabelSupport.WhitelabelSection.Processing)
+        Dim str As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.Stocks, WhiteLabelSupport.WhitelabelSection.Processing)
         Me.tbStockSymbols.Text = str
         _symbols = str.Split(","c)
     End Sub
@@ -64,7 +64,7 @@ Public Class frmManageStocks
         ' way.
         If symbols.Length > _symbols.Length Then
             _newlyAddedSymbol = symbols(symbols.Length - 1)
-            WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.StockSymbols, WhiteLabelSupport.WhitelabelSection.Processing) = Me.tbStockSymbols.Text
+            WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.Stocks, WhiteLabelSupport.WhitelabelSection.Processing) = Me.tbStockSymbols.Text
         End If
     End Sub
 

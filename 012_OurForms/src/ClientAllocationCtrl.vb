@@ -41,7 +41,7 @@ Public Class ClientAllocationCtrl
             Init()
 
             'removing Balance if the feature is disabled
-            rdbBalance.Visible = WhiteLabelBoolean(ThemeItem.ShowPammBalance, WhitelabelSection.Modules, True) AndAlso IsPAMMEnabled()
+            rdbBalance.Visible = WhiteLabelBoolean(ThemeItem.MM_ALLOCATE_BY_BALANCE_VISIBLE, WhitelabelSection.Modules, True) AndAlso IsPAMMEnabled()
             rdbBalance.Text = My.Resources.balance
             If WhiteLabelString(WhiteLabelItem.FalbackPAMMAllocModel, WhitelabelSection.Modules) = MoneyManager.AllocationType.Balance.ToString AndAlso rdbBalance.Visible Then
                 rdbBalance.Checked = True
@@ -80,7 +80,7 @@ Public Class ClientAllocationCtrl
     ''' <summary>
     ''' Reads the selected group as a string, or Nothing when no item is selected.
     ''' </summary>
-    Public Property AllocationGroup As String Implements MoneyManagerAllocatorView.AllocationGroup
+    Public Property AllocationGroup As String
         Get
             Return CStr(ComboBoxGroups.SelectedItem)
         End Get
@@ -99,7 +99,7 @@ Public Class ClientAllocationCtrl
     ''' True also switches the layout's two columns from the designer's 60/40 split to 50/50; False
     ''' only updates the presenter and leaves the columns as they are.
     ''' </summary>
-    Public WriteOnly Property LimitedDisplay As Boolean Implements MoneyManagerAllocatorView.LimitedDisplay
+    Public WriteOnly Property LimitedDisplay As Boolean
         Set(ByVal value As Boolean)
             _presenter.LimitedDisplay = value
             If value Then
@@ -299,7 +299,7 @@ Public Class ClientAllocationCtrl
     ''' Gives Save a custom fill from the white-label theme colour to show unsaved changes;
     ''' DoesntNeedSaving reverts it.
     ''' </summary>
-    Public Sub NeedsSaving()
+    Public Sub NeedsSaving() Implements MoneyManagerAllocatorView.NeedsSaving
         MMButtonSave.PaletteInheritance = Nevron.UI.WinForm.Controls.PaletteInheritance.None
         MMButtonSave.Palette.BaseScheme = Nevron.UI.WinForm.Controls.ColorScheme.Custom
         SetNevronFillInfo(MMButtonSave, WhiteLabelBackGroundColor(ThemeItem.ManagementButtonBackgroundOn, WhitelabelSection.MoneyManagement))
@@ -309,7 +309,7 @@ Public Class ClientAllocationCtrl
     ''' Reverts Save to inherited styling by copying the Undo button's palette, so both buttons look
     ''' alike again.
     ''' </summary>
-    Public Sub DoesntNeedSaving()
+    Public Sub DoesntNeedSaving() Implements MoneyManagerAllocatorView.DoesntNeedSaving
         MMButtonSave.PaletteInheritance = Nevron.UI.WinForm.Controls.PaletteInheritance.All
         MMButtonSave.Palette.BaseScheme = MMButtonUndo.Palette.BaseScheme
         MMButtonSave.ApplyPalette(MMButtonUndo.Palette)
@@ -319,7 +319,7 @@ Public Class ClientAllocationCtrl
     ''' A fresh context menu is built before excluding the button columns from it. The lot size
     ''' panel still follows the LAMM radio, and the grid is made read-only.
     ''' </summary>
-    Public Sub SetLimitedDisplay()
+    Public Sub SetLimitedDisplay() Implements MoneyManagerAllocatorView.SetLimitedDisplay
         PanelAllocationManagement.Enabled = False
         PanelAllocateBy.Enabled = True
         EnableDisableLotSizes()
@@ -341,7 +341,7 @@ Public Class ClientAllocationCtrl
     ''' Disables every input and hides the add/remove and select columns. It narrows the menus made
     ''' during setup, so those must exist before this is called.
     ''' </summary>
-    Public Sub SetViewOnlyDisplay()
+    Public Sub SetViewOnlyDisplay() Implements MoneyManagerAllocatorView.SetViewOnlyDisplay
         PanelAllocationManagement.Enabled = False
         PanelAllocateBy.Enabled = False
         PanelLotSize.Enabled = False
@@ -362,7 +362,7 @@ Public Class ClientAllocationCtrl
     ''' Re-enables the inputs and button columns but does not rebuild the context menus, so
     ''' exclusions made by the other display methods remain.
     ''' </summary>
-    Public Sub SetFullDisplay()
+    Public Sub SetFullDisplay() Implements MoneyManagerAllocatorView.SetFullDisplay
         PanelAllocationManagement.Enabled = True
         PanelAllocateBy.Enabled = True
         EnableDisableLotSizes()
@@ -886,7 +886,7 @@ Public Class ClientAllocationCtrl
     ''' Only these three headers are localised. The allocation header has to match
     ''' My.Resources.allocation, because clicks find that column by header text.
     ''' </summary>
-    Public Sub Relocalize()
+    Public Sub Relocalize() Implements MoneyManagerAllocatorView.Relocalize
         usergrid.Columns("commission" & usergrid.Name).HeaderText = My.Resources.commission
         usergrid.Columns(_ACCOUNT & usergrid.Name).HeaderText = My.Resources.account
         usergrid.Columns("amount" & usergrid.Name).HeaderText = My.Resources.allocation

@@ -35,7 +35,7 @@ Public Class CurrencyCtrl
     ''' presenters are assigned only in the parameterised constructor.
     ''' </summary>
     Private Sub DisposeMe() Implements System.IDisposable.Dispose
-        InstrumentModelManager.UnSubscribe(CurrencyPair, Nothing)
+        ClsGlobalConfig.InstrumentModelManager.UnSubscribe(CurrencyPair, Nothing)
         _dataPresenter.Dispose()
         _displayPresenter.Dispose()
     End Sub
@@ -273,7 +273,7 @@ Public Class CurrencyCtrl
     ''' True when EnforceMinimumAmount raised the last entered amount to the pair minimum.
     ''' AmountLostFocus resets it before each new entry is applied.
     ''' </summary>
-    Public Property AmountChangedToHubMin As Boolean
+    Public Property AmountChangedToHubMin As Boolean Implements IInstrumentDisplayView.AmountChangedToHubMin
         Get
             Return _amountChangedToHubMin
         End Get
@@ -301,7 +301,7 @@ Public Class CurrencyCtrl
         End Set
     End Property
 
-    Public Property FullBookControl() As FullBookCtrl Implements IInstrumentDisplayView.FullBookControl
+    Public Property FullBookControl() As FullBookCtrl
         Get
             Return _fbc
         End Get
@@ -323,13 +323,13 @@ Public Class CurrencyCtrl
                 ' returns to the odd/even background. An active tile gets the active fills on the
                 ' main panel and top row, while the title label keeps its current fill.
                 If Value = False Then
-                    SetNevronFillInfo(TitleLabel, WhiteLabelBackGroundColor(ThemeItem.currencyItemTitleBar, WhitelabelSection.Common))
-                    SetNevronFillInfo(DecoratorTopRow, WhiteLabelBackGroundColor(ThemeItem.currencyItemTopRow, WhitelabelSection.Common))
+                    SetNevronFillInfo(TitleLabel, WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_TITLEBAR_COLOR_N, WhitelabelSection.instrumentsWL))
+                    SetNevronFillInfo(DecoratorTopRow, WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_TITLEBAR_CURR_COLOR_N, WhitelabelSection.instrumentsWL))
                     SetPanelColor(IsOdd())
                 Else
-                    Dim newBackgroundColor As NFillInfo = WhiteLabelBackGroundColor(ThemeItem.currencyItemBackgroundActive, WhitelabelSection.Common)
+                    Dim newBackgroundColor As NFillInfo = WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_SELECTED_BACKGROUND_COLOR_N, WhitelabelSection.instrumentsWL)
                     SetNevronFillInfo(MainPanel, newBackgroundColor)
-                    SetNevronFillInfo(DecoratorTopRow, WhiteLabelBackGroundColor(ThemeItem.currencyItemTitleBarAcive, WhitelabelSection.Common))
+                    SetNevronFillInfo(DecoratorTopRow, WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_SELECTED_TITLEBAR_COLOR_N, WhitelabelSection.instrumentsWL))
                 End If
             End If
         End Set
@@ -346,7 +346,7 @@ Public Class CurrencyCtrl
         PositionLabel.TooltipInfo.ContentImage = headerImage
     End Sub
 
-    Public Property DisplayLocation As Integer
+    Public Property DisplayLocation As Integer Implements IInstrumentDisplayView.DisplayLocation
         Get
             Return m_displayPosition
         End Get
@@ -355,8 +355,8 @@ Public Class CurrencyCtrl
         End Set
     End Property
 
-    Public Property OriginalHeight As Integer Implements IInstrumentDisplayView.OriginalHeight
-    Public Property GridCoordinates() As RowCol Implements IInstrumentDisplayView.GridCoordinates
+    Public Property OriginalHeight As Integer
+    Public Property GridCoordinates() As RowCol
         Set(ByVal Value As RowCol)
             _rowCol = Value
         End Set
@@ -369,7 +369,7 @@ Public Class CurrencyCtrl
     ''' The big-figure part of the bid. The Bid setter writes it and copies it into the big-figure
     ''' label. Its getter is private, so code outside the class can only set it.
     ''' </summary>
-    Public Property Bid1() As String Implements IInstrumentDisplayView.Bid1
+    Public Property Bid1() As String
         Private Get
             Return _bid1
         End Get
@@ -382,7 +382,7 @@ Public Class CurrencyCtrl
     ''' <summary>
     ''' The big-figure part of the offer, filled by the Offer setter in the same way as Bid1.
     ''' </summary>
-    Public Property Offer1() As String Implements IInstrumentDisplayView.Offer1
+    Public Property Offer1() As String
         Private Get
             Return _offer1
         End Get
@@ -454,16 +454,16 @@ Public Class CurrencyCtrl
         _numrows = 5
         If Not Path.GetFileName(Process.GetCurrentProcess().MainModule.FileName).ToLower() = "devenv.exe" Then
 
-            _longPositionColor = WhiteLabelColor(ThemeItem.LongPositionForeColor, WhitelabelSection.General, 0)
-            _shortPositionColor = WhiteLabelColor(ThemeItem.ShortPositionForeColor, WhitelabelSection.General, 0)
+            _longPositionColor = WhiteLabelColor(ThemeItem.LONG_POSITION_COLOR, WhitelabelSection.generalWL, 0)
+            _shortPositionColor = WhiteLabelColor(ThemeItem.SHORT_POSITION_COLOR, WhitelabelSection.generalWL, 0)
 
-            _negativeProfitColor = WhiteLabelColor(ThemeItem.NegativeProfitForeColor, WhitelabelSection.General, 0)
-            _positiveProfitColor = WhiteLabelColor(ThemeItem.PositiveProfitForeColor, WhitelabelSection.General, 0)
+            _negativeProfitColor = WhiteLabelColor(ThemeItem.BLOTTER_LOSINGMONEY_COLOR, WhitelabelSection.generalWL, 0)
+            _positiveProfitColor = WhiteLabelColor(ThemeItem.BLOTTER_PROFIT_COLOR, WhitelabelSection.generalWL, 0)
         End If
         ' When market slippage is not shown, row 4 (the checkbox and numeric box) is removed and
         ' its height is taken off both the control and the table, so the other rows keep their
         ' sizes. For example, a 200-pixel control with a 25-pixel row 4 becomes 175 pixels high.
-        If Not WhiteLabelBoolean(WhiteLabelItem.ShowMarketSlippage, "") Then
+        If Not WhiteLabelBoolean(WhiteLabelItem.ENABLE_MARKET_SLIPPAGE, "") Then
             Dim rowHeight As Integer = CInt(TableLayoutPanel1.RowStyles.Item(4).Height)
             Me.Height -= rowHeight
             TableLayoutPanel1.Height -= rowHeight
@@ -657,7 +657,7 @@ Public Class CurrencyCtrl
 
 
 
-        Dim white_label_overides_current_color_scheme As Boolean = WhiteLabelBoolean(ThemeItem.whiteLabelCustomize, WhitelabelSection.Common, False)
+        Dim white_label_overides_current_color_scheme As Boolean = WhiteLabelBoolean(ThemeItem.INSTRUMENT_USE_THEME, WhitelabelSection.instrumentsWL, False)
         If white_label_overides_current_color_scheme Then
             Me.MainPanel.ApplyPalette(Palette)
         Else
@@ -687,7 +687,7 @@ Public Class CurrencyCtrl
 
             ' Must run before _lastbid is overwritten, because it compares the new price with the
             ' previous one to choose the arrow.
-            DrawLastTickIndicator(QuickFixEngineConstants.ExecutionSide.BUY, Value)
+            DrawLastTickIndicator(QuickFixEngineConstants.ExecutionSide.Bid, Value)
             _lastbid = Value
 
             ' The label's Tag keeps the raw price alongside the split text.
@@ -800,7 +800,7 @@ Public Class CurrencyCtrl
                 Case DisplaySize.extralarge
                     Me.Width = CInt(_extraLargeWidth)
                     Me.Height = CInt(_extraLargeHeight)
-                Case DisplaySize.normal
+                Case DisplaySize.MEDIUM
                     Me.Width = _defaultSize.Width
                     Me.Height = _defaultSize.Height
                 Case DisplaySize.small
@@ -875,7 +875,7 @@ Public Class CurrencyCtrl
         Dim nlbl As NRichTextLabel
 
 
-        If type = QuickFixEngineConstants.ExecutionSide.BUY Then
+        If type = QuickFixEngineConstants.ExecutionSide.Bid Then
             last = _lastbid
             pipLabel = lblBid2
             fractionLabel = lblBid3
@@ -905,7 +905,7 @@ Public Class CurrencyCtrl
         End If
 
 
-        If type = QuickFixEngineConstants.ExecutionSide.BUY Then
+        If type = QuickFixEngineConstants.ExecutionSide.Bid Then
 
             _lastbid = value
         Else
@@ -1002,9 +1002,9 @@ Public Class CurrencyCtrl
     Private Sub SetPanelColor(ByVal odd As Boolean)
         If Not System.IO.Path.GetFileName(System.Diagnostics.Process.GetCurrentProcess().MainModule.FileName).ToLower() = "devenv.exe" Then
             If odd Then
-                SetNevronFillInfo(MainPanel, WhiteLabelBackGroundColor(ThemeItem.currencyItemBackgroundOdd, WhitelabelSection.Common))
+                SetNevronFillInfo(MainPanel, WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_UNSELECTED_ODDBACKGROUND_COLOR_N, WhitelabelSection.instrumentsWL))
             Else
-                SetNevronFillInfo(MainPanel, WhiteLabelBackGroundColor(ThemeItem.currencyItemBackgroundEven, WhitelabelSection.Common))
+                SetNevronFillInfo(MainPanel, WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_UNSELECTED_EVENBACKGROUND_COLOR_N, WhitelabelSection.instrumentsWL))
             End If
         End If
     End Sub
@@ -1248,10 +1248,10 @@ Public Class CurrencyCtrl
     ''' one-click mode, which sets its own. The odd/even background is reapplied last unless the
     ''' tile is active.
     ''' </summary>
-    Public Sub SetColors() Implements IInstrumentDisplayView.SetColors
+    Public Sub SetColors()
         Try
 
-            Dim whiteLabelCustomize As Boolean = WhiteLabelBoolean(ThemeItem.whiteLabelCustomize, WhitelabelSection.Common, False)
+            Dim whiteLabelCustomize As Boolean = WhiteLabelBoolean(ThemeItem.INSTRUMENT_USE_THEME, WhitelabelSection.instrumentsWL, False)
 
             If whiteLabelCustomize Then
                 SetInheritance(PaletteInheritance.All)
@@ -1261,19 +1261,19 @@ Public Class CurrencyCtrl
             End If
             If Not _oneClickMode Then
                 If Not whiteLabelCustomize Then
-                    Dim fi As NFillInfo = WhiteLabelBackGroundColor(ThemeItem.currencyItemBuy, WhitelabelSection.Common)
+                    Dim fi As NFillInfo = WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_BUYBUTTON_COLOR_N, WhitelabelSection.instrumentsWL)
                     SetNevronFillInfo(BuyButton, fi)
-                    fi = WhiteLabelBackGroundColor(ThemeItem.currencyItemSell, WhitelabelSection.Common)
+                    fi = WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_SELLBUTTON_COLOR_N, WhitelabelSection.instrumentsWL)
                     SetNevronFillInfo(SellButton, fi)
                 End If
             Else
                 OneClickMode = True
             End If
             ' The top row always takes the theme fill, even when a palette was applied above.
-            SetNevronFillInfo(DecoratorTopRow, WhiteLabelBackGroundColor(ThemeItem.currencyItemTopRow, WhitelabelSection.Common))
+            SetNevronFillInfo(DecoratorTopRow, WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_TITLEBAR_CURR_COLOR_N, WhitelabelSection.instrumentsWL))
             If Not whiteLabelCustomize Then
-                _fiBid = WhiteLabelBackGroundColor(ThemeItem.currencyItemBid, WhitelabelSection.Common)
-                _fiOffer = WhiteLabelBackGroundColor(ThemeItem.currencyItemOffer, WhitelabelSection.Common)
+                _fiBid = WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_BIDBUTTON_COLOR_N, WhitelabelSection.instrumentsWL)
+                _fiOffer = WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_OFFERBUTTON_COLOR_N, WhitelabelSection.instrumentsWL)
             Else
                 ' Under customisation the bid and offer fills are derived from the palette instead
                 ' of the theme keys.
@@ -1283,12 +1283,12 @@ Public Class CurrencyCtrl
             SetBidOfferButtonColors(True, _fiBid)
             SetBidOfferButtonColors(False, _fiOffer)
 
-            SetNevronFillInfo(TitleLabel, WhiteLabelBackGroundColor(ThemeItem.currencyItemTitleBar, WhitelabelSection.Common))
-            Dim bordercolor As Color = WhiteLabelColor(ThemeItem.currencyItemBorder, WhitelabelSection.Common, 0)
+            SetNevronFillInfo(TitleLabel, WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_TITLEBAR_COLOR_N, WhitelabelSection.instrumentsWL))
+            Dim bordercolor As Color = WhiteLabelColor(ThemeItem.INSTRUMENT_ITEM_BORDER_COLOR_N, WhitelabelSection.instrumentsWL, 0)
             Bid2.StrokeInfo.Color = bordercolor
             Offer2.StrokeInfo.Color = bordercolor
-            SetPositionColorInfo(WhiteLabelBackGroundColor(ThemeItem.currencyItemPositionInfo, WhitelabelSection.Common))
-            SetTextColor(WhiteLabelColor(ThemeItem.currencyItemText, WhitelabelSection.Common, 0))
+            SetPositionColorInfo(WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_POSITIONINFO_COLOR_N, WhitelabelSection.instrumentsWL))
+            SetTextColor(WhiteLabelColor(ThemeItem.INSTRUMENT_ITEM_TEXT_COLOR, WhitelabelSection.instrumentsWL, 0))
 
             If Not _active Then
                 If IsOdd() Then
@@ -1367,8 +1367,8 @@ Public Class CurrencyCtrl
 
             ' Passing −1 clears both arrows and leaves −1 as the last price, so the first real
             ' tick on each side shows no arrow.
-            DrawLastTickIndicator(QuickFixEngineConstants.ExecutionSide.SELL, -1)
-            DrawLastTickIndicator(QuickFixEngineConstants.ExecutionSide.BUY, -1)
+            DrawLastTickIndicator(QuickFixEngineConstants.ExecutionSide.Offer, -1)
+            DrawLastTickIndicator(QuickFixEngineConstants.ExecutionSide.Bid, -1)
             InitializeStaticData()
             SetColors()
 
@@ -1376,7 +1376,7 @@ Public Class CurrencyCtrl
 
 
             ' The white-label flag decides whether the top-of-book size labels are visible.
-            Dim marketslippage As Boolean = WhiteLabelBoolean(WhiteLabelItem.whiteLabelMarketSlippage, "")
+            Dim marketslippage As Boolean = WhiteLabelBoolean(WhiteLabelItem.ENABLE_MARKET_SLIPPAGE, "")
             ShowTopOfBookSize = marketslippage
             Me.RightToLeft = Windows.Forms.RightToLeft.No
             Me.NCheckBoxMarketSlippage.BackColor = Me.nudMarketSlippage.Palette.Control
@@ -1541,7 +1541,7 @@ Public Class CurrencyCtrl
 
     End Sub
 
-    Public Sub ChangeMarketDepth()
+    Public Sub ChangeMarketDepth() Implements IInstrumentDisplayView.ChangeMarketDepth
         ' When MaximumDepthShown is 0 or less, the book can never be opened.
         If MaximumDepthShown <= 0 Then
             Return
@@ -1732,7 +1732,7 @@ Public Class CurrencyCtrl
         End Set
     End Property
 
-    Public ReadOnly Property PriceDifference() As NRichTextLabel Implements IInstrumentDisplayView.PriceDifference
+    Public ReadOnly Property PriceDifference() As NRichTextLabel
         Get
             Return lblPriceDifference
         End Get
@@ -1763,7 +1763,7 @@ Public Class CurrencyCtrl
         Set(ByVal value As Double)
             ' Runs before _lastoffer is replaced, so the arrow reflects the change from the
             ' previous offer.
-            DrawLastTickIndicator(QuickFixEngineConstants.ExecutionSide.SELL, value)
+            DrawLastTickIndicator(QuickFixEngineConstants.ExecutionSide.Offer, value)
             _lastoffer = value
             Me.Offer2.Tag = value
             ' A zero offer clears the offer text and disables the buy side. The spread label is
@@ -1844,7 +1844,7 @@ Public Class CurrencyCtrl
     End Property
 #End Region
 
-    Public Overloads Property Enabled() As Boolean
+    Public Overloads Property Enabled() As Boolean Implements IInstrumentDisplayView.Enabled
         Get
 
         End Get
@@ -1852,7 +1852,7 @@ Public Class CurrencyCtrl
 
         End Set
     End Property
-    Public Overloads Property Visible() As Boolean
+    Public Overloads Property Visible() As Boolean Implements IInstrumentDisplayView.Visible
         Get
 
         End Get
@@ -1877,14 +1877,14 @@ Public Class CurrencyCtrl
                 SetInheritance(PaletteInheritance.None)
                 BuyButton.Palette.BaseScheme = ColorScheme.Office2010Black
                 SellButton.Palette.BaseScheme = ColorScheme.Office2010Black
-                SetNevronFillInfo(BuyButton, WhiteLabelBackGroundColor(ThemeItem.buttonBackgroundOneClick, WhitelabelSection.Common))
-                SetNevronFillInfo(SellButton, WhiteLabelBackGroundColor(ThemeItem.buttonBackgroundOneClick, WhitelabelSection.Common))
+                SetNevronFillInfo(BuyButton, WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_ONECLICK_COLOR_N, WhitelabelSection.instrumentsWL))
+                SetNevronFillInfo(SellButton, WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_ONECLICK_COLOR_N, WhitelabelSection.instrumentsWL))
                 ' Commits whatever is typed in the amount box, so one-click orders use a checked
                 ' amount.
                 AmountLostFocus()
             Else
 
-                Dim whitelabel_changing_control_palette_colors As Boolean = WhiteLabelBoolean(ThemeItem.whiteLabelCustomize, WhitelabelSection.Common, False)
+                Dim whitelabel_changing_control_palette_colors As Boolean = WhiteLabelBoolean(ThemeItem.INSTRUMENT_USE_THEME, WhitelabelSection.instrumentsWL, False)
                 If whitelabel_changing_control_palette_colors Then
 
 
@@ -1896,8 +1896,8 @@ Public Class CurrencyCtrl
 
                     BuyButton.Palette.BaseScheme = Palette.BaseScheme
                     SellButton.Palette.BaseScheme = Palette.BaseScheme
-                    SetNevronFillInfo(BuyButton, WhiteLabelBackGroundColor(ThemeItem.currencyItemBuy, WhitelabelSection.Common))
-                    SetNevronFillInfo(SellButton, WhiteLabelBackGroundColor(ThemeItem.currencyItemSell, WhitelabelSection.Common))
+                    SetNevronFillInfo(BuyButton, WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_BUYBUTTON_COLOR_N, WhitelabelSection.instrumentsWL))
+                    SetNevronFillInfo(SellButton, WhiteLabelBackGroundColor(ThemeItem.INSTRUMENT_ITEM_SELLBUTTON_COLOR_N, WhitelabelSection.instrumentsWL))
 
                 End If
             End If
@@ -1934,7 +1934,7 @@ Public Class CurrencyCtrl
     ''' <summary>
     ''' Shows or hides the checkbox and the numeric box together; the getter reports the checkbox.
     ''' </summary>
-    Public Property MarketSlippageVisible As Boolean Implements IInstrumentDisplayView.marketSlippageVisibile
+    Public Property MarketSlippageVisible As Boolean Implements IInstrumentDisplayView.MarketSlippageVisible
         Get
             Return NCheckBoxMarketSlippage.Visible
         End Get

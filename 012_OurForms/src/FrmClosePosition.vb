@@ -171,7 +171,7 @@ Public Class FrmClosePosition
         ClsGlobalConfig.InstrumentModelManager.UnsubscribeHomeCurrencies(_formHelper.Currency, Nothing)
     End Sub
 
-    Public Sub ShowMe()
+    Public Sub ShowMe() Implements IOrderFormView.ShowMe
         If Not Visible Then
             Show()
         End If
@@ -181,7 +181,7 @@ Public Class FrmClosePosition
         BringToFront()
     End Sub
 
-    Public Sub CloseMe()
+    Public Sub CloseMe() Implements IOrderFormView.CloseMe
         Close()
     End Sub
 

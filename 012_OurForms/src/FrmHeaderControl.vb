@@ -19,6 +19,13 @@ Public Class FrmHeaderControl
     Implements IFormHeaderView
 
 
+    ''' <summary>
+    ''' Where the header is shown; Mode holds it as a number.
+    ''' </summary>
+    Public Enum HeaderModeType
+        FormHeader
+    End Enum
+
     Private _side As QuickFixEngineConstants.SideType
     Private _mode As Integer
     ''' <summary>
@@ -39,10 +46,10 @@ Public Class FrmHeaderControl
     ''' </summary>
     Public Sub ChangeSideClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnChangeSide.Click
         Dim newSide As QuickFixEngineConstants.SideType
-        If Me.Side = QuickFixEngineConstants.SideType.SIDE_BUY Then
-            newSide = QuickFixEngineConstants.SideType.SIDE_SELL
+        If Me.Side = QuickFixEngineConstants.SideType.Buy Then
+            newSide = QuickFixEngineConstants.SideType.Sell
         Else
-            newSide = QuickFixEngineConstants.SideType.SIDE_BUY
+            newSide = QuickFixEngineConstants.SideType.Buy
         End If
         Me.Side = newSide
         DrawPrice()
@@ -211,7 +218,7 @@ Public Class FrmHeaderControl
             ' Inside the Visual Studio designer host the resource texts are skipped, but DrawPrice
             ' still runs.
             If IO.Path.GetFileName(System.Diagnostics.Process.GetCurrentProcess().MainModule.FileName).ToLower <> "devenv.exe" Then
-                If _side = QuickFixEngineConstants.SideType.SIDE_BUY Then
+                If _side = QuickFixEngineConstants.SideType.Buy Then
 
                     lblSide.Text = My.Resources.buy
                     otherSide = My.Resources.sell  'the other side is sell
@@ -279,9 +286,9 @@ Public Class FrmHeaderControl
     ''' Any side that is neither buy nor sell gives 0, which Price shows as the no-rate text.
     ''' </summary>
     Private Sub DrawPrice()
-        If Side = QuickFixEngineConstants.SideType.SIDE_BUY Then
+        If Side = QuickFixEngineConstants.SideType.Buy Then
             Price = _offer
-        ElseIf Side = QuickFixEngineConstants.SideType.SIDE_SELL Then
+        ElseIf Side = QuickFixEngineConstants.SideType.Sell Then
             Price = _bid
         Else
             Price = 0
@@ -497,10 +504,10 @@ Public Class FrmHeaderControl
     ''' One colour from the white-label theme is applied to every price label and the instrument
     ''' name.
     ''' </summary>
-    Sub ThemeChanged()
+    Sub ThemeChanged() Implements IFormHeaderView.ThemeChanged
         ' theme has changed, set all colors of this form
 
-        Dim fillInfo As NFillInfo = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.BIDASK, WhiteLabelSupport.WhitelabelSection.CLIENT)
+        Dim fillInfo As NFillInfo = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_BIDOFFER_TEXT_COLOR, WhiteLabelSupport.WhitelabelSection.CLIENT)
 
 
         lblItem.ForeColor = fillInfo.Color

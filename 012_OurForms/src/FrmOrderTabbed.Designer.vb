@@ -532,7 +532,7 @@ Partial Class FrmOrderTabbed
         Me.headerCtrl.Offer = 0R
         Me.headerCtrl.OfferSize = Nothing
         Me.headerCtrl.Price = 0R
-        Me.headerCtrl.Side = Utilities.QuickFixEngineConstants.SideType.Undefined
+        Me.headerCtrl.Side = Utilities.QuickFixEngineConstants.SideType.Unused
         Me.headerCtrl.Size = New System.Drawing.Size(450, 50)
         Me.headerCtrl.Spread = 0R
         Me.headerCtrl.TabIndex = 304
@@ -601,7 +601,7 @@ Partial Class FrmOrderTabbed
         Me.FrmHeaderControl1.Offer = 0R
         Me.FrmHeaderControl1.OfferSize = Nothing
         Me.FrmHeaderControl1.Price = 0R
-        Me.FrmHeaderControl1.Side = Utilities.QuickFixEngineConstants.SideType.Undefined
+        Me.FrmHeaderControl1.Side = Utilities.QuickFixEngineConstants.SideType.Unused
         Me.FrmHeaderControl1.Size = New System.Drawing.Size(488, 50)
         Me.FrmHeaderControl1.Spread = 0R
         Me.FrmHeaderControl1.TabIndex = 304

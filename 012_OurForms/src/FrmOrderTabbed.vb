@@ -188,7 +188,7 @@ Partial Public Class FrmOrderTabbed
 
         ' The trailing-stop tab is removed when the white-label setting for the active client's
         ' properties key does not allow it. It stays removed for the life of the form.
-        If Not WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.TrailingStopAllowed, Processing.ClsGlobalConfig.ClientManager.GetPropertiesKey) Then
+        If Not WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ALLOWTRAILINGSTOP, Processing.ClsGlobalConfig.ClientManager.GetPropertiesKey) Then
             TabControlAdv1.TabPages.Remove(TabPageTrailingStop)
         End If
 
@@ -231,7 +231,7 @@ Partial Public Class FrmOrderTabbed
         End If
         ' The limit tab's discretion field starts from the white-label default, before any order
         ' data is loaded.
-        LimitOrderDetailsPanel1.Discretion = WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.DefaultDiscretion)
+        LimitOrderDetailsPanel1.Discretion = WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.DEFAULT_DISCRETIONARY_PIPS)
         ' The protection controls are given the helper's increment and decimal count, so their
         ' prices step and round like the instrument.
         InitProtectionControls()
@@ -374,7 +374,7 @@ Partial Public Class FrmOrderTabbed
             MarketOrderDetailsPanel1.SlippageVisible = False
         Else
             MarketOrderDetailsPanel1.SlippageSelected = _formHelper.MarketSlippageEnabled
-            MarketOrderDetailsPanel1.SlippageVisible = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.HideMarketSlippage, "")
+            MarketOrderDetailsPanel1.SlippageVisible = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ENABLE_MARKET_SLIPPAGE, "")
         End If
         ' Money managers placing new orders get the allocation picker. The initial group is the
         ' white-label default when that is non-empty, otherwise the localized default group name.
@@ -429,7 +429,7 @@ Partial Public Class FrmOrderTabbed
     ''' </summary>
     Private Sub ChangeExpiryPossibly()
         Dim expirytype As Char
-        If MarketOrderDetailsPanel1.SlippageSelected AndAlso _formHelper.Mode <> Utilities.ModeType.Modify AndAlso WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.HideMarketSlippage, "") Then
+        If MarketOrderDetailsPanel1.SlippageSelected AndAlso _formHelper.Mode <> Utilities.ModeType.Modify AndAlso WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ENABLE_MARKET_SLIPPAGE, "") Then
             expirytype = "T"c
         End If
 
@@ -803,7 +803,7 @@ Partial Public Class FrmOrderTabbed
                     If tradeMgr.SendOrder(rootOrder) Then
                         SetDefaultTriggers(defaultTriggerBuy, defaultTriggerSell)
                         If suggestedCancelRate > Double.MinValue AndAlso suggestedCancelRate <> Utilities.Utils.UNSET_VALUE Then
-                            WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.TradeMGRStopLossSlipp) = suggestedCancelRate
+                            WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.SLIPPAGE) = suggestedCancelRate
                         End If
                     End If
 
@@ -1020,7 +1020,7 @@ Partial Public Class FrmOrderTabbed
     ''' Rejects orders from a form that is already disabled, meaning an order was sent from it. In
     ''' Quote mode a zero amount is rejected with focus on the lot control. Every other case passes.
     ''' </summary>
-    Public Function ValidateOrder(ByVal amt As ULong) As Boolean
+    Public Function ValidateOrder(ByVal amt As ULong) As Boolean Implements Views.IOrderFormView.ValidateOrder
         If Not Me.Enabled Then
             Utils.ErrorMsg(Utilities.Utils.ErrorCode.OrderAlreadyExecuted, 0, Nothing)
             Return False
@@ -1273,10 +1273,10 @@ Partial Public Class FrmOrderTabbed
     ''' </summary>
     Private Shared Sub SetDefaultTriggers(ByVal buytrigger As String, ByVal selltrigger As String)
         If Not String.IsNullOrEmpty(buytrigger) Then
-            WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.TradeMGRTriggerSideBuy, Nothing) = buytrigger
+            WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.DefaultTriggerSideBuy, Nothing) = buytrigger
         End If
         If Not String.IsNullOrEmpty(selltrigger) Then
-            WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.TradeMGRTriggerSideSell, Nothing) = selltrigger
+            WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.DefaultTriggerSideSell, Nothing) = selltrigger
         End If
     End Sub
 
@@ -1583,7 +1583,7 @@ Partial Public Class FrmOrderTabbed
     ''' <summary>
     ''' Makes a hidden or minimized ticket visible in its normal state and brings it to the front.
     ''' </summary>
-    Public Sub ShowMe()
+    Public Sub ShowMe() Implements Views.IOrderFormView.ShowMe
         If Not Me.Visible Then Me.Show()
         If Me.WindowState = FormWindowState.Minimized Then Me.WindowState = FormWindowState.Normal
         Me.BringToFront()
@@ -1597,7 +1597,7 @@ Partial Public Class FrmOrderTabbed
         ClsGlobalConfig.InstrumentModelManager.UnsubscribeHomeCurrencies(_formHelper.Currency, Nothing)
     End Sub
 
-    Public Sub CloseMe()
+    Public Sub CloseMe() Implements Views.IOrderFormView.CloseMe
         Me.Close()
     End Sub
 
@@ -1653,7 +1653,7 @@ Partial Public Class FrmOrderTabbed
     ''' </summary>
     Private Sub KeyPressHandler(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
 
-        If (WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.TradeKeyboard) = True) Then
+        If (WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.KEYBOARDTRADING_ENABLED) = True) Then
 
             Dim action As String = Nothing
             Utils.ActionFromKeyboard.TryGetValue(e.KeyChar.ToString(), action)
@@ -1783,7 +1783,7 @@ Partial Public Class FrmOrderTabbed
     ''' The expiration control seen as IExpirationView. HandleOrder reads its type, date, seconds
     ''' and partial-fill setting.
     ''' </summary>
-    Private ReadOnly Property ExpirationCtrl() As Views.IExpirationView Implements Views.IOrderFormView.ExpirationCtrl
+    Private ReadOnly Property ExpirationCtrl() As Views.IExpirationView
         Get
             Return ExpirationCtrl1
         End Get
@@ -1896,11 +1896,11 @@ Partial Public Class FrmOrderTabbed
     Private Shared Sub DisplayHelpForm()
         Dim params As List(Of String) = New List(Of String)
 
-        params.Add(HelpIdDefines.EPlaceOrder.ToString)
-        params.Add(HelpIdDefines.e6_PlaceAnOrder.ToString)
-        params.Add(HelpIdDefines.e62_TradeTicketFields.ToString)
-        params.Add(HelpIdDefines.e622_TypesOfOrder.ToString)
-        params.Add(HelpIdDefines.e6221_MarketOrders.ToString)
+        params.Add(HelpIdDefines.HID_PlacingOrders.ToString)
+        params.Add(HelpIdDefines.HID_UsingTelmeTorTrader.ToString)
+        params.Add(HelpIdDefines.HID_WorkingWithOrders.ToString)
+        params.Add(HelpIdDefines.HID_PlacingOrders2.ToString)
+        params.Add(HelpIdDefines.HID_PlacingOrders2Topic.ToString)
 
         ' The help form receives the topic path before it is shown, so it opens on that topic.
         ClsGlobalConfig.HelpForm.SetCshUrl(params)

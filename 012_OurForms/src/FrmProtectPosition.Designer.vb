@@ -92,7 +92,7 @@ Partial Class FrmProtectPosition
         Me.StopLossCtrlTL.StopLossSupported = False
         Me.StopLossCtrlTL.StopType = Utilities.stopT.MKT
         Me.StopLossCtrlTL.TabIndex = 0
-        Me.StopLossCtrlTL.TriggerOn = Utilities.QuickFixEngineConstants.ExecutionSide.Buy
+        Me.StopLossCtrlTL.TriggerOn = Utilities.QuickFixEngineConstants.ExecutionSide.Bid
         Me.StopLossCtrlTL.TriggerOnVisible = True
         Me.StopLossCtrlTL.TriggerRate = New Decimal(New Integer() {0, 0, 0, 0})
         '
@@ -184,7 +184,7 @@ Partial Class FrmProtectPosition
         Me.StopLossCtrlTrailng.StopLossSupported = False
         Me.StopLossCtrlTrailng.StopType = Utilities.stopT.Trail
         Me.StopLossCtrlTrailng.TabIndex = 310
-        Me.StopLossCtrlTrailng.TriggerOn = Utilities.QuickFixEngineConstants.ExecutionSide.Buy
+        Me.StopLossCtrlTrailng.TriggerOn = Utilities.QuickFixEngineConstants.ExecutionSide.Bid
         Me.StopLossCtrlTrailng.TriggerOnVisible = True
         Me.StopLossCtrlTrailng.TriggerRate = New Decimal(New Integer() {0, 0, 0, 0})
         '

@@ -75,7 +75,7 @@ Public Class FrmProtectPosition
         ' follows covers all of them.
         _initialized = True
         ValidateOrder()
-        lblOrderExists.ForeColor = WhiteLabelColor(ThemeItem.ErrorForeColor, WhitelabelSection.Current, Color.Red.ToArgb())
+        lblOrderExists.ForeColor = WhiteLabelColor(ThemeItem.THEME_ERROR_TEXT, WhitelabelSection.themeWL, Color.Red.ToArgb())
 
         With GroupBoxTakeProfit
 
@@ -88,7 +88,7 @@ Public Class FrmProtectPosition
             StopLossCtrlTrailng.TriggerOn = lSide
             ' The trailing stop option is hidden unless the ProSpreadEnabled white-label flag is
             ' on; the Limit radio stays the default.
-            If Not WhiteLabelBoolean(WhiteLabelItem.ProSpreadEnabled, ClsGlobalConfig.ClientManager.GetPropertiesKey) Then
+            If Not WhiteLabelBoolean(WhiteLabelItem.ALLOWTRAILINGSTOP, ClsGlobalConfig.ClientManager.GetPropertiesKey) Then
                 rdbTrailingStop.Visible = False
                 StopLossCtrlTrailng.Visible = False
             End If
@@ -160,7 +160,7 @@ Public Class FrmProtectPosition
     ''' Works whether the form is hidden, minimized or already open, and always ends with it in
     ''' front.
     ''' </summary>
-    Public Sub ShowMe()
+    Public Sub ShowMe() Implements IOrderFormView.ShowMe
         If Not Visible Then
             Show()
         End If
@@ -171,7 +171,7 @@ Public Class FrmProtectPosition
         BringToFront()
     End Sub
 
-    Public Sub CloseMe()
+    Public Sub CloseMe() Implements IOrderFormView.CloseMe
         MyBase.Close()
     End Sub
 
@@ -372,9 +372,9 @@ Public Class FrmProtectPosition
         Dim resultsInLoss As Boolean = LimitRateResultsInLoss()
         lblWarningLoss.Visible = resultsInLoss
         If resultsInLoss Then
-            lblRate.ForeColor = WhiteLabelColor(ThemeItem.ErrorForeColor, WhitelabelSection.Current, Color.Red.ToArgb())
+            lblRate.ForeColor = WhiteLabelColor(ThemeItem.THEME_ERROR_TEXT, WhitelabelSection.themeWL, Color.Red.ToArgb())
         Else
-            lblRate.ForeColor = WhiteLabelColor(ThemeItem.TextForeColor, WhitelabelSection.Current, Color.Black.ToArgb())
+            lblRate.ForeColor = WhiteLabelColor(ThemeItem.THEME_CONTROL_TEXT, WhitelabelSection.themeWL, Color.Black.ToArgb())
         End If
 
     End Sub

@@ -97,6 +97,20 @@ Public Class FullBookCtrl
     End Sub
 
     ''' <summary>
+    ''' A click on a bid row asks to sell at that row's rate and one on an offer row to buy, for the
+    ''' row's quantity as the book shows it; header clicks are ignored.
+    ''' </summary>
+    Private Sub GridCellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles NGridBid.CellClick, NGridOffer.CellClick
+        If e.RowIndex < 0 Then Return
+        Dim row As DataRowView = CType(CType(sender, DataGridView).Rows(e.RowIndex).DataBoundItem, DataRowView)
+        If sender Is NGridBid Then
+            RaiseEvent GridClickedEvent(CDbl(row("bid")), CULng(CDbl(row("qtybid"))), QuickFixEngineConstants.SideType.SELL)
+        Else
+            RaiseEvent GridClickedEvent(CDbl(row("offer")), CULng(CDbl(row("qtyoffer"))), QuickFixEngineConstants.SideType.BUY)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Only the offer grid drives the height; HeightFactor gives both grids the same row height.
     ''' </summary>
     Private Sub RowHeightChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles NGridOffer.RowHeightChanged
@@ -166,7 +180,7 @@ Public Class FullBookCtrl
             ' Any size not listed below keeps these defaults: factor 1 and font 9.5.
             Dim dHdrSF As Double = 0.45, fontsize As Double = 9.5, factor As Double = 1
             Select Case size
-                Case DisplaySize.HUGE
+                Case DisplaySize.EXTRALARGE
 
                     factor = Utils.XLARGE_FACTOR
                     fontsize = 12.5

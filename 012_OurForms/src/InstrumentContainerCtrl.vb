@@ -37,6 +37,10 @@ Partial Public Class InstrumentContainerCtrl
     ''' </summary>
     Private _detachedInstruments As List(Of IInstrumentDisplayView)
     Private _instrumentTilePanel As NUIPanel
+    ''' <summary>
+    ''' Attached tiles by the grid cell SetLocation last placed them in.
+    ''' </summary>
+    Private _grid As Dictionary(Of RowCol, CurrencyCtrl)
 
     ''' <summary>
     ''' Pixel gap placed before the first row and column and between neighbouring tiles.

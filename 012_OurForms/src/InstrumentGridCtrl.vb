@@ -662,7 +662,7 @@ Public Class InstrumentGridCtrl
         ''' <summary>
         ''' A nested class may call the outer class's private LanguageChanged through _ctrl.
         ''' </summary>
-        Public Sub ChangeLanguage()
+        Public Sub ChangeLanguage() Implements IInstrumentDataView.ChangeLanguage
             _ctrl.LanguageChanged()
         End Sub
     End Class
@@ -692,7 +692,7 @@ Public Class InstrumentGridCtrl
     ''' afterwards.
     ''' </summary>
     Public Sub RemoveAll()
-        For Each instr In _datamodels.Keys
+        For Each instr As String In _datamodels.Keys
             Me.InstrumentViewedChanged(instr, False, remove:=False)
         Next
         _datamodels.Clear()

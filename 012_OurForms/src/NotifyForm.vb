@@ -1,6 +1,5 @@
 Imports Foundation.logger
 Imports System.ComponentModel
-Imports Views.INotifier
 Imports Utilities.QuickFixException.ErrorTypeList
 Imports System.IO
 Imports Utilities.WhiteLabelSupport
@@ -99,7 +98,7 @@ Public Class NotifyForm
             _intervalInMS = value
         End Set
     End Property
-    Public Overloads Property Id As String
+    Public Overloads Property Id As String Implements Views.INotifier.Id
 
         Get
             Return _id
@@ -114,7 +113,7 @@ Public Class NotifyForm
             NotifyControl1.lblIDVal.Item.Text = value
         End Set
     End Property
-    Public Overloads Property ExecutionId As String
+    Public Overloads Property ExecutionId As String Implements Views.INotifier.ExecutionId
         Get
             Return _executionId
         End Get
@@ -123,7 +122,7 @@ Public Class NotifyForm
             NotifyControl1.lblExecutionIDVal.Item.Text = value
         End Set
     End Property
-    Public Overloads Property ClientOrderId As String
+    Public Overloads Property ClientOrderId As String Implements Views.INotifier.ClientOrderId
         Get
             Return _clientOrderId
         End Get
@@ -259,7 +258,7 @@ Public Class NotifyForm
     ''' </summary>
     Public Sub SetHostForm(ByVal hostform As Form) Implements Views.INotifier.SetHostForm
     End Sub
-    Public ReadOnly Property Valid As Boolean Implements Views.INotifier.Valid
+    Public ReadOnly Property Valid As Boolean
         Get
             Return _valid
         End Get
@@ -553,7 +552,7 @@ Public Class NotifyForm
     ''' Runs on the thread that owns ClsGlobalConfig.DelegateForm; Invoke waits until the form is
     ''' shown.
     ''' </summary>
-    Public Sub ShowMe()
+    Public Sub ShowMe() Implements Views.INotifier.ShowMe
         If ClsGlobalConfig.DelegateForm.InvokeRequired Then
             Dim showmeDel As New showMeDelegate(AddressOf ShowMe)
             ClsGlobalConfig.DelegateForm.Invoke(showmeDel)
@@ -563,17 +562,17 @@ Public Class NotifyForm
         End If
     End Sub
 
-    Public Sub ResetTimer()
+    Public Sub ResetTimer() Implements Views.INotifier.ResetTimer
         ' Re-enables ticking without zeroing _timerCount, so counting continues from where it
         ' stopped.
         _myTimer.Enabled = True
     End Sub
-    Public Function IsHidden() As Boolean
+    Public Function IsHidden() As Boolean Implements Views.INotifier.IsHidden
         ' A closed form is disposed, so this reports whether the form has been closed.
         Return Me.IsDisposed
     End Function
 
-    Public Sub HideMe()
+    Public Sub HideMe() Implements Views.INotifier.HideMe
 
         ' Uses synchronous Invoke, so the caller waits until Close has run on the UI thread.
         If Me.InvokeRequired Then

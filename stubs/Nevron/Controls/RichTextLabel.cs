@@ -11,7 +11,7 @@ namespace Nevron.UI.WinForm.Controls
     /// <summary>How an item's text is drawn: its font and offset (the other settings are kept).</summary>
     public class NItemStyle
     {
-        private NThemeFontInfo _fontInfo;
+        private NThemeFontInfo _fontInfo = new NThemeFontInfo("Tahoma", 8.25f, FontStyleEx.Regular);
         private NPoint _textOffset;
 
         internal event EventHandler Changed;

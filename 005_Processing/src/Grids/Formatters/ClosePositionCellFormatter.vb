@@ -88,7 +88,7 @@ Namespace Grids.Formatters
         End Function
 
         Private Shared Function GetOneClickColor() As Color
-            Dim fill As NFillInfo = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.CloseButtoninOneClickClose)
+            Dim fill As NFillInfo = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.CloseButtoninOneClickClose, WhiteLabelSupport.WhitelabelSection.blotterWL)
             ' Comparing a Color with Nothing tests for Color.Empty; a fill with no solid colour
             ' uses its second gradient colour.
             If fill.Color = Nothing Then

@@ -17,7 +17,7 @@ Namespace com.obmelor.charting
 ''' panel.
 ''' </summary>
 Public Class DataReader
-    Implements Global.valrinex.prochart.IDataProducer
+    Implements Global.valrinex.prochart.IDataProducer, net.lang.Runnable
 
 #Region "Variables"
 
@@ -139,21 +139,21 @@ Public Class DataReader
                 interval_type = TimeIncrement.Second
                 number = 30
             Case PUBDEFS.INTERVAL_ONE_MINUTE
-                interval_type = TimeIncrement.Minute
+                interval_type = TimeIncrement.MinuteIncrement
             Case PUBDEFS.INTERVAL_TWO_MINUTES
-                interval_type = TimeIncrement.Minute
+                interval_type = TimeIncrement.MinuteIncrement
                 number = 2
             Case PUBDEFS.INTERVAL_FIVE_MINUTES
-                interval_type = TimeIncrement.Minute
+                interval_type = TimeIncrement.MinuteIncrement
                 number = 5
             Case PUBDEFS.INTERVAL_FIFTEEN_MINUTES
-                interval_type = TimeIncrement.Minute
+                interval_type = TimeIncrement.MinuteIncrement
                 number = 15
             Case PUBDEFS.INTERVAL_THIRTY_MINUTES
-                interval_type = TimeIncrement.Minute
+                interval_type = TimeIncrement.MinuteIncrement
                 number = 30
             Case PUBDEFS.INTERVAL_DAILY
-                interval_type = TimeIncrement.Day
+                interval_type = TimeIncrement.DayIncrement
                 number = 1
         End Select
 
@@ -183,7 +183,7 @@ Public Class DataReader
     ''' </summary>
     Sub FullUpdate(ByVal dataHandler_0 As Global.valrinex.prochart.DataHandler)
         dataHandler = dataHandler_0
-        Dim fromDate As Date = Me._myChart.CurrentView(lastZoom:=False).From_date
+        Dim fromDate As Date = Me._myChart.CurrentView(False).From_date
         Dim si As SeriesType
         si = GetNewSeries()
 
@@ -272,7 +272,7 @@ Public Class DataReader
                 numbars = (numbars * ser.DataInterval) \ 5
 
 
-            Case GraphTime.Minute
+            Case GraphTime.OneMin
 
 
             Case Else
@@ -326,7 +326,7 @@ Public Class DataReader
     Public Function GetCustomDuration() As System.Nullable(Of Date)() Implements Global.valrinex.prochart.IDataProducer.GetCustomDuration
         ' Both dates come from the current (non-last-zoom) view and may be MinValue when no range
         ' is set.
-        Return New System.Nullable(Of Date)() {_myChart.CurrentView(lastZoom:=False).From_date, _myChart.CurrentView(lastZoom:=False).To_date}
+        Return New System.Nullable(Of Date)() {_myChart.CurrentView(False).From_date, _myChart.CurrentView(False).To_date}
     End Function
 
     Public Function GetDuration() As Integer Implements Global.valrinex.prochart.IDataProducer.GetDuration
@@ -367,7 +367,7 @@ Public Class DataReader
             Dim v As New dateRange(TimeFormat.PresetLengthTimeSpan)
             v.SetRange(DirectCast(Nothing, Date), DirectCast(Nothing, Date)) 'clear out previous from/to
             If Me._myChart Is Nothing = False Then
-                Me._myChart.CurrentView(lastZoom:=False) = v
+                Me._myChart.CurrentView(False) = v
             End If
         End If
     End Sub
@@ -412,7 +412,7 @@ Public Class DataReader
             Dim disp As TradeDisplayMgr = Nothing
             Me._rts = New SeriesType(Nothing, disp)
             Me._rts.Underlying = ccy
-            _rts.TimeType = TimeIncrement.Tick
+            _rts.TimeType = TimeIncrement.RealTime
             Me._rts = ClsGlobalConfig.TradeDisplayManager.AddDisplayable(Me._rts)
 
             _rts.RegisterForDataUpdates(Me._dataUpdateDel)
@@ -421,13 +421,13 @@ Public Class DataReader
 
     Private Sub SubscribeToDayData(ByVal ser As SeriesType)
         ' Daily and weekly charts get no day lines, so no daily subscription is made for them.
-        If (ser.TimeType = TimeIncrement.Day) OrElse (ser.TimeType = TimeIncrement.Week) Then
+        If (ser.TimeType = TimeIncrement.DayIncrement) OrElse (ser.TimeType = TimeIncrement.Weekly) Then
             Return
         Else
             Dim dsk As TradeDisplayMgr = Nothing
             Me._rtd = New SeriesType(Nothing, dsk)
             Me._rtd.Underlying = ser.Underlying
-            Me._rtd.TimeType = TimeIncrement.Day
+            Me._rtd.TimeType = TimeIncrement.DayIncrement
             Me._rtd = ClsGlobalConfig.TradeDisplayManager.AddDisplayable(Me._rtd)
             Me._rtd.RegisterForDataUpdates(Me._dataDayUpdateDel)
         End If
@@ -506,18 +506,18 @@ Public Class DataReader
 
                     Dim universalTime As Date = currentDateTime.ToUniversalTime()
 
-                    If series.TimeType <> TimeIncrement.Day AndAlso series.TimeType <> TimeIncrement.Week Then
+                    If series.TimeType <> TimeIncrement.DayIncrement AndAlso series.TimeType <> TimeIncrement.Weekly Then
                         ' An intraday bar falling exactly on the UTC hour of the New York end of
                         ' day, at minute 0, gets a vertical day line when day lines are
                         ' registered.
                         If universalTime.Hour = Utils.GMTEndOfDayNY.Hour AndAlso universalTime.Minute = 0 Then
-                            If ClsGlobalConfig.TradeDisplayManager.IsRegistered(Displayer.GraphTypes.DAY_LINES) Then
+                            If ClsGlobalConfig.TradeDisplayManager.IsRegistered(Displayer.GraphTypes.Eod) Then
                                 DrawDayLine(currentDateTime)
                             End If
                         End If
                     End If
 
-                    If series.TimeType = TimeIncrement.Week OrElse series.TimeType = TimeIncrement.Day Then
+                    If series.TimeType = TimeIncrement.Weekly OrElse series.TimeType = TimeIncrement.DayIncrement Then
                         ' Daily and weekly charts show no day lines, so any left from an earlier
                         ' intraday view are cleared.
                         chartPanel.innerChart.verticalLines.Clear()
@@ -678,12 +678,12 @@ Public Class DataReader
     ''' than the loaded data, or all the way back when there is no view start. If the view is
     ''' already inside the loaded data, the flag is cleared and only the scroll bar is reset.
     ''' </summary>
-    Public Sub PrependRequest(ByVal bars As Integer)
+    Public Sub PrependRequest(ByVal bars As Integer) Implements Global.valrinex.prochart.IDataProducer.PrependRequest
 
         ' Ignored while a request is pending, so repeated scroll events start only one fetch.
         If _isprependRequest = False Then
             _isprependRequest = True
-            Dim earlyDate = _myChart.CurrentView(lastZoom:=False).From_date
+            Dim earlyDate = _myChart.CurrentView(False).From_date
 
             If earlyDate <> DateTime.MinValue AndAlso earlyDate < _EarlyDate Then
                 If _myChart.DrawnSeries.GetMoreData(_drawDelegate, earlyDate) = True Then

@@ -144,7 +144,7 @@ Namespace com.obmelor.charting
             If Not DrawnSeries Is Nothing Then
                 Return DrawnSeries.TimeType
             Else
-                Return TimeIncrement.Minute
+                Return TimeIncrement.MinuteIncrement
             End If
         End Function
 
@@ -263,7 +263,7 @@ Namespace com.obmelor.charting
                     _zoomLevel = DEFAULT_ZOOM
                 End If
 
-                _originalTemplate = info.templatestring()
+                _originalTemplate = info.templatestring
                 ' The stored integer is cast straight to the control's CursorStyle enum, matching
                 ' the way SaveDisplay stores it.
                 _chartingControlObject.CursorStyle = CType(info.cursortype, Global.valrinex.prochart.control.CursorStyle)
@@ -381,13 +381,13 @@ Namespace com.obmelor.charting
             ' week.
             If t_time.Contains(My.Resources.Resources.minute) OrElse t_time.Contains(My.Resources.Resources.minutes) Then
                 time = CInt(timeArr(0))
-                type = TimeIncrement.Minute
+                type = TimeIncrement.MinuteIncrement
             ElseIf t_time.Contains(My.Resources.Resources.hour) OrElse t_time.Contains(My.Resources.Resources.hours) Then
                 time = CInt(timeArr(0))
-                type = TimeIncrement.Hour
+                type = TimeIncrement.HourIncrement
             ElseIf t_time.Contains(My.Resources.Resources.day) OrElse t_time.Contains(My.Resources.Resources.days) Then
                 time = CInt(timeArr(0))
-                type = TimeIncrement.Day
+                type = TimeIncrement.DayIncrement
             Else
                 time = 1
                 type = TimeIncrement.Weekly
@@ -549,7 +549,7 @@ Namespace com.obmelor.charting
             ' Arrows are drawn only while BuySellArrow display is registered; an arrow already on
             ' the chart for this order is removed first, so each order has one arrow, stamped with
             ' the current time.
-            If ClsGlobalConfig.TradeDisplayManager.IsRegistered(GraphTypes.BuySellArrow) Then
+            If ClsGlobalConfig.TradeDisplayManager.IsRegistered(GraphTypes.Arrow) Then
                 Dim symtype As SymbolType
                 If order.Side = Utilities.QuickFixEngineConstants.SideType.BUY Then
                     symtype = SymbolType.BUY
@@ -564,7 +564,7 @@ Namespace com.obmelor.charting
         End Sub
 
         Public Overrides Sub DrawExecution(ByRef exec As ExecutionGraphable)
-            If ClsGlobalConfig.TradeDisplayManager.IsRegistered(GraphTypes.BuySellExecutionAnnotation) Then
+            If ClsGlobalConfig.TradeDisplayManager.IsRegistered(GraphTypes.Execution) Then
                 ' Keeps the control's annotation so HideExecution can remove it later.
                 _executions(exec) = _chartingControlObject.AddExecution(exec.Name, exec.TimeStamp, exec.Price, exec.Side, exec.Size)
             End If
@@ -612,7 +612,7 @@ Namespace com.obmelor.charting
         Public Overrides Sub DrawVWAP(ByRef vwapline As VwapGraphable)
             ' One line per PositionId: a second call for the same position is ignored until
             ' HideVWAP removes the first, so a changed rate is not redrawn by this call alone.
-            If ClsGlobalConfig.TradeDisplayManager.IsRegistered(GraphTypes.VwapLines) AndAlso Not _vwap.ContainsKey(vwapline.PositionId) Then
+            If ClsGlobalConfig.TradeDisplayManager.IsRegistered(GraphTypes.Vwap) AndAlso Not _vwap.ContainsKey(vwapline.PositionId) Then
                 _vwap(vwapline.PositionId) = _chartingControlObject.AddVwapLine(vwapline.Rate, vwapline.Name, vwapline.Size, vwapline.PositionId, vwapline.PositionType)
             End If
         End Sub
@@ -621,7 +621,7 @@ Namespace com.obmelor.charting
             ' GraphTypes is used as bit flags: if Quote was drawn every type counts as drawn;
             ' otherwise all bits of type must be set, e.g. a two-flag type counts only if both
             ' flags are set.
-            If (ClsGlobalConfig.PreviouslyDrawnObjects And GraphTypes.Quote) = GraphTypes.Quote Then
+            If (ClsGlobalConfig.PreviouslyDrawnObjects And GraphTypes.BidOffer) = GraphTypes.BidOffer Then
                 Return True
             End If
             Return (ClsGlobalConfig.PreviouslyDrawnObjects And type) = type
@@ -713,7 +713,7 @@ Namespace com.obmelor.charting
         Public Sub ToggleDayMarkers()
             ' Day markers likewise follow the WeeklySeperators registration each time this is
             ' called.
-            _chartingControlObject.ToggleDayMarkers(ClsGlobalConfig.TradeDisplayManager.IsRegistered(GraphTypes.WeeklySeperators))
+            _chartingControlObject.ToggleDayMarkers(ClsGlobalConfig.TradeDisplayManager.IsRegistered(GraphTypes.Eod))
         End Sub
 
         ''' <summary>
