@@ -30,6 +30,13 @@ Public Enum stopT
 End Enum
 
 ''' <summary>
+''' A rate tile's place in its container, numbered from 1; NotSet before it is placed.
+''' </summary>
+Public Enum DisplayLocation
+    NotSet = 0
+End Enum
+
+''' <summary>
 ''' The order form's view of the market: cash ticket, chart or indicative prices.
 ''' </summary>
 Public Enum ViewType

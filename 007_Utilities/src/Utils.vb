@@ -349,6 +349,19 @@ Public Class Utils
 
 
     End Sub
+    ''' <summary>
+    ''' The rate tile's labels take their theme fill the same way as the panels.
+    ''' </summary>
+    Public Shared Sub SetNevronFillInfo(ByRef ctrl As NRichTextLabel, ByVal fillinfo As NFillInfo)
+        If fillinfo IsNot Nothing Then
+            ctrl.FillInfo.Color = fillinfo.Color
+            ctrl.FillInfo.FillStyle = fillinfo.FillStyle
+            ctrl.FillInfo.Gradient1 = fillinfo.Gradient1
+            ctrl.FillInfo.Gradient2 = fillinfo.Gradient2
+            ctrl.FillInfo.GradientStyle = fillinfo.GradientStyle
+            ctrl.FillInfo.HatchStyle = fillinfo.HatchStyle
+        End If
+    End Sub
     Public Shared Sub SetNevronFillInfo(ByRef ctrl As NDecorator, ByVal fillinfo As NFillInfo)
         If fillinfo IsNot Nothing Then
             ctrl.FillInfo.Color = fillinfo.Color

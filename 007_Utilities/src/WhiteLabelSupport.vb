@@ -484,19 +484,16 @@ Public Class WhiteLabelSupport
     ''' </summary>
     Private Shared _databaseSettings As New Dictionary(Of String, String)
 
-    Private Shared aesKey As String = "YOUR_AES_KEY"
-    Private Shared aesVector As String = "YOUR_AES_VECTOR"
+    ' Placeholders (all zero) in the hex form that AESEncrypter reads: the real key and vector
+    ' are not part of the source.
+    Private Shared aesKey As String = "00000000000000000000000000000000"
+    Private Shared aesVector As String = "00000000000000000000000000000000"
     ''' <summary>
-    ''' Built from aesKey and aesVector on first use, once per process; later changes to the two
-    ''' strings do not reach it. While the two stay placeholders, only the AES-encrypted settings fail.
+    ''' Shared initializers run in textual order, so aesKey and aesVector are assigned before this
+    ''' encrypter is built from them. It is created once per process, and later changes to the two
+    ''' strings do not reach it.
     ''' </summary>
-    Private Shared _aesEncrypter As AESEncrypter
-    Private Shared ReadOnly Property aesEncrypter As AESEncrypter
-        Get
-            If _aesEncrypter Is Nothing Then _aesEncrypter = New AESEncrypter(aesKey, aesVector)
-            Return _aesEncrypter
-        End Get
-    End Property
+    Private Shared aesEncrypter As AESEncrypter = New AESEncrypter(aesKey, aesVector)
 
 #End Region
 

@@ -42,6 +42,20 @@ Namespace OrderHistory
         Leg3OcoSecondLeg
     End Enum
 
+    ''' <summary>
+    ''' What happened to an order in an order-history event.
+    ''' </summary>
+    <Serializable(), XmlType([Namespace]:="http://currenex.com/webservice/orderhistory")>
+    Public Enum EventType
+        NewOrd
+        Filled
+        Trigger
+        Cancelled
+        Replaced
+        Expired
+        InitialRateEvent
+    End Enum
+
     <Serializable(), XmlType([Namespace]:="http://currenex.com/webservice/orderhistory")>
     Public Enum EventReason
         none
