@@ -239,6 +239,17 @@ Public MustInherit Class Client : Implements IClient
         End Get
     End Property
 
+    ''' <summary>
+    ''' Marks a client copied from another account's session: the main window gives it no reports
+    ''' and asks no margin for it, as for a client selector.
+    ''' </summary>
+    Public Property IsClone As Boolean
+
+    ''' <summary>
+    ''' Whether the main window may show the trading panels in more than one tab view.
+    ''' </summary>
+    Public Property AllowMultipleTabViews As Boolean = True
+
     Private _enabled As Boolean = True
 
     Public Property Enabled() As Boolean

@@ -615,10 +615,20 @@ namespace QuickFix
                 m_resendBegin = m_resendEnd = 0;
             }
 
-            if (Message.isAdminMsgType(msgType))
-                m_application.fromAdmin(message, m_sessionID);
-            else
-                m_application.fromApp(message, m_sessionID);
+            // The application runs without the session lock, as in QuickFIX: a handler that waits
+            // on another thread which sends on this session would otherwise never return.
+            System.Threading.Monitor.Exit(m_mutex);
+            try
+            {
+                if (Message.isAdminMsgType(msgType))
+                    m_application.fromAdmin(message, m_sessionID);
+                else
+                    m_application.fromApp(message, m_sessionID);
+            }
+            finally
+            {
+                System.Threading.Monitor.Enter(m_mutex);
+            }
             return true;
         }
 
