@@ -53,6 +53,16 @@ Partial Public Class lotCtrl
   ''' </summary>
   Private _enforceMinimum As Boolean
 
+  ''' <summary>
+  ''' In the millions/thousands display, the largest amount taken: the order forms' maximum trade
+  ''' amount. An amount at or above it is replaced with FloatingLotMinValue.
+  ''' </summary>
+  Public Const FloatingLotLimit As Decimal = Utils.MaximumTradeAmount
+  ''' <summary>
+  ''' The smallest amount the millions/thousands display shows: one thousand (1K).
+  ''' </summary>
+  Public Const FloatingLotMinValue As ULong = 1000UL
+
   Public Property ShowLots() As LotMode Implements ILotCtrlView.LotDisplayMode
     Get
       Return _showlots

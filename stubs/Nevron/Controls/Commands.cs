@@ -473,9 +473,9 @@ namespace Nevron.UI.WinForm.Controls
                     t.SizeChanged += (s, e) => FitArea();
                     t.VisibleChanged += (s, e) => FitArea();
                 }
-                // the control last in the collection is docked first, so the first toolbar goes last
-                _area.Controls.SetChildIndex(t, ordered.Count - 1 - i);
             }
+            // the control last in the collection is docked first, so the first toolbar goes last
+            for (int i = 0; i < ordered.Count; i++) _area.Controls.SetChildIndex(ordered[i], ordered.Count - 1 - i);
             _area.ResumeLayout();
             FitArea();
             KeepAreaOutermost();
