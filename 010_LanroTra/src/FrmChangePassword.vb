@@ -22,7 +22,7 @@ Public Class FrmChangePassword : Inherits BaseForm
     ''' password.
     ''' </summary>
     Private Function UserID() As String
-        Return WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.UserName)
+        Return WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.STREAM_ID)
     End Function
 
     Public Sub New(ByVal oldPassword As String, Optional ByVal reason As String = Nothing)
@@ -104,7 +104,7 @@ Public Class FrmChangePassword : Inherits BaseForm
     ''' </summary>
     Public Sub HighlightWarning()
         Dim red As Integer = Color.Red.ToArgb()
-        TextBoxWarning.ForeColor = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.invalid, WhiteLabelSupport.WhitelabelSection.changepasspopup, red)
+        TextBoxWarning.ForeColor = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.THEME_INVALID_ENTRY, WhiteLabelSupport.WhitelabelSection.changepasspopup, red)
         btnOK.Enabled = True
     End Sub
 

@@ -186,7 +186,7 @@ Partial Public Class FrmConnect
         Me.ResumeLayout()
         ' Setting Checked raises NCheckBoxUseProxy_CheckedChanged. That handler enables or
         ' disables btnProxyServer to match the saved flag and writes the same value back.
-        NCheckBoxUseProxy.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.UsePoxy)
+        NCheckBoxUseProxy.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.USE_PROXY_SERVER)
         ' Besides applying right-to-left from the culture, this resets DialogResult to None, so a
         ' modal form is not closed by a leftover result.
         AdjustForRightToLeftLanguage()
@@ -218,7 +218,7 @@ Partial Public Class FrmConnect
     ''' NCheckBoxUseProxy_CheckedChanged writes the flag on every change.
     ''' </summary>
     Private Function UsingProxyServer() As Boolean
-        Return WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.UsePoxy)
+        Return WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.USE_PROXY_SERVER)
     End Function
 
     ''' <summary>
@@ -513,8 +513,8 @@ Partial Public Class FrmConnect
         If (ConfigurationService.Instance.IsDebugMode) Then
             ' The QA override is saved in debug mode so that frmConnect_Load can restore it next
             ' time. The hub override is only applied when the box is checked.
-            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.UseQAOveride) = NCheckBoxUseQAResource.Checked
-            WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.QAOveride) = NTextBoxResource.Text
+            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.useQAResource) = NCheckBoxUseQAResource.Checked
+            WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.qaResource) = NTextBoxResource.Text
             If NCheckBoxUseQAResource.Checked Then
                 WhiteLabelSupport.QAOverideHub = NTextBoxResource.Text.Trim
             End If
@@ -555,10 +555,10 @@ Partial Public Class FrmConnect
     ''' AddLocations later matches by text.
     ''' </summary>
     Private Sub PersistConnectionProperties(ByVal marginUrl As String, ByVal fixStack As String, ByVal user As String, ByVal port As String)
-        WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.IPAddress) = fixStack
-        WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.SCINAActionURL) = marginUrl
-        WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.UserID) = user
-        WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.Port) = port
+        WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.FIX_STACK) = fixStack
+        WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.MARGIN_SERVER) = marginUrl
+        WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.STREAM_ID) = user
+        WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.STREAM_PORT) = port
         WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.Location) = CType(cmbLocation.SelectedItem(), String)
     End Sub
 
@@ -664,9 +664,9 @@ Partial Public Class FrmConnect
                 Case PRODSTACK
                     Select Case cmbLocation.Text
                         Case My.Resources.Resources.europe
-                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.PretFixUrlLD4, WhiteLabelSupport.WhitelabelSection.Servers, PRET_FIX_URL_LDN)
+                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.RETAIL_PROD_FIX_URL_LDN, WhiteLabelSupport.WhitelabelSection.Servers, PRET_FIX_URL_LDN)
                         Case My.Resources.Resources.asia
-                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.PretFixUrlTK1, WhiteLabelSupport.WhitelabelSection.Servers, PRET_FIX_URL_TOK)
+                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.RETAIL_PROD_FIX_URL_TOK, WhiteLabelSupport.WhitelabelSection.Servers, PRET_FIX_URL_TOK)
                         Case Else
                             fixURL = PRET_FIX_URL
                     End Select
@@ -677,18 +677,18 @@ Partial Public Class FrmConnect
                 Case BETASTACK
                     Select Case cmbLocation.Text
                         Case My.Resources.Resources.europe
-                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BretFixUrlLD4, WhiteLabelSupport.WhitelabelSection.Servers, BETA_FIX_URL_LDN)
+                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BETA_FIX_URL_LDN, WhiteLabelSupport.WhitelabelSection.Servers, BETA_FIX_URL_LDN)
                         Case My.Resources.Resources.asia
-                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BretFixUrlTK1, WhiteLabelSupport.WhitelabelSection.Servers, BETA_FIX_URL_TOK)
+                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BETA_FIX_URL_TOK, WhiteLabelSupport.WhitelabelSection.Servers, BETA_FIX_URL_TOK)
                         Case Else
                             fixURL = BETA_FIX_URL
                     End Select
                 Case Else
                     Select Case cmbLocation.Text
                         Case My.Resources.Resources.europe
-                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DretFixUrlLD4, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_FIX_URL_LDN)
+                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DEMO_FIX_URL_LDN, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_FIX_URL_LDN)
                         Case My.Resources.Resources.asia
-                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DretFixUrlTK1, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_FIX_URL_TOK)
+                            fixURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DEMO_FIX_URL_TOK, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_FIX_URL_TOK)
                         Case Else
                             fixURL = DEMO_FIX_URL
                     End Select
@@ -733,27 +733,27 @@ Partial Public Class FrmConnect
                 If cmbServer.Text.ToString() = My.Resources.Resources.production Then
                     Select Case cmbLocation.Text
                         Case My.Resources.Resources.europe
-                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.PretEndPointsLDN, WhiteLabelSupport.WhitelabelSection.Servers, PRET_MARGIN_LDN_URL)
+                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.RETAIL_PROD_MARGIN_URL_LDN, WhiteLabelSupport.WhitelabelSection.Servers, PRET_MARGIN_LDN_URL)
                         Case My.Resources.Resources.asia
-                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.PretEndPointsTOK, WhiteLabelSupport.WhitelabelSection.Servers, PRET_MARGIN_TOK_URL)
+                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.RETAIL_PROD_MARGIN_URL_TOK, WhiteLabelSupport.WhitelabelSection.Servers, PRET_MARGIN_TOK_URL)
                         Case Else
                             marginURL = PRET_MARGIN_URL
                     End Select
                 ElseIf cmbServer.Text.ToString() = My.Resources.Resources.beta Then
                     Select Case cmbLocation.Text
                         Case My.Resources.Resources.europe
-                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BretEndPointsLDN, WhiteLabelSupport.WhitelabelSection.Servers, BETA_MARGIN_LDN_URL)
+                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BETA_MARGIN_LDN_URL, WhiteLabelSupport.WhitelabelSection.Servers, BETA_MARGIN_LDN_URL)
                         Case My.Resources.Resources.asia
-                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BretEndPointsTOK, WhiteLabelSupport.WhitelabelSection.Servers, BETA_MARGIN_TOK_URL)
+                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BETA_MARGIN_TOK_URL, WhiteLabelSupport.WhitelabelSection.Servers, BETA_MARGIN_TOK_URL)
                         Case Else
                             marginURL = BETA_MARGIN_URL
                     End Select
                 Else
                     Select Case cmbLocation.Text
                         Case My.Resources.Resources.europe
-                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DretEndPointsLDN, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_MARGIN_LDN_URL)
+                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DEMO_MARGIN_URL_LDN, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_MARGIN_LDN_URL)
                         Case My.Resources.Resources.asia
-                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DretEndPointsTOK, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_MARGIN_TOK_URL)
+                            marginURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DEMO_MARGIN_URL_TOK, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_MARGIN_TOK_URL)
                         Case Else
                             marginURL = DEMO_MARGIN_URL
                     End Select
@@ -840,7 +840,7 @@ Partial Public Class FrmConnect
             TableLayoutPanelServers.RowStyles(4).Height = 0
 
 
-            Dim fixstack As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.IPAddress)
+            Dim fixstack As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.FIX_STACK)
             SetStackChoices(fixstack)
             Me.GroupBoxServer.Text = My.Resources.Resources.server
         End If
@@ -852,7 +852,7 @@ Partial Public Class FrmConnect
     ''' code. Closes started from code pass through unchanged.
     ''' </summary>
     Private Sub frmConnect_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If (e.CloseReason = CloseReason.UserClosing) Then
+        If (e.CloseReason = CloseReason.UserClosing) AndAlso Me.DialogResult <> DialogResult.OK Then
             System.Diagnostics.Process.GetCurrentProcess().Kill()
         End If
 
@@ -922,8 +922,8 @@ Partial Public Class FrmConnect
             Me.NCheckBoxUseQAResource.Visible = False
             Me.NTextBoxResource.Visible = False
         Else
-            Me.NCheckBoxUseQAResource.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.UseQAOveride)
-            Me.NTextBoxResource.Text = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.QAOveride)
+            Me.NCheckBoxUseQAResource.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.useQAResource)
+            Me.NTextBoxResource.Text = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.qaResource)
         End If
 
 
@@ -949,20 +949,20 @@ Partial Public Class FrmConnect
             If (ClsGlobalConfig.IsBeta AndAlso _runningMode <> RunningModeType.DEBUG) Then
                 fixaddress = GetFixURL(BETASTACK)
             Else
-                fixaddress = GetFixURL(WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.IPAddress))
+                fixaddress = GetFixURL(WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.FIX_STACK))
             End If
 
-            Dim previousfixusername As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.UserID)
-            Dim port As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.Port)
+            Dim previousfixusername As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.STREAM_ID)
+            Dim port As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.STREAM_PORT)
             Dim previousMarginurl As String
             If (ClsGlobalConfig.IsBeta AndAlso _runningMode <> RunningModeType.DEBUG) Then
                 previousMarginurl = GetMarginURL()
             Else
-                previousMarginurl = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.SCINAActionURL)
+                previousMarginurl = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.MARGIN_SERVER)
             End If
 
             ' Loads the saved target id into the shared configuration used by the connection.
-            ClsGlobalConfig.TargetCompId = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.TargetCompId)
+            ClsGlobalConfig.TargetCompId = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.TARGET_COMP_ID)
 
 
 
@@ -1050,15 +1050,16 @@ Partial Public Class FrmConnect
     End Sub
 
     ''' <summary>
-    ''' The proxy server, port and SSL setting are read through the AES-decrypting accessor. With
-    ''' the flag off, any proxy left from an earlier attempt is removed.
+    ''' The proxy address, user and password that frmConfigureProxyServer stores are read through
+    ''' the AES-decrypting accessor. With the flag off, any proxy left from an earlier attempt is
+    ''' removed.
     ''' </summary>
     Private Sub ConfigureProxy()
         If UsingProxyServer() Then
-            Dim proxyServer As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.ProxyServer)
-            Dim proxyPort As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.ProxyPort)
-            Dim proxySSL As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.ProxySSL)
-            ClsGlobalConfig.Connection.SetProxy(proxyServer, proxyPort, proxySSL)
+            Dim proxyServer As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.MARGIN_SERVER_PROXY)
+            Dim proxyUser As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.proxyuser)
+            Dim proxyPassword As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.proxypassword)
+            ClsGlobalConfig.Connection.SetProxy(proxyServer, proxyUser, proxyPassword)
         Else
             ClsGlobalConfig.Connection.RemoveProxy()
         End If
@@ -1159,7 +1160,7 @@ Partial Public Class FrmConnect
                     cmbMargin.Text = _WebConnections(CType(cmbServer.SelectedItem, String))
                 End If
 
-                cmbServer.Text = cmbServer.Items(cmbServer.SelectedIndex).Text
+                cmbServer.Text = cmbServer.Items(cmbServer.SelectedIndex).ToString
             End If
 
             SSLCheckBox1.Checked = GetMarginURL().Contains("https")
@@ -1222,7 +1223,7 @@ Partial Public Class FrmConnect
     ''' </summary>
     Private Sub NCheckBoxUseProxy_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NCheckBoxUseProxy.CheckedChanged
         btnProxyServer.Enabled = NCheckBoxUseProxy.Checked
-        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.UsePoxy) = NCheckBoxUseProxy.Checked
+        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.USE_PROXY_SERVER) = NCheckBoxUseProxy.Checked
     End Sub
 
     ''' <summary>
@@ -1248,16 +1249,16 @@ Partial Public Class FrmConnect
     ''' </summary>
     Private Sub location_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLocation.SelectedIndexChanged
         If _runningMode = RunningModeType.DEBUG Then
-            Dim tempBeta As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BretFixUrl, WhiteLabelSupport.WhitelabelSection.Servers, BETA_FIX_URL)
-            Dim tempBetaLD4 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BretFixUrlLD4, WhiteLabelSupport.WhitelabelSection.Servers, BETA_FIX_URL_LDN)
-            Dim tempBetaTK1 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BretFixUrlTK1, WhiteLabelSupport.WhitelabelSection.Servers, BETA_FIX_URL_TOK)
+            Dim tempBeta As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BETA_FIX_URL, WhiteLabelSupport.WhitelabelSection.Servers, BETA_FIX_URL)
+            Dim tempBetaLD4 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BETA_FIX_URL_LDN, WhiteLabelSupport.WhitelabelSection.Servers, BETA_FIX_URL_LDN)
+            Dim tempBetaTK1 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.BETA_FIX_URL_TOK, WhiteLabelSupport.WhitelabelSection.Servers, BETA_FIX_URL_TOK)
             Dim tempDemo As String = DEMO_FIX_URL
-            Dim tempDemoLD4 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DretFixUrlLD4, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_FIX_URL_LDN)
-            Dim tempDemoTK1 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DretFixUrlTK1, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_FIX_URL_TOK)
+            Dim tempDemoLD4 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DEMO_FIX_URL_LDN, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_FIX_URL_LDN)
+            Dim tempDemoTK1 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DEMO_FIX_URL_TOK, WhiteLabelSupport.WhitelabelSection.Servers, DEMO_FIX_URL_TOK)
 
             Dim tempProduction As String = PRET_FIX_URL
-            Dim tempProductionLD4 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.PretFixUrlLD4, WhiteLabelSupport.WhitelabelSection.Servers, PRET_FIX_URL_LDN)
-            Dim tempProductionTK1 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.PretFixUrlTK1, WhiteLabelSupport.WhitelabelSection.Servers, PRET_FIX_URL_TOK)
+            Dim tempProductionLD4 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.RETAIL_PROD_FIX_URL_LDN, WhiteLabelSupport.WhitelabelSection.Servers, PRET_FIX_URL_LDN)
+            Dim tempProductionTK1 As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.RETAIL_PROD_FIX_URL_TOK, WhiteLabelSupport.WhitelabelSection.Servers, PRET_FIX_URL_TOK)
 
             Dim hostTargetServer As String = String.Empty
             Select Case cmbLocation.Text

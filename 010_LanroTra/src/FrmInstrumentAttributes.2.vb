@@ -29,13 +29,13 @@ Partial Public Class FrmInstrumentAttributes
     Private Sub ApplyChanges()
         ' If Load removed every tab, nothing is saved and nothing is reloaded.
         If Me.TabControl1.TabPages.Count > 0 Then
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.chart, "") Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.PERMISSIONED_TO_CHANGE_CHART, "") Then
                 WhiteLabelSupport.SetChartAttributes(btnChartBGColor.Color, btnChartFGColor.Color, btnChartGridColor.Color, btnChartUpTickColor.Color, btnChartDownTickColor.Color, btnChartBGColor2.Color)
             End If
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.instruments, "") Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.PERMISSIONED_TO_CHANGE_INSTRUMENTS, "") Then
                 ' WhiteLabelBoolean is a parameterised property here, and this assignment writes
                 ' the checkbox into the colors section.
-                WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.UseThemeInstruments, WhiteLabelSupport.WhitelabelSection.colors, False) = cbxUseThemeInstruments.Checked
+                WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.INSTRUMENT_USE_THEME, WhiteLabelSupport.WhitelabelSection.instrumentsWL, False) = cbxUseThemeInstruments.Checked
                 ' The arguments are positional, so their order must match SetInstrumentAttributes.
                 ' ColorCtrlBGSelected fills three slots and Nothing fills the ninth.
                 WhiteLabelSupport.SetInstrumentAttributes(ColorCtrlText.Color, ColorCtrlBid.MyColor, ColorCtrlOffer.MyColor, ColorCtrlTitleBar.MyColor, _
@@ -44,7 +44,7 @@ Partial Public Class FrmInstrumentAttributes
 
             End If
 
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.blotter, "") Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.PERMISSIONED_TO_CHANGE_BLOTTER, "") Then
                 ' Blotter colours are read from each button's BackColor rather than from a Color
                 ' property, so whatever sets these buttons must keep BackColor current.
                 WhiteLabelSupport.SetBlotterAttributes(btnBlotterBackGroundEven.BackColor, _
@@ -54,7 +54,7 @@ Partial Public Class FrmInstrumentAttributes
                                           btnBlotterSelectedBackGround.BackColor, btnProfit.BackColor, btnLoss.BackColor, btnLong.BackColor, btnShort.BackColor, btnBlotterSelectedForeGround.BackColor)
                 ' The news theme flag is saved only when the blotter feature is enabled, although
                 ' Load reads it unconditionally.
-                WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.UseThemeNews, WhiteLabelSupport.WhitelabelSection.blotter, False) = Me.cbxNewsUseTheme.Checked
+                WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.BLOTTER_USE_THEME, WhiteLabelSupport.WhitelabelSection.blotterWL, False) = Me.cbxNewsUseTheme.Checked
             End If
             If Me.TabPageApplication.Visible Then
                 WhiteLabelSupport.SetApplicationAttributes(Me.TextBoxName.Text)
@@ -100,10 +100,10 @@ Partial Public Class FrmInstrumentAttributes
         If s.ToLower <> "devenv.exe" Then
             ' These cached defaults all come from the colors section. Both blotter fields read
             ' BlotterEvenBackColor.
-            _offerDefaultClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.OfferBackColor, WhiteLabelSupport.WhitelabelSection.colors)
-            _bidDefaultClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.BidBackColor, WhiteLabelSupport.WhitelabelSection.colors)
-            _backGroundEvenClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.BlotterEvenBackColor, WhiteLabelSupport.WhitelabelSection.colors)
-            _backGroundOddClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.BlotterEvenBackColor, WhiteLabelSupport.WhitelabelSection.colors)
+            _offerDefaultClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_OFFERBUTTON_COLOR_N, WhiteLabelSupport.WhitelabelSection.instrumentsWL)
+            _bidDefaultClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_BIDBUTTON_COLOR_N, WhiteLabelSupport.WhitelabelSection.instrumentsWL)
+            _backGroundEvenClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.BLOTTER_EVENBACKGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.instrumentsWL)
+            _backGroundOddClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.BLOTTER_EVENBACKGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.instrumentsWL)
             ' This runs before any tab is removed, so the count is the designer's full set of
             ' tabs. It also loads every colour control and wires their change handlers.
             WhiteLabelVisible(Me.TabControl1.TabPages.Count > 0)
@@ -111,20 +111,20 @@ Partial Public Class FrmInstrumentAttributes
 
             ' Each feature that WhiteLabelBoolean reports as disabled loses its tab. Each one that
             ' is kept raises mx to its page height.
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.instruments, "") = False Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.PERMISSIONED_TO_CHANGE_INSTRUMENTS, "") = False Then
                 TabControl1.TabPages.Remove(tbpInstruments)
             Else
                 mx = Math.Max(tbpInstruments.Height, mx)
             End If
 
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.chart, "") = False Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.PERMISSIONED_TO_CHANGE_CHART, "") = False Then
                 TabControl1.TabPages.Remove(tbpChart)
 
             Else
                 mx = Math.Max(tbpChart.Height, mx)
 
             End If
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.themes, "") = False Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.PERMISSIONED_TO_CHANGE_THEME, "") = False Then
                 TabControl1.TabPages.Remove(tbpThemes)
 
             Else
@@ -132,7 +132,7 @@ Partial Public Class FrmInstrumentAttributes
 
             End If
             ' The blotter flag controls the tab named tbpNews.
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.blotter, "") = False Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.PERMISSIONED_TO_CHANGE_BLOTTER, "") = False Then
                 TabControl1.TabPages.Remove(tbpNews)
 
             Else
@@ -140,7 +140,7 @@ Partial Public Class FrmInstrumentAttributes
 
             End If
 
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.application, "") = False Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.CHANGE_APPLICATION_PRIVILEGE, "") = False Then
                 TabControl1.TabPages.Remove(Me.TabPageApplication)
 
             Else
@@ -149,12 +149,12 @@ Partial Public Class FrmInstrumentAttributes
             End If
 
 
-            Me.TextBoxName.Text = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.ApplicationName, WhiteLabelSupport.WhitelabelSection.application, "")
+            Me.TextBoxName.Text = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.APPLICATION_NAME, WhiteLabelSupport.WhitelabelSection.applicationWL, "")
             ' A width of 0 leaves the width free. The height covers the tallest kept tab plus both
             ' bottom panels. For example, a 300 tab, 40 buttons and 30 size panel give a minimum
             ' of 370.
             Me.MinimumSize = New Size(0, mx + TableLayoutPanelButtons.Height + TableLayoutPanelSize.Height)
-            cbxUseThemeInstruments.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.UseThemeInstruments, WhiteLabelSupport.WhitelabelSection.colors, False)
+            cbxUseThemeInstruments.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.INSTRUMENT_USE_THEME, WhiteLabelSupport.WhitelabelSection.instrumentsWL, False)
             SetTheme()
 
             ' Fixed placeholder letters fill the sample tile so only its colours matter. It is
@@ -187,7 +187,7 @@ Partial Public Class FrmInstrumentAttributes
         End If
         ' These lines run even at design time. Colorchanged paints the preview once with
         ' everything loaded above.
-        cbxNewsUseTheme.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.UseThemeNews, WhiteLabelSupport.WhitelabelSection.blotter, False)
+        cbxNewsUseTheme.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.BLOTTER_USE_THEME, WhiteLabelSupport.WhitelabelSection.blotterWL, False)
         Colorchanged()
 
     End Sub
@@ -226,7 +226,7 @@ Partial Public Class FrmInstrumentAttributes
     ''' </summary>
     Private Sub Colorchanged()
         If Me.IsActive Then
-            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.UseThemeInstruments, WhiteLabelSupport.WhitelabelSection.colors, False) = cbxUseThemeInstruments.Checked
+            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.INSTRUMENT_USE_THEME, WhiteLabelSupport.WhitelabelSection.instrumentsWL, False) = cbxUseThemeInstruments.Checked
             CurrencyItemCtrl1.SetColors(ColorCtrlTitleBarLeft.MyColor, ColorCtrlTitleBar.MyColor, ColorCtrlBid.MyColor, ColorCtrlOffer.MyColor, ColorCtrlBuy.MyColor, ColorCtrlSell.MyColor, ColorCtrlBorder.Color, ColorCtrlText.Color, ColorCtrlBGSelected.MyColor, ColorCtrlBGPos.MyColor)
         End If
 
@@ -247,33 +247,33 @@ Partial Public Class FrmInstrumentAttributes
 
         ' Each chart colour is passed directly, so NewPalete sets it on the button and ignores the
         ' item argument.
-        NewPalete(btnChartBGColor, Nothing, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chartScrollFromColor, WhiteLabelSupport.WhitelabelSection.chart, 0))
+        NewPalete(btnChartBGColor, Nothing, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_BACKGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.chartWL, 0))
         ' Where other calls pass 0 as the third argument, this one passes the start colour's ARGB
         ' value.
         NewPalete(btnChartBGColor2, Nothing, _
-         WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chartScrollToColor, WhiteLabelSupport.WhitelabelSection.chart, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chartScrollFromColor, WhiteLabelSupport.WhitelabelSection.chart, 0).ToArgb))
-        NewPalete(btnChartFGColor, Nothing, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chartCurrColor, WhiteLabelSupport.WhitelabelSection.chart, 0))
-        NewPalete(btnChartGridColor, Nothing, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chartGridColor, WhiteLabelSupport.WhitelabelSection.chart, 0))
-        NewPalete(btnChartUpTickColor, Nothing, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chartCurrUpColor, WhiteLabelSupport.WhitelabelSection.chart, 0))
-        NewPalete(btnChartDownTickColor, Nothing, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.chartCurrDownColor, WhiteLabelSupport.WhitelabelSection.chart, 0))
+         WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_BACKGROUND_COLOR2, WhiteLabelSupport.WhitelabelSection.chartWL, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_BACKGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.chartWL, 0).ToArgb))
+        NewPalete(btnChartFGColor, Nothing, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_FOREGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.chartWL, 0))
+        NewPalete(btnChartGridColor, Nothing, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_GRID_COLOR, WhiteLabelSupport.WhitelabelSection.chartWL, 0))
+        NewPalete(btnChartUpTickColor, Nothing, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_UPTICK_COLOR, WhiteLabelSupport.WhitelabelSection.chartWL, 0))
+        NewPalete(btnChartDownTickColor, Nothing, WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.CHART_DOWNTICK_COLOR, WhiteLabelSupport.WhitelabelSection.chartWL, 0))
 
         Dim s As String
 
-        s = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.PanelSelectedBackGroundColor, WhiteLabelSupport.WhitelabelSection.colors, "")
+        s = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_SELECTED_BACKGROUND_COLOR_N, WhiteLabelSupport.WhitelabelSection.instrumentsWL, "")
 
         ' Selected background, title bar and title bar left take their fills from a stored string,
         ' while text and border are plain colours.
         ColorCtrlBGSelected.SetAttributes(s)
 
-        ColorCtrlText.Color = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.Textcolor, WhiteLabelSupport.WhitelabelSection.colors, 0)
-        ColorCtrlBorder.Color = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.BorderColor, WhiteLabelSupport.WhitelabelSection.colors, 0)
-        s = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.CurrencyBackColor, WhiteLabelSupport.WhitelabelSection.colors, String.Empty)
+        ColorCtrlText.Color = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_TEXT_COLOR, WhiteLabelSupport.WhitelabelSection.instrumentsWL, 0)
+        ColorCtrlBorder.Color = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_BORDER_COLOR_N, WhiteLabelSupport.WhitelabelSection.instrumentsWL, 0)
+        s = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_TITLEBAR_CURR_COLOR_N, WhiteLabelSupport.WhitelabelSection.instrumentsWL, String.Empty)
         ColorCtrlTitleBarLeft.SetAttributes(s)
         ' Handlers are attached after the attributes load, so anything SetAttributes raises during
         ' loading does not reach Colorchanged. They are added on every call, so calling this
         ' method twice would repaint the preview more than once per change.
         AddHandler ColorCtrlTitleBarLeft.colorchanged, AddressOf Colorchanged
-        s = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.CurrencyBackColorRight, WhiteLabelSupport.WhitelabelSection.colors, String.Empty)
+        s = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_TITLEBAR_COLOR_N, WhiteLabelSupport.WhitelabelSection.instrumentsWL, String.Empty)
         ColorCtrlTitleBar.SetAttributes(s)
         AddHandler ColorCtrlTitleBar.colorchanged, AddressOf Colorchanged
         AddHandler ColorCtrlBGSelected.colorchanged, AddressOf Colorchanged
@@ -285,14 +285,14 @@ Partial Public Class FrmInstrumentAttributes
         AddHandler ColorCtrlBGPos.colorchanged, AddressOf Colorchanged
 
         ' Passes the stored news theme flag, the same one Load puts into cbxNewsUseTheme.
-        ChangeBlotterColors(WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.UseThemeNews, WhiteLabelSupport.WhitelabelSection.blotter, False))
+        ChangeBlotterColors(WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.BLOTTER_USE_THEME, WhiteLabelSupport.WhitelabelSection.blotterWL, False))
         ' c is left at its default value, so each of the four calls below reads its colour from
         ' the blotter section.
         Dim c As Color
-        NewPalete(btnProfit, WhiteLabelSupport.ThemeItem.profitBackColor, c)
-        NewPalete(btnLoss, WhiteLabelSupport.ThemeItem.lossBackColor, c)
-        NewPalete(btnLong, WhiteLabelSupport.ThemeItem.LongBackColor, c)
-        NewPalete(btnShort, WhiteLabelSupport.ThemeItem.shortBackColor, c)
+        NewPalete(btnProfit, WhiteLabelSupport.ThemeItem.BLOTTER_PROFIT_COLOR, c)
+        NewPalete(btnLoss, WhiteLabelSupport.ThemeItem.BLOTTER_LOSINGMONEY_COLOR, c)
+        NewPalete(btnLong, WhiteLabelSupport.ThemeItem.LONG_POSITION_COLOR, c)
+        NewPalete(btnShort, WhiteLabelSupport.ThemeItem.SHORT_POSITION_COLOR, c)
 
     End Sub
     ''' <summary>
@@ -304,7 +304,7 @@ Partial Public Class FrmInstrumentAttributes
         If c <> Nothing Then
             btn.Color = c
         Else
-            btn.Color = WhiteLabelSupport.WhiteLabelColor(item, WhiteLabelSupport.WhitelabelSection.blotter, 0)
+            btn.Color = WhiteLabelSupport.WhiteLabelColor(item, WhiteLabelSupport.WhitelabelSection.blotterWL, 0)
 
         End If
 

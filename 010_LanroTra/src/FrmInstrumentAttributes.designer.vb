@@ -1427,12 +1427,12 @@ Partial Class FrmInstrumentAttributes
         Me.CurrencyItemCtrl1.Attached = True
         Me.CurrencyItemCtrl1.BackColor = System.Drawing.Color.Maroon
         Me.CurrencyItemCtrl1.Bid1 = ""
-        Me.CurrencyItemCtrl1.BidPrice = 0.0R
+        Me.CurrencyItemCtrl1.Bid = 0.0R
         Me.CurrencyItemCtrl1.BidSize = ""
         Me.CurrencyItemCtrl1.CurrencyPair = Nothing
         Me.CurrencyItemCtrl1.DisplayLocation = Utilities.DisplayLocation.NotSet
         Me.CurrencyItemCtrl1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.CurrencyItemCtrl1.Enabled1 = False
+        Me.CurrencyItemCtrl1.Enabled = False
         Me.CurrencyItemCtrl1.FullBookControl = Nothing
         Me.CurrencyItemCtrl1.GridCoordinates = Nothing
         Me.CurrencyItemCtrl1.High = "--"
@@ -1445,17 +1445,17 @@ Partial Class FrmInstrumentAttributes
         Me.CurrencyItemCtrl1.MySize = Utilities.DisplaySize.Quarter
         Me.CurrencyItemCtrl1.Name = "CurrencyItemCtrl1"
         Me.CurrencyItemCtrl1.Offer1 = ""
-        Me.CurrencyItemCtrl1.OfferPrice = 0.0R
+        Me.CurrencyItemCtrl1.Offer = 0.0R
         Me.CurrencyItemCtrl1.OfferSize = ""
         Me.CurrencyItemCtrl1.OneClickMode = False
         Me.CurrencyItemCtrl1.OriginalHeight = 0
-        Me.CurrencyItemCtrl1.PositionItem = Nothing
+        Me.CurrencyItemCtrl1.Position = Nothing
         Me.CurrencyItemCtrl1.ShowTopOfBookSize = True
         Me.CurrencyItemCtrl1.Size = New System.Drawing.Size(361, 114)
         Me.CurrencyItemCtrl1.Spread = 0.0R
         Me.CurrencyItemCtrl1.TabIndex = 53
         Me.CurrencyItemCtrl1.TradeAmount = CType(0UL, ULong)
-        Me.CurrencyItemCtrl1.Visible1 = False
+        Me.CurrencyItemCtrl1.Visible = False
         '
         'FrmInstrumentAttributes
         '

@@ -69,7 +69,7 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub frmModel_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Try
-            Utils.WriteToConsole("load1:", _write)
+            Foundation.Utils.WriteToConsole("load1:", _write)
             ' The connect form is closed first, as soon as the main form starts loading.
             InitializeApp.o_frmConnect.Close()
             ' The white label generator and server info commands show only in debug mode; the
@@ -86,7 +86,7 @@ Partial Public Class FrmMain
             ' Gives the news summary browser an empty page before any news content is shown.
             wbrNewsSummary.Navigate("about:blank")
 
-            Utils.WriteToConsole("load2:", _write)
+            Foundation.Utils.WriteToConsole("load2:", _write)
             ConfigureMarginInfo()
 
             'QuickFixEngine callback for forcing a logout.  Add all callbacks here because they require the main form to exist. 
@@ -128,9 +128,9 @@ Partial Public Class FrmMain
 
             BuildContextMenu()
 
-            Utils.WriteToConsole("load3:", _write)
+            Foundation.Utils.WriteToConsole("load3:", _write)
 
-            Utils.WriteToConsole("load3.1:", _write)
+            Foundation.Utils.WriteToConsole("load3.1:", _write)
             wbrNewsSummary.ScrollBarsEnabled = False
 
             ' A RowIndex of 1 puts the reports, chart and extra-items toolbars on the second
@@ -147,12 +147,12 @@ Partial Public Class FrmMain
 
             ChangePanelsAttributes(NDockingPanelClientSelector, False)
 
-            Utils.WriteToConsole("load3.2:", _write)
+            Foundation.Utils.WriteToConsole("load3.2:", _write)
 
             ' LoadStocks runs whenever the shared StockSymbolsModified event is raised.
             AddHandler Processing.StockItem.StockSymbolsModified, AddressOf Me.LoadStocks
 
-            Utils.WriteToConsole("load3.25:", _write)
+            Foundation.Utils.WriteToConsole("load3.25:", _write)
             AddAlertsFromDB()
 
             ' Both cultures are logged with ForceConsole, so they are written during every load.
@@ -183,7 +183,7 @@ Partial Public Class FrmMain
         ' If the stored PositionsTile value cannot be read or converted, the empty Catch keeps the
         ' Pair default.
         Try
-            DBTilePosition = CType(WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.PositionsTile), PositionGroupBy)
+            DBTilePosition = CType(WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.POSITION_GROUPBY), PositionGroupBy)
         Catch
         End Try
 
@@ -276,7 +276,7 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub SetApplicationSize()
         'Size the application to user's saved window layout value or default in WhiteLabelMaker
-        Dim whiteLabelWindowState As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.WindowState, Nothing)
+        Dim whiteLabelWindowState As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.ApplicationSize, Nothing)
 
         Try
             If whiteLabelWindowState = WINDOWSTATE_MAXIMIZED Then
@@ -284,7 +284,7 @@ Partial Public Class FrmMain
             Else
                 ' Any other part count leaves the size unchanged. Non-numeric parts make CInt
                 ' throw, and the catch keeps the current size.
-                Dim s As String() = Utils.Split(whiteLabelWindowState)
+                Dim s As String() = Foundation.Utils.Split(whiteLabelWindowState)
                 If s.Length = 2 Then Me.Size = New System.Drawing.Size(CInt(s(0)), CInt(s(1)))
 
             End If

@@ -25,44 +25,44 @@ Partial Public Class FrmMain
         ' Removing the handler before adding it keeps exactly one subscription, so calling
         ' InitializeUser again for a new session does not make AccountInformationChanged run twice
         ' for each account update.
-        With ClientManager.ActiveClient
+        With ClsGlobalConfig.ClientManager.ActiveClient
             RemoveHandler .AccountInfoUpdatedEvent, AddressOf AccountInformationChanged
             AddHandler .AccountInfoUpdatedEvent, AddressOf AccountInformationChanged
         End With
         ' The trade table is emptied before ClientManager.InitializeUser runs, so rows from the
         ' previous session cannot mix with the new user's trades.
         GridManager.ClearTradeTable()
-        ClientManager.InitializeUser()
+        ClsGlobalConfig.ClientManager.InitializeUser()
         ' The same remove-then-add pattern as above keeps OnPositionUpdate subscribed only once,
         ' however many times a session is started.
-        RemoveHandler QuickFixEngine.ReceivedPositionUpdateEvent, AddressOf OnPositionUpdate
-        AddHandler QuickFixEngine.ReceivedPositionUpdateEvent, AddressOf OnPositionUpdate
+        RemoveHandler ClsGlobalConfig.QuickFixEngine.ReceivedPositionUpdateEvent, AddressOf OnPositionUpdate
+        AddHandler ClsGlobalConfig.QuickFixEngine.ReceivedPositionUpdateEvent, AddressOf OnPositionUpdate
 
         'TabView is not needed in One Click Close
-        If ClientManager.ActiveClient.OneClickOnlyClose Then
+        If OneClickClose Then
             ' One-click-close clients get resetTabview(False); the other branch passes True only
             ' when multiple tab views are not allowed, and otherwise leaves the tab view as it is.
             resetTabview(False)
         Else
-            If ClientManager.ActiveClient.AllowMultipleTabViews = False Then
+            If ClsGlobalConfig.ClientManager.ActiveClient.AllowMultipleTabViews = False Then
                 resetTabview(True)
             End If
         End If
         ' Selector clients and cloned clients get no reports toolbar and no margin request. Their
         ' status bar is filled directly from the home currency symbol followed by the formatter
         ' text for that currency.
-        If TypeOf ClientManager.ActiveClient Is ClientSelector OrElse
-            ClientManager.ActiveClient.IsClone Then
+        If TypeOf ClsGlobalConfig.ClientManager.ActiveClient Is ClientSelector OrElse
+            ClsGlobalConfig.ClientManager.ActiveClient.IsClone Then
             Me.NDockingToolbarReports.Enabled = False
-            Dim str As String = ClientManager.ActiveClient.HomeCurrencySymbol & Utilities.Utils.GetFormatterForCurrency(ClientManager.ActiveClient.HomeCurrency)
-            UpdateStatusToolBar(ClientManager.ActiveClient, str)
+            Dim str As String = ClsGlobalConfig.ClientManager.ActiveClient.HomeCurrencySymbol & Utilities.Utils.GetFormatterForCurrency(ClsGlobalConfig.ClientManager.ActiveClient.HomeCurrency)
+            UpdateStatusToolBar(ClsGlobalConfig.ClientManager.ActiveClient, str)
         Else
             Me.NDockingToolbarReports.Enabled = True
             ' Margin clients ask for a trade summary and then push the current account values into
             ' the form at once, instead of waiting for the next AccountInfoUpdatedEvent.
             If UsingMargin Then
                 InitializeApp.RequestTradeSummary()
-                AccountInformationChanged(True, ClientManager.ActiveClient)
+                AccountInformationChanged(True, ClsGlobalConfig.ClientManager.ActiveClient)
             End If
         End If
         ' Selector info is refreshed and the selector is enabled on every session start.
@@ -72,7 +72,7 @@ Partial Public Class FrmMain
         UpdateMarginStatusInfo()
         ' Stocks load only when the white-label flag is set. The empty second argument is passed
         ' unchanged to WhiteLabelBoolean.
-        Dim bUsingWhiteLabelStocks = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelItem.UsingWhiteLabelStocks, "")
+        Dim bUsingWhiteLabelStocks = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelItem.ENABLE_STOCK_QUOTES, "")
         If bUsingWhiteLabelStocks Then LoadStocks()
         GridManager.UpdateLeverageTable(False) ' update the leverage table
         'Allow ( or disable) change password
@@ -81,10 +81,12 @@ Partial Public Class FrmMain
         SetTradeMode()
         'Show or hide the reports
         SetVisibilityOfReports()
+        ' The money-manager window serves advisors, whose client allocations it shows.
+        NCommand1.Properties.Visible = ClsGlobalConfig.ClientManager.ActiveClient.UserType = UserType.Advisor
         ' The account-ID-only layout moves the account grid into the account panel, filling it,
         ' and hides the funds and value boxes. It also turns the one-click command into a panel
         ' with a drop-down arrow that lists the four allocation groups.
-        If ClientManager.ActiveClient.UserType = UserType.AccountIDOnly Then
+        If ClsGlobalConfig.ClientManager.ActiveClient.UserType = UserType.AccountIDOnly Then
             ' Show the account information grid
             Me.accountgrid.Visible = True
             Me.accountgrid.Dock = DockStyle.Fill
@@ -94,7 +96,7 @@ Partial Public Class FrmMain
             Me.gbxAccountvalue.Visible = False
             Me.ComboPositions.Visible = True
             Me.NRichTextLabelGroupBy.Visible = True
-            ClientManager.ActiveClient.ProcessAccountInfoChanges(True)
+            ClsGlobalConfig.ClientManager.ActiveClient.ProcessAccountInfoChanges(True)
             NCmdOneClickDefault.Properties.Text = Resources.AllocationDefaultGroup
             NCmdOneClickGroup1.Properties.Text = Resources.AllocationGroup1
             NCmdOneClickGroup2.Properties.Text = Resources.AllocationGroup2
@@ -104,7 +106,7 @@ Partial Public Class FrmMain
             NCmdOneClick.Properties.ShowArrowStyle = ShowArrowStyle.Normal
             ' The positions combo box is filled last, after it has been made visible.
             LoadComboPositionsBox() 'fill combo position box
-        ElseIf ClientManager.ActiveClient.UserType = UserType.QueryOnly Then
+        ElseIf ClsGlobalConfig.ClientManager.ActiveClient.UserType = UserType.QueryOnly Then
             ' Hide the positions panel
             UIPanelMMPostions.Visible = False
 
@@ -121,11 +123,18 @@ Partial Public Class FrmMain
             NCmdOneClick.Properties.Style = CommandStyle.ImageAndText
         End If
         ' Show lblInfoInUSD for USD clients when the white label allows it
-        If (InstrumentModelManager.HomeCurrency.Equals("USD") AndAlso WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelItem.HasUSDAmountOnTradeDialog, "")) AndAlso ClientManager.ActiveClient.UserType <> UserType.AccountIDOnly Then
+        If (ClsGlobalConfig.InstrumentModelManager.HomeCurrency.Equals("USD") AndAlso WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelItem.ENABLE_USD_EQUIVALENT_WARNING, "")) AndAlso ClsGlobalConfig.ClientManager.ActiveClient.UserType <> UserType.AccountIDOnly Then
             lblInfoInUSD.Visible = True
         Else
             lblInfoInUSD.Visible = False
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Turns the docking manager's tab view of the panels on or off.
+    ''' </summary>
+    Private Sub resetTabview(ByVal tabbed As Boolean)
+        dmgMain.DocumentStyle.DocumentViewEnabled = tabbed
     End Sub
     ''' <summary>
     ''' The theme menu is cleared and detached on every call, then rebuilt from the configured theme
@@ -195,14 +204,14 @@ Partial Public Class FrmMain
         ChangeFormsTheme()
         ' The attribute-changed notification is raised again so that views listening to it refresh
         ' under the new theme.
-        AttributesModel.AttributeChanged(DataBaseItem.HideIntruments.ToString)
+        AttributesModel.AttributeChanged(DataBaseItem.THEME.ToString)
     End Sub
 
     Public Overrides Sub LoadWhiteLabel()
         DisplayLogo(LocalStorageService.Instance.LogoPath)
-        DownloadHelpFileToolStripMenuItem.Properties.Visible = Not WhiteLabelString(ThemeItem.HelpSiteUrl) = String.Empty
+        DownloadHelpFileToolStripMenuItem.Properties.Visible = Not WhiteLabelString(ThemeItem.HELP_FILE_NAME, WhitelabelSection.applicationWL) = String.Empty
         DownloadHelpFileToolStripMenuItem.Enabled = DownloadHelpFileToolStripMenuItem.Properties.Visible
-        AttributesModel.AttributeChanged(DataBaseItem.HideIntruments.ToString)
+        AttributesModel.AttributeChanged(DataBaseItem.THEME.ToString)
 
         ' The closed-position and cancelled-order grids take their cell colours straight from the
         ' palette, so they follow the white label along with the rest of the form.
@@ -240,7 +249,7 @@ Partial Public Class FrmMain
                 ' warning opens it for every client. In both cases userInitiated is False, so a
                 ' successful change logs on again.
                 If errorResource = Resources.passwordexpired Then
-                    If TypeOf ClientManager.ActiveClient Is ClientSelector = False Then
+                    If TypeOf ClsGlobalConfig.ClientManager.ActiveClient Is ClientSelector = False Then
                         ChangePassword(errorResource, False)
                     End If
                     Exit Sub
@@ -287,7 +296,7 @@ Partial Public Class FrmMain
                 ' Only credential failures get here. The engine is disconnected only when the app
                 ' is initialized and the login form is still showing.
                 If IsInitialized AndAlso InitializeApp.o_frmConnect.Visible Then
-                    QuickFixEngine.Disconnect("Connection error", True)
+                    ClsGlobalConfig.QuickFixEngine.Disconnect("Connection error", True)
                 End If
 
                 conn.SetStatus("")
@@ -409,7 +418,7 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub OnPasswordChangeFailed(ByVal reason As String)
         'disconnect and show error message
-        QuickFixEngine.Disconnect("Password change failed", True)
+        ClsGlobalConfig.QuickFixEngine.Disconnect("Password change failed", True)
         ConnectionError("Password change failed", reason)
     End Sub
 
@@ -545,7 +554,7 @@ Partial Public Class FrmMain
         ' Gold and silver defaults are checked only for clients that trade those metals, against
         ' their own minimum sizes.
         Dim goldAmountChanged As Boolean
-        If ClientManager.ActiveClient.HasGold Then
+        If ClsGlobalConfig.ClientManager.ActiveClient.HasGold Then
             If DefaultTradeAmount("XAU") < MinimumTradeSize("XAU") Then
                 DefaultTradeAmount("XAU") = MinimumTradeSize("XAU")
                 goldAmountChanged = True
@@ -553,7 +562,7 @@ Partial Public Class FrmMain
         End If
 
         Dim silverAmountChanged As Boolean
-        If ClientManager.ActiveClient.HasSilver Then
+        If ClsGlobalConfig.ClientManager.ActiveClient.HasSilver Then
             If DefaultTradeAmount("XAG") < MinimumTradeSize("XAG") Then
                 DefaultTradeAmount("XAG") = MinimumTradeSize("XAG")
                 silverAmountChanged = True
@@ -561,7 +570,7 @@ Partial Public Class FrmMain
         End If
         _layoutMgr.Load()
         _layoutMgr.SetTitle()
-        ChangeDockingProperties(WhiteLabelBoolean(DataBaseItem.ShowIconOnDocument))
+        ChangeDockingProperties(WhiteLabelBoolean(DataBaseItem.LAYOUTS_LOCKED))
         LoadTemplates()
         WriteToConsole("load4:", _write)
         SetApplicationSize()
@@ -593,8 +602,8 @@ Partial Public Class FrmMain
         ' group 1 or group 2 text, including an empty one, selects group 3.
         If TradeMode = ModeType.OneClickMode Then
             SetOneClickButton()
-            If ClientManager.ActiveClient.UserType = UserType.AccountIDOnly Then    'Comboboxes displays 4 toolbar buttons as options (first 4 indexes of enumerations)
-                Dim oneClickOption As String = GetSettingFromDB(WhiteLabelItem.OneClickOptionSelected.ToString)
+            If ClsGlobalConfig.ClientManager.ActiveClient.UserType = UserType.AccountIDOnly Then    'Comboboxes displays 4 toolbar buttons as options (first 4 indexes of enumerations)
+                Dim oneClickOption As String = GetSettingFromDB(WhiteLabelItem.OneClickAllocationGroupName.ToString)
                 If oneClickOption = Resources.AllocationDefaultGroup Then
                     OneClickOptionSelected(NCmdOneClickDefault, Nothing)
                 ElseIf oneClickOption = Resources.AllocationGroup1 Then
@@ -647,10 +656,10 @@ Partial Public Class FrmMain
             TradeMode = ModeType.OneClickMode
             InstrumentContainerPresenter.OneClickMode = True
             ' This is True only for account-ID-only users, and it is passed through to MsgboxWait.
-            Dim accountoneClock As Boolean = (ClientManager.ActiveClient.UserType = UserType.AccountIDOnly)
+            Dim accountoneClock As Boolean = (ClsGlobalConfig.ClientManager.ActiveClient.UserType = UserType.AccountIDOnly)
             ' Single-hedge trading mode shows a different closing text in the confirmation. The
             ' other arguments are the same in both calls.
-            If (ClientManager.ActiveClient.TradingMode = TradingMode.CurrencyPairAndSingleHedge) Then
+            If (ClsGlobalConfig.ClientManager.ActiveClient.TradingMode = TradingMode.CurrencyPairAndSingleHedge) Then
                 MsgboxWait(Resources.oneclickenabledmessage, MsgBoxStyle.OkOnly, Resources.oneclickenabledtitle, Resources.oneclickenabledclosedtextSH, WhiteLabelSupport.DataBaseItem.ShowOneClickEnabled, accountoneClock)
             Else
                 MsgboxWait(Resources.oneclickenabledmessage, MsgBoxStyle.OkOnly, Resources.oneclickenabledtitle, Resources.oneclickenabledclosedtext, WhiteLabelSupport.DataBaseItem.ShowOneClickEnabled, accountoneClock)

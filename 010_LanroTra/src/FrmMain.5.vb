@@ -203,7 +203,7 @@ Partial Public Class FrmMain
         ' LoadTemplateForm creates the form or brings it to the front. Only then are the mode and
         ' title set, so the title set inside LoadTemplateForm is always replaced here.
         LoadTemplateForm()
-        _frmSaveTemplate.SubmitMode = OurControls.Saver.mode.Type_Save
+        _frmSaveTemplate.SubmitMode = OurControls.Saver.mode.SAVE
         _frmSaveTemplate.Text = My.Resources.savetemplatetooltip
     End Sub
 
@@ -216,7 +216,7 @@ Partial Public Class FrmMain
         ' Same sequence as saving, but the shared form is switched to delete mode. One
         ' frmSaveTemplate instance serves both modes.
         LoadTemplateForm()
-        _frmSaveTemplate.SubmitMode = OurControls.Saver.mode.Type_Delete
+        _frmSaveTemplate.SubmitMode = OurControls.Saver.mode.DELETE
         _frmSaveTemplate.Text = My.Resources.deletetemplatetooltip
     End Sub
 
@@ -270,7 +270,7 @@ Partial Public Class FrmMain
     Private Sub locklayout_DropDownItemClicked_context(ByVal sender As Object, ByVal e As EventArgs) Handles LockLayoutToolStripMenuItem.Click
         ' The result depends only on the ImmovablePanels white-label flag, not on the current
         ' check state. A set flag unlocks the layout; an unset flag locks it.
-        If get_WhiteLabelBoolean(DataBaseItem.Type_ImmovablePanels) Then
+        If WhiteLabelBoolean(DataBaseItem.LAYOUTS_LOCKED) Then
             ChangeDockingProperties(False)
         Else
             ChangeDockingProperties(True)
@@ -308,7 +308,7 @@ Partial Public Class FrmMain
             ' Stores the new theme in memory and also persists it as the white-label SkinName
             ' value.
             WhiteLabelSupport.ThemeName = value
-            set_WhiteLabelString(WhiteLabelSupport.DataBaseItem.Type_SkinName, Nothing, value)
+            WhiteLabelString(WhiteLabelSupport.DataBaseItem.THEME, Nothing) = value
         End Set
     End Property
 
@@ -322,7 +322,7 @@ Partial Public Class FrmMain
         Try
             TableLayoutPanel3.Controls.Clear()
             TableLayoutPanel3.RowStyles.Clear()
-            Dim stocks As String = WhiteLabelSupport.get_WhiteLabelString(Utilities.WhiteLabelSupport.WhiteLabelItem.Type_Stocks, "")
+            Dim stocks As String = WhiteLabelSupport.WhiteLabelString(Utilities.WhiteLabelSupport.WhiteLabelItem.Stocks, "")
 
             Dim sa As String() = stocks.Split(","c)
             Dim stockItem As StockItem
@@ -626,10 +626,10 @@ Partial Public Class FrmMain
 
         ' The disclaimer is looked up for the current UI culture, with en-US as the fallback when
         ' that text is empty.
-        _disclaimer = WhiteLabelSupport.get_WhiteLabelString(My.Application.UICulture.Name, Utilities.WhiteLabelSupport.WhitelabelSection.RES_Disclaimer)
+        _disclaimer = WhiteLabelSupport.WhiteLabelString(My.Application.UICulture.Name, Utilities.WhiteLabelSupport.WhitelabelSection.disclaimerWL)
         If String.IsNullOrEmpty(_disclaimer) AndAlso _
             (Not My.Application.UICulture.Name.Equals("en-US")) Then
-            _disclaimer = WhiteLabelSupport.get_WhiteLabelString("en-US", WhitelabelSection.RES_Disclaimer)
+            _disclaimer = WhiteLabelSupport.WhiteLabelString("en-US", WhitelabelSection.disclaimerWL)
         End If
         ' Shown at most once per session and only when a text exists. Cancel closes the window and
         ' exits the application; OK sets the shown flag.

@@ -4,7 +4,6 @@ Imports Foundation
 Imports Foundation.Threads
 Imports System.IO
 Imports System.ComponentModel.Design
-Imports LanroTra.My
 Imports System.Environment
 Imports LanroTra.OurControls
 Imports LanroTra.Views
@@ -17,14 +16,14 @@ Imports Processing
 Partial Public Class FrmMain
     Inherits BaseForm
 
-    Private WithEvents _frmEcoCalendar As TradeBaseClasses.FrmEcoCalendar = Nothing
+    Private WithEvents _frmEcoCalendar As FrmEcoCalendar = Nothing
     Private ReadOnly MaxPlugins As Integer = 10
     Private _lastMarginUpdate As DateTime = Now.AddSeconds(-10)
 
     Private _forcingClose As Boolean = False
     Private _wheelPos As Integer = 0
     ReadOnly wbrCalendar As New WebBrowser
-    ReadOnly _updateMarginInfoLabelsTask As New LimitedFrequencyTask(AddressOf UpdateMarginInfoLabels, 500)
+    ReadOnly _updateMarginInfoLabelsTask As New LimitedFrequencyTask(Sub() UpdateMarginInfoLabels(_currencyFormatPattern, _currentUserMarginInfo), 500)
     Private _layoutLoaded As Boolean = False
     Private _write As Boolean = False
 
@@ -38,7 +37,7 @@ Partial Public Class FrmMain
     ''' on to the base class afterwards, so grids still get their normal arrow-key handling.
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-        If WhiteLabelBoolean(DataBaseItem.KeyboardShortcuts) Then
+        If WhiteLabelBoolean(DataBaseItem.KEYBOARDTRADING_ENABLED) Then
             Select Case keyData
                 Case Keys.Up, Keys.Down, Keys.Left, Keys.Right
                     ' The instrument tile panel sends arrows to the shared presenter, while grid
@@ -69,7 +68,7 @@ Partial Public Class FrmMain
                     PanelInstrumentGrid.Select()
                     instrumentgrid.Focus()
             End Select
-        ElseIf keyData = Keys.F1 AndAlso WhiteLabelBoolean(WhiteLabelItem.ShowHelp, WhitelabelSection.Application, False) Then
+        ElseIf keyData = Keys.F1 AndAlso WhiteLabelBoolean(WhiteLabelItem.VIKING_IS_HELP_ENABLED, WhitelabelSection.applicationWL, False) Then
             DisplayVikingHelp()
         End If
         Return MyBase.ProcessCmdKey(msg, keyData)
@@ -167,6 +166,7 @@ Partial Public Class FrmMain
 
         End With
         AddHandler FrmPrefrences.LanguageChanged, AddressOf Me.ChangeLanguage
+        AddHandler FrmPrefrences.UpdateEcoCalInNewsSummary, AddressOf Me.UpdateEcoCalInNewsSummary
         AddHandler Processing.ClsGlobalConfig.QuickFixEngine.FixLogOnAndTradeSsnOpenEvent, AddressOf Me.OnFixLogonAndTradeSsnOpen
         AddHandler Processing.ClsGlobalConfig.QuickFixEngine.ReceivedServerNotificationEvent, AddressOf Me.ReceivedServerNotification
         AddHandler Processing.ClsGlobalConfig.QuickFixEngine.PartyDetailsEvent, AddressOf Me.ReceivedPartyDetails
@@ -174,8 +174,13 @@ Partial Public Class FrmMain
 
         ' Add any initialization after the InitializeComponent() call.
         Dim p As System.Diagnostics.Process = System.Diagnostics.Process.GetCurrentProcess
-        ' Raises the whole process to High priority.
-        p.PriorityClass = ProcessPriorityClass.High
+        ' Raises the whole process to High priority. Where the system refuses it (a user may not
+        ' raise priority on Linux), the window opens at normal priority.
+        Try
+            p.PriorityClass = ProcessPriorityClass.High
+        Catch ex As System.ComponentModel.Win32Exception
+            logger.AddLine(logger.MessageType.Application, "frmMain: process priority not raised: " & ex.Message)
+        End Try
 
         _pluginIdx = 0
         ' VB array bounds are inclusive, so MaxPlugins = 10 creates 11 slots, indexed 0 to 10.
@@ -313,7 +318,7 @@ Partial Public Class FrmMain
         End If
         If conn IsNot Nothing Then
             conn.MakeWebRequest(Utilities.WebRequests.MarginInfo, Nothing)
-            Dim stockQuotesEnabled As Boolean = WhiteLabelBoolean(WhiteLabelItem.StockQuote, "")
+            Dim stockQuotesEnabled As Boolean = WhiteLabelBoolean(WhiteLabelItem.ENABLE_STOCK_QUOTES, "")
             If stockQuotesEnabled Then
                 conn.MakeWebRequest(Utilities.WebRequests.StockQuotes, Nothing)
             End If
@@ -380,9 +385,9 @@ Partial Public Class FrmMain
         ' otherwise width and height are joined, for example 1280 by 800 becomes "1280,800".
         If WindowState <> FormWindowState.Minimized Then
             If WindowState = FormWindowState.Maximized Then
-                WhiteLabelString(DataBaseItem.WindowSize, Nothing) = WINDOWSTATE_MAXIMIZED
+                WhiteLabelString(DataBaseItem.ApplicationSize, Nothing) = WINDOWSTATE_MAXIMIZED
             Else
-                WhiteLabelString(DataBaseItem.WindowSize, Nothing) = CStr(Width) & "," & CStr(Height)
+                WhiteLabelString(DataBaseItem.ApplicationSize, Nothing) = CStr(Width) & "," & CStr(Height)
             End If
         End If
         WhiteLabelSupport.o_dbaccess.CloseDbContext()
@@ -398,7 +403,7 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub WhitelabelChange(ByVal logo As String, ByVal newIcon As String)
         LoadWhiteLabel()
-        Text = WhiteLabelString(ThemeItem.Title, WhitelabelSection.Application, "")
+        Text = WhiteLabelString(ThemeItem.APPLICATION_NAME, WhitelabelSection.applicationWL, "")
         DisplayLogo(logo)
         Icon = Utilities.Utils.RetreiveWLIcon(newIcon)
     End Sub
@@ -458,7 +463,7 @@ Partial Public Class FrmMain
             ViewToolStripMenuItem.Commands.Remove(SummaryMenuItem)
             ViewToolStripMenuItem.Commands.Remove(ClosedPositionsMenuItem)
         End If
-        If Not WhiteLabelBoolean(WhiteLabelItem.StockQuote) Then
+        If Not WhiteLabelBoolean(WhiteLabelItem.ENABLE_STOCK_QUOTES) Then
             pnlStockQuotes.Visible = False
             PanelStockQuotePanel.Close()
         End If
@@ -468,10 +473,10 @@ Partial Public Class FrmMain
             PanelNewsStory.Close()
             PanelNewsHeadlines.Close()
         End If
-        If Not WhiteLabelBoolean(WhiteLabelItem.ChangePasswordMenu) Then
+        If Not WhiteLabelBoolean(WhiteLabelItem.ALLOW_CHANGE_PASSWORD) Then
             ChangePasswordToolStripMenuItem.Properties.Visible = False
         End If
-        ButtonCloseAll.Visible = WhiteLabelBoolean(WhiteLabelItem.CloseAllToolBar)
+        ButtonCloseAll.Visible = WhiteLabelBoolean(WhiteLabelItem.IS_CLOSE_ALL_POSITIONS_ENABLED)
         ' Demo users get no leverage panel but always get the money manager, and it cannot be
         ' hidden. If it is hidden and undocked, it is docked into the positions panel's zone.
         ' Other users lose the money manager and start on positions.

@@ -29,7 +29,7 @@ Partial Public Class FrmMain
         PanelInstrumentGrid.Permissions.Editable = True
         PanelInstrumentGrid.Permissions.AllowHide = False
         PanelInstrumentGrid.Permissions.Editable = False
-        Dim showCurrencyList As Boolean = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.CurrencyList, "")
+        Dim showCurrencyList As Boolean = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ShowInstrumentGrid, "")
         If showCurrencyList = False Then
             PanelInstrumentGrid.Permissions.Editable = True
             CType(PanelInstrumentGrid, NCaptionPanel).Close()
@@ -67,6 +67,19 @@ Partial Public Class FrmMain
         End If
     End Sub
 
+    ''' <summary>
+    ''' Opens the money-manager window (the client allocations of an advisor), or brings the open one
+    ''' to the front. Switching users closes it.
+    ''' </summary>
+    Private Sub NCommand1_Click(ByVal sender As Object, ByVal e As CommandEventArgs) Handles NCommand1.Click
+        If _clientManager IsNot Nothing AndAlso Not _clientManager.IsDisposed Then
+            _clientManager.BringToFront()
+        Else
+            _clientManager = New frmClientManager
+            _clientManager.Show()
+        End If
+    End Sub
+
     Private Sub NewClientSelected()
 
         If ClsGlobalConfig.DelegateForm.InvokeRequired Then
@@ -84,7 +97,7 @@ Partial Public Class FrmMain
 
     Private Sub EnableChangePassword()
 
-        If ClsGlobalConfig.ClientManager.ActiveClient.UserLevel = Processing.Client.UserLevelType.RIA_Trader Then
+        If ClsGlobalConfig.ClientManager.ActiveClient.UserLevel = Processing.Client.UserLevelType.Subuser Then
             ChangePasswordToolStripMenuItem.Enabled = False
             Exit Sub
 
@@ -113,9 +126,21 @@ Partial Public Class FrmMain
 
     End Sub
 
+    ''' <summary>
+    ''' Follows the preference that shows the economic calendar in the news story panel: the
+    ''' calendar page is copied there when it is set, and the panel is cleared when it is not.
+    ''' </summary>
+    Private Sub UpdateEcoCalInNewsSummary()
+        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.ECOCALINNEWS) Then
+            wbrNewsSummary.DocumentText = wbrCalendar.DocumentText
+        Else
+            wbrNewsSummary.Navigate("about:blank")
+        End If
+    End Sub
+
     Private Sub ShowConnectionStatusText()
 
-        Dim connection As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.DbType, Nothing)
+        Dim connection As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.FIX_STACK, Nothing)
         Dim connText As String = Nothing
 
         If "Live".Equals(connection) Then
@@ -275,10 +300,10 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
 
     Private Sub SetClientSelectorInfo()
 
-        TableLayoutPanelClientSelector.Visible = (InitializeApp.ActiveClient().UserLevel = Processing.Client.UserLevelType.RIA_Trader)
+        TableLayoutPanelClientSelector.Visible = (InitializeApp.ActiveClient().UserLevel = Processing.Client.UserLevelType.Subuser)
         TableLayoutPanelClientSelector.BringToFront()
 
-        If InitializeApp.ActiveClient().UserLevel = Processing.Client.UserLevelType.RIA_Trader Then
+        If InitializeApp.ActiveClient().UserLevel = Processing.Client.UserLevelType.Subuser Then
             lblLoggedOnUser.Text = My.Resources.onbehalfof & ":  " & ClsGlobalConfig.ClientManager.ActiveClient.Session.userID
         End If
 
@@ -323,7 +348,7 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
         If dgvHeadlines.CurrentCell Is Nothing Then Exit Sub
 
         Dim htmlImageText As String
-        Dim whiteLabeledBackGroundImage As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.NewsStoryBackgroundImage, WhiteLabelSupport.WhitelabelSection.Theme, "")
+        Dim whiteLabeledBackGroundImage As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.NEWS_BACKGROUND_IMAGE, WhiteLabelSupport.WhitelabelSection.Theme, "")
         Dim backgroundimage As String = System.IO.Path.Combine(Foundation.Utils.RemoveInvalidDirChars(LocalStorageService.Instance.LocalStorageDirectory), Foundation.Utils.RemoveInvalidFileChars(whiteLabeledBackGroundImage))
         backgroundimage = IIf(System.IO.File.Exists(backgroundimage), backgroundimage, Nothing)
 
@@ -493,7 +518,7 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
     End Sub
 
 
-    Private Sub DownloadTradesToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As CommandEventArgs) Handles LanroTra.Click,
+    Private Sub DownloadTradesToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As CommandEventArgs) Handles DownloadTradesToolStripMenuItem1.Click,
         NCommandDownloadTrades.Click
         If _dt IsNot Nothing AndAlso _dt.Visible Then
             _dt.BringToFront()
@@ -615,7 +640,7 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
     End Sub
 
     Private Shared Sub CreateAlertToolStripMenuItem_Click(sender As Object, e As CommandEventArgs) Handles CreateAlertToolStripMenuItem.Click
-        ClsGlobalConfig.AlertManager.ShowAlertForm(Nothing)
+        ClsGlobalConfig.AlertManager.ShowAlertForm()
     End Sub
 
     Private Sub AddChartHolderIcons()

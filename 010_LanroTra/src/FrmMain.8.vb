@@ -54,16 +54,16 @@ Partial Public Class FrmMain
                 Case DisplaySize.medium
                     Return CType(DisplaySize.large, DisplaySize)
                 Case DisplaySize.large
-                    Return CType(DisplaySize.xLarge, DisplaySize)
+                    Return CType(DisplaySize.EXTRALARGE, DisplaySize)
                 ' The top end is clamped: "+" on xLarge returns xLarge again, so repeated presses
                 ' stop at the largest size.
-                Case DisplaySize.xLarge
-                    Return CType(DisplaySize.xLarge, DisplaySize)
+                Case DisplaySize.EXTRALARGE
+                    Return CType(DisplaySize.EXTRALARGE, DisplaySize)
             End Select
         Else
             ' Shrinking mirrors growing. For example, large gives medium and medium gives small.
             Select Case cSize
-                Case DisplaySize.xLarge
+                Case DisplaySize.EXTRALARGE
                     Return CType(DisplaySize.large, DisplaySize)
                 Case DisplaySize.large
                     Return CType(DisplaySize.medium, DisplaySize)
@@ -370,7 +370,7 @@ Partial Public Class FrmMain
     ''' commands and handlers, so calling it once keeps one handler per Alt shortcut.
     ''' </summary>
     Private Sub EnableHotKeys()
-        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.EnableHotkeys, "") Then
+        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ENABLE_HOTKEYS, "") Then
             ' These only apply if hotkeys turned on by WL. Otherwise they only apply due to OneClick buy/sell.
             ' ctrl-A---Z.
             'File
@@ -687,7 +687,7 @@ Partial Public Class FrmMain
     ''' <summary>
     ''' Sets the toolbar check, icon and tooltip to match the state. The tooltip names the action
     ''' the next click performs. KeyPreview lets the form's key handlers see keystrokes before the
-    ''' focused control. The flag is then stored under the white-label OneClick item.
+    ''' focused control. The flag is then stored under the white-label KEYBOARDTRADING_ENABLED item.
     ''' </summary>
     Private Sub ChangeKeyboardTradingStatus(ByVal enabled As Boolean)
         NCommandKeyBoard.Checked = enabled
@@ -701,16 +701,16 @@ Partial Public Class FrmMain
             NCommandKeyBoard.Properties.TooltipText = "Disable Keyboard Trading"
         End If
 
-        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.OneClick) = enabled
+        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.KEYBOARDTRADING_ENABLED) = enabled
     End Sub
 
     ''' <summary>
-    ''' Reads the stored OneClick flag and passes its negation on. Despite its name, disabled holds
+    ''' Reads the stored KEYBOARDTRADING_ENABLED flag and passes its negation on. Despite its name, disabled holds
     ''' the new enabled state. For example, a stored True passes False and turns keyboard trading
     ''' off.
     ''' </summary>
     Private Sub NCommandKeyBoard_Click(ByVal sender As System.Object, ByVal e As Nevron.UI.WinForm.Controls.CommandEventArgs) Handles NCommandKeyBoard.Click
-        Dim disabled As Boolean = Not WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.OneClick)
+        Dim disabled As Boolean = Not WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.KEYBOARDTRADING_ENABLED)
         ChangeKeyboardTradingStatus(disabled)
     End Sub
 

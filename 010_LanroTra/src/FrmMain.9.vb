@@ -11,7 +11,6 @@ Imports Nevron.UI.WinForm.Panels
 Imports Utilities
 Imports Processing
 Imports Foundation
-Imports System.Deployment.Application
 Imports System.Diagnostics
 Imports Views
 Imports Models
@@ -60,25 +59,10 @@ Partial Public Class FrmMain
     ''' OnOrderMassCancelReport does with MassCancelReportDel.
     ''' </summary>
     Private Delegate Sub MassCancelReportDel(ByVal accepted As Boolean, ByVal bo As BaseOrderType)
-    Private Delegate Sub OnPositionUpdateDel(ByVal userid As String, _
-                                                ByVal symbol As String, _
-                                                ByVal amt As Double, _
-                                            ByVal realized As Double, _
-                                            ByVal marginReq As Double, _
-                                            ByVal vwap As Decimal, _
-                                            ByVal posRealizedPLHome As Double, _
-                                            ByVal posUnrealizedPL As Double, _
-                                            ByVal posUnrealizedPLHome As Double, _
-                                            ByVal positionId As String, _
-                                                ByVal isanexecution As Boolean)
     Private Delegate Sub forceLogoutEventDelegate(ByVal s As String)
-    Private Delegate Sub ChangePasswordDel(ByVal reason As String, ByVal userInitiated As Boolean)
     Private Delegate Sub ShowDisclaimerDel()
-    Private Delegate Sub InitAppDel()
     Private Delegate Sub NewClientSelectedDel()
     Private Delegate Sub ReceivedPartyDetailsDel(ByVal partyid As String, ByVal type As PartyDetailsType)
-    Private Delegate Sub ReceivedHubInfoDel(ByVal hubbname As String)
-    Private Delegate Sub ConnectionErrorDel(ByVal msg As String, ByVal errorDetail As String)
     Private Delegate Sub EnableOneClickModeDel(ByVal state As Object)
     Private Delegate Sub SetTradingModeDelegate()
     Private Delegate Sub ReceivedStockQuoteDel(ByVal stockDict As Dictionary(Of String, IList(Of String)))
@@ -89,7 +73,6 @@ Partial Public Class FrmMain
                                                          ByVal type As QuickFixEngineConstants.notificationTypes, _
                                                          ByVal headerText As String, _
                                                          ByVal bodyText As String)
-    Private Delegate Sub QuickFixDisconnectedDel(ByRef conn As Processing.Connection)
 
 
 #End Region
@@ -114,7 +97,7 @@ Partial Public Class FrmMain
             EnableOneClick(Nothing, Nothing)
         End If
         ' store onclick type selected
-        WhiteLabelSupport.o_dbaccess.AddSettingsToDB(WhiteLabelSupport.WhiteLabelItem.OneClickType.ToString, _CmdOneClickSelected.Properties.Text)
+        WhiteLabelSupport.o_dbaccess.AddSettingsToDB(WhiteLabelSupport.WhiteLabelItem.OneClickAllocationGroupName.ToString, _CmdOneClickSelected.Properties.Text)
     End Sub
 
     ''' <summary>
@@ -183,7 +166,7 @@ Partial Public Class FrmMain
     ''' set before the form appears.
     ''' </summary>
     Private Shared Sub DisplayVikingHelp()
-        ClsGlobalConfig.HelpForm.SetCshUrl(HelpIdDefines.ExecutionCenteral.ToString())
+        ClsGlobalConfig.HelpForm.SetCshUrl(HelpIdDefines.HID_TelmeTorTraderUserGuide.ToString())
         ClsGlobalConfig.HelpForm.ShowForm()
     End Sub
 

@@ -1,5 +1,4 @@
 Imports System.Threading
-Imports System.Deployment.Application
 Imports LanroTra.Utilities
 Imports LanroTra.Processing
 Imports LanroTra.TradeOrderTypes
@@ -243,7 +242,7 @@ Partial Public Class FrmMain
     ''' them. Their Click handlers must be attached with AddHandler, and removed with RemoveHandler
     ''' if the items are replaced.
     ''' </summary>
-    Private _ctxLoadTemplate As ToolStripItem
+    Private _ctxLoadTemplate As ToolStripMenuItem
     Private _ctxSaveTemplate As ToolStripItem
     Private _ctxDeleteTemplate As ToolStripItem
 

@@ -59,8 +59,8 @@ Partial Public Class FrmPrefrences
         ' GroupBoxNotify is still disabled here (the designer sets Enabled = False), so the
         ' CheckedChanged handler does nothing. The interval controls take their enabled state
         ' from the stored flag instead.
-        SetAutomaticClosing(WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.DoNotAutomaticallyClose))
-        Me.nudInterval.Value = WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.AutoCloseInterval)
+        SetAutomaticClosing(WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.NOTIFY_DO_NOT_AUTO_CLOSE))
+        Me.nudInterval.Value = WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL)
         ' Currencies use an empty currency code, the same empty key that Load and ApplyChanges
         ' use with DefaultTradeAmount. The metals use the base currency of their USD pairs.
         InitializeLot(Me.lotDefaultOneClickAmt, "")
@@ -148,7 +148,7 @@ Partial Public Class FrmPrefrences
         With Me.nudDiscretion
             ' The stored double is converted to Decimal for the spinner, which shows one
             ' decimal place.
-            .Value = CDec(WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.DefaultDiscretionaryPips))
+            .Value = CDec(WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.DEFAULT_DISCRETIONARY_PIPS))
         End With
 
         Me.NRadioButtonVWAP.Text = My.Resources.Resources.positionVwap
@@ -194,17 +194,17 @@ Partial Public Class FrmPrefrences
         Dim origValue As Boolean
         ' The old value is read before the write so the comparison below can detect a real
         ' change.
-        origValue = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.EconCalInNewsSummary)
-        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.EconCalInNewsSummary) = Me.NCheckBoxEcoCalInNewsSummary.Checked
+        origValue = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.ECOCALINNEWS)
+        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.ECOCALINNEWS) = Me.NCheckBoxEcoCalInNewsSummary.Checked
 
         If origValue <> Me.NCheckBoxEcoCalInNewsSummary.Checked Then
             RaiseEvent UpdateEcoCalInNewsSummary()
         End If
-        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.TradeExecutionSound) = Me.cbxSound.Checked
+        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.SOUND) = Me.cbxSound.Checked
         If Me.cbxSound.Checked Then
-            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.TradeExecutionSound) = True
+            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.SOUND) = True
         Else
-            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.TradeExecutionSound) = False
+            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.SOUND) = False
         End If
 
         'Apply language and culture information from Language Ctrl
@@ -215,27 +215,27 @@ Partial Public Class FrmPrefrences
 
 
         'Setting vals from OrderForm setings
-        WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.WhatNotify) = CUShort(GetNotificationValue(checkedListBox1))
+        WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.NOTIFY_FOR) = CUShort(GetNotificationValue(checkedListBox1))
 
         ' Caps the interval at the configured maximum before it is stored, so the saved value
         ' and the spinner agree.
         If nudInterval.Value > ClsGlobalConfig.MaxPositiveNotificationInterval Then
             nudInterval.Value = ClsGlobalConfig.MaxPositiveNotificationInterval
         End If
-        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.DoNotAutomaticallyClose) = CheckBoxDoNotAutomaticallyClose.Checked()
-        WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.AutoCloseInterval) = nudInterval.Value
+        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.NOTIFY_DO_NOT_AUTO_CLOSE) = CheckBoxDoNotAutomaticallyClose.Checked()
+        WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.NOTIFICATION_INTERVAL) = nudInterval.Value
         Dim ni As New Utilities.NotifyInfo
         ' When notifications should stay open, they are kept for the largest allowed interval.
         ' Otherwise the spinner value is used. For example, with the box unchecked and 5 in
         ' the spinner, keepAroundFor becomes 5.
-        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.DoNotAutomaticallyClose) Then
+        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.NOTIFY_DO_NOT_AUTO_CLOSE) Then
             ni.keepAroundFor = ClsGlobalConfig.MaxPositiveNotificationInterval
         Else
             ni.keepAroundFor = nudInterval.Value
         End If
         ' Re-reads the bitmask that was just stored, so NotificationInfo matches what was
         ' saved.
-        ni.value = WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.WhatNotify)
+        ni.value = WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.NOTIFY_FOR)
         ClsGlobalConfig.NotificationInfo = ni
         ClsGlobalConfig.ChartObjectsToDisplay = GetObjectsToDraw()
         ' Runs after ChartObjectsToDisplay is updated so chart registration follows the new
@@ -268,18 +268,18 @@ Partial Public Class FrmPrefrences
         Me.MarketSlippageCtrl1.ApplyChanges()
         ClsGlobalConfig.InstrumentModelManager.ChangeMarketSlippage()
 
-        WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.DefaultSLPips) = nudTakeLoss.Value
-        WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.DefaultTPPips) = nudTakeProfit.Value
+        WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.TAKELOSS_PIPS) = nudTakeLoss.Value
+        WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.TAKEPROFIT_PIPS) = nudTakeProfit.Value
         ' The two radio buttons form a pair. True means protect distances are relative to the
         ' market rate, and False means relative to the position VWAP.
-        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.DefaultTPSLMarketRate) = NRadioButtonMarket.Checked
-        WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.DefaultDiscretionaryPips) = nudDiscretion.Value
+        WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.PROTECT_RELATIVE_TO_MARKET) = NRadioButtonMarket.Checked
+        WhiteLabelSupport.WhiteLabelDouble(WhiteLabelSupport.DataBaseItem.DEFAULT_DISCRETIONARY_PIPS) = nudDiscretion.Value
 
         ' The control is only shown when the white-label flag allows auto-protection. When
         ' hidden, the stored auto-protect setting is left unchanged.
         If EnableAutoProtectionCtrl.Visible Then
             ClsGlobalConfig.AutoProtectionConfigManager.IsEnabled = EnableAutoProtectionCtrl.EnabledCheckboxChecked
-            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.EnableAutoProtect) = ClsGlobalConfig.AutoProtectionConfigManager.IsEnabled
+            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.AUTO_PROTECT_IS_ENABLED) = ClsGlobalConfig.AutoProtectionConfigManager.IsEnabled
             ClsGlobalConfig.PerisistAutoProtectionManager()
         End If
 
@@ -340,13 +340,13 @@ Partial Public Class FrmPrefrences
         ' (devenv.exe), as happens when the designer loads the form. This keeps configuration
         ' lookups out of design time.
         If (System.IO.Path.GetFileName(Process.GetCurrentProcess().MainModule.FileName).ToLower <> "devenv.exe") Then
-            cbxSound.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.TradeExecutionSound)
+            cbxSound.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.SOUND)
             If Not ClsGlobalConfig.CalendarFlag Then Me.NCheckBoxEcoCalInNewsSummary.Visible = False
-            Me.MarketSlippageCtrl1.Visible = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.HandleMarketSlippage)
+            Me.MarketSlippageCtrl1.Visible = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ENABLE_MARKET_SLIPPAGE)
             Me.lblMarketSlippageWarning.Visible = Me.MarketSlippageCtrl1.Visible
             Me.lblSetMaxSlippage.Visible = Me.MarketSlippageCtrl1.Visible
 
-            Me.NCheckBoxEcoCalInNewsSummary.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.EconCalInNewsSummary)
+            Me.NCheckBoxEcoCalInNewsSummary.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.ECOCALINNEWS)
             ' Replaces the designer maximum of 500,000,000 with the configured limit that
             ' ApplyChanges also enforces.
             nudInterval.Maximum = ClsGlobalConfig.MaxPositiveNotificationInterval
@@ -438,13 +438,13 @@ Partial Public Class FrmPrefrences
             ' enabled and the calendar flag.
             Me.NCheckBoxEcoCalInNewsSummary.Visible = If(ClsGlobalConfig.NewsEnabled AndAlso ClsGlobalConfig.CalendarFlag, True, False)
 
-            Me.nudTakeLoss.Value = WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.DefaultSLPips)
-            Me.nudTakeProfit.Value = WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.DefaultTPPips)
-            Me.NRadioButtonMarket.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.DefaultTPSLMarketRate)
+            Me.nudTakeLoss.Value = WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.TAKELOSS_PIPS)
+            Me.nudTakeProfit.Value = WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.TAKEPROFIT_PIPS)
+            Me.NRadioButtonMarket.Checked = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.PROTECT_RELATIVE_TO_MARKET)
 
             ' EnableAutoProtectionCtrl.Visible here decides whether ApplyChanges saves the
             ' auto-protect setting.
-            Me.EnableAutoProtectionCtrl.Visible = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.EnableAutoProtect)
+            Me.EnableAutoProtectionCtrl.Visible = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.PERMISSIONED_TO_USE_AUTO_PROTECT)
             Me.EnableAutoProtectionCtrl.EnabledCheckboxChecked = ClsGlobalConfig.AutoProtectionConfigManager.IsEnabled
 
         End If
@@ -499,15 +499,15 @@ Partial Public Class FrmPrefrences
     ''' </summary>
     Public Sub SetItemsNotifiedFor()
         Dim power As Integer = CInt(2 ^ 0)
-        Dim Val As Boolean = ((CULng(WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.WhatNotify)) And power) = power)
+        Dim Val As Boolean = ((CULng(WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.NOTIFY_FOR)) And power) = power)
         checkedListBox1.Items(0).Checked = Val
 
         power = CInt(2 ^ 2)
-        Val = ((CULng(WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.WhatNotify)) And power) = power)
+        Val = ((CULng(WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.NOTIFY_FOR)) And power) = power)
         checkedListBox1.Items(1).Checked = Val
 
         power = CInt(2 ^ 3)
-        Val = ((CULng(WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.WhatNotify)) And power) = power)
+        Val = ((CULng(WhiteLabelSupport.WhiteLabelUInteger(WhiteLabelSupport.DataBaseItem.NOTIFY_FOR)) And power) = power)
         checkedListBox1.Items(2).Checked = Val
     End Sub
 

@@ -385,7 +385,7 @@ Partial Public Class FrmReports
     ''' </summary>
     Private Function TenorText(ByVal tenor As TradeType) As String
         Select Case tenor
-            Case TradeType.Spot
+            Case TradeType.SP
                 Return My.Resources.sptenor
             Case Else
                 Return tenor.ToString
@@ -409,7 +409,7 @@ Partial Public Class FrmReports
                 Return My.Resources.roll
             Case JournalEntryType.Adjust
                 Return My.Resources.adjustment
-            Case JournalEntryType.CommissionAdjust
+            Case JournalEntryType.Commission
                 Return My.Resources.commission
             Case JournalEntryType.MMCommissionAdjust
                 Return My.Resources.mmcommission
@@ -558,7 +558,7 @@ Partial Public Class FrmReports
                 ' Add the trades
                 For Each t As Trade In _tsr.trade
                     ' Only the accepted trades
-                    If t.status = TradeStatus.Executed Then
+                    If t.status = TradeStatus.ACCEPTED Then
                         ' Trades with any status other than Executed are skipped entirely.
                         row1 = _dt.NewRow
                         row1(_TradeId) = t.tradeId

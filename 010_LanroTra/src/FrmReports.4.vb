@@ -168,7 +168,7 @@ Partial Public Class FrmReports
             _tempLogoPath = ImageUtils.FlattenAlpha(logotipoPath, Color.White)
             aerInfoList.Add($"file:///{_tempLogoPath}") '  'Enterprise logo
             Dim companyName = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.CompanyName,
-                                                                 WhiteLabelSupport.WhitelabelSection.custStat)
+                                                                 WhiteLabelSupport.WhitelabelSection.custStatFooterWL)
             aerInfoList.Add(companyName) '  'Company Name
             ' The same white-label company name is used for the info row column and for the
             ' CompanyName report parameter.
@@ -178,10 +178,10 @@ Partial Public Class FrmReports
             aerInfoList.Add(My.Resources.phone) ' phone
             aerInfoList.Add(phone) ' phonenumber
             Dim disclaimer As String = String.Empty
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.CustStatementLogo,
-                                                   WhiteLabelSupport.WhitelabelSection.custStat) Then
-                disclaimer = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.CustStatementLogo,
-                                                               WhiteLabelSupport.WhitelabelSection.custStat)
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.REPORT_HEADER_IMAGE,
+                                                   WhiteLabelSupport.WhitelabelSection.custStatFooterWL) Then
+                disclaimer = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.REPORT_HEADER_IMAGE,
+                                                               WhiteLabelSupport.WhitelabelSection.custStatFooterWL)
                 aerInfoList.Add($"file:///{disclaimer}")
             Else
                 aerInfoList.Add(disclaimer)
@@ -208,7 +208,7 @@ Partial Public Class FrmReports
             ' equity; with every flag on, it holds 12 rows.
             mainDict.Add(My.Resources.beginningbalance, GetFormattedString(acctEquityReport.beginningBalance))
             'Bug 1592
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.UseBeginningEquity,
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.EnableCSRptBeginningEquityField,
                                                    ClsGlobalConfig.ClientManager.GetPropertiesKey()) Then
                 mainDict.Add(My.Resources.beginningequity, GetFormattedString(acctEquityReport.beginningEquity))
             End If
@@ -216,23 +216,23 @@ Partial Public Class FrmReports
             mainDict.Add(My.Resources.totalwithdrawals, GetFormattedString(acctEquityReport.totalWithdrawals))
             mainDict.Add(My.Resources.totalrealizedpl, GetFormattedString(acctEquityReport.totalRealizedPL))
             'Bug 1592
-            If (WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.UseAccountCommission,
+            If (WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.COMMISSIONS,
                                                     ClsGlobalConfig.ClientManager.GetPropertiesKey())) Then
                 mainDict.Add(My.Resources.totalcommission, GetFormattedString(acctEquityReport.totalCommission))
             End If
             'Bug 1592
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.UseAccountRolloverInterest,
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.EnableCSRptRolloverInterestField,
                                                    ClsGlobalConfig.ClientManager.GetPropertiesKey()) Then
                 mainDict.Add(My.Resources.totalrollinterest, GetFormattedString(acctEquityReport.totalRollInterest))
             End If
             'Bug 1592
-            If (WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.UseAccountInterest,
+            If (WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.EnableCSRptCashInterestField,
                                                     ClsGlobalConfig.ClientManager.GetPropertiesKey())) Then
                 mainDict.Add(My.Resources.cashinterest, GetFormattedString(acctEquityReport.totalCashInterest))
             End If
             mainDict.Add(My.Resources.unrealizedprofitandloss, GetFormattedString(acctEquityReport.totalUnrealizedPL))
             'Bug 1592
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.UseAccountM2M,
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.EnableCSRptMarkToMarketPLField,
                                                    ClsGlobalConfig.ClientManager.GetPropertiesKey()) Then
                 mainDict.Add(My.Resources.totalmarktomarketpl, GetFormattedString(acctEquityReport.totalMarketToMarketPL))
             End If
@@ -277,9 +277,9 @@ Partial Public Class FrmReports
             aerStatWarningDt.Clear()
             Dim statWithDisclaimer As String = String.Empty
             If (My.Application.UICulture.Name = "ja-JP") Then
-                statWithDisclaimer = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.CustStatFooterSection.CustStatJaJP)
+                statWithDisclaimer = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.CustStatFooterSection.jaJP)
             Else
-                statWithDisclaimer = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.CustStatFooterSection.CustStat)
+                statWithDisclaimer = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.CustStatFooterSection.enUS)
             End If
             If (statWithDisclaimer <> String.Empty) Then
                 aerStatWarningDt.AddAERStatWarningDataTableRow(statWithDisclaimer)
@@ -545,7 +545,7 @@ Partial Public Class FrmReports
                 expStr = My.Resources.filled
             Case Utilities.OrderHistory.OrderStatus.PartialFill
                 expStr = My.Resources.partialfill
-            Case Utilities.OrderHistory.OrderStatus.CANCELLED
+            Case Utilities.OrderHistory.OrderStatus.Canceled
                 expStr = My.Resources.cancelled
             Case Utilities.OrderHistory.OrderStatus.REJECTED
                 expStr = My.Resources.rejected
@@ -587,7 +587,7 @@ Partial Public Class FrmReports
     Private Function GetExpirationString(oOrder As Utilities.OrderHistory.AOrderEvent) As String
         Dim expStr As String = String.Empty
         Select Case oOrder.exp.expirationType
-            Case ExpirationEnum.GTC
+            Case ExpirationEnum.GOOD_TO_CANCEL
                 expStr = BaseOrderType.GTC
             Case ExpirationEnum.GTS
                 expStr = BaseOrderType.GTS
@@ -595,7 +595,7 @@ Partial Public Class FrmReports
                 expStr = BaseOrderType.GFM
             Case ExpirationEnum.GTD
                 expStr = BaseOrderType.GTD
-            Case ExpirationEnum.IOC
+            Case ExpirationEnum.IMMEDIATE_OR_CANCEL
                 expStr = BaseOrderType.IOC
         End Select
         Return expStr

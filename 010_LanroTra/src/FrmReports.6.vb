@@ -7,6 +7,7 @@ Imports Utilities.CustomCollections
 Imports Utilities.DisposablePattern
 Imports Utilities
 Imports Utilities.OrderHistory
+Imports OrderType = Utilities.OrderHistory.OrderType
 Imports Microsoft.Reporting.WinForms
 Imports DateTimeTools = Utilities.DateTimeUtility
 
@@ -126,7 +127,7 @@ Partial Public Class FrmReports 'RPT_OrderHistory   'LOAD REPORT
     End If
 
     'Live Amount
-    If ifdObj.OS = OrderStatus.Working Then
+    If ifdObj.OS = OrderStatus.NEW_ORD Then
       IfdData.Add(ifdObj.amt.ToString)
 
     Else
@@ -242,7 +243,7 @@ Partial Public Class FrmReports 'RPT_OrderHistory   'LOAD REPORT
 
     If ifdObj.OS = OrderStatus.PartiallyFilled OrElse _
        ifdObj.OS = OrderStatus.Filled OrElse _
-       ifdObj.OS = OrderStatus.Working Then
+       ifdObj.OS = OrderStatus.NEW_ORD Then
       ' The trade ID shows only for Working, PartiallyFilled or Filled orders that carry a trade;
       ' every other status gets "--".
       If ifdObj.trd IsNot Nothing Then
@@ -395,7 +396,7 @@ Partial Public Class FrmReports 'RPT_OrderHistory   'LOAD REPORT
     End If
 
     'Live Amount
-    If ifdOcoObj.OS = OrderStatus.Working Then
+    If ifdOcoObj.OS = OrderStatus.NEW_ORD Then
       IfDoneOcoData.Add(ifdOcoObj.amt.ToString)
 
     Else
@@ -525,7 +526,7 @@ Partial Public Class FrmReports 'RPT_OrderHistory   'LOAD REPORT
     'Position Event ID
     If ifdOcoObj.OS = OrderStatus.PartiallyFilled OrElse _
        ifdOcoObj.OS = OrderStatus.Filled OrElse _
-       ifdOcoObj.OS = OrderStatus.Working Then
+       ifdOcoObj.OS = OrderStatus.NEW_ORD Then
       If ifdOcoObj.trd IsNot Nothing Then
         IfDoneOcoData.Add(ifdOcoObj.trd.id)
       Else

@@ -9,10 +9,7 @@ Partial Public Class FrmReports
     Private Delegate Sub OnOrderHistoryEventDelegate(ByRef ohr As Utilities.OrderHistory.ordersHistoryResponse)
     Private Delegate Sub OnOrderHistoryRptEndEventDelegate()
 
-    Private Delegate Sub PdfCreatedEventEventHandler()
-
-    Private Delegate Sub pdfCreateDel()
-    Private Delegate Sub PdfFinishedDel()
+    Public Delegate Sub PdfCreatedEventEventHandler()
 
 
 #Region "render to excel"

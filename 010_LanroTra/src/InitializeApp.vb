@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Linq.Expressions
 Imports System.Security.Cryptography
 Imports System.Threading
-Imports System.Net
+Imports SecurityProtocolType = System.Net.SecurityProtocolType
 Imports System.Reflection
 Imports LanroTra.Views
 Imports Processing
@@ -101,11 +101,11 @@ Module InitializeApp
         BuildDataBaseTables(ClsGlobalConfig.MainAssembly)
         CopySettingsToDatabase(WhiteLabelSupport.o_dbaccess, True)
         WhiteLabelSupport.InitializeProperties()
-        Dim theme As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.ThemeName)
+        Dim theme As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.THEME)
         ' An empty theme name is replaced with "Default" and written back, so ThemeName is never
         ' empty.
-        If theme = "" Then WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.ThemeName) = "Default"
-        WhiteLabelSupport.ThemeName = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.ThemeName)
+        If theme = "" Then WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.THEME) = "Default"
+        WhiteLabelSupport.ThemeName = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.THEME)
         InitializeApp.CreateLanguageMapping()
 
         SetGlobals()
@@ -121,7 +121,7 @@ Module InitializeApp
         Dim installerResource As String = Utilities.Configuration.ReadResourceNameFromInstaller()
         logger.AddLine(logger.MessageType.eLoggerMessageType_ApplicationMessage, "Installer white label resource: " & If(String.IsNullOrEmpty(installerResource), "UNSET", installerResource) & ".")
 
-        Dim profileResourceName As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.WhiteLabelResource, WhiteLabelSupport.WhitelabelSection.Theme)
+        Dim profileResourceName As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.RESOURCE_NAME, WhiteLabelSupport.WhitelabelSection.Theme)
         logger.AddLine(logger.MessageType.eLoggerMessageType_ApplicationMessage, "Profile white label resource: " & If(String.IsNullOrEmpty(profileResourceName), "UNSET", profileResourceName) & ".")
 
         ' Prefer profile setting over installer resource.
@@ -129,7 +129,7 @@ Module InitializeApp
 
         ' In demo mode no theme file is downloaded.
         If Not ConfigurationService.Instance.IsDemoMode Then
-            WhiteLabelSupport.DownloadThemeFile(resourceName)
+            WhiteLabelSupport.DownloadThemeFile(resourceName, True)
         End If
         'on application start, calculating the EndofDay values
         Utilities.Utils.GMTEndOfDayNY = Utilities.Utils.GetGMTEndOfDayNY()
@@ -235,10 +235,10 @@ Module InitializeApp
         ' Nothing happens unless the WL_HasProxy flag is set. When it is, the address, user and
         ' password are read through WhiteLabelStringAESEncrypt and applied as the default web
         ' proxy.
-        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.WL_HasProxy) Then
-            Dim proxyUser As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.WL_ProxyUser)
-            Dim proxyAddress As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.WL_ProxyAddress)
-            Dim proxyPassword As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.WL_ProxyPassword)
+        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.USE_PROXY_SERVER) Then
+            Dim proxyUser As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.PROXYUSER)
+            Dim proxyAddress As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.MARGIN_SERVER_PROXY)
+            Dim proxyPassword As String = WhiteLabelSupport.WhiteLabelStringAESEncrypt(WhiteLabelSupport.DataBaseItem.PROXYPASSWORD)
             Connection.SetWebRequestDefaultProxy(proxyAddress, proxyUser, proxyPassword)
         End If
     End Sub
@@ -260,13 +260,13 @@ Module InitializeApp
                     WhiteLabelSupport.WhiteLabelString(item) = setting
                 End If
             Next
-            Dim LanguageMapping As String = Utilities.Configuration.ReadSetting(WhiteLabelSupport.WhitelabelSection.Theme.ToString, WhiteLabelSupport.DataBaseItem.LanguageMapping.ToString, WhiteLabelSupport.PropertyMapping(WhiteLabelSupport.DataBaseItem.LanguageMapping.ToString).defaultvalue, "")
-            Dim FixThemeResource As String = Utilities.Configuration.ReadSetting(WhiteLabelSupport.WhitelabelSection.Theme.ToString, WhiteLabelSupport.ThemeItem.WhiteLabelResource.ToString, WhiteLabelSupport.PropertyMapping(WhiteLabelSupport.ThemeItem.WhiteLabelResource.ToString).DefaultValue, "")
+            Dim LanguageMapping As String = Utilities.Configuration.ReadSetting(WhiteLabelSupport.WhitelabelSection.Theme.ToString, WhiteLabelSupport.DataBaseItem.LANGUAGE_MAPPING.ToString, WhiteLabelSupport.PropertyMapping(WhiteLabelSupport.DataBaseItem.LANGUAGE_MAPPING.ToString).defaultvalue, "")
+            Dim FixThemeResource As String = Utilities.Configuration.ReadSetting(WhiteLabelSupport.WhitelabelSection.Theme.ToString, WhiteLabelSupport.ThemeItem.RESOURCE_NAME.ToString, WhiteLabelSupport.PropertyMapping(WhiteLabelSupport.ThemeItem.RESOURCE_NAME.ToString).DefaultValue, "")
             Dim usenickname As String = Utilities.Configuration.ReadSetting(WhiteLabelSupport.WhitelabelSection.Theme.ToString, WhiteLabelSupport.ThemeItem.UseNickNameLogin.ToString, WhiteLabelSupport.PropertyMapping(WhiteLabelSupport.ThemeItem.UseNickNameLogin.ToString).DefaultValue, "")
             ' These three theme settings are read from the Theme section and written directly with
             ' AddSettingsToDB instead of through WhiteLabelString.
-            dba.AddSettingsToDB(WhiteLabelSupport.DataBaseItem.LanguageMapping.ToString, LanguageMapping)
-            dba.AddSettingsToDB(WhiteLabelSupport.ThemeItem.WhiteLabelResource.ToString, FixThemeResource)
+            dba.AddSettingsToDB(WhiteLabelSupport.DataBaseItem.LANGUAGE_MAPPING.ToString, LanguageMapping)
+            dba.AddSettingsToDB(WhiteLabelSupport.ThemeItem.RESOURCE_NAME.ToString, FixThemeResource)
             dba.AddSettingsToDB(WhiteLabelSupport.ThemeItem.UseNickNameLogin.ToString, usenickname.ToString)
             ' With deleteconfig False the legacy file stays, so a later call migrates it again;
             ' Main passes True.
@@ -296,7 +296,7 @@ Module InitializeApp
             Dim d As New ShowAgrtScrnDelegate(AddressOf ShowAgreementScrn)
             ClsGlobalConfig.DelegateForm.Invoke(d)
         Else
-            Dim agreementURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.SlaURI, "")
+            Dim agreementURL = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.HUB_AGREEMENT_URL, "")
 
             Dim agrtScrn As New frmAgreementScrn
             agrtScrn.AgreementURL = agreementURL
@@ -333,7 +333,7 @@ Module InitializeApp
     Private Sub SetGlobals()
         ' The UI culture comes from the LanguageMapping setting, so Main has already run
         ' CreateLanguageMapping before this call.
-        My.Application.ChangeUICulture(Utilities.Utils.GetMappedLanguage(WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.LanguageMapping)))
+        My.Application.ChangeUICulture(Utilities.Utils.GetMappedLanguage(WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.LANGUAGE_MAPPING)))
         ClsGlobalConfig.Initialize()
         ' A sell-out for any user triggers a new trade summary request for the current trade date,
         ' because the userid is ignored.
@@ -408,7 +408,7 @@ Module InitializeApp
         ClsGlobalConfig.QuickFixEngine.Disconnect("User cancelled login")
     End Sub
     Private Sub CreateLanguageMapping()
-        Dim langSetting = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.LanguageMapping)
+        Dim langSetting = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.LANGUAGE_MAPPING)
         ' An empty setting leaves o_languageMapping unchanged.
         If langSetting.Length > 0 Then
 

@@ -69,6 +69,17 @@ Public Class LayoutManager
     Public Declare Unicode Function LockWindowUpdate Lib "user32.dll" (ByVal windowHandle As IntPtr) As Boolean
 
     ''' <summary>
+    ''' LockWindowUpdate where user32 is had; where it isn't (Mono on Linux), the layout loads
+    ''' without freezing the drawing.
+    ''' </summary>
+    Private Shared Sub TryLockWindowUpdate(ByVal windowHandle As IntPtr)
+        Try
+            LockWindowUpdate(windowHandle)
+        Catch ex As DllNotFoundException
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Keeps the form whose docking manager and menus all other members use, and seeds the seven
     ''' fallback currency pairs.
     ''' </summary>
@@ -98,7 +109,7 @@ Public Class LayoutManager
 
         ' Reads a comma-separated list from the theme section. Only the first entry becomes the
         ' default layout name, while IsDefaultFile still treats every entry as a default.
-        Dim ar() As String = Split(WhiteLabelSupport.WhiteLabelString(Utilities.WhiteLabelSupport.ThemeItem.DefaultLayout, Utilities.WhiteLabelSupport.WhitelabelSection.Theme, ""), ",")
+        Dim ar() As String = Split(WhiteLabelSupport.WhiteLabelString(Utilities.WhiteLabelSupport.ThemeItem.LAYOUT_LIST, Utilities.WhiteLabelSupport.WhitelabelSection.Theme, ""), ",")
         Dim toReturn As String = "[Default]"
         If ar.Count > 0 Then toReturn = ar(0)
         DefaultLayout = toReturn
@@ -133,12 +144,12 @@ Public Class LayoutManager
         Get
             ' The lock flag lives in the white-label database settings, not in this object, so
             ' every read goes back to that store.
-            Return WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.LayoutsLocked)
+            Return WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.LAYOUTS_LOCKED)
         End Get
         Set(ByVal value As Boolean)
             ' The stored flag is written first, then every docking panel's permissions. Locking
             ' turns off auto-hide, maximize, float and dock, and unlocking turns them back on.
-            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.LayoutsLocked) = value
+            WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.LAYOUTS_LOCKED) = value
             Dim dp As NDockingPanel
             For Each dp In _frm.dmgMain.Panels
                 ' Permissions are changed only between Editable being set to True and then back to
@@ -179,7 +190,7 @@ Public Class LayoutManager
     Private Property CurrentLayout() As String
         Get
             Dim toid As String = String.Empty
-            Dim id As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.WorkSpaceName, Nothing)
+            Dim id As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.CURRENT_LAYOUT, Nothing)
             If Not String.IsNullOrEmpty(id) Then
                 toid = IO.Path.Combine(LocalStorageService.Instance.LayoutDirectoryPath, id)
             End If
@@ -188,7 +199,7 @@ Public Class LayoutManager
         Set(ByVal value As String)
             ' Stores the RemovePath form of the value, so the getter can rebuild the full path
             ' from the layout directory.
-            WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.WorkSpaceName, Nothing) = RemovePath(value, "")
+            WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.CURRENT_LAYOUT, Nothing) = RemovePath(value, "")
         End Set
     End Property
 
@@ -624,7 +635,7 @@ Public Class LayoutManager
     Public Sub DeleteLayout()
         Dim lf As String = _currentLayout & LayoutFileExt
         Dim ln1 As String = RemovePath(lf, LayoutFileExt)
-        Select Case Utilities.Utils.MsgboxWait(My.Resources.confirmdeletemsg & " " & ln1, MsgBoxStyle.YesNo, My.Resources.confirmdeletetitle, "", WhiteLabelSupport.DataBaseItem.WorkSpaceName, False)
+        Select Case Utilities.Utils.MsgboxWait(My.Resources.confirmdeletemsg & " " & ln1, MsgBoxStyle.YesNo, My.Resources.confirmdeletetitle, "", WhiteLabelSupport.DataBaseItem.CURRENT_LAYOUT, False)
             Case MsgBoxResult.Yes
                 Dim i As Integer = 0
                 For i = 0 To _frm.MyLayoutsToolStripMenuItem.Commands.Count - 1
@@ -685,11 +696,11 @@ Public Class LayoutManager
                 ' An existing file whose name is on the default list can't be overwritten, and the
                 ' user is asked for another name.
                 If IsDefaultFile(chosen) Then
-                    Utilities.Utils.MsgboxWait(My.Resources.invalidlayoutname, MsgBoxStyle.OkOnly, My.Resources.savelayout, "", WhiteLabelSupport.DataBaseItem.WorkSpaceName, False)
+                    Utilities.Utils.MsgboxWait(My.Resources.invalidlayoutname, MsgBoxStyle.OkOnly, My.Resources.savelayout, "", WhiteLabelSupport.DataBaseItem.CURRENT_LAYOUT, False)
                     SaveAs(closing)
                     Exit Sub
                 Else
-                    Dim result2 As DialogResult = Utilities.Utils.MsgboxWait(My.Resources.LayoutExists, MsgBoxStyle.YesNo, "", "", WhiteLabelSupport.DataBaseItem.WorkSpaceName, False)
+                    Dim result2 As DialogResult = Utilities.Utils.MsgboxWait(My.Resources.LayoutExists, MsgBoxStyle.YesNo, "", "", WhiteLabelSupport.DataBaseItem.CURRENT_LAYOUT, False)
                     Select Case result2
                         Case DialogResult.Yes
                             ' The path goes on without its extension, and SaveLayoutFile adds it
@@ -741,7 +752,7 @@ Public Class LayoutManager
 
         ' Reads the configured list on every call. Entries are trimmed and both sides lower-cased,
         ' so with a list "Std, Pro" the name "pro" counts as default.
-        Dim items() As String = Split(WhiteLabelSupport.WhiteLabelString(Utilities.WhiteLabelSupport.ThemeItem.DefaultLayout, Utilities.WhiteLabelSupport.WhitelabelSection.Theme, ""), ",")
+        Dim items() As String = Split(WhiteLabelSupport.WhiteLabelString(Utilities.WhiteLabelSupport.ThemeItem.LAYOUT_LIST, Utilities.WhiteLabelSupport.WhitelabelSection.Theme, ""), ",")
         Return items.Select(Function(layout) layout.Trim.ToLower).Contains(filename.ToLower)
 
     End Function
@@ -919,7 +930,7 @@ Public Class LayoutManager
             Next
 
             Dim lc1 As New NCommand
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.HotKeySupport, "") Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ENABLE_HOTKEYS, "") Then
                 ' With hot keys on, the item gets Ctrl+Shift plus the key code 48 + current count.
                 ' Keys.D0 is 48, so the first item gets Ctrl+Shift+0 and the tenth Ctrl+Shift+9.
                 ' Later items get none.
@@ -962,7 +973,7 @@ Public Class LayoutManager
             End If
         End If
         If shouldSave And Not forceClose Then
-            Dim result As DialogResult = Utilities.Utils.MsgboxWait(My.Resources.layoutchanged, MsgBoxStyle.YesNo, My.Resources.savelayout, "", WhiteLabelSupport.DataBaseItem.WorkSpaceName, False)
+            Dim result As DialogResult = Utilities.Utils.MsgboxWait(My.Resources.layoutchanged, MsgBoxStyle.YesNo, My.Resources.savelayout, "", WhiteLabelSupport.DataBaseItem.CURRENT_LAYOUT, False)
             If result = DialogResult.Yes Then
                 SaveOnExit()
             End If
@@ -986,7 +997,7 @@ Public Class LayoutManager
             ' hack to fix InstrumentPanel being moved to the end of DockManagerData
             '----------------------
             _frm.LayoutLoaded = False
-            LockWindowUpdate(_frm.Handle)
+            TryLockWindowUpdate(_frm.Handle)
             '----------------------
 
             _currentLayout = layout
@@ -1031,7 +1042,7 @@ Public Class LayoutManager
             ' hack to fix InstrumentPanel being moved to the end of DockManagerData
             '----------------------
             _frm.LayoutLoaded = True
-            LockWindowUpdate(IntPtr.Zero)
+            TryLockWindowUpdate(IntPtr.Zero)
             '----------------------
         End Try
     End Sub
@@ -1041,7 +1052,7 @@ Public Class LayoutManager
     ''' missing so RemovePath always gets a name ending in .xml.
     ''' </summary>
     Public Sub SetTitle()
-        Dim title As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.ApplicationName, WhiteLabelSupport.WhitelabelSection.Theme, "")
+        Dim title As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.APPLICATION_NAME, WhiteLabelSupport.WhitelabelSection.Theme, "")
         Dim currentLayoutFile As String = _currentLayout
         If Not _currentLayout.EndsWith(LayoutFileExt) Then currentLayoutFile += LayoutFileExt
         _frm.Text = title & " - " & RemovePath(currentLayoutFile, LayoutFileExt)

@@ -6,7 +6,7 @@ Public Class frmConfigureProxyServer
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
         ' The values are written through the same indexed property that the load handler reads
         ' from, with one key for each text box.
-        WhiteLabelStringAESEncrypt(DataBaseItem.proxyipaddressport) = txtBoxWebServer.Text
+        WhiteLabelStringAESEncrypt(DataBaseItem.MARGIN_SERVER_PROXY) = txtBoxWebServer.Text
         WhiteLabelStringAESEncrypt(DataBaseItem.proxyuser) = txtBoxUser.Text
         WhiteLabelStringAESEncrypt(DataBaseItem.proxypassword) = txtBoxPassword.Text
 
@@ -35,7 +35,7 @@ Public Class frmConfigureProxyServer
         GroupBoxCredentials.Text = credentials
         lblURL.Text = url
 
-        Me.txtBoxWebServer.Text = WhiteLabelStringAESEncrypt(DataBaseItem.proxyipaddressport)
+        Me.txtBoxWebServer.Text = WhiteLabelStringAESEncrypt(DataBaseItem.MARGIN_SERVER_PROXY)
         txtBoxUser.Text = WhiteLabelStringAESEncrypt(DataBaseItem.proxyuser)
         txtBoxPassword.Text = WhiteLabelStringAESEncrypt(DataBaseItem.proxypassword)
 

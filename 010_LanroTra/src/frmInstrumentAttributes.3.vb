@@ -25,9 +25,9 @@ Partial Public Class FrmInstrumentAttributes
             _newPalette.ControlLight = c
             _newPalette.Control = c
         Else
-            _newPalette.ControlDark = WhiteLabelSupport.WhiteLabelColor(item)
-            _newPalette.ControlLight = WhiteLabelSupport.WhiteLabelColor(item)
-            _newPalette.Control = WhiteLabelSupport.WhiteLabelColor(item)
+            _newPalette.ControlDark = WhiteLabelSupport.WhiteLabelColor(item, WhiteLabelSupport.WhitelabelSection.blotterWL)
+            _newPalette.ControlLight = WhiteLabelSupport.WhiteLabelColor(item, WhiteLabelSupport.WhitelabelSection.blotterWL)
+            _newPalette.Control = WhiteLabelSupport.WhiteLabelColor(item, WhiteLabelSupport.WhitelabelSection.blotterWL)
         End If
 
         ' Inheritance is switched to Merge only for the ApplyPalette call and is set back to None
@@ -500,7 +500,7 @@ Partial Public Class FrmInstrumentAttributes
         If res = DialogResult.OK Then
             If _palette IsNot Nothing Then
                 WhiteLabelSupport.Palette = _palette
-                FrmInstrumentAttributes.FormPalette = _palette
+                Me.FormPalette = _palette
             End If
 
             ' The model form reloads only after WhiteLabelSupport.Palette holds the new palette,
@@ -573,13 +573,13 @@ Partial Public Class FrmInstrumentAttributes
             NewPalete(btnBlotterSelectedBackGround, WhiteLabelSupport.ThemeItem.Gallery, _Palette.HighlightDark)
             NewPalete(btnBlotterSelectedForeGround, WhiteLabelSupport.ThemeItem.Gallery, _Palette.HighlightText)
         Else
-            NewPalete(btnBlotterBackGroundEven, WhiteLabelSupport.ThemeItem.BlotterBackGroundEven, Nothing)
-            NewPalete(btnBlotterBackGroundOdd, WhiteLabelSupport.ThemeItem.BlotterBackGroundOdd, Nothing)
-            NewPalete(btnBlotterForeGroundOdd, WhiteLabelSupport.ThemeItem.BlotterFontOdd, Nothing)
-            NewPalete(btnBlotterEvenForeGround, WhiteLabelSupport.ThemeItem.BlotterFontEven, Nothing)
-            clr = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.BlotterSelectedBackground, WhiteLabelSupport.WhitelabelSection.Section2)
-            NewPalete(btnBlotterSelectedBackGround, WhiteLabelSupport.ThemeItem.BlotterSelectedBackground, Nothing)
-            NewPalete(btnBlotterSelectedForeGround, WhiteLabelSupport.ThemeItem.BlotterSelectedForeground, Nothing)
+            NewPalete(btnBlotterBackGroundEven, WhiteLabelSupport.ThemeItem.BLOTTER_EVENBACKGROUND_COLOR, Nothing)
+            NewPalete(btnBlotterBackGroundOdd, WhiteLabelSupport.ThemeItem.BLOTTER_ODDBACKGROUND_COLOR, Nothing)
+            NewPalete(btnBlotterForeGroundOdd, WhiteLabelSupport.ThemeItem.BLOTTER_ODDFOREGROUND_COLOR, Nothing)
+            NewPalete(btnBlotterEvenForeGround, WhiteLabelSupport.ThemeItem.BLOTTER_EVENFOREGROUND_COLOR, Nothing)
+            clr = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.BLOTTER_SELECTED_BACKGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.Section2)
+            NewPalete(btnBlotterSelectedBackGround, WhiteLabelSupport.ThemeItem.BLOTTER_SELECTED_BACKGROUND_COLOR, Nothing)
+            NewPalete(btnBlotterSelectedForeGround, WhiteLabelSupport.ThemeItem.BLOTTER_SELECTED_FOREGROUND_COLOR, Nothing)
         End If
     End Sub
 
@@ -600,7 +600,7 @@ Partial Public Class FrmInstrumentAttributes
         ColorCtrlTitleBarLeft.Enabled = Not cbxUseThemeInstruments.Checked
         ColorCtrlTitleBar.Enabled = Not cbxUseThemeInstruments.Checked
 
-        Dim attributes As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DefaultInstrumentOneClick, WhiteLabelSupport.WhitelabelSection.Section2)
+        Dim attributes As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_ONECLICK_COLOR_N, WhiteLabelSupport.WhitelabelSection.Section2)
 
         ColorCtrlOneClick.SetAttributes(attributes)
 
@@ -624,27 +624,27 @@ Partial Public Class FrmInstrumentAttributes
         Else
             ' Without the theme, each control reloads its Section2 default attribute string from
             ' WhiteLabelSupport.
-            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DefaultInstrumentActiveBorder, WhiteLabelSupport.WhitelabelSection.Section2)
+            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_TITLEBAR_CURR_COLOR_N, WhiteLabelSupport.WhitelabelSection.Section2)
             ColorCtrlTitleBarLeft.SetAttributes(attributes)
-            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DefaultInstrumentInActiveBorder, WhiteLabelSupport.WhitelabelSection.Section2)
+            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_TITLEBAR_COLOR_N, WhiteLabelSupport.WhitelabelSection.Section2)
             ColorCtrlTitleBar.SetAttributes(attributes)
-            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DefaultInstrumentSellBackground, WhiteLabelSupport.WhitelabelSection.Section2)
+            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_SELLBUTTON_COLOR_N, WhiteLabelSupport.WhitelabelSection.Section2)
             ColorCtrlSell.SetAttributes(attributes)
-            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DefaultInstrumentBuyBackground, WhiteLabelSupport.WhitelabelSection.Section2)
+            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_BUYBUTTON_COLOR_N, WhiteLabelSupport.WhitelabelSection.Section2)
             ColorCtrlBuy.SetAttributes(attributes)
-            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DefaultInstrumentBidBackground, WhiteLabelSupport.WhitelabelSection.Section2)
+            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_BIDBUTTON_COLOR_N, WhiteLabelSupport.WhitelabelSection.Section2)
             ColorCtrlBid.SetAttributes(attributes)
-            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DefaultInstrumentOfferBackground, WhiteLabelSupport.WhitelabelSection.Section2)
+            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_OFFERBUTTON_COLOR_N, WhiteLabelSupport.WhitelabelSection.Section2)
             ColorCtrlOffer.SetAttributes(attributes)
-            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DefaultInstrumentSelectedBackground, WhiteLabelSupport.WhitelabelSection.Section2)
+            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_SELECTED_BACKGROUND_COLOR_N, WhiteLabelSupport.WhitelabelSection.Section2)
             ColorCtrlBGSelected.SetAttributes(attributes)
-            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DefaultInstrumentSelectedTitle, WhiteLabelSupport.WhitelabelSection.Section2)
+            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_SELECTED_TITLEBAR_COLOR_N, WhiteLabelSupport.WhitelabelSection.Section2)
             ColorCtrl1TitleBarSelected.SetAttributes(attributes)
-            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.DefaultInstrumentBGPos, WhiteLabelSupport.WhitelabelSection.Section2)
+            attributes = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_POSITIONINFO_COLOR_N, WhiteLabelSupport.WhitelabelSection.Section2)
             ColorCtrlBGPos.SetAttributes(attributes)
 
             ' The text color falls back to the stored Section2 GeneralForeground color.
-            ColorCtrlText.Color = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.GeneralForeground, WhiteLabelSupport.WhitelabelSection.Section2)
+            ColorCtrlText.Color = WhiteLabelSupport.WhiteLabelColor(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_TEXT_COLOR, WhiteLabelSupport.WhitelabelSection.Section2)
 
         End If
     End Sub

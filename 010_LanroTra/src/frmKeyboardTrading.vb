@@ -147,7 +147,7 @@ Friend Class frmKeyboardTrading
                 End If
             Next node
 
-            WhiteLabelString(DataBaseItem.keyboardtrade) = newsettings.TrimEnd(","c)
+            WhiteLabelString(DataBaseItem.KEYBOARDTRADING_MAPPING) = newsettings.TrimEnd(","c)
         End If
         Me.Close()
     End Sub

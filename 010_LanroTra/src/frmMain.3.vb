@@ -56,7 +56,7 @@ Partial Public Class FrmMain
         ToolsToolStripMenuItem.Properties.Text = My.Resources.Resources.toolsmenu
         LogViewerToolStripMenuItem.Properties.Text = My.Resources.Resources.logviewer
         EnableOneClickToolStripMenuItem.Properties.Text = My.Resources.Resources.enableoneclick
-        LanroTra.Properties.Text = My.Resources.Resources.downloadtrades & "..."
+        DownloadTradesToolStripMenuItem1.Properties.Text = My.Resources.Resources.downloadtrades & "..."
 
         ReportsToolStripMenuItem.Properties.Text = My.Resources.Resources.reports
         AccountInformationToolStripMenuItem2.Properties.Text = My.Resources.Resources.accountinformation & "..."
@@ -118,11 +118,12 @@ Partial Public Class FrmMain
 
         InstrumentBrowserMenuItem.Properties.Text = My.Resources.Resources.frmmodelinstrumentdock
         EconomicCalendarMenuItem.Properties.Text = My.Resources.Resources.economicevents
+        NCommand1.Properties.Text = My.Resources.Resources.moneymanager & "..."
 
         PanelInstrumentGrid.Text = My.Resources.Resources.instrumentgrid
 
         ' Raised for the instrument grid before its column headers are set below.
-        ClsGlobalConfig.AttributesModel.AttributeChanged(Utilities.WhiteLabelSupport.DataBaseItem.INSTRUMENT_GRID.ToString)
+        ClsGlobalConfig.AttributesModel.AttributeChanged(Utilities.WhiteLabelSupport.DataBaseItem.LANGUAGE.ToString)
         currencyinstrumentgrid.HeaderText = My.Resources.Resources.instrument
         lowinstrumentgrid.HeaderText = My.Resources.Resources.low
         bidinstrumentgrid.HeaderText = My.Resources.Resources.bid
@@ -284,7 +285,7 @@ Partial Public Class FrmMain
                 End If
 
                 ChangeKeyboardTradingStatus( _
-                 WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.USE_KEYBOARD_TRADING))
+                 WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.KEYBOARDTRADING_ENABLED))
 
 
                 ' Show or hide the help file menu item
@@ -320,13 +321,13 @@ Partial Public Class FrmMain
 
             MMCommissionReportToolStripMenuItem7.Properties.Visible = False
 
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.CUSTOMER_STATEMENT) = False Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.EnableCustomerReport) = False Then
                 CustomerStatementToolStripMenuItem3.Properties.Visible = False
                 CustomerStatementToolStripMenuItem3.Enabled = False
                 NCommandCustomerStatement.Properties.Visible = False
             End If
 
-            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ACCOUNT_INFORMATION_REPORT) = False Then
+            If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.EnableAccountInfoReport) = False Then
                 AccountInformationToolStripMenuItem2.Properties.Visible = False
                 AccountInformationToolStripMenuItem2.Enabled = False
                 NCommand2.Properties.Visible = False
@@ -344,12 +345,12 @@ Partial Public Class FrmMain
             AccountInformationToolStripMenuItem2.Properties.Visible = False
             NCommand2.Properties.Visible = False
 
-            LanroTra.Properties.Visible = False
+            DownloadTradesToolStripMenuItem1.Properties.Visible = False
             NCommandDownloadTrades.Properties.Visible = False
         End If
 
         ' Show or hide Orders History report
-        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ORDER_HISTORY_REPORT) = False Then
+        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ENABLE_ORDERHISTORY_REPORT) = False Then
             ' Applies to every user type. With the flag off, the menu item is hidden and disabled
             ' and its toolbar command is hidden.
             OrdersHistoryReportToolStripMenuItem4.Properties.Visible = False
@@ -490,7 +491,7 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub StartRSSTimers()
         If _rssTimer Is Nothing Then
-            _rssTimer = New Threading.Timer(New Threading.TimerCallback(AddressOf OnRSSTimer), Nothing, 0, WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.WhiteLabelItem.RFS_REFRESH_INTERVAL))
+            _rssTimer = New Threading.Timer(New Threading.TimerCallback(AddressOf OnRSSTimer), Nothing, 0, WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.WhiteLabelItem.CALENDAR_NEWS_POLLING_INTERVAL))
         End If
     End Sub
 

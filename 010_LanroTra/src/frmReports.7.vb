@@ -364,7 +364,7 @@ Partial Public Class FrmReports
         ElseIf isCHTDbcs() Then
             ReportViewer1.LocalReport.ReportPath = _templatesPath & RPT_MMCOMMISSIONREPORT_CHTDBCS
         ElseIf isCHSDbcs() Then
-            ReportViewer1.LocalReport.ReportPath = _templatesPath & RPT_TRADESUMMBYCURRPAIR_CHSDBCS
+            ReportViewer1.LocalReport.ReportPath = _templatesPath & RPT_MMCOMMISSIONREPORT_CHSDBCS
         Else
             ReportViewer1.LocalReport.ReportPath = _templatesPath & RPT_MMCOMMISSIONREPORT
         End If

@@ -808,10 +808,10 @@ Partial Public Class FrmOrderTabbed
                     End If
 
                 End If
-                ' Disabling before Close makes any later HandleOrder or ValidateOrder call on this
-                ' form skip or reject the order.
-                Me.Enabled = False
+                ' Closed first, since a disabled form is not closed under Mono. Disabling makes any
+                ' later HandleOrder or ValidateOrder call on this form skip or reject the order.
                 Me.Close()
+                Me.Enabled = False
             End If
             Return True
         End With
