@@ -74,8 +74,8 @@ Public Enum TradingMode
     NetWorthGrossExposure = 19
     ' Other names of the members above (same value)
     None = NET
-    Netting = NET
-    NettingDefault = NET
+    Netting = NetWorthNetExposure
+    NettingDefault = NetWorthGrossExposure
     CurrencyPairAndSingleHedge = SUPERHEDGE
     Virtual = VNET
     Hedging = Hedge

@@ -69,7 +69,6 @@ Public Enum UserType
     Portfolio_Bank_User
     Passive_User
     PropTrader
-    Advisor
     Institution
     SubManagerUser
     PseudoUser
@@ -86,6 +85,7 @@ Public Enum UserType
     ibrokerclient
     <XmlIgnore()> TAKER = Trading_User
     <XmlIgnore()> MoneyManager = Portfolio_Bank_User
+    <XmlIgnore()> Advisor = Portfolio_Bank_User
     <XmlIgnore()> Type_Admin = admin
 End Enum
 

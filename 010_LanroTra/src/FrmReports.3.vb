@@ -140,7 +140,7 @@ Partial Public Class FrmReports
     Private Function ChangeColumnNameForGMT(ByVal node As XmlNode) As String
 
         Dim returnNodeText As String = String.Empty
-        Dim ID As String = node.Attributes.Item("rd:LocID").Value
+        Dim ID As String = node.Attributes.ItemOf("rd:LocID").Value
 
         If _displayLocalTime Then
             returnNodeText = Utils.GetResourceString(ID)

@@ -69,13 +69,13 @@ Public Class LayoutManager
     Public Declare Unicode Function LockWindowUpdate Lib "user32.dll" (ByVal windowHandle As IntPtr) As Boolean
 
     ''' <summary>
-    ''' LockWindowUpdate where user32 is had; where it isn't (Mono on Linux), the layout loads
-    ''' without freezing the drawing.
+    ''' LockWindowUpdate where user32 has it; where it hasn't (Mono on Linux: no such library or
+    ''' entry point), the layout loads without freezing the drawing.
     ''' </summary>
     Private Shared Sub TryLockWindowUpdate(ByVal windowHandle As IntPtr)
         Try
             LockWindowUpdate(windowHandle)
-        Catch ex As DllNotFoundException
+        Catch ex As TypeLoadException
         End Try
     End Sub
 

@@ -19,6 +19,7 @@ namespace TradingServer
         public bool AgreementRequired;
         public string Email;
         public string Sms;
+        public string Manager;
         public DateTime? LastLogon;
         public List<string> Routes = new List<string>();
         public Dictionary<string, string> Properties = new Dictionary<string, string>();
@@ -81,8 +82,15 @@ namespace TradingServer
                     AgreementRequired = (string)a.Attribute("agreement") == "true",
                     Email = (string)a.Attribute("email") ?? "",
                     Sms = (string)a.Attribute("sms") ?? "",
+                    Manager = (string)a.Attribute("manager"),
                     Routes = ((string)a.Attribute("routes") ?? "").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries).ToList()
                 });
+            }
+            // A money manager's balance is the sum of the balances of the accounts that it manages.
+            foreach (Account m in data.Accounts)
+            {
+                List<Account> managed = data.Managed(m.User);
+                if (managed.Count > 0) m.Balance = m.StartBalance = managed.Sum(a => a.Balance);
             }
             foreach (XElement i in root.Elements("instrument"))
             {
@@ -105,6 +113,12 @@ namespace TradingServer
         public Account FindAccount(string user)
         {
             return Accounts.FirstOrDefault(a => string.Equals(a.User, user, StringComparison.OrdinalIgnoreCase));
+        }
+
+        /// <summary>The accounts whose manager is the user.</summary>
+        public List<Account> Managed(string user)
+        {
+            return Accounts.Where(a => string.Equals(a.Manager, user, StringComparison.OrdinalIgnoreCase)).ToList();
         }
 
         public Instrument FindInstrument(string pair)

@@ -1,7 +1,7 @@
 // Stand-in for the trading venue's servers, written from the client's calls: the web side. One HTTP
 // listener answers the SOAP operations that the client's generated proxies call (document/literal,
 // with the session header), in the elements those proxy classes read, the E2EE servlet, the price
-// history text, and the news and calendar feeds. Every answer is computed from the request, the
+// history text, the news and calendar feeds, and the help pages. Every answer is computed from the request, the
 // shared Trading state and the feed file.
 using System;
 using System.Collections.Generic;
@@ -70,6 +70,8 @@ namespace TradingServer
                     Write(context.Response, 200, "text/xml", News(null));
                 else if (path.EndsWith("/calendar", StringComparison.OrdinalIgnoreCase))
                     Write(context.Response, 200, "text/xml", Calendar());
+                else if (path.EndsWith("/help", StringComparison.OrdinalIgnoreCase))
+                    Write(context.Response, 200, "text/html", Help(request.QueryString["POINTER"]));
                 else if (request.HttpMethod == "POST")
                     SoapCall(context);
                 else
@@ -405,7 +407,12 @@ namespace TradingServer
             XNamespace retail = c.Ns("retail");
             XElement r = c.Request;
             List<string> users = Texts(r, "requestedUserID");
-            if (users.Count == 0) users.Add(c.User);
+            if (users.Count == 0)
+            {
+                // No user named: the caller, then the accounts it manages.
+                users.Add(c.User);
+                users.AddRange(_trading.Data.Managed(c.User).Select(a => a.User));
+            }
             XElement type = r.Elements().FirstOrDefault(e => e.Name.LocalName == "dataType");
             Func<string, bool> wants = n => type == null || Text(type, n) == "true";
             XElement filter = r.Elements().FirstOrDefault(e => e.Name.LocalName == "tradeSummaryFilter");
@@ -561,6 +568,8 @@ namespace TradingServer
                 new XElement(oh + "amt", Num(o.Qty)),
                 new XElement(oh + "availAmt", Num(e.Leaves)),
                 new XElement(oh + "submitDate", Time(o.SubmitTime)),
+                new XElement(oh + "exp", new XElement(c.Ns("shared") + "expirationType", o.ExpireSpan != null ? "GOOD_FOR_SECONDS"
+                    : o.Tif == '3' || o.Tif == '4' ? "IMMEDIATE_OR_CANCEL" : o.Tif == '6' ? "GOOD_TO_TIME" : "GOOD_TO_CANCEL")),
                 e.Fill == null ? null : new XElement(oh + "posId", e.Fill.PositionId),
                 e.Fill == null ? null : new XElement(oh + "trd",
                     new XElement(oh + "id", e.Fill.TradeId),
@@ -719,6 +728,14 @@ namespace TradingServer
                     new XElement("RecordID", "event-" + i.ToString(Inv)));
             });
             return new XElement("Calendar", rows).ToString(SaveOptions.DisableFormatting);
+        }
+
+        /// <summary>The help page of the topic asked for (POINTER: topic numbers joined by dots), or of the contents.</summary>
+        private string Help(string pointer)
+        {
+            string title = string.IsNullOrEmpty(pointer) ? "Help contents" : "Help topic " + pointer;
+            return new XElement("html", new XElement("head", new XElement("title", title)),
+                new XElement("body", new XElement("h1", title))).ToString(SaveOptions.DisableFormatting);
         }
         #endregion
 

@@ -1,0 +1,57 @@
+Imports Nevron.UI.WinForm.Controls
+Imports Nevron.UI.WinForm.Docking
+
+Namespace Global.LanroTra.Tests
+    ''' <summary>
+    ''' The main window's menu commands.
+    ''' </summary>
+    <TestFixture, NonParallelizable>
+    Public Class MenuTests
+        <Test>
+        Public Sub EachMenuCommandOpensItsWindowOrTogglesItsPanel()
+            Dim main As FrmMain = TestEnvironment.MainWindow()
+            Dim windows As String(,) = {
+                {"ChangePasswordToolStripMenuItem", "FrmChangePassword"}, {"PrefrencesToolStripMenuItem", "FrmPrefrences"},
+                {"AppearanceToolStripMenuItem", "FrmInstrumentAttributes"}, {"LogViewerToolStripMenuItem", "FrmLogViewer"},
+                {"CreateAlertToolStripMenuItem", "frmAlertSimple"}, {"EconomicCalendarMenuItem", "FrmEcoCalendar"},
+                {"InstrumentBrowserMenuItem", "FrmInstrumentBrowser"}, {"NCommand1", "frmClientManager"},
+                {"AboutToolStripMenuItem", "frmAbout"}, {"VikingHelpFileToolStripMenuItem", "frmHelp"},
+                {"AccountInformationToolStripMenuItem2", "FrmReports"}, {"CustomerStatementToolStripMenuItem3", "FrmReports"},
+                {"OrdersHistoryReportToolStripMenuItem4", "FrmReports"}}
+            Dim missing As New List(Of String)
+            For i As Integer = 0 To windows.GetLength(0) - 1
+                Dim form As Form = TestEnvironment.Click(main, windows(i, 0), windows(i, 1))
+                If form Is Nothing Then
+                    missing.Add(windows(i, 0))
+                Else
+                    form.Invoke(Sub() form.Close())
+                End If
+            Next
+            Assert.That(missing, [Is].Empty)
+
+            Dim panels As String(,) = {
+                {"NewsHeadlinesMenuItem", "PanelNewsHeadlines"}, {"newsStoryMenuItem", "PanelNewsStory"}, {"ChartToolStripMenuItem", "PanelCharts"},
+                {"positionsMenuItem", "NDockingPanelPosition"}, {"ordersMenuItem", "NDockingPanelOrders"}, {"doneOrdersMenuItem", "NDockingPanelDone"},
+                {"LeverageMenuItem", "NDockingPaneLeverage"}, {"AccountMenuItem", "NDockingPanelAccount"}, {"AlertsMenuItem", "NDockingPanelAlerts"},
+                {"ClosedPositionsMenuItem", "NDockingPanelClosedPosition"}, {"SummaryMenuItem", "NDockingPanelSummary"}}
+            For i As Integer = 0 To panels.GetLength(0) - 1
+                Dim panel = TestEnvironment.Member(Of NDockingPanel)(main, panels(i, 1))
+                Dim item = TestEnvironment.Member(Of NCommand)(main, panels(i, 0))
+                Dim shown As Boolean = panel.Visible
+                TestEnvironment.Click(main, panels(i, 0))
+                Assert.That(panel.Visible, [Is].Not.EqualTo(shown), panels(i, 0))
+                Assert.That(item.Checked, [Is].EqualTo(panel.Visible), panels(i, 0))
+                TestEnvironment.Click(main, panels(i, 0))
+                Assert.That(panel.Visible, [Is].EqualTo(shown), panels(i, 0))
+            Next
+
+            For Each toggle As String In {"LockLayoutToolStripMenuItem", "EnableOneClickToolStripMenuItem"}
+                Dim item = TestEnvironment.Member(Of NCommand)(main, toggle)
+                Dim checkedBefore As Boolean = item.Checked
+                TestEnvironment.Click(main, toggle)
+                Assert.That(item.Checked, [Is].Not.EqualTo(checkedBefore), toggle)
+                TestEnvironment.Click(main, toggle)
+            Next
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,35 @@
+Imports Utilities
+
+Namespace Global.LanroTra.Tests
+    ''' <summary>
+    ''' The child process of CloseTests: the program, started from its own Main on a clean profile
+    ''' under the folder given, logs on to the stand-in server given, places an order that stays
+    ''' open and closes its main window, answering the prompt with Yes. It writes what it sees to
+    ''' its output; the program's close then ends the process.
+    ''' </summary>
+    Public Class Program
+        Public Shared Sub Main(args As String())
+            If args.Length < 6 OrElse args(0) <> "close" Then Return
+            TestEnvironment.PrepareProfile(args(1))
+            Dim program As New Thread(Sub() GetType(FrmMain).Assembly.EntryPoint.Invoke(Nothing, {New String() {}}))
+            program.SetApartmentState(ApartmentState.STA)
+            program.IsBackground = True
+            program.Start()
+            Dim main As FrmMain = TestEnvironment.LogOn(TestEnvironment.WaitForForm(Of FrmConnect)(), CInt(args(2)), args(3), args(4), args(5))
+            If main Is Nothing OrElse Not TestEnvironment.WaitFor(Function() ClsGlobalConfig.Loaded) Then Return
+            Dim order = New OrderFactory("EUR/USD", "EUR", QuickFixEngineConstants.SideType.Buy, 5, "T").GetLimitOrder(100000UL, 0.5)
+            ClsGlobalConfig.TradeManager.SendOrder(order)
+            TestEnvironment.WaitFor(Function() ClsGlobalConfig.TradeManager.IsOpenOrders())
+
+            Dim before As Form() = Application.OpenForms.Cast(Of Form).ToArray()
+            main.BeginInvoke(Sub() main.Close())
+            Dim prompt As Form = TestEnvironment.WaitForForm(Of frmMessage)(before)
+            prompt.Invoke(Sub()
+                              Console.WriteLine("prompt " & prompt.Controls(0).Controls.OfType(Of Label).First().Text)
+                              prompt.DialogResult = DialogResult.Yes
+                          End Sub)
+            Thread.Sleep(30000)
+            Console.WriteLine("still running")
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,88 @@
+Imports Microsoft.Reporting.WinForms
+Imports Utilities
+
+Namespace Global.LanroTra.Tests
+    ''' <summary>
+    ''' The reports window over the stand-in's web answers, with one trade of user demo behind it.
+    ''' </summary>
+    <TestFixture, NonParallelizable>
+    Public Class ReportTests
+        Private _main As FrmMain
+
+        <OneTimeSetUp>
+        Public Sub Trade()
+            _main = TestEnvironment.MainWindow()
+            Dim book = TestEnvironment.Trading.BookOf("demo")
+            If book.Fills.Count > 0 Then Return
+            Dim order = New OrderFactory("EUR/USD", "EUR", QuickFixEngineConstants.SideType.Buy, 5, "T").GetMarketOrder(100000UL, Nothing, 0)
+            ClsGlobalConfig.TradeManager.SendOrder(order)
+            Assert.That(TestEnvironment.WaitFor(Function() book.Fills.Count > 0), [Is].True)
+        End Sub
+
+        ''' <summary>
+        ''' Opens the report by its menu command and runs it; the grid in which the viewer shows
+        ''' the data set named, once it shows rows.
+        ''' </summary>
+        Private Function Run(command As String, dataSet As String, ByRef report As Form) As DataGridView
+            Dim form As Form = TestEnvironment.Click(_main, command, "FrmReports")
+            report = form
+            Dim tabs = TestEnvironment.Find(form, "ReportViewer1").Controls.OfType(Of TabControl).Single()
+            form.BeginInvoke(Sub() CType(TestEnvironment.Find(form, "btnRequestInfo"), Button).PerformClick())
+            Dim page As TabPage = Nothing
+            TestEnvironment.WaitFor(Function()
+                                        page = tabs.TabPages.Cast(Of TabPage).FirstOrDefault(Function(p) p.Text = dataSet)
+                                        Return page IsNot Nothing
+                                    End Function)
+            If page Is Nothing Then Return Nothing
+            form.Invoke(Sub() tabs.SelectedTab = page)
+            Dim grid = page.Controls.OfType(Of DataGridView).Single()
+            TestEnvironment.WaitFor(Function() grid.Rows.Count > 0)
+            Return grid
+        End Function
+
+        Private Shared Function Shows(grid As DataGridView, text As String) As Boolean
+            Return grid.Rows.Cast(Of DataGridViewRow).Any(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) text.Equals(c.Value)))
+        End Function
+
+        <Test>
+        Public Sub DownloadTradesMenuItemOpensTheDownloadTradesReportWhichSavesAsText()
+            Dim report As Form = Nothing
+            Dim grid = Run("DownloadTradesToolStripMenuItem1", "ReportsDataSet_TradeDataTable", report)
+            Assert.That(TestEnvironment.Member(Of Integer)(report, "_reportType"), [Is].EqualTo(1))
+            Assert.That(Shows(grid, "EUR/USD"), [Is].True)
+
+            Dim dialog = TestEnvironment.Member(Of SaveFileDialog)(report, "SaveFileDialog1")
+            dialog.InitialDirectory = TestEnvironment.Folder
+            Dim before As Form() = Application.OpenForms.Cast(Of Form).ToArray()
+            report.BeginInvoke(Sub() TestEnvironment.Member(Of Nevron.UI.WinForm.Controls.NCommand)(report, "NSaveAsTextCommand").PerformClick())
+            Dim fileForm As Form = Nothing
+            TestEnvironment.WaitFor(Function()
+                                        fileForm = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso Not before.Contains(f))
+                                        Return fileForm IsNot Nothing
+                                    End Function)
+            fileForm.Invoke(Sub() fileForm.Controls.OfType(Of Button).Single(Function(b) b.Text = "Save").PerformClick())
+            Dim saved As String = Path.Combine(TestEnvironment.Folder, "report.xls")
+            Assert.That(TestEnvironment.WaitFor(Function() File.Exists(saved) AndAlso File.ReadAllText(saved).Contains("EUR/USD")), [Is].True)
+            report.Invoke(Sub() report.Close())
+        End Sub
+
+        <Test>
+        Public Sub EachReportFillsItsTablesFromTheWebAnswerAndShowsItsRows()
+            Dim reports As String(,) = {
+                {"AccountInformationToolStripMenuItem2", "ReportsDataSet_AcctInfoDataTable", "Commission"},
+                {"CustomerStatementToolStripMenuItem3", "ReportsDataSet_AERPositionsDataTable", "EUR/USD"},
+                {"OrdersHistoryReportToolStripMenuItem4", "ReportsDataSet_Orders", "EUR/USD"},
+                {"MMClientPositionReportToolStripMenuItem5", "ReportsDataSet_AERPositionsDataTable", "EUR/USD"},
+                {"MMTradeDetailReportToolStripMenuItem6", "ReportsDataSet_TradeDataTable", "EUR/USD"},
+                {"MMCommissionReportToolStripMenuItem7", "ReportsDataSet_Commissions", TestEnvironment.Trading.BookOf("demo").Fills(0).TradeId}}
+            Dim missing As New List(Of String)
+            For i As Integer = 0 To reports.GetLength(0) - 1
+                Dim report As Form = Nothing
+                Dim grid = Run(reports(i, 0), reports(i, 1), report)
+                If grid Is Nothing OrElse Not Shows(grid, reports(i, 2)) Then missing.Add(reports(i, 0))
+                report.Invoke(Sub() report.Close())
+            Next
+            Assert.That(missing, [Is].Empty)
+        End Sub
+    End Class
+End Namespace
