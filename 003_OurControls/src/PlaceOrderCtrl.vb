@@ -74,7 +74,7 @@ Public Class PlaceOrderCtrl
         End Get
         Set(value As String)
             If ncmbAllocationGroup.Items.Contains(value) Then
-                ncmbAllocationGroup.SelectedItem = ncmbAllocationGroup.Items(value)
+                ncmbAllocationGroup.SelectedItem = value
             End If
         End Set
     End Property

@@ -82,7 +82,7 @@ Public Class StopLossCtrl
         For intIndex As Integer = 0 To comboTriggerOnBidOffer.Items.Count - 1
             Dim sizeFloat As SizeF
 
-            sizeFloat = GraphicsObject.MeasureString(comboTriggerOnBidOffer.Items(intIndex).Text, comboTriggerOnBidOffer.Font)
+            sizeFloat = GraphicsObject.MeasureString(comboTriggerOnBidOffer.Items(intIndex).ToString, comboTriggerOnBidOffer.Font)
 
             ' Each measured width is padded by the system vertical scroll bar width before it is
             ' compared.

@@ -673,12 +673,11 @@ Partial Public Class FrmMain
 #Region "Position window groupings"
 
     ''' <summary>
-    ''' Converts the selected item with CInt and then to PositionGroupBy before regrouping. An item
-    ''' CInt cannot convert throws InvalidCastException. With no selection, CInt(Nothing) gives 0,
-    ''' so the enum's zero value is used.
+    ''' Regroups by the PositionGroupBy that the selected item carries in its Tag. With no
+    ''' selection, CInt(Nothing) gives 0, so the enum's zero value is used.
     ''' </summary>
     Private Sub ComboPositions_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboPositions.SelectedIndexChanged
-        ClsGlobalConfig.GridManager.ChangePositionGroupBy(CType(CInt(ComboPositions.SelectedItem), PositionGroupBy))
+        ClsGlobalConfig.GridManager.ChangePositionGroupBy(CType(CInt(TryCast(ComboPositions.SelectedItem, NListBoxItem)?.Tag), PositionGroupBy))
     End Sub
 
 #End Region

@@ -391,7 +391,7 @@ Public Class ClientAllocationCtrl
     ''' </summary>
     Public Function GetGroupList() As List(Of String) Implements MoneyManagerAllocatorView.GetGroupList
         Dim groupList As New List(Of String)
-        For Each item As Nevron.UI.WinForm.Controls.NListBoxItem In ComboBoxGroups.Items
+        For Each item As Object In ComboBoxGroups.Items
             groupList.Add(item.ToString)
         Next
         Return groupList
