@@ -200,11 +200,12 @@ Public NotInheritable Class MoneyManager
         Manual
         Lamm
         Pamm
-        Lot
         Percentage
         Percentage_Of_Balance
         Percentage_Of_Equity
         Additional_Open_Orders
         Rebalance
+        ' Other names of the members above (same value)
+        Lot = Lamm
     End Enum
 End Class

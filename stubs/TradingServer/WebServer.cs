@@ -709,7 +709,9 @@ namespace TradingServer
                     new XElement("guid", HttpUtility.UrlEncode("news-" + x.i.ToString(Inv))),
                     new XElement("pubDate", x.time.ToString("R", Inv)),
                     new XElement("description", (string)x.n.Attribute("description"))))));
-            return rss.ToString(SaveOptions.DisableFormatting);
+            // One element a line, as feeds are written: the client's reader steps over the node
+            // after each element it reads.
+            return rss.ToString();
         }
 
         /// <summary>The events as rows of Date, Time (UTC), Country, Indicator, Forecast, Previous and RecordID.</summary>

@@ -27,6 +27,9 @@ Namespace Global.LanroTra.Tests
                             Dim panels = TestEnvironment.Member(Of Nevron.UI.WinForm.Docking.NDockManager)(main, "dmgMain").Panels
                             Assert.That(panels.Cast(Of Nevron.UI.WinForm.Docking.NDockingPanel).Count(Function(p) p.Visible), [Is].GreaterThan(3))
                         End Sub)
+            ' The limit order that CloseTests' session left open comes back in the open-orders list.
+            Dim orders = TestEnvironment.Member(Of DataGridView)(main, "OrdersGrid")
+            Assert.That(TestEnvironment.WaitFor(Function() orders.Rows.Count > 0), [Is].True)
         End Sub
     End Class
 End Namespace
