@@ -216,10 +216,14 @@ namespace ILOG.J2CsMapping.Text
             return Format(date.Value);
         }
 
+        /// <summary>A date, or text that reads as one in the current culture (the chart's
+        /// Visual Basic data reader hands the time already written out).</summary>
         public string Format(object obj)
         {
             if (obj is DateTime)
                 return Format((DateTime)obj);
+            if (obj is string)
+                return Format(Convert.ToDateTime(obj, CultureInfo.CurrentCulture));
             throw new ArgumentException("Cannot format given Object as a Date");
         }
 
