@@ -110,30 +110,11 @@ namespace QuickFix
         /// </summary>
         public Session getSession(string msg, Responder responder)
         {
-            Message message = new Message();
-            try
-            {
-                if (!message.setStringHeader(msg))
-                    return null;
-                Message.Header header = message.getHeader();
-                if (header.getField(Tags.MsgType) != "A")
-                    return null;
-                SessionID sessionID = new SessionID(header.getField(Tags.BeginString), header.getField(Tags.TargetCompID),
-                                                    header.getField(Tags.SenderCompID), "");
-                Session session;
-                if (!m_sessions.TryGetValue(sessionID, out session))
-                    return null;
-                session.setResponder(responder);
-                return session;
-            }
-            catch (InvalidMessage)
-            {
+            Session session = Session.lookupSession(msg, true);
+            if (session == null || !m_sessions.ContainsValue(session) || !msg.Contains("\x0001" + "35=A\x0001"))
                 return null;
-            }
-            catch (FieldNotFound)
-            {
-                return null;
-            }
+            session.setResponder(responder);
+            return session;
         }
 
         #region Log Members

@@ -13,8 +13,6 @@ namespace QuickFix
         public const string HEARTBTINT = "HeartBtInt";
         public const string START_TIME = "StartTime";
         public const string END_TIME = "EndTime";
-        public const string START_DAY = "StartDay";
-        public const string END_DAY = "EndDay";
         public const string DATA_DICTIONARY = "DataDictionary";
         public const string RESET_SEQUENCE_NUMBER_FLAG = "ResetSeqNumFlag";
         public const string RESET_ON_LOGOUT = "ResetOnLogout";

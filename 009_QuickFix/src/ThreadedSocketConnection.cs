@@ -244,7 +244,7 @@ public class ThreadedSocketConnection : Responder
                 return false;
 
             // With a bound session, the error goes to its log and the session is disconnected;
-            // without one, only the local flag is set.
+            // without one, disconnect() sets the flag and shuts the socket down.
             if (null != m_pSession)
             {
                 m_pSession.getLog().onEvent(e.Message);

@@ -171,7 +171,7 @@ namespace TradingServer
                 Book book = _trading.BookOf(c.Routed ?? c.User);
                 switch (type)
                 {
-                    case "U13": UserProperties(c, sid, book); break;
+                    case "U13": UserProperties(m, c, sid, book); break;
                     case "U15": UpdateProperty(m, sid, book); break;
                     case "g": TradingSession(m, sid, book); break;
                     case "x": SecurityList(m, sid); break;
@@ -280,7 +280,7 @@ namespace TradingServer
 
         #region Logon, properties and session status
         /// <summary>The data file's properties with the web side's address, then the user's own, in one report.</summary>
-        private void UserProperties(Connection c, SessionID sid, Book book)
+        private void UserProperties(Message m, Connection c, SessionID sid, Book book)
         {
             var properties = new Dictionary<string, string>();
             foreach (KeyValuePair<string, string> p in _trading.Data.Properties)
@@ -288,7 +288,7 @@ namespace TradingServer
             lock (_trading.Lock)
                 foreach (KeyValuePair<string, string> p in book.Account.Properties) properties[p.Key] = p.Value;
             Message r = New("U14");
-            r.setField(262, "properties");
+            r.setField(262, Str(m, 262) ?? "");
             foreach (KeyValuePair<string, string> p in properties)
             {
                 Group g = NewGroup(8014, 8015, 8016);
@@ -789,7 +789,7 @@ namespace TradingServer
             r.setField(60, Stamp(DateTime.UtcNow));
             lock (_trading.Lock)
             {
-                decimal margin = target.Positions.Values.Sum(p => _trading.MarginRequired(target, p));
+                decimal margin = _trading.Margin(target);
                 decimal equity = _trading.Equity(target);
                 r.setField(291, equity >= margin ? "1" : "2");
                 Group g = NewGroup(453, 448, 447, 452);

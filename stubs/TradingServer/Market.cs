@@ -53,8 +53,6 @@ namespace TradingServer
 
         public bool Has(string pair) { return pair != null && _walks.ContainsKey(pair); }
 
-        public IEnumerable<string> Pairs { get { return _walks.Keys; } }
-
         public decimal Bid(string pair)
         {
             lock (_lock)

@@ -47,8 +47,6 @@ namespace TradingServer
         public decimal MarginRate;
         public decimal CommissionPerMillion;
         public decimal QuoteSize;
-        public string HistoryUser;
-        public string HistoryPassword;
         public List<Account> Accounts = new List<Account>();
         public List<Instrument> Instruments = new List<Instrument>();
         public List<KeyValuePair<string, string>> Properties = new List<KeyValuePair<string, string>>();
@@ -64,9 +62,7 @@ namespace TradingServer
                 SystemMinAmount = Num(root, "systemMinAmount", 1000),
                 MarginRate = Num(root, "marginRate", 0.02m),
                 CommissionPerMillion = Num(root, "commissionPerMillion", 0),
-                QuoteSize = Num(root, "quoteSize", 1000000),
-                HistoryUser = (string)root.Attribute("historyUser") ?? "",
-                HistoryPassword = (string)root.Attribute("historyPassword") ?? ""
+                QuoteSize = Num(root, "quoteSize", 1000000)
             };
             foreach (XElement a in root.Elements("account"))
             {

@@ -71,8 +71,6 @@ namespace TradingServer
         public char Status = '0';
         public decimal CumQty;
         public decimal AvgPx;
-        public decimal LastQty;
-        public decimal LastPx;
         public bool Triggered;
         public DateTime SubmitTime;
         public DateTime TransactTime;
@@ -282,6 +280,11 @@ namespace TradingServer
         public decimal MarginRequired(Book book, Position p)
         {
             return Math.Abs(Convert(p.Qty, p.Pair.Substring(0, 3), book.Account.Currency)) * Data.MarginRate;
+        }
+
+        public decimal Margin(Book book)
+        {
+            return book.Positions.Values.Sum(p => MarginRequired(book, p));
         }
 
         public decimal Equity(Book book)
@@ -541,8 +544,6 @@ namespace TradingServer
             };
             o.AvgPx = o.CumQty + amount == 0 ? price : (o.AvgPx * o.CumQty + price * amount) / (o.CumQty + amount);
             o.CumQty += amount;
-            o.LastQty = amount;
-            o.LastPx = price;
             o.ExecutedLeg = leg;
             o.Status = '2';
             o.TransactTime = now;

@@ -218,7 +218,7 @@ namespace TradingServer
             return new XElement(c.Ns("shared") + "changePasswordResponse", new XElement(c.Ns("shared") + "confirmPasswordChanged", "Password changed"));
         }
 
-        /// <summary>The caller's own book, or one named in the request if the caller may see it.</summary>
+        /// <summary>The caller's own book, or the one of the user named in the request.</summary>
         private Book OwnBook(Call c, string user)
         {
             Book book = _trading.BookOf(string.IsNullOrEmpty(user) ? c.User : user);
@@ -370,7 +370,7 @@ namespace TradingServer
             XNamespace shared = c.Ns("shared");
             Account a = book.Account;
             decimal equity = _trading.Equity(book);
-            decimal margin = book.Positions.Values.Sum(p => _trading.MarginRequired(book, p));
+            decimal margin = _trading.Margin(book);
             return new XElement(name,
                 new XElement(shared + "accountID", a.User),
                 new XElement(shared + "partyID", a.User),
@@ -481,7 +481,7 @@ namespace TradingServer
             List<JournalEntry> within = book.Journal.Where(j => (begin == null || j.Time.Date >= begin) && (end == null || j.Time.Date <= end)).ToList();
             decimal beginning = before.Sum(j => j.Amount), ending = beginning + within.Sum(j => j.Amount);
             decimal unrealized = book.Positions.Values.Sum(p => _trading.Unrealized(book, p));
-            decimal margin = book.Positions.Values.Sum(p => _trading.MarginRequired(book, p));
+            decimal margin = _trading.Margin(book);
             long runTime = (long)(DateTime.UtcNow - new DateTime(1970, 1, 1)).TotalMilliseconds;
             Func<string, decimal> sum = comment => within.Where(j => j.Comment != null && j.Comment.StartsWith(comment)).Sum(j => j.Amount);
             return new XElement(retail + "accountEquityReportResponse",
@@ -644,7 +644,9 @@ namespace TradingServer
             if (auth != null && auth.StartsWith("Basic "))
             {
                 string pair = Encoding.UTF8.GetString(Convert.FromBase64String(auth.Substring(6)));
-                if (pair != _trading.Data.HistoryUser + ":" + _trading.Data.HistoryPassword)
+                // The login that the client is given in its user properties.
+                Func<string, string> property = k => _trading.Data.Properties.FirstOrDefault(p => p.Key == k).Value;
+                if (pair != property("VIKING_PRICE_HISTORY_USERNAME") + ":" + property("VIKING_PRICE_HISTORY_PASSWORD"))
                 {
                     Write(context.Response, 401, "text/plain", "Unauthorized");
                     return;
