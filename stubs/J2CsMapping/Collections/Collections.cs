@@ -122,11 +122,6 @@ namespace ILOG.J2CsMapping.Collections
             return old;
         }
 
-        public static object Get(IDictionary d, object key)
-        {
-            return d.Contains(key) ? d[key] : null;
-        }
-
         public static object[] ToArray(ICollection c)
         {
             object[] result = new object[c.Count];

@@ -8,11 +8,6 @@ namespace ILOG.J2CsMapping.Net
 {
     public static class URLEncoding
     {
-        public static string UrlEncode(string s)
-        {
-            return System.Net.WebUtility.UrlEncode(s);
-        }
-
         /// <summary>The encoding name is ignored: text is encoded as UTF-8.</summary>
         public static string UrlEncode(string s, string encoding)
         {

@@ -40,7 +40,6 @@ namespace ILOG.J2CsMapping.Text
             }
         }
 
-        public const int FULL = 0;
         public const int LONG = 1;
         public const int MEDIUM = 2;
         public const int SHORT = 3;
@@ -48,7 +47,6 @@ namespace ILOG.J2CsMapping.Text
         private string pattern;
         private List<Token> tokens;
         private readonly CultureInfo culture;
-        private bool lenient = true;
 
         public SimpleDateFormat(string pattern) : this(pattern, CultureInfo.CurrentCulture)
         {
@@ -60,7 +58,7 @@ namespace ILOG.J2CsMapping.Text
             ApplyPattern(pattern);
         }
 
-        /// <summary>The culture's date pattern for the style (FULL, LONG, MEDIUM or SHORT).</summary>
+        /// <summary>The culture's date pattern for the style (LONG, MEDIUM or SHORT).</summary>
         public static SimpleDateFormat GetDateInstance(int style)
         {
             CultureInfo c = CultureInfo.CurrentCulture;
@@ -196,19 +194,9 @@ namespace ILOG.J2CsMapping.Text
                 tokens.Add(new Token { literal = literal.ToString() });
         }
 
-        public string ToPattern()
-        {
-            return pattern;
-        }
-
         public string ToLocalizedPattern()
         {
             return pattern;
-        }
-
-        public void SetLenient(bool lenient)
-        {
-            this.lenient = lenient;
         }
 
         public string Format(DateTime? date)
@@ -421,8 +409,6 @@ namespace ILOG.J2CsMapping.Text
                 hour = hour12 + (pm == true ? 12 : 0);
             else if (pm == true && hour < 12)
                 hour += 12;
-            if (!lenient && (month < 1 || month > 12 || day < 1 || day > 31 || hour > 23 || minute > 59 || second > 59))
-                throw Fail(text, 0);
             try
             {
                 return new DateTime(year, 1, 1).AddMonths(month - 1).AddDays(day - 1).AddHours(hour)

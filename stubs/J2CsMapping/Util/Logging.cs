@@ -11,7 +11,6 @@ namespace ILOG.J2CsMapping.Util.Logging
     public class Level
     {
         public static readonly Level SEVERE = new Level("SEVERE", 1000);
-        public static readonly Level WARNING = new Level("WARNING", 900);
         public static readonly Level INFO = new Level("INFO", 800);
         public static readonly Level FINE = new Level("FINE", 500);
 
@@ -37,14 +36,6 @@ namespace ILOG.J2CsMapping.Util.Logging
 
     public class LogRecord
     {
-        private readonly Level level;
-        private readonly string message;
-
-        public LogRecord(Level level, string message)
-        {
-            this.level = level;
-            this.message = message;
-        }
     }
 
     public class Logger

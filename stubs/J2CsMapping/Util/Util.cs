@@ -41,32 +41,20 @@ namespace ILOG.J2CsMapping.Util
     /// <summary>Thrown when text cannot be parsed as a date or a number.</summary>
     public class ParseException : Exception
     {
-        private readonly int errorOffset;
-
         public ParseException(string message, int errorOffset) : base(message)
         {
-            this.errorOffset = errorOffset;
-        }
-
-        public int GetErrorOffset()
-        {
-            return errorOffset;
         }
     }
 
     /// <summary>
     /// Splits a string into tokens at any of the delimiter characters; delimiters are never
-    /// returned and empty tokens are skipped, as in Java. The default delimiters are white space.
+    /// returned and empty tokens are skipped, as in Java.
     /// </summary>
     public class StringTokenizer
     {
         private readonly string text;
         private readonly string delimiters;
         private int position;
-
-        public StringTokenizer(string text) : this(text, " \t\n\r\f")
-        {
-        }
 
         public StringTokenizer(string text, string delimiters)
         {

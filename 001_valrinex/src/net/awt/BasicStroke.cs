@@ -1,5 +1,5 @@
 /*
- * Java-style stroke over a GDI+ Pen kept in netPen: width, end caps, joins and an optional dash
+ * Java-style stroke over a GDI+ Pen kept in netPen: width, butt or square end caps, mitred joins and an optional dash
  * pattern. Java gives dash lengths in pixels while GDI+ counts them in pen widths, so the pattern
  * is divided by the width when it is set.
  */
@@ -11,15 +11,10 @@ namespace net.awt
     public class BasicStroke : Stroke
     {
         public const int CAP_BUTT = 0;
-        public const int CAP_ROUND = 1;
         public const int CAP_SQUARE = 2;
         public const int JOIN_MITER = 0;
-        public const int JOIN_ROUND = 1;
-        public const int JOIN_BEVEL = 2;
 
         internal System.Drawing.Pen netPen;
-        private readonly float width;
-        private readonly float[] dash;
 
         public BasicStroke() : this(1.0f)
         {
@@ -38,13 +33,11 @@ namespace net.awt
         {
             if (width < 0)
                 throw new ArgumentException("negative width");
-            this.width = width;
-            this.dash = dash;
             netPen = new System.Drawing.Pen(System.Drawing.Color.Black, width);
-            LineCap lineCap = cap == CAP_ROUND ? LineCap.Round : cap == CAP_SQUARE ? LineCap.Square : LineCap.Flat;
+            LineCap lineCap = cap == CAP_SQUARE ? LineCap.Square : LineCap.Flat;
             netPen.StartCap = lineCap;
             netPen.EndCap = lineCap;
-            netPen.LineJoin = join == JOIN_ROUND ? LineJoin.Round : join == JOIN_BEVEL ? LineJoin.Bevel : LineJoin.Miter;
+            netPen.LineJoin = LineJoin.Miter;
             netPen.MiterLimit = Math.Max(1.0f, miterlimit);
             if (dash != null && dash.Length > 0)
             {
@@ -65,16 +58,6 @@ namespace net.awt
                 netPen.DashPattern = pattern;
                 netPen.DashOffset = dashPhase / unit;
             }
-        }
-
-        public float GetLineWidth()
-        {
-            return width;
-        }
-
-        public float[] GetDashArray()
-        {
-            return dash;
         }
     }
 }

@@ -76,11 +76,6 @@ namespace net.awt
             return netColor.A;
         }
 
-        public int GetRGB()
-        {
-            return netColor.ToArgb();
-        }
-
         /// <summary>
         /// Divides each component by 0.7, up to 255; a component of 0 starts from 3, and black
         /// becomes (3, 3, 3).

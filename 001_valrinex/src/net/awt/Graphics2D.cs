@@ -53,11 +53,6 @@ namespace net.awt
             stroke = (BasicStroke)s;
         }
 
-        public Paint GetPaint()
-        {
-            return paint;
-        }
-
         /// <summary>A gradient or texture paint is used by the fill calls until SetColor is called.</summary>
         public void SetPaint(Paint p)
         {
