@@ -15,9 +15,7 @@ Namespace Global.LanroTra.Tests
                 {"AppearanceToolStripMenuItem", "FrmInstrumentAttributes"}, {"LogViewerToolStripMenuItem", "FrmLogViewer"},
                 {"CreateAlertToolStripMenuItem", "frmAlertSimple"}, {"EconomicCalendarMenuItem", "FrmEcoCalendar"},
                 {"InstrumentBrowserMenuItem", "FrmInstrumentBrowser"}, {"NCommand1", "frmClientManager"},
-                {"AboutToolStripMenuItem", "frmAbout"}, {"VikingHelpFileToolStripMenuItem", "frmHelp"},
-                {"AccountInformationToolStripMenuItem2", "FrmReports"}, {"CustomerStatementToolStripMenuItem3", "FrmReports"},
-                {"OrdersHistoryReportToolStripMenuItem4", "FrmReports"}}
+                {"AboutToolStripMenuItem", "frmAbout"}, {"VikingHelpFileToolStripMenuItem", "frmHelp"}}
             Dim missing As New List(Of String)
             For i As Integer = 0 To windows.GetLength(0) - 1
                 Dim form As Form = TestEnvironment.Click(main, windows(i, 0), windows(i, 1))

@@ -29,7 +29,6 @@ Namespace Global.LanroTra.Tests
                               prompt.DialogResult = DialogResult.Yes
                           End Sub)
             Thread.Sleep(30000)
-            Console.WriteLine("still running")
         End Sub
     End Class
 End Namespace

@@ -54,11 +54,11 @@ Namespace Global.Processing.Tests.Tickets
         ''' <summary>
         ''' Opens and shows the pair's ticket on the program's UI thread.
         ''' </summary>
-        Public Shared Function Open(pair As String, sd As Side, mode As ModeType, Optional positionId As String = Nothing, Optional amount As ULong = 100000UL) As Form
+        Public Shared Function Open(pair As String, sd As Side, mode As ModeType, Optional positionId As String = Nothing) As Form
             Dim m = Model(pair)
             Dim form As Form = Nothing
             TestEnvironment.OnUiThread(Sub()
-                                           Dim helper = m.GetOrderForm(sd, If(positionId, pair), amount, mode)
+                                           Dim helper = m.GetOrderForm(sd, If(positionId, pair), 100000UL, mode)
                                            helper.ShowMe()
                                            form = CType(helper.MyInterface, Form)
                                        End Sub)
