@@ -183,7 +183,7 @@ Public Class AutoProtectConfigTable
 	End Property
 
 	''' <summary>
-	''' The getter can read False after a True set when ConditionalTouchOrderStopLossSide is off.
+	''' The getter can read False after a True set when VIKING_ENABLE_STOP_TRIGGER_SIDE is off.
 	''' </summary>
 	Property ShowTriggerSideColumn() As Boolean
 		Get

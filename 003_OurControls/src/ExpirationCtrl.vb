@@ -266,7 +266,7 @@ Public Class ExpirationCtrl
                 DateTimePicker.MinDate = Date.Now
             End If
             Dim maxDays As Integer = WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.WhiteLabelItem.MaximumGTD, "")
-            ' For example, a minimum of Wednesday 00:00 and a MaxExpDays of 30 allows dates up to
+            ' For example, a minimum of Wednesday 00:00 and a MaximumGTD of 30 allows dates up to
             ' 30 days after that Wednesday.
             DateTimePicker.MaxDate = DateTimePicker.MinDate.AddDays(maxDays)
             ' With DateModifyable False a GTD order shows neither the date row nor its cut-off
@@ -332,7 +332,7 @@ Public Class ExpirationCtrl
                 cmbExipration.Items.Clear()
                 AddExpirationTypes()                
 
-                ' The rebuilt list depends on GtsSupport, so the saved text may be missing;
+                ' The rebuilt list depends on PERMISSIONED_FOR_EXTENDED_EXPIRETYPES, so the saved text may be missing;
                 ' setting it fires the selection handler.
                 cmbExipration.SelectedItem = _previousExpiration
                 _previousExpiration = String.Empty
@@ -440,7 +440,8 @@ Public Class ExpirationCtrl
 
     Private Sub AddExpirationTypes()
         cmbExipration.Items.Clear()
-        ' GTC, GTD and Day are always offered; GTS and IOC are appended only with GtsSupport, and
+        ' GTC, GTD and Day are always offered; GTS and IOC are appended only with
+        ' PERMISSIONED_FOR_EXTENDED_EXPIRETYPES, and
         ' all of them are plain strings.
         cmbExipration.Items.Add(BaseOrderType.GTC)
         cmbExipration.Items.Add(BaseOrderType.GTD)

@@ -392,7 +392,7 @@ Public Class LimitOrder
     ''' Passes Entry straight to the delegate, with no prompt.
     ''' </summary>
     Private Sub ModifyOrderToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        _modifyOrder.DynamicInvoke(Me, Utilities.UpdateType.Modify)
+        _modifyOrder.DynamicInvoke(Me, Utilities.UpdateType.Entry)
     End Sub
 
     Private _oid As String

@@ -175,7 +175,7 @@ Partial Class ProtectionControl
         Me.StopLossCtrl.StopLossSupported = False
         Me.StopLossCtrl.StopType = Utilities.stopT.Market
         Me.StopLossCtrl.TabIndex = 4
-        Me.StopLossCtrl.Triggeron = Utilities.QuickFixEngineConstants.ExecutionSide.Bid
+        Me.StopLossCtrl.Triggeron = Utilities.QuickFixEngineConstants.ExecutionSide.SellSide
         Me.StopLossCtrl.TriggerOnVisible = False
         Me.StopLossCtrl.Triggerrate = CType(0, Decimal)
         '

@@ -160,11 +160,11 @@ Public Class ProtectionControl
         Case TriggerSide.ASK
           StopLossCtrl.Triggeron = ExecutionSide.BuySide
         Case TriggerSide.BID
-          StopLossCtrl.Triggeron = ExecutionSide.Bid
+          StopLossCtrl.Triggeron = ExecutionSide.SellSide
         Case TriggerSide.PRIMARY
           Select Case _side
             Case SideType.BUY
-              StopLossCtrl.Triggeron = ExecutionSide.Bid
+              StopLossCtrl.Triggeron = ExecutionSide.SellSide
             Case SideType.SELL
               StopLossCtrl.Triggeron = ExecutionSide.BuySide
           End Select
@@ -173,7 +173,7 @@ Public Class ProtectionControl
             Case SideType.BUY
               StopLossCtrl.Triggeron = ExecutionSide.BuySide
             Case SideType.SELL
-              StopLossCtrl.Triggeron = ExecutionSide.Bid
+              StopLossCtrl.Triggeron = ExecutionSide.SellSide
           End Select
       End Select
     End If

@@ -87,7 +87,7 @@ Public MustInherit Class AbstractInstrumentBrowserPresenter
     End Sub
 
     Private Sub AttributesChanged(ByVal attr As String)
-        ' Only a change to the Instruments attribute refreshes the view's language; other
+        ' Only a change to the Language attribute refreshes the view's language; other
         ' attributes are ignored.
         If attr.Equals(WhiteLabelSupport.DataBaseItem.LANGUAGE.ToString) Then
             View.ChangeLanguage()

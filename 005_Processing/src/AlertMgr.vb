@@ -71,17 +71,17 @@ Public Class AlertMgr
 
 #Region "Public Methods"
 	''' <summary>
-	''' Files an alert built from its own conditions under both sides of each of its currencies, so
-	''' that a tick on any of them evaluates it.
+	''' Files an alert built from its own conditions under each of its currencies, on the side
+	''' that DeleteAlert looks in (BUY when its name holds the buy text, else SELL), so that ticks
+	''' on that side evaluate it and a delete removes it.
 	''' </summary>
 	Public Sub AddAlert(ByRef alert As Alert)
+		Dim side As String = If(alert.Name.Contains(buy), "BUY", "SELL")
 		For Each ccy As String In alert.Currencies
 			ClsGlobalConfig.InstrumentModelManager.Subscribe(ccy, _onDataDel)
-			For Each side As String In New String() {"BUY", "SELL"}
-				Dim p_strHashName As String = Processing.AlertMgr.GetHashName(ccy, side)
-				If Not _alerts.ContainsKey(p_strHashName) Then _alerts.Add(p_strHashName, New Hashtable)
-				_alerts(p_strHashName)(alert.Name) = alert
-			Next
+			Dim p_strHashName As String = Processing.AlertMgr.GetHashName(ccy, side)
+			If Not _alerts.ContainsKey(p_strHashName) Then _alerts.Add(p_strHashName, New Hashtable)
+			_alerts(p_strHashName)(alert.Name) = alert
 		Next
 		RaiseEvent AlertAdded(alert)
 	End Sub

@@ -89,8 +89,8 @@ Private _extraItems As New Hashtable
 
 ''' <summary>
 ''' Callback registered with the attributes model in the constructor; a change to the
-''' UserCreateSeparateProcess attribute reloads the language on every chart, and a change to
-''' Background reapplies the look and feel. Any other attribute is ignored.
+''' Language attribute reloads the language on every chart, and a change to the Theme
+''' reapplies the look and feel. Any other attribute is ignored.
 ''' </summary>
 Private Sub AttributesChanged(ByVal attr As String)
 If attr.Equals(WhiteLabelSupport.DataBaseItem.LANGUAGE.ToString) Then

@@ -302,7 +302,7 @@ Public Class InstrumentDisplayContainerPresenter : Implements IPresenter
     End Sub
 
     ''' <summary>
-    ''' Matches the attribute name against the enum member names. Instrument pair changes refresh
+    ''' Matches the attribute name against the enum member names. Language changes refresh
     ''' the language and theme changes refresh the theme; any other name is ignored.
     ''' </summary>
     Private Sub AttributesChanged(ByVal attr As String)

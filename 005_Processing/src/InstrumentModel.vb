@@ -318,7 +318,7 @@ Public Class InstrumentModel
     End Sub
 
     ''' <summary>
-    ''' Builds one combined quote from the book. A Sell request picks the highest bid, and any
+    ''' Builds one combined quote from the book. An Offer request picks the highest bid, and any
     ''' other side picks the lowest offer. A second pass then sums Amount over every entry at
     ''' exactly that price. Example: bids 1.2 (amount 3), 1.2 (amount 2) and 1.1 give bid 1.2
     ''' with amount 5.

@@ -55,6 +55,7 @@ Public Enum UpdateType
     Modify
     ConfirmRedisplay
     DeleteOrder = Cancel
+    Entry = Modify
 End Enum
 
 ''' <summary>

@@ -678,7 +678,7 @@ Partial Public Class QuickFixEngine
 
     ''' <summary>
     ''' Returns silently when not logged on, whereas calling SubmitOrder directly would raise
-    ''' QFEError.
+    ''' QFEErrorEvent.
     ''' </summary>
     Public Sub NewOrder(ByVal o As QFBaseOrderType)
         If Not IsLoggedOn Then

@@ -1,21 +1,15 @@
 ''' <summary>
 ''' The program's message box: title, body (with the note txt below it when given) and the buttons
-''' that the MsgBoxStyle asks for. ShowDialog returns the button pressed. item names the setting
-''' that the message is about, and isMoneyManager marks a message shown to a money manager; both
-''' are kept for the caller.
+''' that the MsgBoxStyle asks for. ShowDialog returns the button pressed. item (the setting that
+''' the message is about) and isMoneyManager are taken as the callers pass them.
 ''' </summary>
 Public Class frmMessage
     Inherits Form
-
-    Public ReadOnly Item As WhiteLabelSupport.DataBaseItem
-    Public ReadOnly IsMoneyManager As Boolean
 
     Public Sub New(ByVal title As String, ByVal body As String, ByVal type As MsgBoxStyle,
                    Optional ByVal txt As String = "",
                    Optional ByVal item As WhiteLabelSupport.DataBaseItem = WhiteLabelSupport.DataBaseItem.CURRENT_LAYOUT,
                    Optional ByVal isMoneyManager As Boolean = False)
-        Me.Item = item
-        Me.IsMoneyManager = isMoneyManager
         Text = title
         FormBorderStyle = FormBorderStyle.FixedDialog
         StartPosition = FormStartPosition.CenterScreen

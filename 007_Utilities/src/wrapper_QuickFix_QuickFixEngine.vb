@@ -1043,6 +1043,7 @@ Public Class QuickFixEngineConstants
         None = 0
         ' Other names of the members above (same value)
         BuySide = Offer
+        SellSide = Bid
     End Enum
 #End Region
 

@@ -502,7 +502,7 @@ Partial Public Class FrmConnect
         End If
         connect.Password = TextBoxPassword.Text
         ' This saves settings before the connection is attempted, so they are kept even if the
-        ' logon fails. The value stored as IPAddress is GetFixStack's result: a stack name in live
+        ' logon fails. The value stored as FIX_STACK is GetFixStack's result: a stack name in live
         ' mode and the host text in debug mode. SetView and Initialize read it back in that form.
         PersistConnectionProperties(ClsGlobalConfig.MarginUrl, GetFixStack, frmSession.userID, connect.StreamPort)
         ' The one-time code is set on the connection only when the OTP row is shown.
@@ -654,7 +654,7 @@ Partial Public Class FrmConnect
     ''' In debug mode the input is returned unchanged. In live mode a stack name plus the location
     ''' text selects the host, and unknown stack names fall into the demo branch. For Europe and
     ''' Asia a white-label Servers value wins over the constant, while any other location uses the
-    ''' default constant. For example, PRODSTACK with the Asia text gives the PretFixUrlTK1 setting,
+    ''' default constant. For example, PRODSTACK with the Asia text gives the RETAIL_PROD_FIX_URL_TOK setting,
     ''' or PRET_FIX_URL_TOK if that setting is absent.
     ''' </summary>
     Private Function GetFixURL(ByVal fixstack As String) As String

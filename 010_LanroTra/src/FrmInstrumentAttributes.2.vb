@@ -34,7 +34,7 @@ Partial Public Class FrmInstrumentAttributes
             End If
             If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.PERMISSIONED_TO_CHANGE_INSTRUMENTS, "") Then
                 ' WhiteLabelBoolean is a parameterised property here, and this assignment writes
-                ' the checkbox into the colors section.
+                ' the checkbox into the instruments section.
                 WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.INSTRUMENT_USE_THEME, WhiteLabelSupport.WhitelabelSection.instrumentsWL, False) = cbxUseThemeInstruments.Checked
                 ' The arguments are positional, so their order must match SetInstrumentAttributes.
                 ' ColorCtrlBGSelected fills three slots and Nothing fills the ninth.
@@ -98,12 +98,12 @@ Partial Public Class FrmInstrumentAttributes
         ' minimum height covers only the button and size panels.
         Dim mx As Integer
         If s.ToLower <> "devenv.exe" Then
-            ' These cached defaults all come from the colors section. Both blotter fields read
-            ' BlotterEvenBackColor.
+            ' These cached defaults come from the instruments and blotter sections. Both blotter
+            ' fields read BLOTTER_EVENBACKGROUND_COLOR.
             _offerDefaultClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_OFFERBUTTON_COLOR_N, WhiteLabelSupport.WhitelabelSection.instrumentsWL)
             _bidDefaultClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.INSTRUMENT_ITEM_BIDBUTTON_COLOR_N, WhiteLabelSupport.WhitelabelSection.instrumentsWL)
-            _backGroundEvenClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.BLOTTER_EVENBACKGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.instrumentsWL)
-            _backGroundOddClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.BLOTTER_EVENBACKGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.instrumentsWL)
+            _backGroundEvenClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.BLOTTER_EVENBACKGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.blotterWL)
+            _backGroundOddClr = WhiteLabelSupport.WhiteLabelBackGroundColor(WhiteLabelSupport.ThemeItem.BLOTTER_EVENBACKGROUND_COLOR, WhiteLabelSupport.WhitelabelSection.blotterWL)
             ' This runs before any tab is removed, so the count is the designer's full set of
             ' tabs. It also loads every colour control and wires their change handlers.
             WhiteLabelVisible(Me.TabControl1.TabPages.Count > 0)

@@ -180,7 +180,7 @@ Partial Public Class FrmMain
         Dim DBTilePosition As PositionGroupBy = PositionGroupBy.Pair
 
 
-        ' If the stored PositionsTile value cannot be read or converted, the empty Catch keeps the
+        ' If the stored POSITION_GROUPBY value cannot be read or converted, the empty Catch keeps the
         ' Pair default.
         Try
             DBTilePosition = CType(WhiteLabelSupport.WhiteLabelInteger(WhiteLabelSupport.DataBaseItem.POSITION_GROUPBY), PositionGroupBy)

@@ -81,8 +81,6 @@ Partial Public Class FrmMain
         SetTradeMode()
         'Show or hide the reports
         SetVisibilityOfReports()
-        ' The money-manager window serves advisors, whose client allocations it shows.
-        NCommand1.Properties.Visible = ClsGlobalConfig.ClientManager.ActiveClient.UserType = UserType.Advisor
         ' The account-ID-only layout moves the account grid into the account panel, filling it,
         ' and hides the funds and value boxes. It also turns the one-click command into a panel
         ' with a drop-down arrow that lists the four allocation groups.

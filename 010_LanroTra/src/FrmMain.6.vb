@@ -32,7 +32,7 @@ Partial Public Class FrmMain
     ''' <summary>
     ''' Runs before normal key dispatch. When the branding enables keyboard shortcuts, arrow keys
     ''' are routed by the active panel and F1 to F6 jump to panels and focus their grids. When
-    ''' shortcuts are off, only F1 is handled, and it opens help only if ShowHelp is set; that
+    ''' shortcuts are off, only F1 is handled, and it opens help only if VIKING_IS_HELP_ENABLED is set; that
     ''' setting defaults to False. With shortcuts on, F1 never opens help. The key is always passed
     ''' on to the base class afterwards, so grids still get their normal arrow-key handling.
     ''' </summary>

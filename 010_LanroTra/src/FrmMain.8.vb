@@ -364,7 +364,7 @@ Partial Public Class FrmMain
     End Sub
 
     ''' <summary>
-    ''' Assigns shortcuts only when the white-label EnableHotkeys setting is true. Ctrl+letter goes
+    ''' Assigns shortcuts only when the white-label ENABLE_HOTKEYS setting is true. Ctrl+letter goes
     ''' on existing menu commands and Ctrl+End on Exit. Alt+letter goes on hidden commands added
     ''' under the Help menu that switch the trading tabs. Each call appends another set of hidden
     ''' commands and handlers, so calling it once keeps one handler per Alt shortcut.

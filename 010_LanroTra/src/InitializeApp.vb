@@ -232,7 +232,7 @@ Module InitializeApp
         logger.AddLine(logger.MessageType.eLoggerMessageType_ApplicationMessage, "Launch directory = " & GetDataDirectory())
     End Sub
     Private Sub PreInitDefaultWebProxy()
-        ' Nothing happens unless the WL_HasProxy flag is set. When it is, the address, user and
+        ' Nothing happens unless the USE_PROXY_SERVER flag is set. When it is, the address, user and
         ' password are read through WhiteLabelStringAESEncrypt and applied as the default web
         ' proxy.
         If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.USE_PROXY_SERVER) Then

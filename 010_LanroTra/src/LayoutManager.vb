@@ -184,7 +184,7 @@ Public Class LayoutManager
     End Property
 
     ''' <summary>
-    ''' Only the name is stored, under the WorkSpaceName setting. The getter joins it to the layout
+    ''' Only the name is stored, under the CURRENT_LAYOUT setting. The getter joins it to the layout
     ''' directory and returns an empty string when nothing is stored.
     ''' </summary>
     Private Property CurrentLayout() As String

@@ -8,7 +8,7 @@ Namespace OrderExecutionModels
         ''' The largest amount a lot control takes, as the order forms set it (OrderFormHelper,
         ''' FrmDefaults).
         ''' </summary>
-        Public Const LotsMaximum As ULong = 10000000000UL
+        Public Const LotsMaximum As ULong = CULng(Utilities.Utils.MaximumTradeAmount)
     End Class
 
 End Namespace
