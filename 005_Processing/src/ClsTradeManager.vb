@@ -377,7 +377,7 @@ Public Class ClsTradeManager
                     currency = CType(ClsGlobalConfig.InstrumentModelManager.Subscribe(bo.CurrencyPair, Nothing), InstrumentModel)
                 End If
 
-                msUtil = currency.GetOrderForm(bo.Side, String.Empty, bo.Size)
+                msUtil = currency.GetOrderForm(bo.Side, String.Empty, bo.Size, ModeType.Modify)
 
                 If Not msUtil Is Nothing Then
                     msUtil.Order = bo

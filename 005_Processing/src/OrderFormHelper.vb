@@ -579,8 +579,8 @@ Public Class OrderFormHelper
     Public Function GetStopOrder(ByVal slCtrl As StopLossCtrl, ByVal helper As OrderFactory, ByRef stickySlippage As Double) As BaseOrderType
         Dim tempOrder As BaseOrderType = Nothing
         helper.Stopside = slCtrl.TriggerOn
-        ' Limit and StopLimit both build a stop-limit order and always overwrite
-        ' stickySlippage.
+        ' Limit (the trailing stop) and StopLimit are both built by GetStopLimitOrder, which
+        ' takes the stop type, and always overwrite stickySlippage.
         If slCtrl.StopType = stopT.Limit OrElse slCtrl.StopType() = stopT.StopLimit Then
             tempOrder = helper.GetStopLimitOrder(Amount, slCtrl.TriggerRate(), slCtrl.LimitRate(Side), slCtrl.StopType)
             stickySlippage = slCtrl.Slippage()
@@ -591,7 +591,7 @@ Public Class OrderFormHelper
         ElseIf slCtrl.StopType() = stopT.StopLoss Then
             tempOrder = helper.GetStopLossOrder(Amount(), slCtrl.TriggerRate())
         End If
-        ' Any other stop type, such as Trailing, reaches here with tempOrder still Nothing.
+        ' Any other stop type reaches here with tempOrder still Nothing.
         Return tempOrder
     End Function
 

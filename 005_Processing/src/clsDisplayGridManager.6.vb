@@ -292,7 +292,7 @@ Partial Public Class ClsDisplayGridManager
                     ClsGlobalConfig.TradeManager.SendOrder(mo)
                 End If
             Else
-                Dim newOrderForm As OrderFormHelper = curStorage.GetOrderForm(sd, positionId, amt)
+                Dim newOrderForm As OrderFormHelper = curStorage.GetOrderForm(sd, positionId, amt, ModeType.ClosePosition)
                 If newOrderForm Is Nothing Then Return
                 newOrderForm.ShowMe()
             End If

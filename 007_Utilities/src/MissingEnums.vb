@@ -22,8 +22,8 @@ Public Enum stopT
     Market = stoplossmarket
     MKT = stoplossmarket
     StopLimit = stoplimitmarket
-    Limit = stoplimitmarket
     TrailingStop = stopValue
+    Limit = stopValue
     Trailing = stopValue
     Trail = stopValue
     SLSLLO = stoplossorlimit

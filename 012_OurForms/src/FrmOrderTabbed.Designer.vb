@@ -400,7 +400,7 @@ Partial Class FrmOrderTabbed
         Me.TableLayoutTrailingStop.Name = "TableLayoutTrailingStop"
         Me.TableLayoutTrailingStop.RowCount = 2
         Me.TableLayoutTrailingStop.RowStyles.Add(New System.Windows.Forms.RowStyle())
-        Me.TableLayoutTrailingStop.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 20.0!))
+        Me.TableLayoutTrailingStop.RowStyles.Add(New System.Windows.Forms.RowStyle())
         Me.TableLayoutTrailingStop.Size = New System.Drawing.Size(442, 277)
         Me.TableLayoutTrailingStop.TabIndex = 35
         '

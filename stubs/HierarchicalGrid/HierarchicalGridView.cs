@@ -155,7 +155,7 @@ namespace HierarchicalGrid
             var node = Rows[e.RowIndex] as HierarchicalGridNode;
             if (node == null) return;
             bool selected = (e.State & DataGridViewElementStates.Selected) != 0;
-            e.Paint(e.ClipBounds, DataGridViewPaintParts.Background | DataGridViewPaintParts.Border);
+            e.Paint(e.ClipBounds, DataGridViewPaintParts.Background | DataGridViewPaintParts.SelectionBackground | DataGridViewPaintParts.Border);
             Rectangle cell = e.CellBounds;
             int x = cell.X + node.Level * Indent + 4;
             if (node.HasChildren)

@@ -690,9 +690,25 @@ namespace TradingServer
         {
             SessionID sid = SessionOf(order.Account);
             Post(Execution(order, execType, fill, text, null), sid);
+            if (fill != null && fill.Commission != 0) Post(CommissionNotice(order, fill), sid);
             if (fill != null)
                 foreach (KeyValuePair<SessionID, Connection> p in Connections().Where(p => p.Value.TradeCapture && (p.Value.Routed ?? p.Value.User) == order.Account))
                     Post(TradeCaptureReport(fill), p.Key);
+        }
+
+        /// <summary>A fill's commission as the client reads it: a notice (U10) of type 7 with the house commission type (8017 = 0).</summary>
+        private Message CommissionNotice(Order o, Fill f)
+        {
+            Message r = New("U10");
+            r.setField(7999, "1");
+            r.setField(7593, "7");
+            r.setField(1, o.Account);
+            r.setField(1003, f.TradeId);
+            r.setField(32, Num(f.Commission));
+            r.setField(15, _trading.BookOf(o.Account).Account.Currency);
+            r.setField(75, f.Time.ToString("yyyyMMdd", Inv));
+            r.setField(8017, "0");
+            return r;
         }
 
         public void TriggerMoved(Order order)

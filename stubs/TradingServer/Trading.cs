@@ -14,7 +14,8 @@ namespace TradingServer
     public class Fill
     {
         public string TradeId;
-        public string ExecId;
+        /// <summary>A fill's execution is its trade: the client keys its done trades and their commissions by either.</summary>
+        public string ExecId { get { return TradeId; } }
         public Order Order;
         public string Pair;
         public char Side;
@@ -319,8 +320,7 @@ namespace TradingServer
                 }
                 if (o.Type == 'V')
                 {
-                    decimal trail = o.TrailBy.Value * inst.Pip;
-                    o.StopPx = o.InitialTrigger ?? (o.Side == '1' ? Market.Offer(o.Pair) + trail : Market.Bid(o.Pair) - trail);
+                    o.StopPx = o.InitialTrigger ?? (o.Side == '1' ? Market.Offer(o.Pair) + o.TrailBy.Value : Market.Bid(o.Pair) - o.TrailBy.Value);
                 }
                 Report(o, '0', null, null);
                 if (o.Type == 'C' || o.Type == 'T')
@@ -390,6 +390,9 @@ namespace TradingServer
             {
                 List<Order> open = book.Orders.Where(o => o.IsOpen).ToList();
                 foreach (Order o in open) Close(o, '4', '4', "Mass cancel");
+                // The client's mass order is its "Close all positions": each open position is closed at the market.
+                foreach (Position p in book.Positions.Values.Where(p => p.Qty != 0).ToList())
+                    NewOrder(book, new Order { Pair = p.Pair, Side = p.Qty > 0 ? '2' : '1', Type = 'C', Qty = Math.Abs(p.Qty), Currency = p.Pair.Substring(0, 3) });
                 return open;
             }
         }
@@ -441,8 +444,7 @@ namespace TradingServer
                     if (o.Triggered && Crossed(o.Side, rate, o.Price.Value)) { Execute(book, o, rate, 0); return true; }
                     return false;
                 case 'V':
-                    decimal trail = o.TrailBy.Value * Data.FindInstrument(o.Pair).Pip;
-                    decimal follow = o.Side == '1' ? offer + trail : bid - trail;
+                    decimal follow = o.Side == '1' ? offer + o.TrailBy.Value : bid - o.TrailBy.Value;
                     if (o.Side == '1' ? follow < o.StopPx : follow > o.StopPx)
                     {
                         o.StopPx = follow;
@@ -528,7 +530,6 @@ namespace TradingServer
             var fill = new Fill
             {
                 TradeId = NextId("T"),
-                ExecId = NextId("E"),
                 Order = o,
                 Pair = o.Pair,
                 Side = o.Side,
@@ -559,7 +560,7 @@ namespace TradingServer
             Position p;
             if (!book.Positions.TryGetValue(fill.Pair, out p))
             {
-                p = new Position { Id = "P" + book.Account.User + fill.Pair.Replace("/", ""), Pair = fill.Pair };
+                p = new Position { Id = fill.Pair, Pair = fill.Pair };
                 book.Positions[fill.Pair] = p;
             }
             fill.PositionId = p.Id;
