@@ -8,7 +8,7 @@ Partial Public Class FrmReports
     Inherits Utilities.BaseForm
 
     Private WithEvents ReportViewer1 As ReportViewer
-    Private Shared _reportType As Integer
+    Private _reportType As Integer
 
     Private _reportsDataSet As New ReportsDataSet
 

@@ -655,7 +655,7 @@ Partial Public Class FrmReports
         Return strVal
     End Function
 
-    Private Sub BeginDate_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BeginDate_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BeginDate.ValueChanged
         ' Keeps the end date from being set earlier than the begin date by raising the end
         ' picker's minimum.
         EndDate.MinDate = BeginDate.Value
