@@ -417,13 +417,16 @@ namespace TradingServer
             Func<string, bool> wants = n => type == null || Text(type, n) == "true";
             XElement filter = r.Elements().FirstOrDefault(e => e.Name.LocalName == "tradeSummaryFilter");
             XElement brPeriod = r.Elements().FirstOrDefault(e => e.Name.LocalName == "brDataPeriod");
+            // A dealing-desk manager is listed as the money manager of its accounts, then once more
+            // under its own user type, which the client keeps as the last one given.
+            Func<Account, bool> desk = a => a.Type == "DealingDeskManager";
             return new XElement(retail + "retailAccountsResponse", users.Select(u =>
             {
                 Book book = OwnBook(c, u);
                 Account a = book.Account;
                 List<Fill> fills = Trades(book, filter, false).ToList();
                 return new XElement(retail + "account", new XAttribute("userID", a.User),
-                    new XElement(retail + "userType", a.Type),
+                    new XElement(retail + "userType", desk(a) ? "Portfolio_Bank_User" : a.Type),
                     wants("userDetails") ? UserDetails(c, retail + "userDetails", book) : null,
                     wants("accountDetails") ? AccountDetails(c, retail + "accountDetails", book) : null,
                     wants("balanceInformation") ? Balance(c, retail + "balanceInformation", book) : null,
@@ -431,7 +434,8 @@ namespace TradingServer
                     wants("securityInformation") ? new XElement(retail + "securityInformation", _trading.Data.Instruments.Select(i => PairInfo(c, retail + "currencyPair", i))) : null,
                     wants("tradeSummary") ? new XElement(retail + "tradeSummary", new XElement(retail + "nbTradesFound", fills.Count), fills.Select(f => Trade(c, retail + "trade", book, f))) : null,
                     wants("brJournal") ? new XElement(retail + "brJournal", JournalBody(c, retail, book, brPeriod)) : null);
-            }));
+            }), users.Select(u => OwnBook(c, u).Account).Where(desk).Select(a =>
+                new XElement(retail + "account", new XAttribute("userID", a.User), new XElement(retail + "userType", a.Type))));
         }
 
         private XElement BrJournal(Call c)
@@ -446,14 +450,14 @@ namespace TradingServer
                 JournalBody(c, retail, book, period));
         }
 
-        /// <summary>The start balance before the period and the cash entries within it.</summary>
+        /// <summary>The start balance before the period and the cash entries within it, newest first.</summary>
         private IEnumerable<XElement> JournalBody(Call c, XNamespace ns, Book book, XElement period)
         {
             XNamespace shared = c.Ns("shared");
             DateTime? begin = DateOf(period, "begin"), end = DateOf(period, "end");
             decimal start = book.Journal.Where(j => begin != null && j.Time.Date < begin).Sum(j => j.Amount);
             yield return new XElement(ns + "startBalance", Num(start));
-            foreach (JournalEntry j in book.Journal.Where(j => (begin == null || j.Time.Date >= begin) && (end == null || j.Time.Date <= end)))
+            foreach (JournalEntry j in book.Journal.Where(j => (begin == null || j.Time.Date >= begin) && (end == null || j.Time.Date <= end)).Reverse())
             {
                 yield return new XElement(ns + "journalEntry",
                     new XElement(shared + "type", j.Type),
