@@ -2,14 +2,15 @@ Imports Utilities
 
 Namespace Global.LanroTra.Tests
     ''' <summary>
-    ''' The child process of CloseTests: the program, started from its own Main on a clean profile
-    ''' under the folder given, logs on to the stand-in server given, places an order that stays
-    ''' open and closes its main window, answering the prompt with Yes. It writes what it sees to
-    ''' its output; the program's close then ends the process.
+    ''' The child process of CloseTests and ReportTests: the program, started from its own Main on
+    ''' a clean profile under the folder given, logs on to the stand-in server given. With "close"
+    ''' it places an order that stays open and closes its main window, answering the prompt with
+    ''' Yes; the program's close then ends the process. With "reports" it names the Reports menu's
+    ''' commands that show. It writes what it sees to its output.
     ''' </summary>
     Public Class Program
         Public Shared Sub Main(args As String())
-            If args.Length < 6 OrElse args(0) <> "close" Then Return
+            If args.Length < 6 OrElse (args(0) <> "close" AndAlso args(0) <> "reports") Then Return
             TestEnvironment.PrepareProfile(args(1))
             Dim program As New Thread(Sub() GetType(FrmMain).Assembly.EntryPoint.Invoke(Nothing, {New String() {}}))
             program.SetApartmentState(ApartmentState.STA)
@@ -17,6 +18,13 @@ Namespace Global.LanroTra.Tests
             program.Start()
             Dim main As FrmMain = TestEnvironment.LogOn(TestEnvironment.WaitForForm(Of FrmConnect)(), CInt(args(2)), args(3), args(4), args(5))
             If main Is Nothing OrElse Not TestEnvironment.WaitFor(Function() ClsGlobalConfig.Loaded) Then Return
+            If args(0) = "reports" Then
+                For Each name In {"DownloadTradesToolStripMenuItem1", "AccountInformationToolStripMenuItem2", "CustomerStatementToolStripMenuItem3", "OrdersHistoryReportToolStripMenuItem4",
+                                  "MMClientPositionReportToolStripMenuItem5", "MMTradeDetailReportToolStripMenuItem6", "MMCommissionReportToolStripMenuItem7"}
+                    If TestEnvironment.Member(Of Nevron.UI.WinForm.Controls.NCommand)(main, name).Properties.Visible Then Console.WriteLine("shows " & name)
+                Next
+                Environment.Exit(0)
+            End If
             Dim order = New OrderFactory("EUR/USD", "EUR", QuickFixEngineConstants.SideType.Buy, 5, "T").GetLimitOrder(100000UL, 0.5)
             ClsGlobalConfig.TradeManager.SendOrder(order)
             TestEnvironment.WaitFor(Function() ClsGlobalConfig.TradeManager.IsOpenOrders())

@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports Microsoft.Reporting.WinForms
 Imports Utilities
 
@@ -20,11 +21,11 @@ Namespace Global.LanroTra.Tests
         End Sub
 
         ''' <summary>
-        ''' Opens the report by its menu command and runs it; the grid in which the viewer shows
-        ''' the data set named, once it shows rows.
+        ''' Opens the report by its menu command, unless it is open already, and runs it; the grid
+        ''' in which the viewer shows the data set named, once it shows rows.
         ''' </summary>
         Private Function Run(command As String, dataSet As String, ByRef report As Form) As DataGridView
-            Dim form As Form = TestEnvironment.Click(_main, command, "FrmReports")
+            Dim form As Form = If(report, TestEnvironment.Click(_main, command, "FrmReports"))
             report = form
             Dim tabs = TestEnvironment.Find(form, "ReportViewer1").Controls.OfType(Of TabControl).Single()
             form.BeginInvoke(Sub() CType(TestEnvironment.Find(form, "btnRequestInfo"), Button).PerformClick())
@@ -83,6 +84,58 @@ Namespace Global.LanroTra.Tests
                 report.Invoke(Sub() report.Close())
             Next
             Assert.That(missing, [Is].Empty)
+        End Sub
+
+        <Test>
+        Public Sub CustomerStatementFillsWithItsOwnDataWhenAnotherReportWindowOpensAfterIt()
+            Dim statement As Form = TestEnvironment.Click(_main, "CustomerStatementToolStripMenuItem3", "FrmReports")
+            Dim other As Form = TestEnvironment.Click(_main, "OrdersHistoryReportToolStripMenuItem4", "FrmReports")
+            Dim grid = Run(Nothing, "ReportsDataSet_AERPositionsDataTable", statement)
+            Assert.That(grid IsNot Nothing AndAlso Shows(grid, "EUR/USD"), [Is].True)
+            other.Invoke(Sub() other.Close())
+            statement.Invoke(Sub() statement.Close())
+        End Sub
+
+        <Test>
+        Public Sub AccountInformationRunsTheBalanceFromTheOpeningBalanceUpToTheAccountsBalance()
+            Dim report As Form = Nothing
+            Dim rows = Run("AccountInformationToolStripMenuItem2", "ReportsDataSet_AcctInfoDataTable", report).Rows.Cast(Of DataGridViewRow).ToList()
+            Dim opening = rows.Single(Function(r) "Opening balance".Equals(r.Cells("Description").Value))
+            Assert.That(opening.Cells("Balance").Value, [Is].EqualTo(String.Format("{0:N2}", 100000D)))
+            Assert.That(rows(0).Cells("Balance").Value, [Is].EqualTo(String.Format("{0:N2}", TestEnvironment.Trading.BookOf("demo").Account.Balance)))
+            report.Invoke(Sub() report.Close())
+        End Sub
+
+        <Test>
+        Public Sub EndDateFollowsAStartDatePickedAfterIt()
+            Dim report As Form = TestEnvironment.Click(_main, "DownloadTradesToolStripMenuItem1", "FrmReports")
+            Dim endDate As Date
+            report.Invoke(Sub()
+                              CType(TestEnvironment.Find(report, "EndDate"), DateTimePicker).Value = Date.Today.AddDays(-10)
+                              CType(TestEnvironment.Find(report, "BeginDate"), DateTimePicker).Value = Date.Today.AddDays(-5)
+                              endDate = CType(TestEnvironment.Find(report, "EndDate"), DateTimePicker).Value
+                              report.Close()
+                          End Sub)
+            Assert.That(endDate.Date, [Is].EqualTo(Date.Today.AddDays(-5)))
+        End Sub
+
+        ''' <summary>
+        ''' The stand-in's dealing-desk account, logged on in a child process (Program), is offered
+        ''' the money manager's reports in place of the trader's.
+        ''' </summary>
+        <Test>
+        Public Sub TheDealingDeskAccountIsOfferedTheMoneyManagerReports()
+            Dim start As New ProcessStartInfo("mono", String.Join(" ", "LanroTra.Tests.dll", "reports", Path.Combine(TestEnvironment.Folder, "desk"),
+                                                                 TestEnvironment.FixPort, TestEnvironment.Web.BaseUrl, "desk", "desk123")) With {
+                .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
+            Dim output As New System.Text.StringBuilder()
+            Dim child As Process = Process.Start(start)
+            AddHandler child.OutputDataReceived, Sub(s, e) output.AppendLine(e.Data)
+            child.BeginOutputReadLine()
+            If Not child.WaitForExit(120000) Then child.Kill()
+            child.WaitForExit()
+            Assert.That(output.ToString(), Does.Contain("shows MMClientPositionReportToolStripMenuItem5").And.Contain("shows MMTradeDetailReportToolStripMenuItem6").And.Contain("shows MMCommissionReportToolStripMenuItem7"))
+            Assert.That(output.ToString(), Does.Not.Contain("shows CustomerStatementToolStripMenuItem3").And.Not.Contain("shows DownloadTradesToolStripMenuItem1"))
         End Sub
     End Class
 End Namespace
