@@ -108,7 +108,6 @@ Public Class WhiteLabelSupport
         None
         Company_Id
         IB_NoLimitOrdersFromIB
-        KeyTrading
         SAVED_LATEST_ORDER_TICKET_DIR
         ShowOneClickEnabled
         TradePanesShowTickets
@@ -846,7 +845,6 @@ Public Class WhiteLabelSupport
         whitelabelItems(DataBaseItem.None.ToString()) = New WhiteLabelMapping("")
         whitelabelItems(DataBaseItem.Company_Id.ToString()) = New WhiteLabelMapping("")
         whitelabelItems(DataBaseItem.IB_NoLimitOrdersFromIB.ToString()) = New WhiteLabelMapping(False)
-        whitelabelItems(DataBaseItem.KeyTrading.ToString()) = New WhiteLabelMapping(False)
         whitelabelItems(DataBaseItem.SAVED_LATEST_ORDER_TICKET_DIR.ToString()) = New WhiteLabelMapping(Nothing)
         whitelabelItems(DataBaseItem.ShowOneClickEnabled.ToString()) = New WhiteLabelMapping(True)
         whitelabelItems(DataBaseItem.TradePanesShowTickets.ToString()) = New WhiteLabelMapping(False)

@@ -164,8 +164,8 @@ Partial Public Class FrmMain
 
             AddHandler _chartContainer.ChartActivatedEvent, AddressOf Me.HandleChartActivated
 
-            ' Keyboard trading shows only when the white label KeyTrading setting is true.
-            NCommandKeyboardTrading.Properties.Visible = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.KeyTrading)
+            ' The keyboard trading keys show only while keyboard trading is on (KEYBOARDTRADING_ENABLED).
+            NCommandKeyboardTrading.Properties.Visible = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.KEYBOARDTRADING_ENABLED)
         Catch ex As Exception
             logger.AddLine(logger.MessageType.ForceConsole, "Exception in frmMain/load: " & ex.Message & ControlChars.NewLine & ex.StackTrace)
         End Try

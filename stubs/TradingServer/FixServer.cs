@@ -706,7 +706,7 @@ namespace TradingServer
             r.setField(1003, f.TradeId);
             r.setField(32, Num(f.Commission));
             r.setField(15, _trading.BookOf(o.Account).Account.Currency);
-            r.setField(75, f.Time.ToString("yyyyMMdd", Inv));
+            r.setField(75, f.ValueDate.ToString("yyyyMMdd", Inv));
             r.setField(8017, "0");
             return r;
         }
@@ -877,7 +877,7 @@ namespace TradingServer
             r.setField(15, f.DealtCurrency);
             r.setField(119, Num(f.ContraAmount));
             r.setField(120, f.DealtCurrency == f.Pair.Substring(0, 3) ? f.Pair.Substring(4, 3) : f.Pair.Substring(0, 3));
-            r.setField(75, f.Time.ToString("yyyyMMdd", Inv));
+            r.setField(75, f.ValueDate.ToString("yyyyMMdd", Inv));
             r.setField(60, Stamp(f.Time));
             r.setField(64, f.ValueDate.ToString("yyyyMMdd", Inv));
             Group side = NewGroup(552, 54, 37, 453);
