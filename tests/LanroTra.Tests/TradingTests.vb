@@ -166,7 +166,7 @@ Namespace Global.LanroTra.Tests
         Private Shared Function WaitForRow(grid As DataGridView, column As String, value As String) As DataGridViewRow
             Dim row As DataGridViewRow = Nothing
             TestEnvironment.WaitFor(Function()
-                                        grid.Invoke(Sub() row = grid.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) value.Equals(CStr(r.Cells(column & grid.Name).Value))))
+                                        grid.Invoke(Sub() row = grid.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) value.Equals(Convert.ToString(r.Cells(column & grid.Name).Value))))
                                         Return row IsNot Nothing
                                     End Function)
             Return row
@@ -194,10 +194,14 @@ Namespace Global.LanroTra.Tests
         ''' Runs the setting on the ticket's thread and clicks its place button.
         ''' </summary>
         Private Shared Sub Place(ticket As Form, Optional setUp As Action = Nothing)
+            Dim place As Button = Nothing
             ticket.Invoke(Sub()
                               If setUp IsNot Nothing Then setUp()
-                              CType(TestEnvironment.Find(ticket, "PlaceOrderCtrl1"), PlaceOrderCtrl).PlaceOrderButton.PerformClick()
+                              place = CType(TestEnvironment.Find(ticket, "PlaceOrderCtrl1"), PlaceOrderCtrl).PlaceOrderButton
                           End Sub)
+            ' The ticket enables its place button once it has validated its values against the rates.
+            TestEnvironment.WaitFor(Function() CBool(ticket.Invoke(Function() place.Enabled)))
+            ticket.Invoke(Sub() place.PerformClick())
         End Sub
     End Class
 End Namespace
