@@ -708,7 +708,7 @@ Public Class WhiteLabelSupport
         whitelabelItems(WhiteLabelItem.PERMISSIONED_TO_CHANGE_INSTRUMENTS.ToString()) = New WhiteLabelMapping("CHANGE_INSTRUMENTS_PRIVILEGE", WhitelabelSection.applicationWL.ToString, False)
         whitelabelItems(WhiteLabelItem.PERMISSIONED_TO_CHANGE_CHART.ToString()) = New WhiteLabelMapping("CHANGE_CHART_PRIVILEGE", WhitelabelSection.applicationWL.ToString, False)
         whitelabelItems(WhiteLabelItem.PERMISSIONED_TO_CHANGE_BLOTTER.ToString()) = New WhiteLabelMapping("CHANGE_BLOTTER_PRIVILEGE", WhitelabelSection.applicationWL.ToString, False)
-        whitelabelItems(WhiteLabelItem.CHANGE_APPLICATION_PRIVILEGE.ToString()) = New WhiteLabelMapping("CHANGE_APPLICATION_PRIVILEGE ", WhitelabelSection.applicationWL.ToString, False)
+        whitelabelItems(WhiteLabelItem.CHANGE_APPLICATION_PRIVILEGE.ToString()) = New WhiteLabelMapping("CHANGE_APPLICATION_PRIVILEGE", WhitelabelSection.applicationWL.ToString, False)
         whitelabelItems(WhiteLabelItem.PERMISSIONED_TO_CHANGE_THEME.ToString()) = New WhiteLabelMapping("CHANGE_THEME_PRIVILEGE", WhitelabelSection.applicationWL.ToString, False)
         whitelabelItems(WhiteLabelItem.PERMISSIONED_FOR_EXTENDED_EXPIRETYPES.ToString()) = New WhiteLabelMapping("EXTENDED_EXPIRETYPES_PRIVILEGE", WhitelabelSection.applicationWL.ToString, False)
         'Partial Fills
