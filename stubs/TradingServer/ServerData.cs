@@ -1,5 +1,6 @@
-// Stand-in for the trading venue's servers, written from the client's calls: the accounts,
-// instruments, hub minimum amounts and user properties read from the server's data file.
+// Stand-in for the trading venue's servers, written from the client's calls: the accounts (with
+// their own user properties), instruments, hub minimum amounts and user properties read from the
+// server's data file.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -81,6 +82,7 @@ namespace TradingServer
                     Manager = (string)a.Attribute("manager"),
                     Routes = ((string)a.Attribute("routes") ?? "").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries).ToList()
                 });
+                foreach (XElement p in a.Elements("property")) data.Accounts.Last().Properties[(string)p.Attribute("key")] = (string)p.Attribute("value");
             }
             // A money manager's balance is the sum of the balances of the accounts that it manages.
             foreach (Account m in data.Accounts)
