@@ -3,7 +3,8 @@ Imports Utilities
 ''' <summary>
 ''' Language switch of the login and preferences forms: a drop-down of the languages that the
 ''' SUPPORTED_LANGUAGES setting lists (culture names such as "en-US,fr-FR"), shown by their native
-''' names. Apply makes the chosen culture the UI culture and stores it as the LANGUAGE_MAPPING
+''' names. The list is the theme file's (applicationWL section), as the login comes before any
+''' user property. Apply makes the chosen culture the UI culture and stores it as the LANGUAGE_MAPPING
 ''' setting, from which the program takes its UI culture at the next start.
 ''' </summary>
 Public Class LanguageCtrl
@@ -39,7 +40,7 @@ Public Class LanguageCtrl
     Private Sub FillLanguages()
         _filling = True
         cmbLanguage.Items.Clear()
-        Dim supported As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.SUPPORTED_LANGUAGES, "")
+        Dim supported As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.SUPPORTED_LANGUAGES.ToString(), WhiteLabelSupport.WhitelabelSection.applicationWL)
         cmbLanguage.Items.AddRange(CultureClass.EnglishCultureList(supported).ToArray())
         cmbLanguage.SelectedItem = CultureClass.ToShortName(Threading.Thread.CurrentThread.CurrentUICulture.Name)
         _filling = False
