@@ -1,8 +1,8 @@
 // Stand-in for the trading venue's servers, written from the client's calls. It runs the web side
-// (WebServer) and the FIX side (FixServer) on 127.0.0.1 only, at the ports of its settings file
-// (TradingServer.exe.config), over one shared state (Trading) built from its data file; the rates
-// move by a seeded random walk (Market). Start it with "mono TradingServer.exe" and stop it with
-// Enter or Ctrl+C.
+// (WebServer), the FIX side (FixServer) and the stock-quote proxy (QuoteProxy) on 127.0.0.1 only,
+// at the ports of its settings file (TradingServer.exe.config), over one shared state (Trading)
+// built from its data file; the rates move by a seeded random walk (Market). Start it with
+// "mono TradingServer.exe" and stop it with Enter or Ctrl+C.
 using System;
 using System.Configuration;
 using System.Globalization;
@@ -29,6 +29,8 @@ namespace TradingServer
             web.Start();
             var fix = new FixServer(trading, web.BaseUrl, host, fixPort, settings["CompId"], dir);
             fix.Start();
+            var quotes = new QuoteProxy(trading, host, int.Parse(settings["ProxyPort"], CultureInfo.InvariantCulture));
+            quotes.Start();
             var timer = new Timer(_ =>
             {
                 try
@@ -40,7 +42,7 @@ namespace TradingServer
             }, null, tick, tick);
 
             Console.WriteLine("Trading server: web side at " + web.BaseUrl + "/webservice/request, FIX side at " + host + ":" + fixPort
-                + " (comp ID " + settings["CompId"] + ")");
+                + " (comp ID " + settings["CompId"] + "), stock-quote proxy at " + host + ":" + settings["ProxyPort"]);
             var stop = new ManualResetEvent(false);
             Console.CancelKeyPress += (s, e) => { e.Cancel = true; stop.Set(); };
             new Thread(() => { if (Console.In.ReadLine() != null) stop.Set(); }) { IsBackground = true }.Start();
@@ -48,6 +50,7 @@ namespace TradingServer
             timer.Dispose();
             fix.Stop();
             web.Stop();
+            quotes.Stop();
             return 0;
         }
     }
