@@ -167,7 +167,7 @@ Namespace Global.LanroTra.Tests
             Return True
         End Function
 
-        Private Shared Function FreePort() As Integer
+        Public Shared Function FreePort() As Integer
             Dim listener As New System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0)
             listener.Start()
             Dim port As Integer = CType(listener.LocalEndpoint, System.Net.IPEndPoint).Port
