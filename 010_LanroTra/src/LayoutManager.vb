@@ -107,9 +107,9 @@ Public Class LayoutManager
 
         AddHandler _frm.PanelInstrumentPanel.AfterDock, AddressOf InstrumentPanelDocked
 
-        ' Reads a comma-separated list from the theme section. Only the first entry becomes the
+        ' Reads a comma-separated list from the applicationWL section, as DownloadWhiteLabel does. Only the first entry becomes the
         ' default layout name, while IsDefaultFile still treats every entry as a default.
-        Dim ar() As String = Split(WhiteLabelSupport.WhiteLabelString(Utilities.WhiteLabelSupport.ThemeItem.LAYOUT_LIST, Utilities.WhiteLabelSupport.WhitelabelSection.Theme, ""), ",")
+        Dim ar() As String = Split(WhiteLabelSupport.WhiteLabelString(Utilities.WhiteLabelSupport.ThemeItem.LAYOUT_LIST, Utilities.WhiteLabelSupport.WhitelabelSection.applicationWL, ""), ",")
         Dim toReturn As String = "[Default]"
         If ar.Count > 0 Then toReturn = ar(0)
         DefaultLayout = toReturn
@@ -752,7 +752,7 @@ Public Class LayoutManager
 
         ' Reads the configured list on every call. Entries are trimmed and both sides lower-cased,
         ' so with a list "Std, Pro" the name "pro" counts as default.
-        Dim items() As String = Split(WhiteLabelSupport.WhiteLabelString(Utilities.WhiteLabelSupport.ThemeItem.LAYOUT_LIST, Utilities.WhiteLabelSupport.WhitelabelSection.Theme, ""), ",")
+        Dim items() As String = Split(WhiteLabelSupport.WhiteLabelString(Utilities.WhiteLabelSupport.ThemeItem.LAYOUT_LIST, Utilities.WhiteLabelSupport.WhitelabelSection.applicationWL, ""), ",")
         Return items.Select(Function(layout) layout.Trim.ToLower).Contains(filename.ToLower)
 
     End Function

@@ -23,6 +23,8 @@ Namespace Global.LanroTra.Tests
             Dim tabs As Integer = CInt(appearance.Invoke(Function() TestEnvironment.Member(Of NTabControl)(appearance, "TabControl1").TabPages.Count))
             appearance.Invoke(Sub() appearance.Close())
             Assert.That(tabs, [Is].EqualTo(5))
+            ' The theme's layout list makes the default layout no custom one (not offered to delete).
+            Assert.That(TestEnvironment.Member(Of LayoutManager)(main, "_layoutMgr").IsDefaultFile("[Default]"), [Is].True)
             ' A tile's menu starts with the new-chart entry while fewer charts than the theme's maximum are open.
             main.Invoke(Sub()
                             Dim menu As New ContextMenuStrip
