@@ -16,8 +16,10 @@ Partial Public Class ClientCtrlPresenter
 
     ''' <summary>
     ''' Balance and equity allocations are worked out again for the listed and selected accounts;
-    ''' other types keep the amounts in _accountList. Every listed account is then loaded into the
-    ''' users grid, an id with no client as a dummy row.
+    ''' other types keep the amounts in _accountList. Every listed account, and every managed client
+    ''' of the active client that is not among the omitted ones (at 0 when unlisted, so that a group
+    ''' change moves it to the omitted list), is then loaded into the users grid, an id with no client
+    ''' as a dummy row.
     ''' </summary>
     Private Sub RecalculateAllAllocations()
         If _alloctype = Utilities.MoneyManager.AllocationType.Balance OrElse _alloctype = Utilities.MoneyManager.AllocationType.Equity Then
@@ -27,7 +29,8 @@ Partial Public Class ClientCtrlPresenter
                 _accountList(kvp.Key.AccountDetails.accountID) = kvp.Value
             Next
         End If
-        For Each id As String In _accountList.Keys.ToList()
+        Dim managed = ClsGlobalConfig.ClientManager.ActiveClient.ManagedClients.Keys.Where(Function(id) _omittedUsersTable.Rows.Find(id) Is Nothing)
+        For Each id As String In _accountList.Keys.Union(managed).ToList()
             Dim acct = ClsGlobalConfig.ClientManager.GetClient(id, False)
             If acct Is Nothing Then
                 AddDummyUserRow(id)

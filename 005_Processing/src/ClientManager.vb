@@ -574,8 +574,9 @@ Public Class ClientManager
     End Sub
 
     ''' <summary>
-    ''' Returns True when the active client's account id equals userId, or when the active client is
-    ''' a login-as-user session, which accepts updates for any id. It reads the shared
+    ''' Returns True when the active client's account id equals userId, when the active client is
+    ''' a login-as-user session, which accepts updates for any id, or when it is a money manager and
+    ''' userId one of its managed accounts (whose positions it adds up). It reads the shared
     ''' ClsGlobalConfig.ClientManager instance, not a caller's instance.
     ''' </summary>
     Public Shared Function ShouldBeReceivingPositionUpdatesFor(ByRef userId As String) As Boolean
@@ -583,7 +584,8 @@ Public Class ClientManager
         If ClsGlobalConfig.ClientManager.ActiveClient IsNot Nothing _
             AndAlso ((ClsGlobalConfig.ClientManager.ActiveClient.AccountDetails IsNot Nothing _
             AndAlso ClsGlobalConfig.ClientManager.ActiveClient.AccountDetails.accountID.Equals(userId)) _
-            OrElse ClsGlobalConfig.ClientManager.ActiveClient.UserType = UserType.Login_As_User) Then
+            OrElse ClsGlobalConfig.ClientManager.ActiveClient.UserType = UserType.Login_As_User _
+            OrElse (TypeOf ClsGlobalConfig.ClientManager.ActiveClient Is MoneyManagerClient AndAlso ClsGlobalConfig.ClientManager.ActiveClient.ManagedClients.ContainsKey(userId))) Then
             Return True
         End If
 

@@ -512,6 +512,13 @@ namespace TradingServer
             Order o = ReadOrder(m);
             if (o.Tif == '\0') o.Tif = '1';
             if (o.Currency == null && o.Pair != null && o.Pair.Length == 7) o.Currency = o.Pair.Substring(0, 3);
+            int n = m.isSetField(78) ? m.getInt(78) : 0;
+            for (int i = 1; i <= n; i++)
+            {
+                var g = new Group(78, 79);
+                m.getGroup(i, 78, g);
+                if (g.isSetField(79) && g.isSetField(80)) o.Allocations.Add(new KeyValuePair<string, decimal>(g.getField(79), decimal.Parse(g.getField(80), Inv)));
+            }
             _trading.NewOrder(book, o);
         }
 
@@ -717,7 +724,8 @@ namespace TradingServer
             if (requestType == "1") c.Positions = true;
             List<Message> reports;
             lock (_trading.Lock)
-                reports = book.Positions.Values.Where(p => p.Qty != 0).Select(p => PositionReport(book, p, Str(m, 710), "0")).ToList();
+                reports = new[] { book }.Concat(_trading.Data.Managed(book.Account.User).Select(a => _trading.BookOf(a.User)))
+                    .SelectMany(b => b.Positions.Values.Where(p => p.Qty != 0).Select(p => PositionReport(b, p, Str(m, 710), "0"))).ToList();
             Message ack = New("AO");
             ack.setField(721, NextId());
             ack.setField(710, Str(m, 710) ?? "");
@@ -772,7 +780,8 @@ namespace TradingServer
 
         public void PositionChanged(Book book, Position position)
         {
-            foreach (KeyValuePair<SessionID, Connection> p in Connections().Where(p => p.Value.Positions && (p.Value.Routed ?? p.Value.User) == book.Account.User))
+            // A managed account's positions are also reported to its money manager.
+            foreach (KeyValuePair<SessionID, Connection> p in Connections().Where(p => p.Value.Positions && ((p.Value.Routed ?? p.Value.User) == book.Account.User || (p.Value.Routed ?? p.Value.User) == book.Account.Manager)))
                 Post(PositionReport(book, position, null, "1"), p.Key);
             foreach (KeyValuePair<SessionID, Connection> p in Connections().Where(p => p.Value.Collateral && (p.Value.Routed ?? p.Value.User) == book.Account.User))
                 CollateralReport("0", p.Key, book, book.Fills.LastOrDefault());

@@ -29,6 +29,18 @@ namespace TradingServer
         public bool Opening;
         public decimal Commission;
         public string PositionId;
+
+        /// <summary>The part of this fill that an allocation gives to one account, under its own trade ID.</summary>
+        public Fill Share(decimal part, string tradeId)
+        {
+            var f = (Fill)MemberwiseClone();
+            f.TradeId = tradeId;
+            f.BaseQty = Math.Round(BaseQty * part, 2);
+            f.DealtAmount = Math.Round(DealtAmount * part, 2);
+            f.ContraAmount = Math.Round(ContraAmount * part, 2);
+            f.Commission = Math.Round(Commission * part, 2);
+            return f;
+        }
     }
 
     public class OrderEvent
@@ -75,6 +87,8 @@ namespace TradingServer
         public DateTime SubmitTime;
         public DateTime TransactTime;
         public List<OrderEvent> Events = new List<OrderEvent>();
+        /// <summary>A money manager's split of the order: account and amount (NoAllocs).</summary>
+        public List<KeyValuePair<string, decimal>> Allocations = new List<KeyValuePair<string, decimal>>();
         public decimal Leaves { get { return IsOpen ? Qty - CumQty : 0; } }
         public bool IsOpen { get { return Status == '0' || Status == '1' || Status == '5'; } }
     }
@@ -548,9 +562,24 @@ namespace TradingServer
             o.Status = '2';
             o.TransactTime = now;
             book.Fills.Add(fill);
-            Position p = Book(book, fill);
+            if (o.Allocations.Count == 0)
+            {
+                Position p = Book(book, fill);
+                Report(o, 'F', fill, null);
+                if (Events != null) Events.PositionChanged(book, p);
+                return;
+            }
+            // An allocated order is booked to the accounts that it is allocated to, each its share.
             Report(o, 'F', fill, null);
-            if (Events != null) Events.PositionChanged(book, p);
+            foreach (KeyValuePair<string, decimal> a in o.Allocations)
+            {
+                Book target = BookOf(a.Key);
+                if (target == null) continue;
+                Fill share = fill.Share(a.Value / o.Qty, NextId("T"));
+                target.Fills.Add(share);
+                Position p = Book(target, share);
+                if (Events != null) Events.PositionChanged(target, p);
+            }
         }
 
         /// <summary>Books a fill into the position, its realized P/L and the commission into the balance.</summary>
@@ -559,7 +588,8 @@ namespace TradingServer
             Position p;
             if (!book.Positions.TryGetValue(fill.Pair, out p))
             {
-                p = new Position { Id = "P" + book.Account.User + fill.Pair.Replace("/", ""), Pair = fill.Pair };
+                // A money manager's accounts hold their positions under the ID "0", the one that it adds them up under.
+                p = new Position { Id = book.Account.Manager != null ? "0" : "P" + book.Account.User + fill.Pair.Replace("/", ""), Pair = fill.Pair };
                 book.Positions[fill.Pair] = p;
             }
             fill.PositionId = p.Id;
