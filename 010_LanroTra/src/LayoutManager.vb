@@ -122,9 +122,11 @@ Public Class LayoutManager
             LoadLayout(_currentLayout)
         Else
             ' Neither a stored layout nor the default file exists. The current docking state is
-            ' written as the default file, then the database entry is loaded by name and deleting
-            ' is disabled.
+            ' written as the default file and stored as the current layout (the name under which
+            ' the exit files its instruments and charts), then the database entry is loaded by name
+            ' and deleting is disabled.
             SaveDefaultLayout()
+            HandleLastSavedLayout(Create)
 
             LoadLayoutFromDB(GetDefaultLayoutFile())
             DeleteMenuItemEnabled(False)
