@@ -26,10 +26,15 @@ if [ ! -e "$profile/modelTraderPlugin.db3" ]; then
     > "$profile/LanroTra.exe.config"
 fi
 
-(cd "$server" && exec mono TradingServer.exe < /dev/null) &
-server_pid=$!
-trap 'kill $server_pid 2>/dev/null' EXIT
-sleep 2
+# A stand-in server that already answers on its web port (started alone, as the README shows) is
+# used and left running; else one is started here and stopped when the program exits.
+port=$(sed -n 's/.*key="HttpPort" value="\([0-9]*\)".*/\1/p' "$server/TradingServer.exe.config")
+if ! (exec 3<>"/dev/tcp/127.0.0.1/$port") 2>/dev/null; then
+  (cd "$server" && exec mono TradingServer.exe < /dev/null) &
+  server_pid=$!
+  trap 'kill $server_pid 2>/dev/null' EXIT
+  sleep 2
+fi
 
 # The FIX engine finds its data dictionary and writes its logs under the current directory.
 cd "$program"
