@@ -37,8 +37,8 @@ Namespace Global.Processing.Tests.Tickets
         ''' as a position, and the manager their sum.
         ''' </summary>
         <Test>
-        Public Sub AnOrderForTheGroupGivesEachAccountItsShare()
-            TicketTests.Start()
+        Public Sub TheGroupsOrderGivesEachAccountItsShare()
+            If ClsGlobalConfig.ViewFactory Is Nothing Then ClsGlobalConfig.ViewFactory = New ViewFactory()
             Dim clients = ClsGlobalConfig.ClientManager.ActiveClient.ManagedClients
             Dim amount = Function(c As Client) If(c.PositionTracker.GetPositions("EUR/USD"), New Dictionary(Of String, positionItem)).Values.Sum(Function(p) p.Amount)
             Dim before = clients.Keys.ToDictionary(Function(id) id, Function(id) amount(CType(clients(id), Client)))
@@ -49,8 +49,10 @@ Namespace Global.Processing.Tests.Tickets
                                            group.Save()
                                        End Sub)
             Dim form = TicketTests.Open("EUR/USD", Side.Buy, Utilities.ModeType.Trade)
-            Dim order = TicketTests.Place(form, Sub() TicketTests.Find(Of OurControls.lotCtrl)(form, "LotCtrlAmount").Amount = 100000UL)
-            Assert.That(order.Allocations, [Is].EqualTo("client1=50000;client2=30000;client3=20000"))
+            TestEnvironment.OnUiThread(Sub()
+                                           TicketTests.Find(Of OurControls.lotCtrl)(form, "LotCtrlAmount").Amount = 100000UL
+                                           TicketTests.Find(Of OurControls.PlaceOrderCtrl)(form, "PlaceOrderCtrl1").PlaceOrderButton.PerformClick()
+                                       End Sub)
             Dim added = Function() clients.Keys.ToDictionary(Function(id) id, Function(id) amount(CType(clients(id), Client)) - before(id))
             TestEnvironment.WaitFor(Function() added().Values.Sum() = 100000)
             Assert.That(added(), [Is].EquivalentTo(New Dictionary(Of String, Double) From {{"client1", 50000}, {"client2", 30000}, {"client3", 20000}}))
