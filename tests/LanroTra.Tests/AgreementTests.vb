@@ -10,11 +10,13 @@ Namespace Global.LanroTra.Tests
         Private Shared Function Run(answer As String) As String
             Dim start As New ProcessStartInfo("mono", String.Join(" ", "LanroTra.Tests.dll", answer, Path.Combine(TestEnvironment.Folder, answer),
                                                                  TestEnvironment.FixPort, TestEnvironment.Web.BaseUrl, "demo2", "demo456")) With {
-                .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
+                .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
             Dim output As New Text.StringBuilder()
             Dim child As Process = Process.Start(start)
             AddHandler child.OutputDataReceived, Sub(s, e) output.AppendLine(e.Data)
+            AddHandler child.ErrorDataReceived, Sub(s, e) output.AppendLine(e.Data)
             child.BeginOutputReadLine()
+            child.BeginErrorReadLine()
             If Not child.WaitForExit(120000) Then child.Kill()
             child.WaitForExit()
             Return output.ToString()
