@@ -76,7 +76,9 @@ Public Class ActiveOrderTracker
     ''' <remarks></remarks>
     Public Sub TrackOrder(ByRef order As QFBaseOrderType, Optional ByVal prevClientOrderId As String = Nothing)
         ' The same object is stored under both IDs, so a lookup by either one reaches the same
-        ' instance.
+        ' instance. The FIX thread tracks orders while the blotters list them on the UI thread, so
+        ' changes and that list are made under one lock.
+        SyncLock ClientIdToOrder
         If order.CXOrderID IsNot Nothing Then
             CxIdToOrder(order.CXOrderID) = order
         End If
@@ -89,6 +91,7 @@ Public Class ActiveOrderTracker
             ' throw.
             ClientIdToOrder(order.ClientOrderId) = order
         End If
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -98,6 +101,7 @@ Public Class ActiveOrderTracker
     ''' <param name="cxOrderId">Server order id. Passing in Nothing makes this param ignored</param>
     ''' <remarks></remarks>
     Public Sub RemoveOrder(ByVal clientOrderId As String, ByVal cxOrderId As String)
+        SyncLock ClientIdToOrder
         If clientOrderId IsNot Nothing Then
             ' Dictionary.Remove returns False for a missing key, so removing an untracked ID does
             ' nothing.
@@ -108,6 +112,7 @@ Public Class ActiveOrderTracker
         If cxOrderId IsNot Nothing Then
             CxIdToOrder.Remove(cxOrderId)
         End If
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -115,9 +120,11 @@ Public Class ActiveOrderTracker
     ''' </summary>
     ''' <returns>a collection of all active orders</returns>
     Public Function GetActiveAllActiveOrders() As IEnumerable(Of QFBaseOrderType)
-        ' Union drops duplicates, so an instance stored in both maps is listed once. The result is
-        ' lazy and reads the dictionaries when it is enumerated, not when this method returns.
-        Return CxIdToOrder.Values.Union(ClientIdToOrder.Values)
+        ' Union drops duplicates, so an instance stored in both maps is listed once. The list is
+        ' taken when this method is called.
+        SyncLock ClientIdToOrder
+            Return CxIdToOrder.Values.Union(ClientIdToOrder.Values).ToList()
+        End SyncLock
     End Function
 
     ''' <summary>
@@ -125,8 +132,10 @@ Public Class ActiveOrderTracker
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub Clear()
+        SyncLock ClientIdToOrder
         ClientIdToOrder.Clear()
         CxIdToOrder.Clear()
+        End SyncLock
     End Sub
 
 End Class
