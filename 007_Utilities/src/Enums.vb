@@ -139,7 +139,6 @@ Public Enum DataUpdateType
     ' Other names of the members above (same value)
     Bar = LatestBarUpdate
     CHANGEDBAR = LatestBarUpdate
-    Update = LatestBarUpdate
     NewBar = NewBarUpdate
     TopOfBookBid = TopOfBookBidUpdate
     Bid = TopOfBookBidUpdate
@@ -147,6 +146,7 @@ Public Enum DataUpdateType
     NewBid = TopOfBookBidUpdate
     OnBid = TopOfBookBidUpdate
     BidRefresh = TopOfBookBidUpdate
+    Update = TopOfBookBidUpdate
     TopOfBookAsk = TopOfBookOfferUpdate
     Offer = TopOfBookOfferUpdate
     ASKS_UPDATE_TYPE = TopOfBookOfferUpdate

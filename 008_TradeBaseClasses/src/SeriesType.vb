@@ -112,8 +112,12 @@ Public Class SeriesType
                 Else
                     Return GraphTime.OneMin
                 End If
+            Case TimeIncrement.HourIncrement
+                Return GraphTime.OneHour
             Case TimeIncrement.DayIncrement
                 Return GraphTime.OneDay
+            Case TimeIncrement.Weekly
+                Return GraphTime.Weekly
             Case TimeIncrement.Months
                 Return GraphTime.monthly
             Case TimeIncrement.Years
@@ -147,12 +151,14 @@ Public Class SeriesType
 
     ''' <summary>
     ''' Does nothing for a historical series. A datapoint series drops its REFRESH subscription,
-    ''' and a bar series drops both NEWBAR and CHANGEDBAR.
+    ''' a real-time series its top-of-book one, and a bar series both NEWBAR and CHANGEDBAR.
     ''' </summary>
     Public Sub UnRegisterForDataUpdates(ByVal cb As OnDataUpdate)
         If (Not Me.Live) Then Return
         If (Me.TimeType = TimeIncrement.Datapoints) Then
             _dataSource.UnregisterForData(Me, cb, DataUpdateType.REFRESH)
+        ElseIf Me.TimeType = TimeIncrement.RealTime Then
+            _dataSource.UnregisterForData(Me, cb, DataUpdateType.TopOfBook)
         Else
             _dataSource.UnregisterForData(Me, cb, DataUpdateType.NEWBAR)
             _dataSource.UnregisterForData(Me, cb, DataUpdateType.CHANGEDBAR)
@@ -160,13 +166,16 @@ Public Class SeriesType
     End Sub
 
     ''' <summary>
-    ''' Does nothing for a historical series. A datapoint series subscribes to BIGCHANGE, and a
-    ''' bar series subscribes to NEWBAR and CHANGEDBAR for the same callback.
+    ''' Does nothing for a historical series. A datapoint series subscribes to BIGCHANGE, a
+    ''' real-time series to the top of book, and a bar series to NEWBAR and CHANGEDBAR for the
+    ''' same callback.
     ''' </summary>
     Public Sub RegisterForDataUpdates(ByVal cb As OnDataUpdate)
         If (Not Me.Live) Then Return
         If Me.TimeType = TimeIncrement.Datapoints Then
             _dataSource.RegisterForData(Me, cb, DataUpdateType.BIGCHANGE)
+        ElseIf Me.TimeType = TimeIncrement.RealTime Then
+            _dataSource.RegisterForData(Me, cb, DataUpdateType.TopOfBook)
         Else
             _dataSource.RegisterForData(Me, cb, DataUpdateType.NEWBAR)
             _dataSource.RegisterForData(Me, cb, DataUpdateType.CHANGEDBAR)

@@ -47,7 +47,8 @@ Public Class frmSaveTemplate
 
     End Sub
     Private Sub CloseMe(ByVal sender As Object, ByVal e As EventArgs) Handles Saver1.Disposed
-        Me.Close()
+        ' Saver is also disposed with this form, which is then closing already.
+        If Not Disposing Then Me.Close()
     End Sub
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClose.Click
         Me.Close()

@@ -253,12 +253,12 @@ namespace valrinex.prochart.studies
 		/// <summary>
 		/// Sets the properties, in order, from ';'-separated values; each value is read as the type
 		/// of the default it replaces (whole number, number, price type or text), and values beyond
-		/// the properties are ignored.
+		/// the properties are ignored; "-1", which a newly added study is given, keeps the defaults.
 		/// </summary>
 		public void SetParams(string s)
 		{
 			PropertySet set = (PropertySet)defaultPropertySet.Clone();
-			string[] tokens = s.Split(';');
+			string[] tokens = s == "-1" ? new string[0] : s.Split(';');
 			for (int i = 0; i < tokens.Length && i < set.parameters.Count; i++)
 			{
 				string token = tokens[i].Trim();

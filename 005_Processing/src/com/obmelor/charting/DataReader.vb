@@ -152,9 +152,22 @@ Public Class DataReader
             Case PUBDEFS.INTERVAL_THIRTY_MINUTES
                 interval_type = TimeIncrement.MinuteIncrement
                 number = 30
+            Case PUBDEFS.INTERVAL_ONE_HOUR
+                interval_type = TimeIncrement.HourIncrement
+            Case PUBDEFS.INTERVAL_TWO_HOURS
+                interval_type = TimeIncrement.HourIncrement
+                number = 2
+            Case PUBDEFS.INTERVAL_FOUR_HOURS
+                interval_type = TimeIncrement.HourIncrement
+                number = 4
+            Case PUBDEFS.INTERVAL_EIGHT_HOURS
+                interval_type = TimeIncrement.HourIncrement
+                number = 8
             Case PUBDEFS.INTERVAL_DAILY
                 interval_type = TimeIncrement.DayIncrement
                 number = 1
+            Case PUBDEFS.INTERVAL_WEEKLY
+                interval_type = TimeIncrement.Weekly
         End Select
 
         ' The pair comes from dataHandler, so the field must be set before this runs, as

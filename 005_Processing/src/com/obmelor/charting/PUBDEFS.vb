@@ -15,7 +15,12 @@ Namespace com.obmelor.charting
         Public Const INTERVAL_FIVE_MINUTES As Integer = valrinex.prochart.IDataConsumer_Constants.FIVE_MINUTES
         Public Const INTERVAL_FIFTEEN_MINUTES As Integer = valrinex.prochart.IDataConsumer_Constants.FIFTEEN_MINUTES
         Public Const INTERVAL_THIRTY_MINUTES As Integer = valrinex.prochart.IDataConsumer_Constants.THIRTY_MINUTES
+        Public Const INTERVAL_ONE_HOUR As Integer = valrinex.prochart.IDataConsumer_Constants.ONE_HOUR
+        Public Const INTERVAL_TWO_HOURS As Integer = valrinex.prochart.IDataConsumer_Constants.TWO_HOURS
+        Public Const INTERVAL_FOUR_HOURS As Integer = valrinex.prochart.IDataConsumer_Constants.FOUR_HOURS
+        Public Const INTERVAL_EIGHT_HOURS As Integer = valrinex.prochart.IDataConsumer_Constants.EIGHT_HOURS
         Public Const INTERVAL_DAILY As Integer = valrinex.prochart.IDataConsumer_Constants.DAILY
+        Public Const INTERVAL_WEEKLY As Integer = valrinex.prochart.IDataConsumer_Constants.WEEKLY
     End Class
 
 End Namespace

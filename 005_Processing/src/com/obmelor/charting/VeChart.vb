@@ -96,11 +96,12 @@ Namespace com.obmelor.charting
         '
         ' Setting context menu items for the chart
         Public Overrides Sub SetContextMenu(ByVal menuItems() As ToolStripItem)
-            ' The given items are placed into a fresh strip in array order before it is handed to
-            ' the control.
+            ' The given items are taken from the strip that held them and placed into a fresh strip
+            ' in array order before it is handed to the control.
             Dim cms As ContextMenuStrip = New ContextMenuStrip()
             Dim y As ToolStripItem
             For Each y In menuItems
+                If y.Owner IsNot Nothing Then y.Owner.Items.Remove(y)
                 cms.Items.Add(y)
             Next y
             _chartingControlObject.SetContextMenu(cms)
