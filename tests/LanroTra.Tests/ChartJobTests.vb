@@ -11,10 +11,20 @@ Namespace Global.LanroTra.Tests
     <TestFixture, NonParallelizable>
     Public Class ChartJobTests
         Private _main As FrmMain
+        Private ReadOnly _opened As New List(Of Displayer)
 
         <OneTimeSetUp>
         Public Sub LogOn()
             _main = TestEnvironment.MainWindow()
+        End Sub
+
+        ''' <summary>Closes the charts a test opened, as their close buttons do.</summary>
+        <TearDown>
+        Public Sub CloseCharts()
+            For Each chart In _opened
+                _main.Invoke(Sub() chart.Close(True))
+            Next
+            _opened.Clear()
         End Sub
 
         ''' <summary>A new chart of a pair that has its rate tile, once it shows its bars.</summary>
@@ -25,6 +35,7 @@ Namespace Global.LanroTra.Tests
             Dim title As String = TestEnvironment.Member(Of String)(ClsGlobalConfig.TradeDisplayManager, "ChartToNew")
             _main.Invoke(Sub() ClsGlobalConfig.TradeDisplayManager.DrawChart(pair, title))
             Dim chart As Displayer = ClsGlobalConfig.ChartContainer.ActiveChart
+            _opened.Add(chart)
             Assert.That(TestEnvironment.WaitFor(Function() Not chart.Loading AndAlso Bars(chart) > 0), [Is].True)
             Return chart
         End Function
