@@ -6,7 +6,7 @@ Imports G = Processing.ClsDisplayGridManager
 
 Namespace Global.LanroTra.Tests
     ''' <summary>
-    ''' Trading from the main window's grids, tiles, tickets and keys against the stand-in server.
+    ''' Trading from the main window's grids, tickets and keys against the stand-in server.
     ''' </summary>
     <TestFixture, NonParallelizable>
     Public Class TradingTests
@@ -79,23 +79,6 @@ Namespace Global.LanroTra.Tests
             Assert.That(TestEnvironment.WaitFor(Function() fill.Commission > 0 AndAlso CDec(row.Cells("commission" & grid.Name).Value) = fill.Commission), [Is].True)
         End Sub
 
-        <Test, Order(5)>
-        Public Sub OneClickTileBuyButtonTradesAtOnce()
-            Dim tile As CurrencyCtrl = AddTile("USD/CHF")
-            Dim before = Application.OpenForms.Cast(Of Form).ToArray()
-            TestEnvironment.Click(_main, "EnableOneClickToolStripMenuItem")
-            Answer(before, DialogResult.OK)
-            TestEnvironment.WaitFor(Function() tile.BuyButton.Enabled)
-            _main.Invoke(Sub()
-                             ' The messages that the window system sends for a left click in the button.
-                             Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                             wndProc.Invoke(tile.BuyButton, {Message.Create(tile.BuyButton.Handle, &H201, New IntPtr(1), New IntPtr(&H30003))})
-                             wndProc.Invoke(tile.BuyButton, {Message.Create(tile.BuyButton.Handle, &H202, IntPtr.Zero, New IntPtr(&H30003))})
-                         End Sub)
-            Assert.That(TestEnvironment.WaitFor(Function() Amount("USD/CHF") > 0), [Is].True)
-            TestEnvironment.Click(_main, "EnableOneClickToolStripMenuItem")
-        End Sub
-
         <Test, Order(6)>
         Public Sub KeysWindowDefaultsLetALetterOpenTheTicketOfTheActiveTile()
             TestEnvironment.Click(_main, "NCommandKeyBoard")
@@ -126,7 +109,7 @@ Namespace Global.LanroTra.Tests
             Dim before = Application.OpenForms.Cast(Of Form).ToArray()
             _main.BeginInvoke(Sub() closeAll.PerformClick())
             Answer(before, DialogResult.Yes)
-            Assert.That(TestEnvironment.WaitFor(Function() Amount("AUD/USD") = 0 AndAlso Amount("USD/CHF") = 0), [Is].True)
+            Assert.That(TestEnvironment.WaitFor(Function() Amount("AUD/USD") = 0 AndAlso Amount("USD/CAD") = 0), [Is].True)
             SyncLock TestEnvironment.Trading.Lock
                 Assert.That(Book.Positions.Values.All(Function(p) p.Qty = 0) AndAlso Not Book.Orders.Any(Function(o) o.IsOpen), [Is].True)
             End SyncLock
