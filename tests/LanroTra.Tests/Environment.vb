@@ -105,9 +105,9 @@ Namespace Global.LanroTra.Tests
             ' A user who has not accepted the hub's agreement is shown it first.
             Dim main As FrmMain = Nothing
             WaitFor(Function()
-                        Dim agreement = Application.OpenForms.OfType(Of frmAgreementScrn).FirstOrDefault(Function(f) f.Visible)
+                        Dim agreement = Application.OpenForms.OfType(Of frmAgreementScrn).FirstOrDefault(Function(f) Shown(f))
                         If agreement IsNot Nothing Then agreement.Invoke(Sub() CType(Find(agreement, "btnOK"), Button).PerformClick())
-                        main = Application.OpenForms.OfType(Of FrmMain).FirstOrDefault(Function(f) f.Visible)
+                        main = Application.OpenForms.OfType(Of FrmMain).FirstOrDefault(Function(f) Shown(f))
                         Return main IsNot Nothing
                     End Function)
             Return main
@@ -126,7 +126,7 @@ Namespace Global.LanroTra.Tests
             End If
             Dim found As Form = Nothing
             WaitFor(Function()
-                        found = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = formType AndAlso Not before.Contains(f))
+                        found = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) Shown(f) AndAlso f.GetType().Name = formType AndAlso Not before.Contains(f))
                         Return found IsNot Nothing
                     End Function)
             Return found
@@ -152,10 +152,18 @@ Namespace Global.LanroTra.Tests
         Public Shared Function WaitForForm(Of T As Form)(Optional except As Form() = Nothing) As T
             Dim found As T = Nothing
             WaitFor(Function()
-                        found = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso (except Is Nothing OrElse Not except.Contains(f)))
+                        found = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) Shown(f) AndAlso (except Is Nothing OrElse Not except.Contains(f)))
                         Return found IsNot Nothing
                     End Function)
             Return found
+        End Function
+
+        ''' <summary>
+        ''' A form is shown once its Load has run; Mono makes it visible before that.
+        ''' </summary>
+        Public Shared Function Shown(form As Form) As Boolean
+            Dim loaded As FieldInfo = GetType(Form).GetField("is_loaded", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Return form.Visible AndAlso (loaded Is Nothing OrElse CBool(loaded.GetValue(form)))
         End Function
 
         Public Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean

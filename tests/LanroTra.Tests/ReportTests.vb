@@ -58,7 +58,7 @@ Namespace Global.LanroTra.Tests
             report.BeginInvoke(Sub() TestEnvironment.Member(Of Nevron.UI.WinForm.Controls.NCommand)(report, "NSaveAsTextCommand").PerformClick())
             Dim fileForm As Form = Nothing
             TestEnvironment.WaitFor(Function()
-                                        fileForm = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso Not before.Contains(f))
+                                        fileForm = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) TestEnvironment.Shown(f) AndAlso Not before.Contains(f))
                                         Return fileForm IsNot Nothing
                                     End Function)
             fileForm.Invoke(Sub() fileForm.Controls.OfType(Of Button).Single(Function(b) b.Text = "Save").PerformClick())
