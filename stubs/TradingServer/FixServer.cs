@@ -489,7 +489,7 @@ namespace TradingServer
                 Qty = Dec(m, 38) ?? 0,
                 Currency = Str(m, 15),
                 Price = Dec(m, 44),
-                StopPx = Dec(m, 99),
+                StopPx = Dec(m, 99) ?? Dec(m, 7570),
                 StopSide = m.isSetField(7534) ? m.getInt(7534) : 0,
                 TrailBy = Dec(m, 7587),
                 MaxSlippage = Dec(m, 7588),
@@ -499,6 +499,12 @@ namespace TradingServer
                 Leg2Stop = Dec(m, 7542),
                 Leg2StopSide = m.isSetField(7543) ? m.getInt(7543) : 0,
                 Leg2Limit = Dec(m, 7544),
+                Leg1Type = (Str(m, 7569) ?? "F")[0],
+                ThenType = (Str(m, 7535) ?? "\0")[0],
+                ThenSide = (Str(m, 7536) ?? "\0")[0],
+                ThenStop = Dec(m, 7537),
+                ThenLimit = Dec(m, 7538),
+                ThenStopSide = m.isSetField(7539) ? m.getInt(7539) : 0,
                 Tif = (Str(m, 59) ?? "\0")[0],
                 ExpireDate = Str(m, 432),
                 ExpireSpan = Str(m, 7558)
@@ -647,7 +653,8 @@ namespace TradingServer
             r.setField(59, o.Tif.ToString());
             if (o.Currency != null) r.setField(15, o.Currency);
             if (o.Price != null) r.setField(44, Num(o.Price.Value));
-            if (o.StopPx != null) r.setField(99, Num(o.StopPx.Value));
+            bool ifDone = o.Type == 'X' || o.Type == 'Y';
+            if (o.StopPx != null) r.setField(ifDone ? 7570 : 99, Num(o.StopPx.Value));
             if (o.StopSide != 0) r.setField(7534, o.StopSide.ToString(Inv));
             if (o.Type == 'V')
             {
@@ -655,18 +662,34 @@ namespace TradingServer
                 if (o.MaxSlippage != null) r.setField(7588, Num(o.MaxSlippage.Value));
                 if (o.StopPx != null) r.setField(7589, Num(o.StopPx.Value));
             }
-            if (o.Type == 'W')
+            if (ifDone)
             {
+                // The if-done's legs as the client reads them: first leg type and status, second leg type, side, prices, open amount and fill; 7545 names the leg of a fill.
+                r.setField(7569, o.Leg1Type.ToString());
+                if (o.Type == 'Y' || o.ThenType != '\0') r.setField(7535, o.Type == 'Y' ? "W" : o.ThenType.ToString());
+                if (o.ThenSide != '\0') r.setField(7536, o.ThenSide.ToString());
+                if (o.ThenStop != null) r.setField(7537, Num(o.ThenStop.Value));
+                if (o.ThenLimit != null) r.setField(7538, Num(o.ThenLimit.Value));
+                if (o.ThenStopSide != 0) r.setField(7539, o.ThenStopSide.ToString(Inv));
+                r.setField(7545, o.ThenCumQty > 0 ? "2" : "1");
+                r.setField(7547, (o.Done ? '2' : o.Status).ToString());
+                r.setField(7556, Num(o.Done ? o.Leaves : 0));
+                r.setField(7554, Num(o.ThenAvgPx));
+                r.setField(7555, Num(o.ThenCumQty));
+            }
+            if (o.Type == 'W' || o.Type == 'Y')
+            {
+                decimal legQty = o.Type == 'Y' ? o.ThenCumQty : o.CumQty, legPx = o.Type == 'Y' ? o.ThenAvgPx : o.AvgPx;
                 if (o.Leg1Limit != null) r.setField(7540, Num(o.Leg1Limit.Value));
                 r.setField(7541, o.Leg2Type == '4' ? "4" : "3");
                 if (o.Leg2Stop != null) r.setField(7542, Num(o.Leg2Stop.Value));
                 r.setField(7543, (o.Leg2StopSide == 0 ? (o.Side == '1' ? 2 : 1) : o.Leg2StopSide).ToString(Inv));
                 if (o.Leg2Limit != null) r.setField(7544, Num(o.Leg2Limit.Value));
                 r.setField(7546, (o.ExecutedLeg == 0 ? 1 : o.ExecutedLeg).ToString(Inv));
-                r.setField(7549, Num(o.ExecutedLeg == 1 ? o.CumQty : 0));
-                r.setField(7551, Num(o.ExecutedLeg == 2 ? o.CumQty : 0));
-                r.setField(7548, Num(o.ExecutedLeg == 1 ? o.AvgPx : 0));
-                r.setField(7550, Num(o.ExecutedLeg == 2 ? o.AvgPx : 0));
+                r.setField(7549, Num(o.ExecutedLeg == 1 ? legQty : 0));
+                r.setField(7551, Num(o.ExecutedLeg == 2 ? legQty : 0));
+                r.setField(7548, Num(o.ExecutedLeg == 1 ? legPx : 0));
+                r.setField(7550, Num(o.ExecutedLeg == 2 ? legPx : 0));
             }
             if (o.ExpireAt != null) r.setField(126, Stamp(o.ExpireAt.Value));
             if (o.ExpireSpan != null) r.setField(7558, o.ExpireSpan);

@@ -77,6 +77,16 @@ namespace TradingServer
         public int Leg2StopSide;
         public decimal? Leg2Limit;
         public int ExecutedLeg;
+        /// <summary>An if-done's first leg (market, limit, stop or stop-limit) and its second, placed when the first is done.</summary>
+        public char Leg1Type;
+        public char ThenType;
+        public char ThenSide;
+        public decimal? ThenStop;
+        public int ThenStopSide;
+        public decimal? ThenLimit;
+        public bool Done;
+        public decimal ThenCumQty;
+        public decimal ThenAvgPx;
         public char Tif = '1';
         public string ExpireDate;
         public string ExpireSpan;
@@ -90,7 +100,7 @@ namespace TradingServer
         public List<OrderEvent> Events = new List<OrderEvent>();
         /// <summary>A money manager's split of the order: account and amount (NoAllocs).</summary>
         public List<KeyValuePair<string, decimal>> Allocations = new List<KeyValuePair<string, decimal>>();
-        public decimal Leaves { get { return IsOpen ? Qty - CumQty : 0; } }
+        public decimal Leaves { get { return IsOpen ? (Done ? CumQty - ThenCumQty : Qty - CumQty) : 0; } }
         public bool IsOpen { get { return Status == '0' || Status == '1' || Status == '5'; } }
     }
 
@@ -322,8 +332,10 @@ namespace TradingServer
                 string reject = null;
                 if (inst == null) reject = "Unknown symbol";
                 else if (o.Qty < inst.MinAmount) reject = "invalid amount";
-                else if ("CTFR34VWZ".IndexOf(o.Type) < 0) reject = "Unsupported order type";
-                else if (o.Type == 'W' ? o.Leg1Limit == null || o.Leg2Stop == null
+                else if ("CTFR34VWZXY".IndexOf(o.Type) < 0 || (o.Type == 'X' || o.Type == 'Y') && ("CF34".IndexOf(o.Leg1Type) < 0 || o.Type == 'X' && "F34".IndexOf(o.ThenType) < 0))
+                    reject = "Unsupported order type";
+                else if (o.Type == 'X' || o.Type == 'Y' ? !Priced(o.Leg1Type, o.Price, o.StopPx) || (o.Type == 'X' ? !Priced(o.ThenType, o.ThenLimit, o.ThenStop) : o.Leg1Limit == null || o.Leg2Stop == null)
+                         : o.Type == 'W' ? o.Leg1Limit == null || o.Leg2Stop == null
                          : ("FRZ4".IndexOf(o.Type) >= 0 && o.Price == null) || ("34".IndexOf(o.Type) >= 0 && o.StopPx == null) || (o.Type == 'V' && o.TrailBy == null))
                     reject = "Missing price";
                 else if (!SetExpiry(o)) reject = "invalid expiration";
@@ -471,8 +483,37 @@ namespace TradingServer
                     if (!o.Triggered && Stopped(o.Side, o.Leg2StopSide, bid, offer, o.Leg2Stop.Value)) o.Triggered = true;
                     if (o.Triggered && (o.Leg2Type != '4' || Crossed(o.Side, rate, o.Leg2Limit ?? rate))) { Execute(book, o, rate, 2); return true; }
                     return false;
+                case 'X':
+                case 'Y':
+                    // The first leg works as its own type; once it is done, the second leg (of "Y" an OCO pair: leg 1 limit, leg 2 stop) on its own side.
+                    if (!o.Done)
+                    {
+                        if (!Hits(o, o.Leg1Type, o.Side, o.Price, o.StopPx, o.StopSide, bid, offer)) return false;
+                        Execute(book, o, rate, 0);
+                        return true;
+                    }
+                    int leg = o.Type == 'X' ? (Hits(o, o.ThenType, o.ThenSide, o.ThenLimit, o.ThenStop, o.ThenStopSide, bid, offer) ? 2 : 0)
+                        : Hits(o, 'F', o.ThenSide, o.Leg1Limit, null, 0, bid, offer) ? 1
+                        : Hits(o, o.Leg2Type == '4' ? '4' : '3', o.ThenSide, o.Leg2Limit, o.Leg2Stop, o.Leg2StopSide, bid, offer) ? 2 : 0;
+                    if (leg == 0) return false;
+                    Execute(book, o, o.ThenSide == '1' ? offer : bid, leg);
+                    return true;
             }
             return false;
+        }
+
+        private static bool Priced(char type, decimal? limit, decimal? stop)
+        {
+            return ("F4".IndexOf(type) < 0 || limit != null) && ("34".IndexOf(type) < 0 || stop != null);
+        }
+
+        /// <summary>Whether a leg of the type fills at the current rates; a stop-limit keeps its trigger in the order.</summary>
+        private static bool Hits(Order o, char type, char side, decimal? limit, decimal? stop, int stopSide, decimal bid, decimal offer)
+        {
+            if (type == 'C') return true;
+            if (type == '3') return Stopped(side, stopSide, bid, offer, stop.Value);
+            if (type == '4' && !o.Triggered && Stopped(side, stopSide, bid, offer, stop.Value)) o.Triggered = true;
+            return (type != '4' || o.Triggered) && Crossed(side, side == '1' ? offer : bid, limit.Value);
         }
 
         private static bool Crossed(char side, decimal rate, decimal limit)
@@ -532,11 +573,12 @@ namespace TradingServer
             return TimeZoneInfo.CreateCustomTimeZone("NY", TimeSpan.FromHours(-5), "NY", "NY");
         }
 
-        /// <summary>Fills the whole open amount at the rate; leg is the OCO leg that executed, else 0.</summary>
+        /// <summary>Fills the whole open amount at the rate; leg is the OCO leg that executed, else 0. An if-done's second leg fills the first one's amount.</summary>
         private void Execute(Book book, Order o, decimal price, int leg)
         {
             Instrument inst = Data.FindInstrument(o.Pair);
-            decimal amount = o.Qty - o.CumQty;
+            bool then = o.Done;
+            decimal amount = then ? o.CumQty - o.ThenCumQty : o.Qty - o.CumQty;
             bool termDealt = o.Currency == inst.Term;
             decimal baseQty = termDealt ? Math.Round(amount / price, 2) : amount;
             decimal contra = termDealt ? baseQty : Math.Round(amount * price, 2);
@@ -546,7 +588,7 @@ namespace TradingServer
                 TradeId = NextId("T"),
                 Order = o,
                 Pair = o.Pair,
-                Side = o.Side,
+                Side = then ? o.ThenSide : o.Side,
                 BaseQty = baseQty,
                 Price = price,
                 Time = now,
@@ -557,10 +599,20 @@ namespace TradingServer
                 Leg = leg,
                 Commission = Math.Round(Math.Abs(Convert(baseQty, inst.Base, book.Account.Currency)) / 1000000m * Data.CommissionPerMillion, 2)
             };
-            o.AvgPx = o.CumQty + amount == 0 ? price : (o.AvgPx * o.CumQty + price * amount) / (o.CumQty + amount);
-            o.CumQty += amount;
+            if (then)
+            {
+                o.ThenAvgPx = price;
+                o.ThenCumQty += amount;
+            }
+            else
+            {
+                o.AvgPx = o.CumQty + amount == 0 ? price : (o.AvgPx * o.CumQty + price * amount) / (o.CumQty + amount);
+                o.CumQty += amount;
+                o.Done = o.Type == 'X' || o.Type == 'Y';
+                o.Triggered = false;
+            }
             o.ExecutedLeg = leg;
-            o.Status = '2';
+            o.Status = o.Done && !then ? '1' : '2';
             o.TransactTime = now;
             book.Fills.Add(fill);
             if (o.Allocations.Count == 0)
