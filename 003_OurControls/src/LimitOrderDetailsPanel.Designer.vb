@@ -54,7 +54,7 @@ Partial Class LimitOrderDetailsPanel
         Me.LayoutTable.RowStyles.Add(New System.Windows.Forms.RowStyle)
         Me.LayoutTable.RowStyles.Add(New System.Windows.Forms.RowStyle)
         Me.LayoutTable.RowStyles.Add(New System.Windows.Forms.RowStyle)
-        Me.LayoutTable.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 20.0!))
+        Me.LayoutTable.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.LayoutTable.Size = New System.Drawing.Size(442, 250)
         Me.LayoutTable.TabIndex = 36
         '
