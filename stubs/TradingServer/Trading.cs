@@ -443,7 +443,8 @@ namespace TradingServer
                 {
                     foreach (Order o in book.Orders.Where(x => x.IsOpen).ToList())
                     {
-                        if (o.ExpireAt != null && now >= o.ExpireAt) Close(o, 'C', 'C', "Expired");
+                        // An if-done's expiry bounds its first leg; once that is done, the second leg works until it fills or is cancelled.
+                        if (o.ExpireAt != null && now >= o.ExpireAt && !o.Done) Close(o, 'C', 'C', "Expired");
                         else Check(book, o);
                     }
                 }
