@@ -550,13 +550,13 @@ namespace TradingServer
         private static readonly Dictionary<char, string> EventTypes = new Dictionary<char, string>
         { { '0', "NewOrd" }, { 'F', "Filled" }, { '4', "Cancelled" }, { '5', "Replaced" }, { 'C', "Expired" }, { '8', "NewOrd" } };
         private static readonly Dictionary<char, string> OrderStates = new Dictionary<char, string>
-        { { '0', "NEW_ORD" }, { '1', "PartialFill" }, { '2', "Filled" }, { '4', "CANCELLED" }, { '8', "REJECTED" }, { 'C', "EXPIRED" } };
+        { { '0', "NEW_ORD" }, { '1', "PartiallyFilled" }, { '2', "Filled" }, { '4', "Canceled" }, { '8', "Rejected" }, { 'C', "Expired" } };
 
         private XElement OrderEventElement(Call c, Order o, OrderEvent e)
         {
             XNamespace oh = c.Ns("orderhistory");
             string type = o.Type == 'C' || o.Type == 'T' ? "MarketOE" : o.Type == '3' ? "StopOE" : o.Type == '4' ? "StopLimitOE"
-                : o.Type == 'V' ? "TrailingStopOE" : o.Type == 'W' ? "OcoOE" : "LimitOE";
+                : o.Type == 'V' ? "TrailingStopOE" : o.Type == 'W' ? "OcoOE" : o.Type == 'X' ? "IfDoneOE" : o.Type == 'Y' ? "IfDoneOcoOE" : "LimitOE";
             Instrument inst = _trading.Data.FindInstrument(o.Pair);
             var x = new XElement(oh + "orders", new XAttribute(Xsi + "type", type), new XAttribute(XNamespace.Xmlns + "oh", oh),
                 new XElement(oh + "transTime", Time(e.Time)),
@@ -603,8 +603,36 @@ namespace TradingServer
                         new XElement(oh + "l2StopSide", StopSide(o.Side, o.Leg2StopSide)),
                         new XElement(oh + "l2BuySell", o.Side == '1' ? "BUY" : "SELL"));
                     break;
+                case "IfDoneOE":
+                case "IfDoneOcoOE":
+                    // The first leg, the leg of a fill (an OCO pair's legs are the third), then the second leg or OCO pair on the amount still open.
+                    string side = o.ThenSide == '1' ? "BUY" : "SELL", open = Num(o.Done && o.IsOpen ? o.CumQty - o.ThenCumQty : 0);
+                    x.Add(new XElement(oh + "l1OT", LegType(o.Leg1Type)),
+                        o.Price == null ? null : new XElement(oh + "l1LimitRate", Num(o.Price.Value)),
+                        o.StopPx == null ? null : new XElement(oh + "l1StopRate", Num(o.StopPx.Value)),
+                        o.StopPx == null ? null : new XElement(oh + "l1StopSide", StopSide(o.Side, o.StopSide)),
+                        e.Fill == null ? null : new XElement(oh + "leg", e.Fill.Leg == 0 ? "Leg1" : type == "IfDoneOE" ? "Leg2" : e.Fill.Leg == 1 ? "Leg3OcoFirstLeg" : "Leg3OcoSecondLeg"));
+                    if (type == "IfDoneOE")
+                        x.Add(new XElement(oh + "l2OT", LegType(o.ThenType)), new XElement(oh + "l2BuySell", side),
+                            o.ThenLimit == null ? null : new XElement(oh + "l2LimitRate", Num(o.ThenLimit.Value)),
+                            o.ThenStop == null ? null : new XElement(oh + "l2StopRate", Num(o.ThenStop.Value)),
+                            o.ThenStop == null ? null : new XElement(oh + "l2StopSide", StopSide(o.ThenSide, o.ThenStopSide)),
+                            new XElement(oh + "l2AvailAmt", open));
+                    else
+                        x.Add(new XElement(oh + "ocoL1BuySell", side), new XElement(oh + "ocoL1LimitRate", Num(o.Leg1Limit ?? 0)), new XElement(oh + "ocoL1AvailAmt", open),
+                            new XElement(oh + "ocoL2OT", o.Leg2Type == '4' ? "STOP_LIMIT" : "STOP"), new XElement(oh + "ocoL2BuySell", side),
+                            o.Leg2Limit == null ? null : new XElement(oh + "ocoL2LimitRate", Num(o.Leg2Limit.Value)),
+                            new XElement(oh + "ocoL2StopRate", Num(o.Leg2Stop ?? 0)),
+                            new XElement(oh + "ocoL2StopSide", StopSide(o.ThenSide, o.Leg2StopSide)),
+                            new XElement(oh + "ocoL2AvailAmt", open));
+                    break;
             }
             return x;
+        }
+
+        private static string LegType(char type)
+        {
+            return type == 'C' ? "MARKET" : type == '3' ? "STOP" : type == '4' ? "STOP_LIMIT" : "LIMIT";
         }
 
         private static string StopSide(char side, int stopSide)

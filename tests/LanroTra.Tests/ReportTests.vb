@@ -14,10 +14,10 @@ Namespace Global.LanroTra.Tests
         Public Sub Trade()
             _main = TestEnvironment.MainWindow()
             Dim book = TestEnvironment.Trading.BookOf("demo")
-            If book.Fills.Count > 0 Then Return
+            If book.Fills.Any(Function(f) f.Pair = "EUR/USD") Then Return
             Dim order = New OrderFactory("EUR/USD", "EUR", QuickFixEngineConstants.SideType.Buy, 5, "T").GetMarketOrder(100000UL, Nothing, 0)
             ClsGlobalConfig.TradeManager.SendOrder(order)
-            Assert.That(TestEnvironment.WaitFor(Function() book.Fills.Count > 0), [Is].True)
+            Assert.That(TestEnvironment.WaitFor(Function() book.Fills.Any(Function(f) f.Pair = "EUR/USD")), [Is].True)
         End Sub
 
         ''' <summary>
