@@ -32,6 +32,7 @@ namespace TradingServer
             public bool Rejected;
             public string Routed;
             public Dictionary<string, string> Prices = new Dictionary<string, string>();
+            public Dictionary<string, int> Depths = new Dictionary<string, int>();
             public bool Positions;
             public bool TradeCapture;
             public bool Collateral;
@@ -175,7 +176,7 @@ namespace TradingServer
                     case "U15": UpdateProperty(m, sid, book); break;
                     case "g": TradingSession(m, sid, book); break;
                     case "x": SecurityList(m, sid); break;
-                    case "V": MarketData(c, m, sid); break;
+                    case "V": MarketData(c, m, sid, book); break;
                     case "D": NewOrder(m, book); break;
                     case "G": Replace(m, sid, book); break;
                     case "F": Cancel(m, sid, book); break;
@@ -411,9 +412,18 @@ namespace TradingServer
         #endregion
 
         #region Prices
-        private void MarketData(Connection c, Message m, SessionID sid)
+        private void MarketData(Connection c, Message m, SessionID sid, Book book)
         {
             string reqId = Str(m, 262) ?? "";
+            // MarketDepth (264) 0 is the full book: as many levels a side as the user's MAX_DEPTH_SHOWN
+            // property (its own, else the server-wide one) shows, else the top of book.
+            int depth = m.isSetField(264) ? m.getInt(264) : 1;
+            string shown = null;
+            if (depth == 0)
+                lock (_trading.Lock)
+                    if (!book.Account.Properties.TryGetValue("MAX_DEPTH_SHOWN", out shown))
+                        shown = _trading.Data.Properties.Where(p => p.Key == "MAX_DEPTH_SHOWN").Select(p => p.Value).FirstOrDefault();
+            if (depth == 0) depth = int.TryParse(shown, out depth) && depth > 0 ? depth : 1;
             var symbols = new List<string>();
             int n = m.isSetField(146) ? m.getInt(146) : 0;
             for (int i = 1; i <= n; i++)
@@ -440,24 +450,34 @@ namespace TradingServer
                     Post(r, sid);
                     continue;
                 }
-                lock (c.Prices) c.Prices[symbol] = reqId;
-                Post(Prices(symbol, reqId), sid);
+                lock (c.Prices)
+                {
+                    c.Prices[symbol] = reqId;
+                    c.Depths[symbol] = depth;
+                }
+                Post(Prices(symbol, reqId, depth), sid);
             }
         }
 
-        private Message Prices(string symbol, string reqId)
+        /// <summary>
+        /// The rates as levels a side: each level one pip further from the rate than the one before, for
+        /// one more quote size. A level keeps its entry ID, so each message replaces the book's rows.
+        /// </summary>
+        private Message Prices(string symbol, string reqId, int depth)
         {
             Message r = New("X");
             r.setField(262, reqId);
-            foreach (var side in new[] { Tuple.Create("0", _trading.Market.Bid(symbol)), Tuple.Create("1", _trading.Market.Offer(symbol)) })
+            decimal pip = _trading.Data.FindInstrument(symbol).Pip;
+            for (int level = 0; level < depth; level++)
+            foreach (var side in new[] { Tuple.Create("0", _trading.Market.Bid(symbol) - level * pip), Tuple.Create("1", _trading.Market.Offer(symbol) + level * pip) })
             {
                 Group g = NewGroup(268, 279, 269, 278, 55, 270, 271, 282);
                 g.setField(279, "0");
                 g.setField(269, side.Item1);
-                g.setField(278, NextId());
+                g.setField(278, symbol + "-" + side.Item1 + "-" + level.ToString(Inv));
                 g.setField(55, symbol);
                 g.setField(270, Num(side.Item2));
-                g.setField(271, Num(_trading.Data.QuoteSize));
+                g.setField(271, Num(_trading.Data.QuoteSize * (level + 1)));
                 g.setField(282, _trading.Data.Hub);
                 r.addGroup(g);
             }
@@ -470,8 +490,13 @@ namespace TradingServer
             foreach (KeyValuePair<SessionID, Connection> p in Connections())
             {
                 List<KeyValuePair<string, string>> subscriptions;
-                lock (p.Value.Prices) subscriptions = p.Value.Prices.ToList();
-                foreach (KeyValuePair<string, string> s in subscriptions) Post(Prices(s.Key, s.Value), p.Key);
+                Dictionary<string, int> depths;
+                lock (p.Value.Prices)
+                {
+                    subscriptions = p.Value.Prices.ToList();
+                    depths = new Dictionary<string, int>(p.Value.Depths);
+                }
+                foreach (KeyValuePair<string, string> s in subscriptions) Post(Prices(s.Key, s.Value, depths[s.Key]), p.Key);
             }
         }
         #endregion
