@@ -708,14 +708,15 @@ Public MustInherit Class DataSource
     End Function
     ''' <summary>
     ''' Returns the start of the current server trade date in UTC, moved back a number of days
-    ''' chosen by the graph time. For hour this is 30 days earlier. Any graph time not listed
+    ''' chosen by the graph time. For hour this is 30 days earlier; for day 369, which holds the 261
+    ''' daily bars that a chart asks for (up to 368 days and an hour back). Any graph time not listed
     ''' leaves r at 0, which returns the trade-date start itself. gt is passed ByRef but is
     ''' never changed.
     ''' </summary>
     Public Shared Function GetEarliestDateAllowed(ByRef gt As GraphTime) As Date
         Dim r As Long
         If gt = Utilities.GraphTime.OneDay Then
-            r = 7
+            r = 369
         ElseIf gt = GraphTime.OneHour Then
             r = 30
         ElseIf gt = GraphTime.ThirtyMin Then
