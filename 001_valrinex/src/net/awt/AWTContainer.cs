@@ -152,7 +152,8 @@ namespace net.awt
         /// <summary>
         /// A stored prefSize always wins. Otherwise the manager's or base size is used, and when
         /// the control is a NetBox (the group box JComponent.SetBorder wraps around titled
-        /// components) the box's own preferred width and height are added on top.
+        /// components) the box's frame (its title and edges, around the area that holds the
+        /// content) is added on top.
         /// </summary>
         public override Dimension GetPreferredSize()
         {
@@ -168,8 +169,8 @@ namespace net.awt
 
                 if (netControl is net.controls.NetBox)
                 {
-                    size.width += netControl.PreferredSize.Width;
-                    size.height += netControl.PreferredSize.Height;
+                    size.width += netControl.Width - netControl.DisplayRectangle.Width;
+                    size.height += netControl.Height - netControl.DisplayRectangle.Height;
                 }
 
                 return size;

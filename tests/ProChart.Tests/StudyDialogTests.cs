@@ -1,0 +1,45 @@
+using System.Drawing;
+using System.Windows.Forms;
+using NUnit.Framework;
+using valrinex.prochart;
+using valrinex.prochart.studies;
+using valrinex.prochart.ui;
+
+namespace ProChart.Tests
+{
+    [TestFixture, Apartment(System.Threading.ApartmentState.STA)]
+    public class StudyDialogTests
+    {
+        /// <summary>
+        /// The study properties dialog, opened as a legend's double-click opens it, keeps its size
+        /// when it packs again and fits its Done button; Done gives the study the period typed.
+        /// </summary>
+        [Test]
+        public void StudyPropertiesKeepTheirSizeAndDoneSetsTheNewPeriod()
+        {
+            ChartPanel panel = ChartFixture.Chart(new double[152]);
+            panel.DoCommand("STA;0;SimpleMovingAverage;20;0;0");
+            Study sma = panel.innerChart.GetStudy(0);
+            IndividualStudyDialog dialog = new IndividualStudyDialog(panel, null);
+            dialog.SetCurrentStudy(sma);
+            Size shown = Size.Empty, repacked = Size.Empty;
+            Rectangle done = Rectangle.Empty;
+            dialog.netForm.Shown += (s, e) =>
+            {
+                shown = dialog.netForm.ClientSize;
+                dialog.Pack();
+                repacked = dialog.netForm.ClientSize;
+                Control button = dialog.doneButton.netControl;
+                done = dialog.netForm.RectangleToClient(button.RectangleToScreen(button.ClientRectangle));
+                dialog.fields[0].SetText("10");
+                dialog.doneButton.netButton.PerformClick();
+            };
+            dialog.SetVisible(true);
+
+            Assert.AreEqual(shown, repacked);
+            Assert.IsTrue(new Rectangle(Point.Empty, shown).Contains(done), "Done at " + done + " in " + shown);
+            Assert.Less(shown.Width, 600);
+            Assert.AreEqual(10, sma.GetPropertyValues()[0]);
+        }
+    }
+}
