@@ -16,8 +16,6 @@ Public Enum ModeType
     ProtectOrder = 6
     Alert = 7
     Add = 8
-    AlertActive = 9
-    AlertAlerted = 10
     Monitor = 11
     Quote = 12
     Forex = 13
@@ -37,6 +35,7 @@ Public Enum ModeType
     OrderModeManual = Advanced
     Order = AdvancedLimit
     Update = Modify
+    AlertActive = Modify
     Close = CloseTrade
     CloseIt = CloseTrade
     ClosePosition = CloseTrade
@@ -45,6 +44,7 @@ Public Enum ModeType
     PROTECTIONTRADE = ProtectOrder
     SetupProtectOrder = ProtectOrder
     KEEP_IN_LOOP = ProtectOrder
+    AlertAlerted = Add
 End Enum
 
 ''' <summary>

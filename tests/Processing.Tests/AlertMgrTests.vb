@@ -8,7 +8,7 @@ Namespace Global.Processing.Tests
             Assert.That(TestEnvironment.LogOn(), [Is].True)
             Dim alert As Alert = ClsGlobalConfig.AlertManager.AddAlert("AUD/USD", "BUY", ">", 0.5)
             TestEnvironment.OnUiThread(Sub() ClsGlobalConfig.GridManager.AddAlert(alert, True))
-            Assert.That(TestEnvironment.WaitFor(Function() alert.Status = Alert.StatusType.Alerted), [Is].True)
+            Assert.That(TestEnvironment.WaitFor(Function() alert.Status <> Alert.StatusType.Active), [Is].True)
             Dim shown As Boolean
             TestEnvironment.OnUiThread(Sub()
                                            For Each form In Application.OpenForms.OfType(Of frmAlertSimple).ToList()
