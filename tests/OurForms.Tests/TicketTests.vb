@@ -43,6 +43,8 @@ Namespace Global.Processing.Tests.Tickets
         <OneTimeSetUp>
         Public Sub LogOn()
             Start()
+            ' Auto-protection off, as the preferences switch it: these tickets place their orders bare.
+            TestEnvironment.OnUiThread(Sub() ClsGlobalConfig.AutoProtectionConfigManager.IsEnabled = False)
         End Sub
 
         Public Shared Function Model(pair As String) As InstrumentModel
