@@ -1054,7 +1054,7 @@ Public Class LayoutManager
     ''' missing so RemovePath always gets a name ending in .xml.
     ''' </summary>
     Public Sub SetTitle()
-        Dim title As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.APPLICATION_NAME, WhiteLabelSupport.WhitelabelSection.Theme, "")
+        Dim title As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.ThemeItem.APPLICATION_NAME, WhiteLabelSupport.WhitelabelSection.applicationWL, "")
         Dim currentLayoutFile As String = _currentLayout
         If Not _currentLayout.EndsWith(LayoutFileExt) Then currentLayoutFile += LayoutFileExt
         _frm.Text = title & " - " & RemovePath(currentLayoutFile, LayoutFileExt)
