@@ -339,6 +339,8 @@ namespace TradingServer
                          : ("FRZ4".IndexOf(o.Type) >= 0 && o.Price == null) || ("34".IndexOf(o.Type) >= 0 && o.StopPx == null) || (o.Type == 'V' && o.TrailBy == null))
                     reject = "Missing price";
                 else if (!SetExpiry(o)) reject = "invalid expiration";
+                // A money manager trades for its accounts only: its positions are theirs added up.
+                else if (o.Allocations.Count == 0 && Data.Managed(book.Account.User).Count > 0) reject = "No allocation to accounts";
                 if (reject != null)
                 {
                     Close(o, '8', '8', reject);
