@@ -2,7 +2,8 @@
 // A docking manager lays its panels out in a tree of zones on its form: a zone puts its children
 // side by side (Horizontal) or one above the other (Vertical), with draggable gaps between them;
 // a panel host shows its panels as tabs; a panel shows a caption with its text and buttons above
-// its controls. A panel can be docked, closed (hidden) and displayed again. Floating and
+// its controls; a press anywhere in a panel, or focus entering it, makes it the active panel
+// and brings its tab forward. A panel can be docked, closed (hidden) and displayed again. Floating and
 // auto-hidden panels are not modelled: such panels stay docked.
 using System;
 using System.Collections;
@@ -327,7 +328,7 @@ namespace Nevron.UI.WinForm.Docking
             foreach (NDockingPanel p in open)
             {
                 NDockingPanel target = p;
-                var tab = new ToolStripButton(p.Text) { Checked = p == _selected };
+                var tab = new ToolStripButton(p.Text) { Checked = p == _selected, Tag = p };
                 tab.Click += (s, e) => Select(target);
                 _tabs.Items.Add(tab);
             }
@@ -336,6 +337,12 @@ namespace Nevron.UI.WinForm.Docking
             _selected?.BringToFront();
             (Parent as NDockZone)?.PerformLayout();
             (Parent as NDockZone)?.Parent?.PerformLayout();
+        }
+
+        /// <summary>Gives the panel's tab the panel's text.</summary>
+        internal void Retitle(NDockingPanel panel)
+        {
+            foreach (ToolStripItem tab in _tabs.Items) if (tab.Tag == panel) tab.Text = panel.Text;
         }
     }
 
@@ -687,15 +694,15 @@ namespace Nevron.UI.WinForm.Docking
             };
         }
 
+        protected override void OnTextChanged(EventArgs e)
+        {
+            base.OnTextChanged(e);
+            Host?.Retitle(this);
+        }
+
         protected override void OnEnter(EventArgs e)
         {
             base.OnEnter(e);
-            Manager?.Activate(this);
-        }
-
-        protected override void OnMouseDown(MouseEventArgs e)
-        {
-            base.OnMouseDown(e);
             Manager?.Activate(this);
         }
     }
@@ -799,6 +806,11 @@ namespace Nevron.UI.WinForm.Docking
         private NDockingPanel _active;
         private readonly NPalette _palette = new NUIPalette();
 
+        static NDockManager()
+        {
+            Application.AddMessageFilter(new PressFilter());
+        }
+
         public NDockManager()
         {
             RootContainer = new NDockingRootContainer(this);
@@ -878,8 +890,10 @@ namespace Nevron.UI.WinForm.Docking
             if (zone != null) foreach (Control c in zone.ChildList) Register(c);
         }
 
+        /// <summary>Makes the panel the active one and brings its tab to the front.</summary>
         internal void Activate(NDockingPanel panel)
         {
+            if (panel.Host != null && panel.Host.SelectedPanel != panel) panel.Host.Select(panel);
             if (_active == panel) return;
             NDockingPanel old = _active;
             _active = panel;
@@ -920,6 +934,26 @@ namespace Nevron.UI.WinForm.Docking
         }
 
         public void BeginInit() { }
+
+        /// <summary>
+        /// A mouse button pressed anywhere inside a panel (its caption or any control in it)
+        /// activates that panel, and each panel holding it, before the control gets the press.
+        /// </summary>
+        private sealed class PressFilter : IMessageFilter
+        {
+            private const int WM_LBUTTONDOWN = 0x201, WM_RBUTTONDOWN = 0x204, WM_MBUTTONDOWN = 0x207;
+
+            public bool PreFilterMessage(ref Message m)
+            {
+                if (m.Msg != WM_LBUTTONDOWN && m.Msg != WM_RBUTTONDOWN && m.Msg != WM_MBUTTONDOWN) return false;
+                for (Control c = Control.FromChildHandle(m.HWnd); c != null; c = c.Parent)
+                {
+                    var panel = c as NDockingPanel;
+                    panel?.Manager?.Activate(panel);
+                }
+                return false;
+            }
+        }
 
         public void EndInit()
         {
