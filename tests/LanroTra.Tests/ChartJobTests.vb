@@ -112,7 +112,7 @@ Namespace Global.LanroTra.Tests
             Dim chart = NewChart("EUR/USD")
             Dim rate As Double = Math.Round(ClsGlobalConfig.InstrumentModelManager.GetCurrency("EUR/USD").Bid - 0.001, 5)
             Panel(chart).GetChartPanel().lastMenuPrice = rate
-            Dim before = Application.OpenForms.OfType(Of OurForms.FrmOrderTabbed).ToArray()
+            Dim before = TestEnvironment.OpenForms().OfType(Of OurForms.FrmOrderTabbed).ToArray()
             Dim menu = ShowMenu(chart)
             _main.Invoke(Sub()
                              menu.Items(0).PerformClick()

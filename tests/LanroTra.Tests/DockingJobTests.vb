@@ -73,7 +73,7 @@ Namespace Global.LanroTra.Tests
             Assert.That(TestEnvironment.WaitFor(Function() Tabs(orders).Any(Function(t) t.Checked AndAlso t.Text = orders.Text)), [Is].True)
 
             ' Back on the tile, M opens its market ticket.
-            Dim before = Application.OpenForms.Cast(Of Form).ToArray()
+            Dim before = TestEnvironment.OpenForms()
             Input.ClickOn(label)
             Input.TypeChar(label, "M"c)
             Dim ticket = TestEnvironment.WaitForForm(Of FrmOrderTabbed)(before)

@@ -105,9 +105,9 @@ Namespace Global.LanroTra.Tests
             ' A user who has not accepted the hub's agreement is shown it first.
             Dim main As FrmMain = Nothing
             WaitFor(Function()
-                        Dim agreement = Application.OpenForms.OfType(Of frmAgreementScrn).FirstOrDefault(Function(f) Shown(f))
+                        Dim agreement = OpenForms().OfType(Of frmAgreementScrn).FirstOrDefault(Function(f) Shown(f))
                         If agreement IsNot Nothing Then agreement.Invoke(Sub() CType(Find(agreement, "btnOK"), Button).PerformClick())
-                        main = Application.OpenForms.OfType(Of FrmMain).FirstOrDefault(Function(f) Shown(f))
+                        main = OpenForms().OfType(Of FrmMain).FirstOrDefault(Function(f) Shown(f))
                         Return main IsNot Nothing
                     End Function)
             Return main
@@ -118,7 +118,7 @@ Namespace Global.LanroTra.Tests
         ''' opens, and returns the new form of the type named, once it shows.
         ''' </summary>
         Public Shared Function Click(main As FrmMain, command As String, Optional formType As String = Nothing) As Form
-            Dim before As Form() = Application.OpenForms.Cast(Of Form).ToArray()
+            Dim before As Form() = OpenForms()
             main.BeginInvoke(Sub() Member(Of Nevron.UI.WinForm.Controls.NCommand)(main, command).PerformClick())
             If formType Is Nothing Then
                 main.Invoke(Sub() Application.DoEvents())
@@ -126,7 +126,7 @@ Namespace Global.LanroTra.Tests
             End If
             Dim found As Form = Nothing
             WaitFor(Function()
-                        found = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) Shown(f) AndAlso f.GetType().Name = formType AndAlso Not before.Contains(f))
+                        found = OpenForms().FirstOrDefault(Function(f) Shown(f) AndAlso f.GetType().Name = formType AndAlso Not before.Contains(f))
                         Return found IsNot Nothing
                     End Function)
             Return found
@@ -152,7 +152,7 @@ Namespace Global.LanroTra.Tests
         Public Shared Function WaitForForm(Of T As Form)(Optional except As Form() = Nothing) As T
             Dim found As T = Nothing
             WaitFor(Function()
-                        found = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) Shown(f) AndAlso (except Is Nothing OrElse Not except.Contains(f)))
+                        found = OpenForms().OfType(Of T)().FirstOrDefault(Function(f) Shown(f) AndAlso (except Is Nothing OrElse Not except.Contains(f)))
                         Return found IsNot Nothing
                     End Function)
             Return found
@@ -164,6 +164,19 @@ Namespace Global.LanroTra.Tests
         Public Shared Function Shown(form As Form) As Boolean
             Dim loaded As FieldInfo = GetType(Form).GetField("is_loaded", BindingFlags.Instance Or BindingFlags.NonPublic)
             Return form.Visible AndAlso (loaded Is Nothing OrElse CBool(loaded.GetValue(form)))
+        End Function
+
+        ''' <summary>
+        ''' The open forms, read from a test thread while the program's thread may open or close one
+        ''' (the read is taken again when that changes the list under it).
+        ''' </summary>
+        Public Shared Function OpenForms() As Form()
+            Do
+                Try
+                    Return Application.OpenForms.Cast(Of Form).ToArray()
+                Catch ex As InvalidOperationException
+                End Try
+            Loop
         End Function
 
         Public Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean

@@ -46,7 +46,7 @@ Namespace Global.LanroTra.Tests
             For Each toggle As String In {"LockLayoutToolStripMenuItem", "EnableOneClickToolStripMenuItem"}
                 Dim item = TestEnvironment.Member(Of NCommand)(main, toggle)
                 Dim checkedBefore As Boolean = item.Checked
-                Dim before As Form() = Application.OpenForms.Cast(Of Form).ToArray()
+                Dim before As Form() = TestEnvironment.OpenForms()
                 TestEnvironment.Click(main, toggle)
                 ' Turning one click on asks the user to confirm it.
                 If toggle = "EnableOneClickToolStripMenuItem" Then TestEnvironment.WaitForForm(Of Utilities.frmMessage)(before).Invoke(Sub() Application.OpenForms.OfType(Of Utilities.frmMessage).Last().DialogResult = DialogResult.OK)

@@ -40,7 +40,7 @@ Namespace Global.LanroTra.Tests
             ClsGlobalConfig.TradeManager.SendOrder(order)
             TestEnvironment.WaitFor(Function() ClsGlobalConfig.TradeManager.IsOpenOrders())
 
-            Dim before As Form() = Application.OpenForms.Cast(Of Form).ToArray()
+            Dim before As Form() = TestEnvironment.OpenForms()
             main.BeginInvoke(Sub() main.Close())
             Dim prompt As Form = TestEnvironment.WaitForForm(Of frmMessage)(before)
             prompt.Invoke(Sub()

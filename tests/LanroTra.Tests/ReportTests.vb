@@ -54,11 +54,11 @@ Namespace Global.LanroTra.Tests
 
             Dim dialog = TestEnvironment.Member(Of SaveFileDialog)(report, "SaveFileDialog1")
             dialog.InitialDirectory = TestEnvironment.Folder
-            Dim before As Form() = Application.OpenForms.Cast(Of Form).ToArray()
+            Dim before As Form() = TestEnvironment.OpenForms()
             report.BeginInvoke(Sub() TestEnvironment.Member(Of Nevron.UI.WinForm.Controls.NCommand)(report, "NSaveAsTextCommand").PerformClick())
             Dim fileForm As Form = Nothing
             TestEnvironment.WaitFor(Function()
-                                        fileForm = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) TestEnvironment.Shown(f) AndAlso Not before.Contains(f))
+                                        fileForm = TestEnvironment.OpenForms().FirstOrDefault(Function(f) TestEnvironment.Shown(f) AndAlso Not before.Contains(f))
                                         Return fileForm IsNot Nothing
                                     End Function)
             fileForm.Invoke(Sub() fileForm.Controls.OfType(Of Button).Single(Function(b) b.Text = "Save").PerformClick())
