@@ -255,6 +255,7 @@ Partial Class FrmMain
         Me.GridBoundColumn3.DataPropertyName = "conditionvalueAlert"
         Me.Column2 = NewColumn(Of DataGridViewCheckBoxColumn)("Column2", "Enable/Disable")
         Me.Column2.DataPropertyName = "enabledAlert"
+        Me.Column2.CellTemplate = New EnabledAlertCell
         Me.Column2.TrueValue = "True"
         Me.Column2.FalseValue = "False"
         Me.Column3 = NewColumn(Of DataGridViewTextBoxColumn)("Column3", "", False)
@@ -482,6 +483,17 @@ Partial Class FrmMain
         column.Visible = visible
         Return column
     End Function
+
+    ''' <summary>
+    ''' The alert table holds the enabled state as the text "True" or "False"; Mono's check box cell
+    ''' draws only a Boolean (or CheckState) value, so this cell gives the text as a Boolean.
+    ''' </summary>
+    Private Class EnabledAlertCell
+        Inherits DataGridViewCheckBoxCell
+        Protected Overrides Function GetValue(ByVal rowIndex As Integer) As Object
+            Return CBool(MyBase.GetValue(rowIndex))
+        End Function
+    End Class
 
     ''' <summary>
     ''' A read-only grid filling its panel, selecting whole rows one at a time, with no new-row line.
