@@ -76,6 +76,14 @@ Namespace Global.LanroTra.Tests
                 {"MMClientPositionReportToolStripMenuItem5", "ReportsDataSet_AERPositionsDataTable", "EUR/USD"},
                 {"MMTradeDetailReportToolStripMenuItem6", "ReportsDataSet_TradeDataTable", "EUR/USD"},
                 {"MMCommissionReportToolStripMenuItem7", "ReportsDataSet_Commissions", TestEnvironment.Trading.BookOf("demo").Fills(0).TradeId}}
+            ' The order history shows a trading day, which ends at 5 PM New York time, and offers no later day than
+            ' today: after that hour the test's orders are dated back into today's.
+            Dim close As Date = Date.UtcNow.Date.AddHours(Utils.FivePMInGMT())
+            If Date.UtcNow >= close Then
+                For Each e In TestEnvironment.Trading.BookOf("demo").Orders.SelectMany(Function(o) o.Events)
+                    e.Time = close.AddHours(-1)
+                Next
+            End If
             Dim missing As New List(Of String)
             For i As Integer = 0 To reports.GetLength(0) - 1
                 Dim report As Form = Nothing
