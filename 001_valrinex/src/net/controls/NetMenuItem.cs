@@ -47,7 +47,7 @@ namespace net.controls{
 		
 		protected override void OnDrawItem(DrawItemEventArgs e) {
 			base.OnDrawItem(e);
-			using (Graphics g = e.Graphics) {
+			Graphics g = e.Graphics; {
 				// Background
 				bool selected = (e.State & DrawItemState.Selected) == DrawItemState.Selected;
 				NetBrush brush = new NetSolidBrush(selected ? SystemColors.Highlight : BackColor);
