@@ -131,7 +131,7 @@ namespace net {
             protected void DrawItem(object sender, DrawItemEventArgs e) {
                 if (e.Index < 0) return;
 
-                using (System.Drawing.Graphics g = e.Graphics) {
+                System.Drawing.Graphics g = e.Graphics; {
                     System.Drawing.Rectangle r = e.Bounds;
                     ImageIcon ii = (ImageIcon)GetItemAt(e.Index);
                     System.Drawing.Image i = ((net.awt.image.BufferedImage)ii.GetImage()).netBitmap;
