@@ -679,7 +679,7 @@ Public Class ChartHolder
             ' The emptied root zone is rebuilt as a vertical stack of horizontal row zones, with
             ' each panel wrapped in its own host. Placement stops once chartsPlaced reaches the
             ' panel count.
-            For rowCount As Integer = 0 To rows
+            For rowCount As Integer = 0 To rows - 1
                 Dim z As New NDockZone(Orientation.Horizontal)
                 DockingManager1.RootContainer.RootZone.AddChild(z)
                 For columnCount As Integer = 0 To columnsPerRow - 1
@@ -697,7 +697,7 @@ Public Class ChartHolder
             Next
 
         Catch ex As Exception
-
+            logger.AddLine(143, "Exception in chartHolder/GridLayout: " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
 
     End Sub
@@ -1576,6 +1576,8 @@ Public Class ChartHolder
                     'remember to send event about adding time inteval & adding indicator/drawtool so you add them in dll but not in ui for multiscreen support
                     Dim text As String = GetIncrementAsText(disi.DataInterval, disi.TimeType)
                     Dim menu As MenuItems = AddItem(_timeIncrements, _timeIncrementsContextMenu, text, String.Empty, ehT, ehC, False)
+                    menu.interval = disi.DataInterval
+                    menu.increment = disi.TimeType
                     Me._customizedIntervals.Add(menu)
                 End If
             Next
