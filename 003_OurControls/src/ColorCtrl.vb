@@ -30,12 +30,12 @@ Public Class ColorCtrl
 
    ''' <summary>
    ''' Locks the control to a single colour by disabling the second picker and the style list. It
-   ''' sets the first picker's BackColor, not its Color, before refreshing the sample.
+   ''' sets the first picker's Color before refreshing the sample.
    ''' </summary>
    Public Sub SetAttributes(ByVal bg As Color)
       Me.ColorPickerButton2.Enabled = False
       Me.ComboBoxAdv1.Enabled = False
-      Me.ColorPickerButton1.BackColor = bg
+      Me.ColorPickerButton1.Color = bg
       ChangeColor()
    End Sub
    ''' <summary>
