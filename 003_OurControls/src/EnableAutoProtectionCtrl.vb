@@ -22,6 +22,12 @@ Public Class EnableAutoProtectionCtrl
 
     End Sub
 
+    Private Sub EnableCheckbox_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnableCheckbox.CheckedChanged
+
+        RaiseEvent CheckChanged()
+
+    End Sub
+
     Public Property EnabledCheckboxChecked() As Boolean
         Get
             Return EnableCheckbox.Checked
