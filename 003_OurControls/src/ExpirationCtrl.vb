@@ -236,6 +236,9 @@ Public Class ExpirationCtrl
         ' and it doesn't match anything in then dropdown list so selected index = -1. This 
         'migth happen on programatically.
         Dim type As String
+        If cmbExipration.SelectedItem Is Nothing Then
+            Return
+        End If
         ' Items added in the designer are NListBoxItem objects while AddExpirationTypes adds plain
         ' strings, so the text is read in either form.
         If cmbExipration.SelectedItem.GetType() Is GetType(Nevron.UI.WinForm.Controls.NListBoxItem) Then
@@ -319,7 +322,7 @@ Public Class ExpirationCtrl
         ' "T" locks the combo to a single GTS item; any other character restores the full list.
         If CStr(orderType) = "T" Then
             ' A repeated "T" call must not overwrite the saved choice with GTS itself.
-            If CStr(cmbExipration.SelectedItem) <> BaseOrderType.GTS Then
+            If CStr(cmbExipration.SelectedItem) <> BaseOrderType.GTS OrElse String.IsNullOrEmpty(_previousExpiration) Then
                 _previousExpiration = CStr(cmbExipration.SelectedItem)
             End If
             cmbExipration.Items.Clear()
@@ -403,7 +406,10 @@ Public Class ExpirationCtrl
         _expirationTip = New System.Windows.Forms.ToolTip
         ' When running inside devenv.exe, resource captions, white-label lookups and the item list
         ' rebuild are skipped, so the designer's five items remain.
-        Dim mainAppName As String = System.IO.Path.GetFileName(Diagnostics.Process.GetCurrentProcess().MainModule.FileName).ToLower()
+        Dim mainAppName As String
+        Using currentProcess As Diagnostics.Process = Diagnostics.Process.GetCurrentProcess()
+            mainAppName = System.IO.Path.GetFileName(currentProcess.MainModule.FileName).ToLower()
+        End Using
         If mainAppName <> "devenv.exe" Then 'Boolean check for designer mode
             InitializeStaticData()
             ' The partial-fill row is hidden only when ShowAllPartialFillOptions and

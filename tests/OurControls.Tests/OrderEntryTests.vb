@@ -64,6 +64,20 @@ Namespace Global.OurControls.Tests
         End Sub
 
         <Test>
+        Public Sub ExpirationOffersEveryTypeAgainOnceMarketSlippageIsOffWithGtsChosenBefore()
+            WhiteLabelSupport.SetUserProperty(WhiteLabelSupport.PropertyMapping(WhiteLabelSupport.WhiteLabelItem.PERMISSIONED_FOR_EXTENDED_EXPIRETYPES.ToString()).mapping, "True", False)
+            Using ctrl As New ExpirationCtrl()
+                ctrl.TypeControl.SelectedItem = BaseOrderType.GTS
+                ' The ticket passes "T" while market slippage is on, and the default Char once it is off.
+                ctrl.ChangeExpiryType("T"c)
+                ctrl.ChangeExpiryType(Nothing)
+
+                CollectionAssert.Contains(ctrl.TypeControl.Items, BaseOrderType.GTC)
+                Assert.AreEqual(BaseOrderType.GTS, ctrl.TypeControl.SelectedItem)
+            End Using
+        End Sub
+
+        <Test>
         Public Sub ConfirmWarnsWhileTheNewRateIsOnTheWrongSideOfTheMarket()
             Dim eurusd As New Instrument() With {.Bid = 1.1D, .Offer = 1.1002D}
             Dim order As New QFLimitOrder("EUR/USD", QuickFixEngineConstants.SideType.Buy, 100000UL, 1.099D)
