@@ -192,7 +192,7 @@ Public Class LimitOrder
 
         g.DrawLine(x1, y, x2, y)
 
-        g.DrawString(My.Resources.sell & " " & My.Resources.stoplimit & " @ " & Rate, 10, y + 10)
+        g.DrawString(If(buyTrigger, My.Resources.buy, My.Resources.sell) & " @ " & Rate, 10, y + 10)
 
         y += 100
 
@@ -291,7 +291,7 @@ Public Class LimitOrder
         If t Is Nothing Then
             Exit Sub
         End If
-        yVal = t.YValue(chart.GetGlobals.GetMaxY - mouseVal.y)
+        yVal = t.YValue(chart.GetGlobals.GetMaxY - (mouseVal.y - 100))
     End Sub
 
     ''' <summary>
@@ -333,6 +333,7 @@ Public Class LimitOrder
             Return 0
 
         End If
+        Return 2
     End Function
 
     Public Function ProcessMouseMove(ByVal e As events.MouseEvent) As Integer Implements tools.MouseActionProcessor.ProcessMouseMove
