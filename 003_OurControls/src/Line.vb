@@ -117,10 +117,11 @@ Public Class Line
 
     Public Overrides Function Equals(ByVal o As Object) As Boolean
         ' Two lines with the same position id and type count as equal even if their price or
-        ' size differ; because only hash codes are compared, distinct pairs whose hashes
-        ' collide also match.
-        If Not Object.ReferenceEquals(Me, o) AndAlso Not Me.getHashCode.Equals(o.getHashCode) Then Return False
-        Return True
+        ' size differ.
+        If Object.ReferenceEquals(Me, o) Then Return True
+        Dim other As Line = TryCast(o, Line)
+        If other Is Nothing Then Return False
+        Return String.Equals(_positionId, other._positionId) AndAlso _pt = other._pt
     End Function
 
     Public Overrides Function GetHashCode() As Integer
