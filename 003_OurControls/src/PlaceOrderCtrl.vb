@@ -167,11 +167,12 @@ Public Class PlaceOrderCtrl
         End If
         _controlsToWarningMappings.Clear()
         If labelid > 0 Then
-            If labelid = 1 Then
+            If CType(alertable.AlertLabel, Nevron.UI.WinForm.Controls.NRichTextLabel).Item.Image Is _errorImage Then
                 _totalErrors = 1
             End If
             _controlsToWarningMappings(alertable) = labelid
         End If
+        Enable(True)
 
     End Sub
     ''' <summary>
@@ -233,7 +234,7 @@ Public Class PlaceOrderCtrl
     ''' 20-pixel minimum height.
     ''' </summary>
     Private Shared Sub AdjustHeight(ByVal lbl As Nevron.UI.WinForm.Controls.NRichTextLabel)
-        Dim fnt As System.Drawing.Font = lbl.Item.Style.FontInfo.ToFont()
+        Using fnt As System.Drawing.Font = lbl.Item.Style.FontInfo.ToFont()
         Dim height, width As Integer
         ' The text is measured at the label width minus horizontal padding and margin, which is
         ' the width it actually has to wrap in.
@@ -241,6 +242,7 @@ Public Class PlaceOrderCtrl
         ' Example: a measured height of 27 gives Ceiling(1.35) = 2 rows, so the height is 40.
         Dim div = Math.Ceiling(height / 20.0)
         lbl.Height = 20 * div
+        End Using
     End Sub
     ''' <summary>
     ''' Returns False and changes nothing if the control holds no line.
