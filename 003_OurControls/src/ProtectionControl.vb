@@ -306,7 +306,8 @@ Public Class ProtectionControl
 #Region "AutoProtection Checkbox"
   Private Sub enableAutoProtectionCheckBox_OnCheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles EnableAutoProtectionCheckBox.CheckedChanged
     ' Ticking auto-protection disables every manual protection control, and unticking it
-    ' re-enables them, before AutoProtectionEnabledChanged is raised.
+    ' re-enables them (each editor only while its box is ticked), before
+    ' AutoProtectionEnabledChanged is raised.
     If Not _permissionedForAutoProtect Then Exit Sub
 
     EnableProtectionControls(Not AutoProtectionEnabled)
@@ -314,16 +315,17 @@ Public Class ProtectionControl
   End Sub
 
   ''' <summary>
-  ''' Every control gets the same flag. Enabling therefore also enables StopLossCtrl and
-  ''' TakeProfitTriggerCtrl even when their checkboxes are unticked.
+  ''' The labels and checkboxes get the flag directly. StopLossCtrl and TakeProfitTriggerCtrl are
+  ''' enabled only when their checkboxes are also ticked.
   ''' </summary>
   Private Sub EnableProtectionControls(ByVal enable As Boolean)
     Me.lblTakeLossDescr.Enabled = enable
     Me.ckbxStopLoss.Enabled = enable
     Me.ckbxTakeProfit.Enabled = enable
-    Me.StopLossCtrl.Enabled = enable
+    Me.StopLossCtrl.Enabled = enable AndAlso ckbxStopLoss.Checked
     Me.lblTakeProfitDescr.Enabled = enable
-    Me.TakeProfitTriggerCtrl.Enabled = enable
+    Me.TakeProfitTriggerCtrl.Enabled = enable AndAlso ckbxTakeProfit.Checked
+    Me.TakeProfitTriggerCtrl.Pricer.Enabled = enable AndAlso ckbxTakeProfit.Checked
   End Sub
 
 #End Region
