@@ -15,7 +15,7 @@ Public Class Saver
     End Enum
 
     Private _items As New ArrayList
-    Private _submitMode As mode
+    Private _submitMode As mode = mode.SAVE
     ''' <summary>
     ''' Setting this after construction replaces the save caption the constructor applied: DELETE
     ''' shows the delete caption, and any other value shows the save caption.
