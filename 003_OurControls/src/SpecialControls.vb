@@ -73,6 +73,7 @@ Public Class ConditionalComponent
             _head = exp
             _current = exp
         Else
+            If _current Is Nothing Then _current = _head
             _current.NextComp = exp
             exp.Previous = _current
             _current = exp
@@ -96,6 +97,24 @@ Public Class ConditionalComponent
     End Sub
 
     Public Overrides Function Evaluate() As Boolean
+
+        If IsComposite() Then
+            ' Combine the chain from left to right through its And and Or components, up to
+            ' the last component Add linked in.
+            Dim comp As ExpressionComponent = _head
+            Dim result As Boolean = comp.Evaluate
+            Do Until comp Is _current OrElse comp.NextComp Is Nothing
+                comp = comp.NextComp
+                If TypeOf comp Is AndComponent AndAlso Not (comp.NextComp Is Nothing) Then
+                    comp = comp.NextComp
+                    result = result And comp.Evaluate
+                ElseIf TypeOf comp Is OrComponent AndAlso Not (comp.NextComp Is Nothing) Then
+                    comp = comp.NextComp
+                    result = result Or comp.Evaluate
+                End If
+            Loop
+            Return result
+        End If
 
         Dim currentBid As Double
 
