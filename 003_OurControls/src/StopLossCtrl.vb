@@ -94,6 +94,7 @@ Public Class StopLossCtrl
                 comboTriggerOnBidOffer.Width = CInt(sizeFloat.Width)
             End If
         Next
+        GraphicsObject.Dispose()
     End Sub
 
     ''' <summary>
@@ -616,6 +617,7 @@ Public Class StopLossCtrl
     ''' stop-limit or "V" loads as stop-loss market.
     ''' </summary>
     Public Sub SetOrder(ByVal bo As Utilities.BaseOrderType)
+        _inModifyMode = True
         Triggeron = bo.StopSide
 
         If Utilities.BaseOrderType.StopLimitOrder = bo.OrderType Then
@@ -652,8 +654,8 @@ Public Class StopLossCtrl
             nudMaxSlippage.Enabled = False
             ckbxMaxSlippage.Checked = False
         End If
-        ' Applied only after the fields are loaded, so the checkbox changes above run with
-        ' whatever _inModifyMode held before this call.
+        ' Applied only after the fields are loaded; _inModifyMode is raised at the start, so the
+        ' checkbox changes above leave the stored default as it was.
         ModifyMode = True
     End Sub
 
@@ -798,9 +800,9 @@ Public Class StopLossCtrl
                 End If
             End If
         Else
-            ' Turns slippage pips into a negative price distance, for example an increment of
+            ' Turns slippage pips into a negative price distance, for example a pip increment of
             ' 0.0001 times 15 pips gives -0.0015.
-            cdma = -_ph.Increment * CDbl(Utilities.Utils.ControlValue(nudMaxSlippage))
+            cdma = -_ph.PipIncrement * CDbl(Utilities.Utils.ControlValue(nudMaxSlippage))
 
             ' The mirror case for sells: a trigger at or above the market rate fails unless a
             ' stop-limit's limit is above it.
