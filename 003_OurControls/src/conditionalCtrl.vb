@@ -95,7 +95,6 @@ Public Class ConditionalCtrl
         ' combobox.
         tscbxBidOffer.Items.Add(My.Resources.Resources.bid)
         tscbxBidOffer.Items.Add(My.Resources.Resources.offer)
-        tscbxBidOffer.Items.Add(My.Resources.Resources.bid)
         EnableToolBarItems(items_t.combobox)
 
     End Sub
