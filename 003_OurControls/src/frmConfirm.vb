@@ -56,19 +56,20 @@ Public Class frmConfirm : Inherits BaseForm : Implements IAlertable, IDataSink
     End Sub
 
     ''' <summary>
-    ''' Buy orders warn when the offer is at or below the new rate, sell orders when the bid is at
-    ''' or above it. Example: buy, new rate 1.3456, offer 1.3450 adds the warning, offer 1.3460
+    ''' Buy limit orders warn when the offer is at or below the new rate, sell limit orders when the
+    ''' bid is at or above it; stop orders use the opposite comparisons. Example: buy limit, new
+    ''' rate 1.3456, offer 1.3450 adds the warning, offer 1.3460
     ''' removes it. Other sides change nothing, and the label text is parsed again on every call.
     ''' </summary>
     Private Sub ValidateLimitRates(ByVal tob As Utilities.MarketDataItem)
         If (_priceSide = Utilities.QuickFixEngineConstants.SideType.BUY) Then
-            If (tob.Offer <= CDec(Me.LabelNewVal.Text)) Then
+            If (If(Utilities.BaseOrderType.StopOrder = _orderType, tob.Offer >= CDec(Me.LabelNewVal.Text), tob.Offer <= CDec(Me.LabelNewVal.Text))) Then
                 Me.PlaceOrderCtrl1.AddWarning(Utils.ErrorCode.WarnExecuteImmediately, My.Resources.Resources.errormsgexecutesimmediately, Me)
             Else
                 Me.PlaceOrderCtrl1.RemoveWarning(Me)
             End If
         ElseIf (_priceSide = Utilities.QuickFixEngineConstants.SideType.SELL) Then
-            If (tob.Bid >= CDec(Me.LabelNewVal.Text)) Then
+            If (If(Utilities.BaseOrderType.StopOrder = _orderType, tob.Bid <= CDec(Me.LabelNewVal.Text), tob.Bid >= CDec(Me.LabelNewVal.Text))) Then
                 Me.PlaceOrderCtrl1.AddWarning(Utils.ErrorCode.WarnExecuteImmediately, My.Resources.Resources.errormsgexecutesimmediately, Me)
             Else
                 Me.PlaceOrderCtrl1.RemoveWarning(Me)
