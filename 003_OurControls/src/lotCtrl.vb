@@ -144,7 +144,9 @@ Partial Public Class lotCtrl
     Get
       ' Derived from the stored minimum amount. For example, a 200,000 minimum with a block size
       ' of 100,000 gives 2 lots.
-      Return CType(_minimumAmount/BlockSize, ULong)
+      Dim blocks As ULong = BlockSize()
+      If blocks = 0 Then Return 0
+      Return CType(_minimumAmount/blocks, ULong)
     End Get
     Set(ByVal value As ULong)
       ' The guard skips the work when the host process is devenv.exe, which is the Visual Studio
@@ -289,6 +291,7 @@ Partial Public Class lotCtrl
             ' lots rather than 2.
             Dim lotCount As Double = value/_incrementAmount
             If lotCount >= nudLot.Minimum Then
+              If lotCount > nudLot.Maximum Then nudLot.Maximum = lotCount
               nudLot.Value = lotCount
             Else
               ' When the derived lot count falls under the lot floor, the amount is rebuilt from
@@ -449,6 +452,9 @@ returnerror:
       ' SetBlockSize also wires the amount box's typing, edit and focus handlers, so the amount
       ' box reacts to user edits only after Currency is assigned.
       targetCtrl.Increment = BlockSize()
+      RemoveHandler nudAmount.KeyPress, AddressOf KeyPressed
+      RemoveHandler nudAmount.EditTextChanged, AddressOf AmountBoxManuallyChanged
+      RemoveHandler nudAmount.GotFocus, AddressOf MyGotFocus
       AddHandler nudAmount.KeyPress, AddressOf KeyPressed
       AddHandler nudAmount.EditTextChanged, AddressOf AmountBoxManuallyChanged
       AddHandler nudAmount.GotFocus, AddressOf MyGotFocus
@@ -611,9 +617,9 @@ returnerror:
 
   Private Sub ChangeAmount()
     ' Example: 3 lots times 100,000 gives 300,000. That value is applied and reported only if it
-    ' does not exceed Maximum; otherwise the amount is left as it was.
+    ' is above zero and does not exceed Maximum; otherwise the amount is left as it was.
     Dim tmpAmount As ULong = CType(nudLot.Value*_incrementAmount, ULong)
-    If tmpAmount <= Maximum Then
+    If tmpAmount > 0 AndAlso tmpAmount <= Maximum Then
       Amount = CType(nudLot.Value*_incrementAmount, ULong)
       RaiseEvent ValueChangedEvent(DisplayWarningPossibly())
     End If
