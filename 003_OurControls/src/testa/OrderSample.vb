@@ -89,10 +89,10 @@ Namespace testa
         End Sub
 
         ''' <summary>
-        ''' Returns false for every argument, and GetHashCode below returns 0 for every instance.
+        ''' Returns true only for this same instance, and GetHashCode below returns 0 for every instance.
         ''' </summary>
         Public Overrides Overloads Function Equals(ByVal o As Object) As Boolean
-            Return False
+            Return o Is Me
         End Function
         Protected Overrides Function GenerateDescription() As String
             Return "a SELL limit order of " & quantity & " units at " & format.Format(price)
