@@ -38,8 +38,8 @@ Public Class ActiveClient
 
     Protected Overrides Sub UpdateUnrealizedDisplays(ByVal pos As positionItem)
 
-        ' The manager is told of the position only for the active client, but the currency item
-        ' below is updated for every client.
+        ' The manager is told of the position only for the active client, and the currency item
+        ' below is updated only for the active client as well.
         If ClsGlobalConfig.ClientManager.ActiveClient Is Me Then
             ClsGlobalConfig.ClientManager.SendPositionUpdate(pos, Me)
         End If
@@ -48,7 +48,7 @@ Public Class ActiveClient
         Dim tempCCY As CurrencyItem = ClsGlobalConfig.InstrumentModelManager.GetCurrency(pos.Currency)
         ' GetCurrency can return Nothing for a currency the instrument model doesn't hold; then no
         ' currency item is updated.
-        If tempCCY IsNot Nothing Then
+        If ClsGlobalConfig.ClientManager.ActiveClient Is Me AndAlso tempCCY IsNot Nothing Then
             tempCCY.PositionItem = pos
         End If
 
