@@ -178,7 +178,7 @@ Public Class AlertMgr
 		ByVal op As String, ByVal soundorenablechanged As Boolean) As Alert
 		Dim p_strHashName As String = Processing.AlertMgr.GetHashName(alert.Currency, bidoffer)
 		Dim p_strAlertName As String = Processing.AlertMgr.GetHashName(alert.Currency, bidoffer, _
-			alert.Op, alert.AlertAtValue)
+			op, alert.AlertAtValue)
 		If Not soundorenablechanged Then
 			If _alerts.ContainsKey(p_strHashName) AndAlso _
 				_alerts(p_strHashName).ContainsKey(p_strAlertName) Then
