@@ -702,8 +702,6 @@ Public MustInherit Class Client : Implements IClient
         Else
             Me.TradingMode = TradingMode.Hedge
         End If
-        HomeCurrency = info.homeCurrency
-
         If info.homeCurrency <> String.Empty Then
             HomeCurrency = info.homeCurrency
         End If
