@@ -171,8 +171,11 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
 
     Private Sub HandleSelectUser(ByVal sender As Object, ByVal e As Views.SelectUserEventArgs)
         Dim acct = ClsGlobalConfig.ClientManager.GetClient(e.GetUserName, False)
+        If IsNothing(acct) Then
+            Return
+        End If
         If e.IsSelected Then
-            ' Assumes the client lookup succeeds; the account id, not the displayed user id,
+            ' Only reached with a client; the account id, not the displayed user id,
             ' is what the selection set holds.
             selectedUsersList.Add(acct.AccountDetails.accountID)
         Else
@@ -250,7 +253,10 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
         ' A manual edit goes through the GetAllocation overload with the typed value, then the
         ' grid is copied into _accountList; no full recalculation runs, so the typed value is
         ' kept.
-        AddUserToSelectedUsers(ClsGlobalConfig.ClientManager.GetClient(e.GetUserName, False), Convert.ToDouble(e.GetNewAllocation()))
+        Dim acct = ClsGlobalConfig.ClientManager.GetClient(e.GetUserName, False)
+        If acct IsNot Nothing Then
+            AddUserToSelectedUsers(acct, Convert.ToDouble(e.GetNewAllocation()))
+        End If
         LoadAllocationsToAllocationList()
         ShowAllocationAmount()
         MarkViewToSave()
@@ -364,7 +370,7 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
     Private Sub UserEnabled(ByVal c As Object)
         Try
             ' Marshals to the UI thread like AccountBalanceChanged; if Invoke throws, the
-            ' error is written to the console and processing continues on the calling thread.
+            ' error is written to the console and nothing more is done.
             If ClsGlobalConfig.DelegateForm IsNot Nothing AndAlso ClsGlobalConfig.DelegateForm.InvokeRequired Then
                 Dim d As New UserEnabledDelegate(AddressOf UserEnabled)
                 ClsGlobalConfig.DelegateForm.Invoke(d, New Object() {c})
@@ -372,6 +378,7 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
             End If
         Catch e As Exception
             Console.WriteLine(e.ToString)
+            Return
         End Try
         ProcessUserStatusChangedEvent(c)
     End Sub
@@ -870,10 +877,9 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
         ' allocations.
         _usersTable.Clear()
         _omittedUsersTable.Clear()
-        ' Lot sizes go to the view only when switching to a different group whose currency
-        ' size is set, so reloading the same group (as Undo does) leaves the view's lot sizes
-        ' as they are.
-        If Not IsNothing(group) AndAlso Not group.Equals(selectedGroup) Then
+        ' Lot sizes go to the view whenever a group whose currency size is set is loaded,
+        ' including a reload of the same group as Undo does.
+        If Not IsNothing(group) Then
             selectedGroup = group
             If MoneyManagerService.Instance.GetAllocationGroup(selectedGroup).LotSizes.Currency IsNot Nothing Then
                 ' get correct lot sizes after logon - group lot sizes are not stored in templates
@@ -971,7 +977,7 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
         Try
             View.SelectedAllocationMode = _allocationMode
             ' Each mode starts from its default type, lot or percentage, using saved
-            ' allocations; exceptions from that are ignored, and the recalculation below
+            ' allocations; exceptions from that are logged, and the recalculation below
             ' always runs.
             If _allocationMode = Utilities.MoneyManager.AllocationMode.PAMM Then
                 AllocationTypeChanged(Utilities.MoneyManager.AllocationType.lot, True)
@@ -979,6 +985,7 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
                 AllocationTypeChanged(Utilities.MoneyManager.AllocationType.percentage, True)
             End If
         Catch ex As Exception
+            logger.AddLine(logger.MessageType.Exception, ex.ToString)
         End Try
         RecalculateAllAllocations()
     End Sub
@@ -1048,10 +1055,9 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
     End Sub
 
     Private Function IsViewOnly() As Boolean
-        ' With limited display only the two new-group templates are editable; selectedGroup
-        ' must not be Nothing when limited display is on, since AndAlso only skips the check
-        ' when it is off.
-        Return _limiteddisplay AndAlso Not (selectedGroup.Equals(My.Resources.Resources.newpammgroup) OrElse selectedGroup.Equals(My.Resources.Resources.newlammGroup))
+        ' With limited display only the two new-group templates are editable; before any
+        ' group is loaded the display is view-only.
+        Return _limiteddisplay AndAlso Not (String.Equals(selectedGroup, My.Resources.Resources.newpammgroup) OrElse String.Equals(selectedGroup, My.Resources.Resources.newlammGroup))
     End Function
 
     Private Shared Function GetAllocationTypeForGroup(ByVal groupName As String) As Utilities.MoneyManager.AllocationType
