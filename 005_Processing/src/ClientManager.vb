@@ -187,7 +187,7 @@ Public Class ClientManager
             Dim lotsize = CULng(GetLotSize(group, bo.CurrencyPair))
             Dim newtotal As ULong
             For Each id In allocationlist.Keys
-                If allocationlist(id) > 0 Then
+                If allocationlist(id) > 0 AndAlso GetClient(id, False) IsNot Nothing Then
                     If newallocation <> String.Empty Then newallocation &= ";"
                     ' CType rounds a fractional lot count to the nearest whole lot before
                     ' multiplying.
@@ -233,12 +233,11 @@ Public Class ClientManager
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function TurnUsersAndAllocationsIntoString(ByVal usableaccountlist As IEnumerable(Of Client), ByVal allocation As IDictionary(Of Client, ULong)) As String
-        ' Follows the order of usableaccountlist and leaves out accounts whose amount is zero.
-        ' Every account in the list must have a key in allocation, because the lookup has no
-        ' fallback.
+        ' Follows the order of usableaccountlist and leaves out accounts whose amount is zero
+        ' or that have no key in allocation.
         Dim answer = ""
         For Each u In usableaccountlist
-            If allocation(u) = 0 Then Continue For
+            If Not allocation.ContainsKey(u) OrElse allocation(u) = 0 Then Continue For
             If answer <> String.Empty Then answer &= ";"
             answer &= u.AccountDetails.accountID & "=" & CStr(allocation(u))
         Next
@@ -274,15 +273,17 @@ Public Class ClientManager
     ''' <param name="disabledaccounts"></param>
     ''' <remarks></remarks>
     Public Sub RemoveDisabledAccounts(ByVal disabledaccounts As ArrayList, ByVal allocation As String, ByVal groupalloc As WhiteLabelSupport.WhiteLabelItem)
-        ' Each disabled "id=value" text is removed from the string, and the doubled separator it
-        ' leaves is collapsed. For example, "A=2;B=3;C=1" with "B=3" disabled becomes "A=2;;C=1"
-        ' and then "A=2;C=1". Because allocation is passed ByVal, only the stored group value
+        ' Each entry that equals a disabled "id=value" text is removed from the string, and any
+        ' doubled separator is collapsed. For example, "A=2;B=3;C=1" with "B=3" disabled becomes
+        ' "A=2;C=1". Because allocation is passed ByVal, only the stored group value
         ' changes, not the caller's string.
         If disabledaccounts.Count > 0 Then
             Dim user As String
+            Dim entries As New List(Of String)(allocation.Split(";"c))
             For Each user In disabledaccounts
-                allocation = allocation.Replace(user, "")
+                entries.RemoveAll(Function(e) e.Trim = user)
             Next
+            allocation = String.Join(";", entries.ToArray)
             allocation = allocation.Replace(";;", ";")
             WhiteLabelSupport.WhiteLabelString(groupalloc) = allocation
         End If
@@ -822,7 +823,9 @@ Public Class ClientManager
     Private Sub CreateClientSelector(ByVal acct As retailAccountsResponseAccount)
         ' Also makes the selector the active client and puts the application in client-selector
         ' mode.
-        _clientSelector = New ClientSelector(acct.userID)
+        Dim existing As ClientSelector = Nothing
+        If _clients.ContainsKey(acct.userID) Then existing = TryCast(_clients.Item(acct.userID), ClientSelector)
+        _clientSelector = If(existing, New ClientSelector(acct.userID))
         If Not _clients.ContainsKey(acct.userID) Then
             _clients.Item(acct.userID) = _clientSelector
         End If
@@ -958,9 +961,9 @@ Public Class ClientManager
             End If
 
             If String.IsNullOrEmpty(acct.userID) Then Continue For
-            ' The client must already exist, which AddClients ensures, because the result is used
-            ' without a null check.
+            ' Entries whose client was not created by AddClients are skipped.
             Dim client As Client = GetClient(acct.userID, False)
+            If client Is Nothing Then Continue For
             client.UserType = acct.userType
 
             If acct.securityInformation IsNot Nothing Then
