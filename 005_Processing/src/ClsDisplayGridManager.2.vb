@@ -256,10 +256,10 @@ Partial Public Class ClsDisplayGridManager
         'this is needed when you switch grids
         Dim newNode = n.Nodes.Add(String.Empty)
 
-        ' Home unrealized is passed as UNSET_VALUE, so a newly added child shows n/a there
-        ' until its next update through UpdatePositionNode.
+        ' Home unrealized is taken from the position, so a newly added child shows it
+        ' straight away.
         UpdatePositionNode(newNode, position.Currency, position.Amount, position.Vwap, position.UnrealizedTerm, _
-                           UNSET_VALUE, GetUnrealizedInPips(position), position.MarginRequirement, _
+                           position.UnrealizedHome, GetUnrealizedInPips(position), position.MarginRequirement, _
                            position.ProfitTerm, position.ProfitHome, position.TakeProfitProtectionRate, _
                            position.StopLossProtectionRate)
 
