@@ -653,6 +653,7 @@ Partial Public Class ClsDisplayGridManager
                 Dim g As Graphics = Graphics.FromImage(ccyBmp)
                 g.TextRenderingHint = Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit
                 g.DrawString(ccy, cellFont, Brushes.Black, 5, 5)
+                g.Dispose()
                 CurrencyBitmaps(ccy) = ccyBmp
             End If
             Return ccyBmp
@@ -666,6 +667,7 @@ Partial Public Class ClsDisplayGridManager
                 ga.TextRenderingHint = Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit
                 ga.DrawString(ccy, cellFont, Brushes.Black, 5, 5)
                 ga.DrawImage(My.Resources.bell16, twidth, 5, 14, 14)
+                ga.Dispose()
                 CurrencyBitmapsA(ccy) = ccyBmpA
             End If
             Return ccyBmpA
