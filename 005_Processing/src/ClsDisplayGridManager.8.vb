@@ -261,12 +261,12 @@ Partial Public Class ClsDisplayGridManager
             Dim value1 As Double? = retrieveDoubleFromCellValue(e.CellValue1)
             Dim value2 As Double? = retrieveDoubleFromCellValue(e.CellValue2)
 
-            ' If neither value parses, both nullable values print as empty strings, so the compare
-            ' gives 0. If only one parses, the unparsed value sorts first.
+            ' If neither value parses, the cell texts are compared. If only one parses, the
+            ' unparsed value sorts first.
             Dim stringComparison As Boolean = Not value1.HasValue And Not value2.HasValue
             If (stringComparison) Then
-                Dim value1str As String = value1.ToString()
-                Dim value2str As String = value2.ToString()
+                Dim value1str As String = e.CellValue1.ToString()
+                Dim value2str As String = e.CellValue2.ToString()
                 e.SortResult = String.Compare(value1str, value2str)
             ElseIf (Not value1.HasValue) Then
                 e.SortResult = -1
@@ -344,10 +344,10 @@ Partial Public Class ClsDisplayGridManager
         ' caught exception, ends with Handled = True through the Finally.
         If (_doneGrid.Columns("commission" & _doneGrid.Name).HeaderText = e.Column.HeaderText) Then
             Try
-                ' A Nothing second value counts as equal. A Nothing first value throws on
-                ' ToString, which is logged, and the result stays at its default of 0.
-                If (e.CellValue2 Is Nothing) Then
-                    e.SortResult = 0
+                ' A Nothing value sorts before any other value, and two Nothing values count as
+                ' equal.
+                If (e.CellValue1 Is Nothing OrElse e.CellValue2 Is Nothing) Then
+                    e.SortResult = If(e.CellValue1 Is e.CellValue2, 0, If(e.CellValue1 Is Nothing, -1, 1))
                     Return
                 End If
                 If (e.CellValue1.ToString() = e.CellValue2.ToString()) Then
