@@ -379,13 +379,19 @@ Public Class ClsGlobalConfig
         ' AddOrUpdateConfig.
         Dim manager = New AutoProtectionConfigManager(New Dictionary(Of String, AutoProtectionConfig))
         Try
-            ' The Select in LoadAutoProtectConfigsFromDb is deferred, so parsing errors are raised
-            ' inside this loop and swallowed here. Configs added before the failing entry stay,
-            ' the rest are dropped, and the enable flags below are still applied.
-            For Each config In LoadAutoProtectConfigsFromDb(manager.IsTakeProfitEnabledGetter, manager.IsStopLossEnabledGetter)
-                manager.AddOrUpdateConfig(config)
+            ' Each stored config is parsed on its own, so a parsing error is logged and skips only
+            ' that entry. The other configs are still added, and the enable flags below are still
+            ' applied.
+            For Each configString In WhiteLabelStringAESEncrypt(DataBaseItem.AUTO_PROTECT_CONFIGS).Split(SEP)
+                Try
+                    manager.AddOrUpdateConfig(ApplyPermissionsToConfig(
+                        AutoProtectionConfig.CreateFromSaveString(configString, manager.IsTakeProfitEnabledGetter, manager.IsStopLossEnabledGetter)))
+                Catch ex As Exception
+                    logger.AddLine(logger.MessageType.E_Error, "Exception loading auto protect config: " & ex.Message & vbNewLine & ex.StackTrace)
+                End Try
             Next
         Catch e As Exception
+            logger.AddLine(logger.MessageType.E_Error, "Exception loading auto protect configs: " & e.Message & vbNewLine & e.StackTrace)
         End Try
         ' Auto-protection is on only when the white label allows auto-close and the stored switch
         ' is also on. The take-profit and stop-loss flags are read from storage without any
