@@ -484,7 +484,7 @@ Public Sub SetActive(ByRef instr As String, Optional ByVal chartTitle As String 
         ' target chart title is given; a non-empty title always forces a draw, even for the
         ' same instrument.
         If clsGlobalConfig.InstrumentContainerPresenter.ActivePanel IsNot Nothing AndAlso
-                Not (IsAdifferentChart(instr, chartTitle)) Then
+                instr IsNot Nothing AndAlso Not (IsAdifferentChart(instr, chartTitle)) Then
             Return
         End If
         ' Passing Nothing as the instrument closes the active chart instead of drawing.
@@ -791,7 +791,7 @@ End Sub
 ''' </summary>
 Private Sub RemoveOrderFromChart(ByRef order As BaseOrderType)
 Dim ag As Graphable
-Dim toRemove As Graphable = Nothing
+Dim toRemove As New List(Of Graphable)
 For Each ag In Graphables(order.CurrencyPair)
 If ag.Name = order.ClientOrderId _
   Or (order.ClientOrderId.Equals(RemoveAllOrders) And ag.GetType() Is GetType(ArrowGraphable)) Then
@@ -801,13 +801,13 @@ If ag.Name = order.ClientOrderId _
 			disp.HideArrow(CType(ag, ArrowGraphable))
 		End If
 	Next
-	toRemove = ag
+	toRemove.Add(ag)
 End If
 Next
 
-If toRemove IsNot Nothing Then
-RemoveGraphable(toRemove, order.CurrencyPair)
-End If
+For Each graph As Graphable In toRemove
+RemoveGraphable(graph, order.CurrencyPair)
+Next
 End Sub
 
 ''' <summary>
@@ -1082,8 +1082,8 @@ End If
 End Sub
 
     ''' <summary>
-    ''' Sorts active charts first: Compare returns -1 whenever x is active and 0 otherwise, no
-    ''' matter what y is.
+    ''' Sorts active charts first: Compare returns -1 when only x is active, 1 when only y is
+    ''' active, and 0 otherwise.
     ''' </summary>
     Public Class ChartComparer
       Implements IComparer
@@ -1098,7 +1098,7 @@ End Sub
 
             Dim activeComp As Integer = If(chart1.active, 1, 0)
 
-            Return -activeComp
+            Return If(chart2.active, 1, 0) - activeComp
 
 
         End Function
