@@ -220,7 +220,7 @@ Public Class ClsTradeManager
     ''' UI thread.
     ''' </summary>
     Private Sub OnExecutionReport(ByVal executionReport As ExecutionReport, ByVal originatedFromUser As Boolean, ByVal qfm As QuickFix.Message)
-        If ClsGlobalConfig.DelegateForm.Disposing Then Return
+        If ClsGlobalConfig.DelegateForm IsNot Nothing AndAlso ClsGlobalConfig.DelegateForm.Disposing Then Return
 
         If ClsGlobalConfig.DelegateForm IsNot Nothing Then
             Try
@@ -392,7 +392,7 @@ Public Class ClsTradeManager
     ''' <summary>
     ''' Compared directly against OrdStatus in ModifyOrder.
     ''' </summary>
-    Private Const ORDER_PENDING As String = "Pending New"
+    Private Const ORDER_PENDING As String = "A"
 
     ''' <summary>
     ''' These tags appear in client order ids. ProtectOrderTag matches the Contains("P") tests in
