@@ -84,14 +84,13 @@ Public Class ColumnManagerContextMenu
         tagName = item.Tag.ToString
 
 
-        ' Hiding is refused when only one column is displayed. DisplayedColumnCount(True) also
-        ' counts partly visible columns.
-        If check Or grid.DisplayedColumnCount(True) > 1 Then
+        ' Hiding is refused when only one column is visible, whether or not it is on screen.
+        If check Or grid.Columns.GetColumnCount(DataGridViewElementStates.Visible) > 1 Then
             grid.Columns.Item(tagName).Visible = check
         End If
 
         ' Resets the tick from the column's actual visibility. For example, unticking the last
-        ' displayed column leaves it visible and ticks the item again.
+        ' visible column leaves it visible and ticks the item again.
         item.Checked = IsColumnChecked(grid, item.Tag.ToString)
         Return True
     End Function
