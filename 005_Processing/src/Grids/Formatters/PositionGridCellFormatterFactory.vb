@@ -12,7 +12,8 @@ Namespace Grids.Formatters
     Public NotInheritable Class PositionGridCellFormatterFactory
         ''' <summary>
         ''' Keyed by cell instance; an entry is added on a cell's first request and returned on
-        ''' every later one.
+        ''' every later one while the cell stays in a grid. Entries for cells no longer in a grid
+        ''' are dropped before a new entry is added.
         ''' </summary>
         Private Shared ReadOnly Formatters As New Dictionary(Of DataGridViewCell, CellFormatter)
 
@@ -33,11 +34,22 @@ Namespace Grids.Formatters
 
         Private Shared Function GetFormatterForCell(ByVal cell As DataGridViewCell) As CellFormatter
             If Not Formatters.ContainsKey(cell) Then
+                RemoveDetachedCells()
                 Formatters(cell) = GetNewFormatterForCell(cell)
             End If
 
             Return Formatters(cell)
         End Function
+
+        Private Shared Sub RemoveDetachedCells()
+            Dim detached As New List(Of DataGridViewCell)
+            For Each key As DataGridViewCell In Formatters.Keys
+                If key.DataGridView Is Nothing Then detached.Add(key)
+            Next
+            For Each key As DataGridViewCell In detached
+                Formatters.Remove(key)
+            Next
+        End Sub
 
         Private Shared Function GetNewFormatterForCell(ByVal cell As DataGridViewCell) As CellFormatter
             ' Names are compared whole, e.g. the amount column of a grid named X is "amountX".
