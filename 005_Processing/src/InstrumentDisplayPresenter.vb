@@ -162,6 +162,10 @@ Public Class InstrumentDisplayPresenter
     Private Function ShowContextMenu(ByVal mev As MouseEventArgs) As Boolean
         If mev.Button = Windows.Forms.MouseButtons.Right Then
 
+            If _cms IsNot Nothing Then
+                RemoveHandler _cms.ItemClicked, AddressOf ContextMenuClicked
+                _cms.Dispose()
+            End If
             _cms = New ContextMenuStrip
             AddHandler _cms.ItemClicked, AddressOf ContextMenuClicked
             ' When charts are enabled, chart entries come first. Their texts later act as section
@@ -509,8 +513,8 @@ Public Class InstrumentDisplayPresenter
         MarketSlippageChanged()
     End Sub
     ''' <summary>
-    ''' Detaches exactly the handlers added in the constructor, so the view and model stop calling
-    ''' into this presenter once it is disposed.
+    ''' Detaches the handlers added in the constructor, so the view and model stop calling
+    ''' into this presenter once it is disposed, and releases the current menu strip.
     ''' </summary>
     Public Sub Dispose() Implements IPresenter.Dispose
         RemoveHandler _view.FullBookOrderEvent, AddressOf FullBookOrderRequest
@@ -518,6 +522,11 @@ Public Class InstrumentDisplayPresenter
         RemoveHandler _instrumentModel.TradeAmountChangedEvent, AddressOf SetTradeAmount
         RemoveHandler _instrumentModel.MarketSlippageChangedEvent, AddressOf MarketSlippageChanged
         RemoveHandler _instrumentModel.PositionChangedEvent, AddressOf SetPositionInfo
+        If _cms IsNot Nothing Then
+            RemoveHandler _cms.ItemClicked, AddressOf ContextMenuClicked
+            _cms.Dispose()
+            _cms = Nothing
+        End If
     End Sub
     ''' <summary>
     ''' Shared helper reporting whether amounts are displayed in lots, using the same test as the
