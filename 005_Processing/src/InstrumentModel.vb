@@ -516,7 +516,7 @@ Public Class InstrumentModel
         If val <> -1 Then
             ' Counts the characters after "0." in the pip value's text. Example: 0.01 becomes
             ' "0.01", length 4, minus 2 gives 2.
-            Dim result As Integer = (val.ToString.Length - 2)
+            Dim result As Integer = (CDec(val).ToString(CultureInfo.InvariantCulture).Length - 2)
             If result = 0 Then logger.AddLine(logger.MessageType.Exception, "Zero pips configured for currency pair " + m_currency)
             Return result
         End If
