@@ -279,7 +279,7 @@ Public Class InstrumentModelManager
     Public Sub OnMarketUpdate(ByVal marketItems As ArrayList)
         Try
 
-            If ClsGlobalConfig.DelegateForm.Disposing Or ClsGlobalConfig.DelegateForm.IsDisposed Then
+            If ClsGlobalConfig.DelegateForm IsNot Nothing AndAlso (ClsGlobalConfig.DelegateForm.Disposing Or ClsGlobalConfig.DelegateForm.IsDisposed) Then
                 Exit Sub
             End If
 
@@ -303,7 +303,7 @@ Public Class InstrumentModelManager
 
         Catch ex As Exception
             ' Errors raised while the form is closing are not logged.
-            If Not ClsGlobalConfig.DelegateForm.Disposing Then
+            If ClsGlobalConfig.DelegateForm Is Nothing OrElse Not ClsGlobalConfig.DelegateForm.Disposing Then
                 Foundation.logger.AddLine(Foundation.logger.MessageType.Error, "Exception in QuickFix/OnBidUpdate: " & ex.Message & ControlChars.CrLf & ex.StackTrace)
             End If
         End Try
