@@ -57,5 +57,20 @@ Namespace Global.Processing.Tests.Tickets
             Assert.That(got, [Is].True)
             Assert.That(reasons(0), Does.StartWith("No allocation"))
         End Sub
+
+        ''' <summary>
+        ''' A share too small for the four places that are stored is saved as none, and the group
+        ''' still loads with its other shares.
+        ''' </summary>
+        <Test>
+        Public Sub ASplitWithATinyShareSavedUnderGroup1LoadsBack()
+            TestEnvironment.OnUiThread(Sub()
+                                           Dim group = MoneyManagerService.Instance.GetAllocationGroup("Allocation group 1")
+                                           group.Allocations = New Dictionary(Of String, Decimal) From {{"client1", 0.6D}, {"client3", 0.00001D}}
+                                           group.Save()
+                                       End Sub)
+            Dim loaded = MoneyManagerService.Instance.GetAllocationGroup("Allocation group 1")
+            Assert.That(loaded.Allocations("client1"), [Is].EqualTo(0.6D))
+        End Sub
     End Class
 End Namespace

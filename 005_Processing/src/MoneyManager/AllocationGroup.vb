@@ -218,15 +218,15 @@ Public Class AllocationGroup
 
     ''' <summary>
     ''' Builds the stored form "account=amount;" for each entry with a positive amount. Zero and
-    ''' negative amounts are dropped, so they disappear after a save and reload. The "#.####" format
-    ''' rounds to four decimals and writes no leading zero, e.g. 1.23456 gives "1.2346" and 0.25
-    ''' gives ".25", using the current culture's decimal separator.
+    ''' negative amounts are dropped, so they disappear after a save and reload. The "0.####" format
+    ''' rounds to four decimals and writes a leading zero, e.g. 1.23456 gives "1.2346" and 0.25
+    ''' gives "0.25", using the invariant culture's decimal separator.
     ''' </summary>
     Public Function ToAllocationString() As String
         Dim query As IEnumerable(Of String) =
             From kvp In Allocations
             Where kvp.Value > 0
-            Select String.Concat(kvp.Key, "=", kvp.Value.ToString("#.####"), ";")
+            Select String.Concat(kvp.Key, "=", kvp.Value.ToString("0.####", CultureInfo.InvariantCulture), ";")
 
         Return String.Join("", query.ToArray())
     End Function
@@ -423,14 +423,15 @@ Public Class AllocationGroup
     End Function
 
     ''' <summary>
-    ''' Accepts only digits and a decimal point in the current culture, and anything else, including
+    ''' Accepts only digits and a decimal point, invariant first and then the current culture's, and anything else, including
     ''' a minus sign, yields 0. In a culture using '.', "1.5" gives 1.5 and "-2" gives 0.
     ''' </summary>
     Private Shared Function RetrieveAmountFromAllocation(ByVal allocation As String) As Decimal
         Dim value As Decimal
         Dim amount As String = allocation.Split({"="c}, StringSplitOptions.RemoveEmptyEntries)(1)
 
-        If Not Decimal.TryParse(amount, NumberStyles.AllowDecimalPoint, NumberFormatInfo.CurrentInfo, value) Then
+        If Not Decimal.TryParse(amount, NumberStyles.AllowDecimalPoint, NumberFormatInfo.InvariantInfo, value) AndAlso
+           Not Decimal.TryParse(amount, NumberStyles.AllowDecimalPoint, NumberFormatInfo.CurrentInfo, value) Then
             Return 0D
         End If
 
