@@ -214,6 +214,9 @@ Public Class MoneyManagerClient
                                           Optional ByVal processRealized As Boolean = True) As TradeBaseClasses.positionItem
         Try
             Dim managedclient As Client = DirectCast(ManagedClients(userid), Client)
+            ' The client's margin before this trade, so that only its change is added to the
+            ' pooled position below.
+            Dim previousMargin As Double = managedclient.PositionTracker.UsedForMargin
             'First, add this position to the underlying client.
             Dim cliPos As TradeBaseClasses.positionItem = managedclient.AddPosition(userid, ccy, vwap, amount, mr, realizedPL, realizedPLHome, unrealized, unrealizedPLHome, positionId, processRealized)
             ClsGlobalConfig.ClientManager.SendPositionUpdate(cliPos, managedclient)
@@ -237,7 +240,7 @@ Public Class MoneyManagerClient
                 stp = changeInAmount * -1
             End If
             Dim managedpos As TradeBaseClasses.positionItem = PositionTracker.AddToPosition(ccy, positionId, changeInAmount, ltp, stp, cliPos.deltaUnrealizedHome, cliPos.deltaUnrealizedTerm, cliPos.deltaRealizedHome, cliPos.deltaRealizedTerm)
-            managedpos.MarginRequirement += cliPos.MarginRequirement
+            managedpos.MarginRequirement += managedclient.PositionTracker.UsedForMargin - previousMargin
 
             ' The pooled VWAP is recomputed across all managed clients rather than taken from
             ' the managed position.

@@ -58,5 +58,37 @@ Namespace Global.Processing.Tests.Tickets
             Assert.That(added(), [Is].EquivalentTo(New Dictionary(Of String, Double) From {{"client1", 50000}, {"client2", 30000}, {"client3", 20000}}))
             Assert.That(amount(ClsGlobalConfig.ClientManager.ActiveClient), [Is].EqualTo(before.Values.Sum() + 100000))
         End Sub
+
+        ''' <summary>
+        ''' Two orders for the group in one pair: the manager's margin for the pair stays the sum of
+        ''' its accounts' margins, each account's second trade adding only its change.
+        ''' </summary>
+        <Test>
+        Public Sub TheManagersMarginStaysTheSumOfItsAccountsOnASecondOrderInAHeldPair()
+            If ClsGlobalConfig.ViewFactory Is Nothing Then ClsGlobalConfig.ViewFactory = New ViewFactory()
+            Dim manager As Client = ClsGlobalConfig.ClientManager.ActiveClient
+            Dim held = Function(c As Client) If(c.PositionTracker.GetPositions("GBP/USD"), New Dictionary(Of String, positionItem)).Values
+            Dim accounts = Function(f As Func(Of positionItem, Double)) manager.ManagedClients.Values.Cast(Of Client).Sum(Function(c) held(c).Sum(f))
+            TestEnvironment.OnUiThread(Sub()
+                                           Dim group = MoneyManagerService.Instance.GetAllocationGroup("Default")
+                                           group.Type = Processing.MoneyManager.AllocationType.Balance
+                                           group.Allocations = New Dictionary(Of String, Decimal) From {{"client1", 0.5D}, {"client2", 0.3D}, {"client3", 0.2D}}
+                                           group.Save()
+                                       End Sub)
+            Dim start = accounts(Function(p) p.Amount)
+            For Each n In {1, 2}
+                Dim form = TicketTests.Open("GBP/USD", Side.Buy, Utilities.ModeType.Trade)
+                TestEnvironment.OnUiThread(Sub()
+                                               TicketTests.Find(Of OurControls.lotCtrl)(form, "LotCtrlAmount").Amount = 100000UL
+                                               TicketTests.Find(Of OurControls.PlaceOrderCtrl)(form, "PlaceOrderCtrl1").PlaceOrderButton.PerformClick()
+                                           End Sub)
+                Assert.That(TestEnvironment.WaitFor(Function() accounts(Function(p) p.Amount) = start + n * 100000), [Is].True)
+            Next
+            ' Read on the UI thread, which books the positions, as soon as the second trade is held.
+            Dim margins As Tuple(Of Double, Double) = Nothing
+            TestEnvironment.OnUiThread(Sub() margins = Tuple.Create(held(manager).Sum(Function(p) p.MarginRequirement), accounts(Function(p) p.MarginRequirement)))
+            Assert.That(margins.Item2, [Is].GreaterThan(0))
+            Assert.That(margins.Item1, [Is].EqualTo(margins.Item2).Within(1).Percent)
+        End Sub
     End Class
 End Namespace
