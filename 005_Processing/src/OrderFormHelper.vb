@@ -385,6 +385,7 @@ Public Class OrderFormHelper
     ''' HandlePlaceOrder.
     ''' </summary>
     Public Sub CloseMe()
+        RemoveHandler WhiteLabelSupport.ThemeChangedEvent, AddressOf ThemeChanged
         If _headerView IsNot Nothing Then
             _headerView.Dispose()
         End If
