@@ -162,11 +162,11 @@ Public Class StockItem
 
                 ' The symbol is cut together with the one separator character before it; e.g.
                 ' in "AAA;BBB" BBB is at index 4, so 4 characters are removed from index 3,
-                ' leaving "AAA". A symbol at the very start is removed without any separator.
+                ' leaving "AAA". A symbol at the very start is removed with the separator after it.
                 Dim index As Integer = symbols.IndexOf(_symbol)
                 If index >= 0 Then
                     If index = 0 Then 'symbol is at the beginning
-                        symbols = symbols.Remove(index, _symbol.Length)
+                        symbols = symbols.Remove(index, Math.Min(_symbol.Length + 1, symbols.Length))
                     Else 'symbol follows a separator
                         symbols = symbols.Remove(index - 1, _symbol.Length + 1)
                     End If
@@ -180,6 +180,7 @@ Public Class StockItem
 
             End If
         End If
+        manage.Dispose()
     End Sub
 
     ''' <summary>
