@@ -53,6 +53,7 @@ Partial Public Class ClsDisplayGridManager
                 ' Grouped by user: a parent row's ID equals its own group name, and that equality
                 ' is what separates a parent click from a child click.
                 If ClsGlobalConfig.Mode = UserModeType.MoneyManager AndAlso _PositionGroupBy = PositionGroupBy.User Then
+                    If e.ColumnIndex <> _positionGrid.CurrentRow.Cells(_CLOSEPOSITION & _positionGrid.Name).ColumnIndex Then Exit Sub
                     'If the selected cell is on the parent node
                     Dim parentUserText As String = GetParentGroupName(grid, e.RowIndex)
 
@@ -80,6 +81,7 @@ Partial Public Class ClsDisplayGridManager
 
                     ' Grouped by currency pair: the parent row holds the pair and the child rows
                     ' hold clients.
+                    If e.ColumnIndex <> _positionGrid.CurrentRow.Cells(_CLOSEPOSITION & _positionGrid.Name).ColumnIndex Then Exit Sub
                     Dim parentUserText As String = GetParentGroupName(grid, e.RowIndex)
 
                     ' Parent click: each managed client holding this position gets its own close
@@ -217,7 +219,7 @@ Partial Public Class ClsDisplayGridManager
                 If amount > 0 Then
                     totalAmountLong += positions.Item(positionID).Amount
                     allocationString &= client.Session.userID & "=" & Math.Abs(amount) & ";"
-                Else
+                ElseIf amount < 0 Then
                     totalAmountShort += positions.Item(positionID).Amount
                     allocationStringShort &= client.Session.userID & "=" & Math.Abs(amount) & ";"
                 End If
@@ -298,6 +300,7 @@ Partial Public Class ClsDisplayGridManager
             End If
         Catch ex As Exception
             logger.AddLine(logger.MessageType.Exception, "Exception in clsDisplayGridManager/HandleClosePosition: " & ex.ToString & vbCrLf & ex.StackTrace)
+            Utils.Msgbox(My.Resources.cannotcloseposition, MsgBoxStyle.OkOnly, My.Resources.defaulterrortitle)
         End Try
     End Sub
 
@@ -435,23 +438,25 @@ Partial Public Class ClsDisplayGridManager
     End Sub
 
     ''' <summary>
-    ''' Without rollover the orders table is emptied first, so the unsubscribe loop below runs over
-    ''' no rows. With rollover the orders remain, and each order's currency is unsubscribed.
+    ''' Without rollover each order's currency is unsubscribed and the orders table is then emptied.
+    ''' With rollover the orders remain, and their currencies stay subscribed.
     ''' </summary>
     Public Sub ClearGrid(ByVal isrollover As Boolean)
         Try
 
-            If Not isrollover Then _ordersTable.Clear()
+            If Not isrollover Then
+                For Each row As DataRow In _ordersTable.Rows
+                    ' Unsubscribing happens once per order row, so a currency with three open orders
+                    ' is unsubscribed three times.
+                    Dim ccyName As String = CType(row(_CURRENCY & "Orders"), String)
+                    If Not String.IsNullOrEmpty(ccyName) Then
+                        ClsGlobalConfig.InstrumentModelManager.UnSubscribe(ccyName)
+                    End If
+                Next
+                _ordersTable.Clear()
+            End If
             _doneGrid.Nodes.Clear()
             ClearPositions()
-            For Each row As DataRow In _ordersTable.Rows
-                ' Unsubscribing happens once per order row, so a currency with three open orders
-                ' is unsubscribed three times.
-                Dim ccyName As String = CType(row(_CURRENCY & "Orders"), String)
-                If Not String.IsNullOrEmpty(ccyName) Then
-                    ClsGlobalConfig.InstrumentModelManager.UnSubscribe(ccyName)
-                End If
-            Next
 
             _closedPositionTable.Clear()
             _summaryTable.Clear()
