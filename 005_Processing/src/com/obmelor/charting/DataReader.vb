@@ -203,7 +203,9 @@ Public Class DataReader
         ' Same series already drawn: only fetch the earlier data
         If fromDate <> DateTime.MinValue AndAlso si.DataInterval = _myChart.DrawnSeries.DataInterval AndAlso si.TimeType = _myChart.DrawnSeries.TimeType AndAlso si.Underlying = _myChart.DrawnSeries.Underlying AndAlso Not _isprependRequest Then
             _isprependRequest = True
-            _myChart.DrawnSeries.GetMoreData(_drawDelegate, fromDate)
+            If _myChart.DrawnSeries.GetMoreData(_drawDelegate, fromDate) = False Then
+                _isprependRequest = False
+            End If
             Return
         End If
 
@@ -701,6 +703,8 @@ Public Class DataReader
             If earlyDate <> DateTime.MinValue AndAlso earlyDate < _EarlyDate Then
                 If _myChart.DrawnSeries.GetMoreData(_drawDelegate, earlyDate) = True Then
                     dataHandler.StartWaitingForDataPainter()
+                Else
+                    _isprependRequest = False
                 End If
             ElseIf earlyDate = DateTime.MinValue Then
                 If _myChart.DrawnSeries.GetMoreData(_drawDelegate, DateTime.MinValue) = True Then
