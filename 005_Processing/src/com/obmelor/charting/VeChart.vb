@@ -16,8 +16,8 @@ Namespace com.obmelor.charting
         Inherits Displayer
 
         ''' <summary>
-        ''' Matches MakeOverlayRequest so that DrawSeries can run it through BeginInvoke on a
-        ''' thread-pool thread.
+        ''' Matches MakeOverlayRequest so that DrawSeries can queue it through the control's
+        ''' BeginInvoke on the UI thread.
         ''' </summary>
         Public Delegate Function AsyncOverlayRequest(ByVal ser As SeriesType) As Boolean
 
@@ -346,7 +346,7 @@ Namespace com.obmelor.charting
                     ' In multi-chart mode BeginInvoke returns at once, so DrawSeries can finish
                     ' before the overlay commands are sent.
                     Dim caller As New AsyncOverlayRequest(AddressOf MakeOverlayRequest)
-                    Dim result As IAsyncResult = caller.BeginInvoke(series, Nothing, Nothing)
+                    Dim result As IAsyncResult = _chartingControlObject.BeginInvoke(caller, series)
                 Else
                     NameChanged()
                     ' Single chart: the title is refreshed, then three commands are sent, the
@@ -683,9 +683,11 @@ Namespace com.obmelor.charting
                 _setDateInterval = New SetChartDateInterval(Me)
                 AddHandler _setDateInterval.FormClosed, AddressOf CloseForm
                 _setDateInterval.Mode = dumpData
-                _setDateInterval.ShowDialog()
+                Dim dlg As SetChartDateInterval = _setDateInterval
+                dlg.ShowDialog()
+                dlg.Dispose()
             Else
-                _setDateInterval.Mode = Not dumpData
+                _setDateInterval.Mode = dumpData
                 _setDateInterval.BringToFront()
             End If
 
