@@ -349,7 +349,15 @@ Public Class frmAlertSimple
         For Each ccy As String In _subscribedCurrs
             ClsGlobalConfig.InstrumentModelManager.UnSubscribe(ccy, _onDataDel)
         Next
+        _subscribedCurrs.Clear()
         Me.Close()
+    End Sub
+
+    Private Sub frmAlertSimple_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyClass.FormClosed
+        For Each ccy As String In _subscribedCurrs
+            ClsGlobalConfig.InstrumentModelManager.UnSubscribe(ccy, _onDataDel)
+        Next
+        _subscribedCurrs.Clear()
     End Sub
 
     Private Sub CheckBoxSound_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxSound.CheckedChanged
