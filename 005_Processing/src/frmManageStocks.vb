@@ -52,7 +52,7 @@ Public Class frmManageStocks
     Private Sub frmManageStocks_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim str As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.Stocks, WhiteLabelSupport.WhitelabelSection.Processing)
         Me.tbStockSymbols.Text = str
-        _symbols = str.Split(","c)
+        _symbols = If(String.IsNullOrEmpty(str), New String() {}, str.Split(","c))
     End Sub
 
     Private Sub btnFinished_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFinished.Click
