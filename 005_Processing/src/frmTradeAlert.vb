@@ -96,9 +96,9 @@ Public Class frmTradeAlert
     Private Function ValidateEmail() As Boolean
         Dim emailMatch As Match
         If cbxSendToEmail.Checked Then
-            Dim pattern As String = "[a-z0-9!#$%&'*+/=?^_`{|}~-]+(?:\.[a-z0-9!#$%&'*+/=?^_`{|}~-]+)*@(?:[a-z0-9](?:[a-z0-9-]*[a-z0-9])?\.)+[a-z0-9](?:[a-z0-9-]*[a-z0-9])?"
-            emailMatch = Regex.Match(UpdatedEmail, pattern, RegexOptions.None)
-            ' A length of zero means no match anywhere in the text. When the checkbox is not
+            Dim pattern As String = "\A[a-z0-9!#$%&'*+/=?^_`{|}~-]+(?:\.[a-z0-9!#$%&'*+/=?^_`{|}~-]+)*@(?:[a-z0-9](?:[a-z0-9-]*[a-z0-9])?\.)+[a-z0-9](?:[a-z0-9-]*[a-z0-9])?\z"
+            emailMatch = Regex.Match(UpdatedEmail, pattern, RegexOptions.IgnoreCase)
+            ' A length of zero means the whole text is not an address. When the checkbox is not
             ' ticked, this check is skipped and the result is True.
             If emailMatch.Length = 0 Then
                 Utilities.Utils.Msgbox(My.Resources.Resources.invalidemailormobile, MsgBoxStyle.OkOnly, My.Resources.Resources.invalidemailormobiletitle, "", Nothing)
