@@ -620,10 +620,10 @@ Public MustInherit Class BaseOrderType
             Return ParentOrder._expirationTimeSpan
         End Get
         Set(ByVal Value As TimeSpan)
-            ' The hook runs before the new span is stored, so an override reading
-            ' ExpirationTimeSpan here still sees the previous value.
-            SetSecondsToExpire()
+            ' The hook runs after the new span is stored, so an override reading
+            ' ExpirationTimeSpan here sees the new value.
             ParentOrder._expirationTimeSpan = Value
+            SetSecondsToExpire()
         End Set
     End Property
 
@@ -1269,10 +1269,10 @@ Public MustInherit Class BaseOrderType
     ' (ClOrdId stands for the Client Order Id)
     Public Shared Function GetOriginalID(ByRef cid As String) As String
         Dim result As String = Nothing
-        ' Cuts at the first "L" found after position 0, so "ABCL2" gives "ABC". An id with no "L",
+        ' Cuts at the last "L" found after position 0, so "ABCL2" gives "ABC". An id with no "L",
         ' or one that starts with it, is returned unchanged. An id whose base already contains an
-        ' "L" is cut at that earlier one.
-        Dim pos As Integer = cid.IndexOf("L")
+        ' "L" keeps it, since only the trailing link suffix is cut.
+        Dim pos As Integer = cid.LastIndexOf("L")
         If pos > 0 Then
             result = cid.Substring(0, pos)
         Else
@@ -1284,8 +1284,7 @@ Public MustInherit Class BaseOrderType
 #Region "Onreplace"
     ''' <summary>
     ''' Every hook in this region is empty here. The matching setters call them after storing the
-    ''' new value (ExpirationTimeSpan calls its hook before storing), so a subclass overrides only
-    ''' the hooks whose changes it must forward.
+    ''' new value, so a subclass overrides only the hooks whose changes it must forward.
     ''' </summary>
     Public Overridable Sub SetSide()
     End Sub
