@@ -57,7 +57,7 @@ Public Class Configuration
 
     ''' <summary>
     ''' With no theme name, this searches the config file, which is Nothing when the file is absent,
-    ''' so SelectSingleNode then throws. With any theme name, it searches //themes/section in the
+    ''' so it then returns Nothing. With any theme name, it searches //themes/section in the
     ''' theme file, whichever theme was named.
     ''' </summary>
     Public Shared Function ReadSetting(ByVal section As String, Optional themeName As String = "") As System.Xml.XmlNode
@@ -69,6 +69,7 @@ Public Class Configuration
         Else
             searchExpression = "//themes/" & section
         End If
+        If doc Is Nothing Then Return Nothing
         Return doc.SelectSingleNode(searchExpression)
     End Function
 
@@ -194,6 +195,9 @@ Public Class Configuration
     ''' throws from LoadXml before anything is saved.
     ''' </summary>
     Public Shared Sub UpdateThemeFile(xmlData As String)
+        Dim parsed As New System.Xml.XmlDocument()
+        parsed.XmlResolver = Nothing
+        parsed.LoadXml(xmlData)
         ThemeFile.LoadXml(xmlData)
         ThemeFile.Save(LocalStorageService.Instance.ThemeFilePath)
     End Sub
