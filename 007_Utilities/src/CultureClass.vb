@@ -8,6 +8,7 @@ Imports System.Globalization
 Public Class CultureClass
     Private Shared _shortNameLookUp As New Dictionary(Of String, String)
     Private Shared _englishLangLookUp As New Dictionary(Of String, String)
+    Private Shared ReadOnly _lookupLock As New Object
     ''' <summary>
     ''' Turns a comma-separated list of culture names into their native names, in input order.
     ''' Spaces are removed first and unknown names are skipped, so "en-US, fr-FR" gives two entries.
@@ -70,10 +71,18 @@ Public Class CultureClass
     ''' map keeps the last culture returned for each native name.
     ''' </summary>
     Private Shared Sub CreateLookupTable()
-        For Each ls As CultureInfo In CultureInfo.GetCultures(CultureTypes.AllCultures)
-            _shortNameLookUp(ls.Name) = ls.NativeName
-            _englishLangLookUp(ls.NativeName) = ls.Name
-        Next
+        SyncLock _lookupLock
+            If _shortNameLookUp.Count > 0 Then Return
+            Dim shortNames As New Dictionary(Of String, String)
+            Dim englishNames As New Dictionary(Of String, String)
+            For Each ls As CultureInfo In CultureInfo.GetCultures(CultureTypes.AllCultures)
+                shortNames(ls.Name) = ls.NativeName
+                englishNames(ls.NativeName) = ls.Name
+            Next
+            Threading.Thread.MemoryBarrier()
+            _englishLangLookUp = englishNames
+            _shortNameLookUp = shortNames
+        End SyncLock
 
     End Sub
 End Class
