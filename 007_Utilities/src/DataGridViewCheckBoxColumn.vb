@@ -45,7 +45,7 @@ Public Class DataGridViewDisableButtonCell
             Dim buttonValue As String = CStr(formattedCellValue)
             ' Uses the selection back colour when this cell's row is selected, otherwise the
             ' normal back colour.
-            Dim paintBackground As New System.Drawing.SolidBrush(If(Me.DataGridView.SelectedRows.Contains(Me.DataGridView.Rows(RowIndex)), cellStyle.SelectionBackColor, cellStyle.BackColor))
+            Dim paintBackground As New System.Drawing.SolidBrush(If((Me.DataGridView.Rows.GetRowState(index) And DataGridViewElementStates.Selected) = DataGridViewElementStates.Selected, cellStyle.SelectionBackColor, cellStyle.BackColor))
             'set background
             If (paintParts And DataGridViewPaintParts.Background) = DataGridViewPaintParts.Background Then
                 graphics.FillRectangle(paintBackground, cellBounds)
