@@ -8,27 +8,26 @@ Imports Foundation
 Namespace E2EE
 ''' <summary>
 ''' Fetches the key and salt by POSTing the username on a BackgroundWorker, then passes the result
-''' to the stored callback in RunWorkerCompleted.
+''' to the caller's callback in RunWorkerCompleted.
 ''' </summary>
 Public Class E2EEWebServiceParameterRetriever
     Implements IE2EEParameterRetriever
 
     Private ReadOnly _e2EEServletUri As Uri
-    Private _callback As Action(Of E2EEParameters)
 
     Public Sub New(e2EEServletUri As Uri)
         _e2EEServletUri = e2EEServletUri
     End Sub
 
     ''' <summary>
-    ''' The callback is kept in a field so the completion handler can reach it. The username travels
-    ''' to DoWork as the RunWorkerAsync argument.
+    ''' The callback is captured by this call's completion handler, so each call reaches its own.
+    ''' The username travels to DoWork as the RunWorkerAsync argument. CType of a Nothing result
+    ''' yields Nothing, so a failed lookup still reaches the callback.
     ''' </summary>
     Public Sub RetrieveParameters(username As String, callback As Action(Of E2EEParameters)) Implements IE2EEParameterRetriever.RetrieveParameters
-        _callback = callback
         Dim worker As BackgroundWorker = New BackgroundWorker()
         AddHandler worker.DoWork, AddressOf RetrieveParametersAsync
-        AddHandler worker.RunWorkerCompleted, AddressOf ParameterRetrievalCompleted
+        AddHandler worker.RunWorkerCompleted, Sub(s As Object, e As RunWorkerCompletedEventArgs) callback(CType(e.Result, E2EEParameters))
         worker.RunWorkerAsync(username)
     End Sub
 
@@ -60,10 +59,10 @@ Public Class E2EEWebServiceParameterRetriever
                     salt = reader.ReadLine()
                 End Using
             End Using
-        Catch ex As WebException
+        Catch ex As Exception
         End Try
 
-        ' A WebException is caught above and leaves both values Nothing. A network or HTTP error
+        ' An exception is caught above and leaves the unread values Nothing. A network or HTTP error
         ' therefore ends as a failed validation and a Nothing result, not as an exception.
         parameters = New E2EEParameters(rsaKey, salt)
         If parameters.Validate() Then
@@ -72,11 +71,6 @@ Public Class E2EEWebServiceParameterRetriever
             e.Result = Nothing
             logger.AddLine(logger.MessageType.Exception, "An error occurred during encryption setup.")
         End If
-    End Sub
-
-    Private Sub ParameterRetrievalCompleted(sender As Object, e As RunWorkerCompletedEventArgs)
-        ' CType of a Nothing result yields Nothing, so a failed lookup still reaches the callback.
-        _callback(CType(e.Result, E2EEParameters))
     End Sub
 
     Private Shared Function BuildRequestBytes(username As String) As Byte()
