@@ -8,7 +8,7 @@ Public Class InputBox
         InitializeComponent()
 
         'init focus on combobox
-        cmbItems.Focus()
+        Me.ActiveControl = cmbItems
 
     End Sub
 
