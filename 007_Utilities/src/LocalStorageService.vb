@@ -363,12 +363,12 @@ Public NotInheritable Class LocalStorageService
     End Sub
 
     ''' <summary>
-    ''' The destination comes from PathInAppData, so it lies in the folder of the profile selected
-    ''' at the time of the call.
+    ''' The destination lies in the default profile folder, whichever profile is selected at the
+    ''' time of the call.
     ''' </summary>
     Private Sub CopyFileFromLegacyProfileToCurrentProfile(fileName As String)
         Dim legacyFilePath As String = IO.Path.Combine(_context.LegacyAppDataDirectory, fileName)
-        Dim currentProfileFilePath As String = PathInAppData(fileName)
+        Dim currentProfileFilePath As String = IO.Path.Combine(Me.DefaultProfileDirectory, fileName)
 
         If _fileManager.Exists(currentProfileFilePath) Then Return
         If Not _fileManager.Exists(legacyFilePath) Then Return
@@ -400,7 +400,7 @@ Public NotInheritable Class LocalStorageService
 
     Private Sub CopyDirectoryFromLegacyProfileToCurrentProfile(directoryName As String)
         Dim legacyDirectoryPath = IO.Path.Combine(_context.LegacyAppDataDirectory, directoryName)
-        Dim currentProfileDirectoryPath = PathInAppData(directoryName)
+        Dim currentProfileDirectoryPath = IO.Path.Combine(Me.DefaultProfileDirectory, directoryName)
         If _fileManager.Exists(currentProfileDirectoryPath) Then Return
         If Not _fileManager.Exists(legacyDirectoryPath) Then Return
         _fileManager.Copy(legacyDirectoryPath, currentProfileDirectoryPath)

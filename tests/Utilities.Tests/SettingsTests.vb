@@ -85,5 +85,25 @@ Namespace Global.Utilities.Tests
             RetailWrapper.wLogin(New loginRequest With {.userID = "demo", .password = encrypted, .loginType = loginRequestLoginType.userID}, login)
             Assert.That(login.sessionTicket, [Is].Not.Empty)
         End Sub
+
+        <Test>
+        Public Sub LegacyProfileFillsTheDefaultProfileThatNewProfilesCopy()
+            Dim root As String = Path.Combine(TestEnvironment.Folder, "legacy" & Guid.NewGuid().ToString("N"))
+            Dim legacy As String = Path.Combine(root, "legacy")
+            Directory.CreateDirectory(Path.Combine(legacy, LocalStorageService.LAYOUT_DIRECTORY))
+            For Each name In {LocalStorageService.THEME_FILE, LocalStorageService.DATABASE_FILE, Path.Combine(LocalStorageService.LAYOUT_DIRECTORY, "Trading.xml")}
+                File.WriteAllText(Path.Combine(legacy, name), "legacy " & name)
+            Next
+            Dim profiles As String = Path.Combine(root, "appdata", "LanroTra", LocalStorageService.PROFILES_DIRECTORY)
+            Directory.CreateDirectory(profiles)
+            File.WriteAllText(Path.Combine(profiles, LocalStorageService.LAST_PROFILE), "alice")
+
+            Dim storage As New LocalStorageService(TestEnvironment.Context(root))
+            storage.Initialize()
+            Assert.That(File.ReadAllText(storage.DatabasePath), [Is].EqualTo("legacy " & LocalStorageService.DATABASE_FILE))
+            storage.SetProfilePathForUser("bob")
+            Assert.That(File.ReadAllText(storage.DatabasePath), [Is].EqualTo("legacy " & LocalStorageService.DATABASE_FILE))
+            Assert.That(File.Exists(Path.Combine(storage.LayoutDirectoryPath, "Trading.xml")), [Is].True)
+        End Sub
     End Class
 End Namespace
