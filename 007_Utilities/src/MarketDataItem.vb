@@ -17,10 +17,11 @@ Public Class MarketDataItem
     Private _action As MDUPDATEACTION
 
     ''' <summary>
-    ''' The numbers skip 1: DELETE is 2, although UpdateType maps the character 1 to it.
+    ''' The numbers match the update action characters that UpdateType maps to them.
     ''' </summary>
     Enum MDUPDATEACTION As Integer
         [NEW] = 0
+        CHANGE = 1
         DELETE = 2
         ' Other names of the members above (same value)
         New_ = [NEW]
@@ -94,7 +95,7 @@ Public Class MarketDataItem
     End Property
 
     ''' <summary>
-    ''' Maps by character: 0 gives NEW and 1 gives DELETE. Any other value, including Nothing,
+    ''' Maps by character: 0 gives NEW, 1 gives CHANGE and 2 gives DELETE. Any other value, including Nothing,
     ''' leaves the Select without a Return, so the property yields the enum default 0, which is NEW.
     ''' </summary>
     Public ReadOnly Property UpdateType() As MDUPDATEACTION
@@ -103,6 +104,8 @@ Public Class MarketDataItem
                 Case "0"
                     Return MDUPDATEACTION.[NEW]
                 Case "1"
+                    Return MDUPDATEACTION.CHANGE
+                Case "2"
                     Return MDUPDATEACTION.DELETE
             End Select
         End Get
