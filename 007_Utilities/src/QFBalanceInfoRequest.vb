@@ -21,7 +21,7 @@ Public Class QFBalanceInfoRequest
         ' The party count is 1, matching the single group added below with role 3 and the given
         ' party id.
         Me.QFMessage.setField(453, "1") 'tag 453 nopartyIds
-        Dim group As New QuickFix.Group(453, 1)
+        Dim group As New QuickFix.Group(453, 448)
         group.setField(New QuickFix.PartyRole(3))
         group.setField(New QuickFix.PartyID(partyid)) 'Party Id
         Me.QFMessage.addGroup(group)
