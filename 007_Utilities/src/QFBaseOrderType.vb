@@ -395,7 +395,7 @@ Public Class QFIceBergOrder
     Public Sub New(ByVal clorderId As String, ByVal pair As String, ByVal dealt As String, ByVal buySell As QuickFixEngineConstants.SideType, ByVal ordersize As ULong, ByVal limitRate As Double, ByVal showSize As Double, ByVal expirationType As Char, ByVal expirationTypeDate As Date)
 
         MyBase.New()
-        CreateOrder(clorderId, pair, dealt, buySell, ordersize, "Z"c, "1"c)
+        CreateOrder(clorderId, pair, dealt, buySell, ordersize, "Z"c, expirationType, expirationTypeDate)
         _limitPrice = limitRate
         _ShowSize = showSize
 
@@ -551,7 +551,12 @@ Public Class QFStopLimit
     Inherits QFBaseOrderType
 
     Public Overrides Function Clone() As QFBaseOrderType
-        Dim t_clone As New QFStopLimit(Me.ClientOrderId, Me.CurrencyPair, Me.DealtCurrency, Me.Side, Me.Size, Me.TrailBy, _maxSlippage, Me.WhenToExpire, _dateToExpire, Me.ExpirationTimeSpan.TotalMilliseconds, Me.StopSide, _stopType)
+        Dim t_clone As QFStopLimit
+        If _stopType = stopT.TrailingStop Then
+            t_clone = New QFStopLimit(Me.ClientOrderId, Me.CurrencyPair, Me.DealtCurrency, Me.Side, Me.Size, Me.TrailBy, _maxSlippage, Me.WhenToExpire, _dateToExpire, Me.ExpirationTimeSpan.TotalMilliseconds, Me.StopSide, _stopType)
+        Else
+            t_clone = New QFStopLimit(Me.ClientOrderId, Me.CurrencyPair, Me.DealtCurrency, Me.Side, Me.Size, _StopPrice, _limitPrice, Me.WhenToExpire, _dateToExpire, Me.ExpirationTimeSpan.TotalMilliseconds, Me.StopSide, _stopType)
+        End If
         Return t_clone
     End Function
 
@@ -1037,9 +1042,10 @@ Public Class QFOrderCancelRequest
 
 
         Catch ex As Exception
-            ' Any failure only logs a line; the constructor still returns, leaving the request
-            ' partly filled.
+            ' Any failure logs a line and is then thrown on to the caller, so no partly filled
+            ' request is returned.
             logger.AddLine(logger.MessageType.Error_, "Unable to make Cancel Request")
+            Throw
 
         End Try
 
