@@ -15,9 +15,9 @@ Public Class QFCollateralInquiry
         header.setField(New [MsgType]("BB"))
         Me.QFMessage.setField(CollInquiryID.FIELD, "tradeclient")
         Me.QFMessage.setField(SubscriptionRequestType.FIELD, "1")
-        ' ClearingBusinessDate gets local Now in the current culture's default format, so its text
-        ' depends on machine settings.
-        Me.QFMessage.setField(New ClearingBusinessDate(Now.ToString))
+        ' ClearingBusinessDate gets local Now as a yyyyMMdd date in the invariant culture, so its text
+        ' does not depend on machine settings.
+        Me.QFMessage.setField(New ClearingBusinessDate(Now.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture)))
     End Sub
 
 End Class
