@@ -449,7 +449,7 @@ Public Class QFMassOrder
         ' The cancel-all type and a TransactTime with milliseconds are stamped once, at
         ' construction.
         QFMessage.setField(New QuickFix.MassCancelRequestType(QuickFix.MassCancelRequestType.CANCEL_ALL_ORDERS))
-        QFMessage.setField(New QuickFix.TransactTime(Now(), True))
+        QFMessage.setField(New QuickFix.TransactTime(DateTime.UtcNow, True))
 
     End Sub
 

@@ -35,8 +35,8 @@ Public Class QFPositionRequest
             QFMessage.setField(1, userName)
         End If
         QFMessage.setField(581, "1")
-        ' The timestamp is local Now, not converted to UTC.
-        QFMessage.setField(New TransactTime(Now, True))
+        ' The timestamp is the current time in UTC.
+        QFMessage.setField(New TransactTime(DateTime.UtcNow, True))
     End Sub
 
 End Class
