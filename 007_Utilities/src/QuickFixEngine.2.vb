@@ -174,9 +174,9 @@ Partial Public Class QuickFixEngine
 
         Console.WriteLine("Session Logged out " + sessionID.getBeginString().getValue())
 
-        ' The reason is read from the session qualifier. If it contains LEC4, the logout is logged
+        ' The reason is read from the close reason. If it contains LEC4, the logout is logged
         ' and a forced logoff is raised.
-        Dim reason = sessionID.getSessionQualifier()
+        Dim reason = _closeReason
         If reason.Contains("LEC4") Then
             logger.AddLine(logger.MessageType.FixConnection, "Received FIX Logout due to: " & reason)
             _isFixReconnection = False
