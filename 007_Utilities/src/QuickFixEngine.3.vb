@@ -106,8 +106,8 @@ Partial Public Class QuickFixEngine
 
     ''' <summary>
     ''' Turns each order in a list status into a QFMarketOrder, registers it as active and requests
-    ''' its status, in group order. orderType, tmsTime, discVol and cTIF are declared outside the
-    ''' loop and set only when their fields are present. An order lacking one of them therefore
+    ''' its status, in group order. tmsTime, discVol and cTIF are reset for each order. orderType is
+    ''' declared outside the loop and set only when its field is present, so an order lacking it
     ''' keeps the value left by the previous order.
     ''' </summary>
     Private Sub ParseListStatus(ByVal msg As Message)
@@ -130,6 +130,9 @@ Partial Public Class QuickFixEngine
         Dim cTIF As Char
         discVol = 0
         For i As Integer = 1 To numOrders
+            tmsTime = Nothing
+            discVol = 0
+            cTIF = Nothing
             msg.GetGroup(i, gr)
             listOrderId = gr.GetField(QuickFix.OrderID.FIELD)
             ' ClOrdID is optional in the group. Without it the server OrderID doubles as the
@@ -154,8 +157,8 @@ Partial Public Class QuickFixEngine
             If gr.IsSetField(QuickFix.OrdType.FIELD) Then
                 orderType = gr.GetField(QuickFix.OrdType.FIELD)
             End If
-            ' The double negation means TimeInForce is present. Without it cTIF keeps the previous
-            ' order's value, or the null character for the first order.
+            ' The double negation means TimeInForce is present. Without it cTIF stays the null
+            ' character.
             If Not gr.IsSetField(cTimeInForce) = False Then
                 Dim outerField As CharField
                 outerField = gr.GetField(cTimeInForce)
@@ -170,7 +173,7 @@ Partial Public Class QuickFixEngine
                 ElseIf cTIF = "X"c OrElse _
                     cTIF = "Y"c Then
                     ' For time in force 'X' or 'Y', discVol is read from tag 7558 when present;
-                    ' otherwise it keeps its earlier value.
+                    ' otherwise it stays zero.
                     If gr.IsSetField(7558) Then
                         discVol = CUInt(gr.GetInt(7558))
                     End If
@@ -223,8 +226,9 @@ Partial Public Class QuickFixEngine
                 cxErr = QuickFixException.ErrorTypeList.OrderAlreadyPendingCancel
                 helpInfo = My.Resources.Resources.alreadypending
         End Select
-        ' Text is read without a presence check, so a reject that lacks it throws here.
-        Dim extraMsg As String = message.GetField(QuickFix.Text.FIELD)
+        ' Text is optional; a reject that lacks it leaves the extra message empty.
+        Dim extraMsg As String = String.Empty
+        If message.IsSetField(QuickFix.Text.FIELD) Then extraMsg = message.GetField(QuickFix.Text.FIELD)
         Dim qfe As QuickFixException = New QuickFixException(fix, cxErr, rejectReason & extraMsg & " (" & helpInfo & ")", extraMsg, Nothing)
         ' The original order is looked up by OrigClOrdID with an empty second key and attached to
         ' the exception. Its SubmittedTime is then replaced with the reject's TransactTime.
@@ -374,9 +378,8 @@ Partial Public Class QuickFixEngine
         If message.IsSetField(QuickFix.SecondaryClOrdID.FIELD) Then secClientOrderID = message.GetField(QuickFix.SecondaryClOrdID.FIELD)
 
         If message.IsSetField(QuickFix.StartCash.FIELD) Then startCashValue = message.GetField(QuickFix.StartCash.FIELD)
-        ' EndCash is converted with CType, which uses the current culture, unlike the Quantity
-        ' parse above.
-        If message.IsSetField(QuickFix.EndCash.FIELD) Then strEndCash = CType(message.GetField(QuickFix.EndCash.FIELD), Decimal)
+        ' EndCash is parsed with the USA culture, like the Quantity parse above.
+        If message.IsSetField(QuickFix.EndCash.FIELD) Then strEndCash = Decimal.Parse(message.GetField(QuickFix.EndCash.FIELD), NumberStyles.AllowLeadingSign Or NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
         Dim groupTrdRegTimestamp As New Group(QuickFix.NoTrdRegTimestamps.FIELD, 1)
         ' Only the first NoTrdRegTimestamps group is read, and the message must carry at least
         ' one.
