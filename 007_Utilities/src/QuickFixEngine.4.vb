@@ -241,7 +241,10 @@ Partial Public Class QuickFixEngine
                 ' example, Text "invalid amount" plus a translated reason gives the invalidamount
                 ' resource followed by "(reason)", while the legs receive only the resource text.
                 Case QuickFix.OrdStatus.REJECTED
-                    statusstring = OrdRejReasonTranslator(Message.getString(QuickFix.Fields.OrdRejReason.FIELD))
+                    statusstring = String.Empty
+                    If Message.isSetField(QuickFix.Fields.OrdRejReason.FIELD) Then
+                        statusstring = OrdRejReasonTranslator(Message.getString(QuickFix.Fields.OrdRejReason.FIELD))
+                    End If
                     If Not String.IsNullOrEmpty(statusstring) Then
                         bo.OrdStatusString = bo.OrdStatusString & "(" & statusstring & ")"
                     End If
@@ -478,9 +481,10 @@ Partial Public Class QuickFixEngine
                     ' rebuilt order is marked REPLACED.
                     ReplaceFields(message, baseOrder)
                     If BaseOrderType.IsContainer(baseOrder) = True Then
+                        Dim oldAllowPartialFills As Boolean = baseOrder.AllowPartialFills
                         baseOrder = GetOrderType(message, True, False)
                         er.Order = baseOrder
-                        er.Order.AllowPartialFills = baseOrder.AllowPartialFills
+                        er.Order.AllowPartialFills = oldAllowPartialFills
                         SetOrderToReplaced(er.Order)
                     End If
                 ' Closed orders take their time from header field 56's neighbour, field 52, rather
@@ -529,15 +533,18 @@ Partial Public Class QuickFixEngine
         Else
             ' The trader is chosen in this order: the routed user name, then any trader already on
             ' the order, then header field 56.
-            If String.IsNullOrEmpty(_routedUserName) Then
-                If String.IsNullOrEmpty(er.Order.trader) Then
-                    er.Order.trader = message.getHeader.getString(56)
+            If er.Order IsNot Nothing Then
+                If String.IsNullOrEmpty(_routedUserName) Then
+                    If String.IsNullOrEmpty(er.Order.trader) Then
+                        er.Order.trader = message.getHeader.getString(56)
+                    End If
+                Else
+                    er.Order.trader = _routedUserName
                 End If
-            Else
-                er.Order.trader = _routedUserName
+                ' Listeners receive the report, True and the raw message; they read its order, so a
+                ' report that resolved to none is not raised.
+                RaiseEvent ExecutionReportEvent(er, True, message)
             End If
-            ' Listeners receive the report, True and the raw message.
-            RaiseEvent ExecutionReportEvent(er, True, message)
         End If
 
 

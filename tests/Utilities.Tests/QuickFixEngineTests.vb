@@ -84,5 +84,24 @@ Namespace Global.Utilities.Tests
             _engine.CancelOrder(order.ClientOrderId, accepted.Order.CXOrderID)
             Assert.That(ReportFor(order.ClientOrderId, "4"), [Is].Not.Null)
         End Sub
+
+        ''' <summary>
+        ''' A reject whose optional reason code (tag 103) is left out still reaches the listeners.
+        ''' </summary>
+        <Test>
+        Public Sub RejectWithoutAReasonCodeIsReported()
+            Dim reject As New QuickFix.Message()
+            reject.getHeader().setField(35, "8")
+            reject.getHeader().setField(56, "demo")
+            reject.getHeader().setField(52, "20261218-10:00:00")
+            For Each field In {"37=NR1", "11=NOREASON1", "17=E1", "150=8", "39=8", "55=EUR/USD", "54=1", "38=100000", "40=F", "44=1.1", "59=1", "14=0", "151=0", "6=0", "60=20261218-10:00:00", "58=Order rejected"}
+                Dim pair = field.Split("="c)
+                reject.setField(CInt(pair(0)), pair(1))
+            Next
+            _engine.fromApp(reject, New QuickFix.SessionID("FIX.4.4", "demo", "STANDIN", ""))
+            Dim report As ExecutionReport = ReportFor("NOREASON1", "8")
+            Assert.That(report, [Is].Not.Null)
+            Assert.That(report.Order.OrdStatusString, [Is].EqualTo("Order rejected"))
+        End Sub
     End Class
 End Namespace
