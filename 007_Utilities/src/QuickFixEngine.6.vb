@@ -84,7 +84,7 @@ Partial Public Class QuickFixEngine
         ' Each position group yields a signed quantity: LongQty as positive when it is set,
         ' otherwise ShortQty negated, so ShortQty 250000 becomes -250000.
         For j As Integer = 1 To i
-            msg.getGroup(1, NoPositionsSubGroups)
+            msg.getGroup(j, NoPositionsSubGroups)
             PosType = CType(NoPositionsSubGroups.getPosType(), StringField).getValue()
             If NoPositionsSubGroups.isSetLongQty Then
                 LongShortQty = Double.Parse(NoPositionsSubGroups.getField(LongQty.FIELD), NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
@@ -141,9 +141,9 @@ Partial Public Class QuickFixEngine
             accountName = msg.getString(QuickFix.Account.FIELD)
         End If
 
-        ' The value passed as bookedNetExposure is LongShortQty, which holds the quantity from the
-        ' last position group read in the loop above.
-        RaiseEvent ReceivedPositionUpdateEvent(accountName, currencyPair, LongShortQty, totalVariationMargin, PREMemIUM, avgPrice, PosAccumInt, IncptIntMarket, FMTM, reqID, issnapshot)
+        ' The value passed as bookedNetExposure is BookedNetExposure, which holds the quantity from
+        ' the TOT position group read in the loop above.
+        RaiseEvent ReceivedPositionUpdateEvent(accountName, currencyPair, BookedNetExposure, totalVariationMargin, PREMemIUM, avgPrice, PosAccumInt, IncptIntMarket, FMTM, reqID, issnapshot)
 
     End Sub
 
@@ -390,7 +390,7 @@ Partial Public Class QuickFixEngine
     ''' </summary>
     Private Sub SubmitOrder(ByVal o As QFBaseOrderType)
         o.SubmittedTime = ServerTime
-        o.QFMessage.setField(New TransactTime(Now, False))
+        o.QFMessage.setField(New TransactTime(DateTime.UtcNow, False))
         o.QFMessage.setField(New QuickFix.Product(Product))
         SetMessageSpecificTags(o)
         SendMessage(o.QFMessage)
@@ -423,7 +423,7 @@ Partial Public Class QuickFixEngine
             message.setField(New OrderID(o.CXOrderID))
             message.setField(New ClOrdID(o.ClientOrderId))
             message.setField(New OrigClOrdID(o.ClientOrderId))
-            message.setField(New TransactTime(Now, False))
+            message.setField(New TransactTime(DateTime.UtcNow, False))
 
             If o.trader IsNot Nothing Then
                 ' Replaces the parties group (tag 453) with a single entry of role 3 holding the
@@ -475,7 +475,7 @@ Partial Public Class QuickFixEngine
                 Dim sideChar As Char = CStr(CInt(o.Side))
                 message.setField(New Side(sideChar))
                 message.setField(New Symbol(o.CurrencyPair))
-                message.setField(New TransactTime(Now, False))
+                message.setField(New TransactTime(DateTime.UtcNow, False))
                 SetMessageSpecificTags(o)
             End If
 

@@ -103,5 +103,33 @@ Namespace Global.Utilities.Tests
             Assert.That(report, [Is].Not.Null)
             Assert.That(report.Order.OrdStatusString, [Is].EqualTo("Order rejected"))
         End Sub
+
+        ''' <summary>
+        ''' The booked amount is the TOT group's quantity, also when another group comes first.
+        ''' </summary>
+        <Test>
+        Public Sub PositionReportTakesTheTotalGroup()
+            Dim amount As Double? = Nothing
+            Dim handler As QuickFixEngine.ReceivedPositionUpdateEventEventHandler = Sub(account, symbol, qty, realized, marginReq, vwap, realizedHome, unrealized, unrealizedHome, positionId, isAnExecution) amount = qty
+            Dim report As New QuickFix.Message()
+            report.getHeader().setField(35, "AP")
+            For Each field In {"721=P1", "263=1", "55=EUR/USD", "730=1.1", "1=demo", "753=0"}
+                Dim pair = field.Split("="c)
+                report.setField(CInt(pair(0)), pair(1))
+            Next
+            Dim startOfDay As New QuickFix44.PositionReport.NoPositions()
+            startOfDay.setField(703, "SD")
+            startOfDay.setField(704, "100000")
+            report.addGroup(startOfDay)
+            Dim total As New QuickFix44.PositionReport.NoPositions()
+            total.setField(703, "TOT")
+            total.setField(705, "250000")
+            report.addGroup(total)
+
+            AddHandler _engine.ReceivedPositionUpdateEvent, handler
+            _engine.fromApp(report, New QuickFix.SessionID("FIX.4.4", "demo", "STANDIN", ""))
+            RemoveHandler _engine.ReceivedPositionUpdateEvent, handler
+            Assert.That(amount, [Is].EqualTo(-250000))
+        End Sub
     End Class
 End Namespace
