@@ -357,9 +357,9 @@ Partial Public Class QuickFixEngine
                 Foundation.logger.AddLine(Foundation.logger.MessageType.QuickFix, "FIX logoff message received")
             End If
         ElseIf message.getHeader().getString(35) = "3" Then
-            ' Tag 58 is read without an isSetField check, unlike the Text handling in the logout
-            ' and logon branches.
-            Dim rejectText As String = message.getField(58)
+            ' Tag 58 is read only when it is set, like the Text handling in the logout and logon
+            ' branches.
+            Dim rejectText As String = If(message.isSetField(58), message.getField(58), String.Empty)
             If rejectText = "Invalid MsgType" Then
                 ' A session-level reject whose text is "Invalid MsgType" and whose referenced
                 ' message type (tag 372) is "U13" is reported through ReceivedUserPropertiesEvent
