@@ -11,7 +11,7 @@ Public Class QuickFixException
         NoError = 0
         NotLoggedIn = 1000
         UnknownOrder = 1001
-        BrokerOption = 1001
+        BrokerOption
 
         ' ----------------------------
         ' Order Status
