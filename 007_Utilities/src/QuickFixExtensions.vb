@@ -6,11 +6,11 @@ Imports System.Runtime.CompilerServices
 Module QuickFixExtensions
 
     ''' <summary>
-    ''' Returns Nothing when hasGroup reports the tag absent or when the field text does not parse
+    ''' Returns Nothing when isSetField reports the tag absent or when the field text does not parse
     ''' as a 32-bit integer, so callers must check HasValue before using the result.
     ''' </summary>
     <Extension()> Public Function TryGetIntField(ByRef message As QuickFix.Message, field As Int32) As Int32?
-        If Not message.hasGroup(field) Then
+        If Not message.isSetField(field) Then
             Return Nothing
         End If
 
