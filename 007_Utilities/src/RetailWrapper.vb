@@ -497,6 +497,8 @@ Public Class RetailWrapper
     GetInstance()._ClientRetailBinding.Proxy = np
     GetInstance()._TradesBinding.Proxy = np
     GetInstance()._UserInformationBinding.Proxy = np
+    GetInstance()._OrdersHistoryBinding.Proxy = np
+    GetInstance()._hubBinding.Proxy = np
 
   End Sub
   ''' <summary>
@@ -507,6 +509,8 @@ Public Class RetailWrapper
     GetInstance()._ClientRetailBinding.Proxy = Nothing
     GetInstance()._TradesBinding.Proxy = Nothing
     GetInstance()._UserInformationBinding.Proxy = Nothing
+    GetInstance()._OrdersHistoryBinding.Proxy = Nothing
+    GetInstance()._hubBinding.Proxy = Nothing
 
   End Sub
   ''' <summary>
@@ -586,7 +590,8 @@ Public Class RetailWrapper
     GetInstance()._AuthenticationBinding.Abort()
     GetInstance()._UserInformationBinding.Abort()
     GetInstance()._ClientRetailBinding.Abort()
-    GetInstance()._UserInformationBinding.Abort()
+    GetInstance()._OrdersHistoryBinding.Abort()
+    GetInstance()._hubBinding.Abort()
   End Sub
 
   ''' <summary>
