@@ -8,7 +8,11 @@ Public NotInheritable Class DatabaseUserTriggerSideGetter
         Dim sTriggerSide As String = GetTriggerSideStringFromDatabase(side)
         If String.IsNullOrEmpty(sTriggerSide) Then Return Nothing
 
-        Return ParseTriggerSideString(sTriggerSide)
+        Try
+            Return ParseTriggerSideString(sTriggerSide)
+        Catch ex As Exception
+            Return Nothing
+        End Try
     End Function
 
 #Region "Private Methods"
@@ -28,7 +32,7 @@ Public NotInheritable Class DatabaseUserTriggerSideGetter
             Return CType(parsed, QuickFixEngineConstants.ExecutionSide)
         Catch ex As Exception
             logger.AddLine(logger.MessageType.LogInfoToServer, String.Format("Error parsing user trigger side from string ""{0}"".", side))
-            Return CType(0, QuickFixEngineConstants.ExecutionSide)
+            Throw
         End Try
     End Function
 
