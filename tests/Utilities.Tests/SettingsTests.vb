@@ -105,5 +105,20 @@ Namespace Global.Utilities.Tests
             Assert.That(File.ReadAllText(storage.DatabasePath), [Is].EqualTo("legacy " & LocalStorageService.DATABASE_FILE))
             Assert.That(File.Exists(Path.Combine(storage.LayoutDirectoryPath, "Trading.xml")), [Is].True)
         End Sub
+
+        <Test>
+        Public Sub UserSetThemeEntriesAreCarriedIntoTheNewTheme()
+            Dim userFile As String = Path.Combine(TestEnvironment.Folder, "usertheme" & Guid.NewGuid().ToString("N") & ".xml")
+            Dim hubFile As String = Path.Combine(TestEnvironment.Folder, "hubtheme" & Guid.NewGuid().ToString("N") & ".xml")
+            File.WriteAllText(userFile, "<themes><theme name=""Default""><themeWL><add key=""A"" value=""1"" setByUser=""true"" /><add key=""B"" value=""P&amp;L"" setByUser=""true"" /></themeWL>" &
+                              "<chartWL><add key=""C"" value=""3"" setByUser=""true"" /></chartWL></theme></themes>")
+            File.WriteAllText(hubFile, "<themes><theme name=""Default""><themeWL><add key=""A"" value=""9"" /><add key=""B"" value=""9"" /></themeWL><chartWL><add key=""C"" value=""9"" /></chartWL></theme></themes>")
+
+            Dim userSettings As New Themes.UserThemeSettingCollection(userFile)
+            Dim merged As New Xml.XmlDocument()
+            merged.LoadXml(userSettings.ApplyUserThemeSettings(hubFile, New Themes.UserThemeSettingPermissions With {.CanModifyTheme = True, .CanModifyChart = True}))
+            Dim values = merged.SelectNodes("//add").Cast(Of Xml.XmlElement)().ToDictionary(Function(a) a.GetAttribute("key"), Function(a) a.GetAttribute("value"))
+            Assert.That(values, [Is].EquivalentTo(New Dictionary(Of String, String) From {{"A", "1"}, {"B", "P&L"}, {"C", "3"}}))
+        End Sub
     End Class
 End Namespace

@@ -1,5 +1,6 @@
 Imports Utilities.WhiteLabelSupport
 Imports System.IO
+Imports System.Security
 Imports System.Text
 Imports System.Xml
 Imports System.Xml.XPath
@@ -30,20 +31,20 @@ Public Class UserThemeSettingCollection
 
             If Not permissions.PermittedSections.Contains(setting.Section) Then Continue For
 
-            Dim selectNode As String = String.Format("themes/theme[@name=""{0}""]/{1}", setting.Theme, setting.Section)
+            Dim selectNode As String = String.Format("themes/theme[@name={0}]/{1}", XPathLiteral(setting.Theme), setting.Section)
             Dim parentNode As XPathNavigator = themeNavigator.SelectSingleNode(selectNode)
 
             If parentNode Is Nothing Then
                 Continue For
             End If
 
-            Dim deleteNode As String = String.Format("{0}/add[@key=""{1}""]", selectNode, setting.Key)
+            Dim deleteNode As String = String.Format("{0}/add[@key={1}]", selectNode, XPathLiteral(setting.Key))
             Dim existingNode As XPathNavigator = themeNavigator.SelectSingleNode(deleteNode)
             If Not existingNode Is Nothing Then
                 existingNode.DeleteSelf()
             End If
 
-            Dim newNode As String = String.Format("<add key=""{0}"" value=""{1}"" setByUser=""true"" />", setting.Key, setting.Value)
+            Dim newNode As String = String.Format("<add key=""{0}"" value=""{1}"" setByUser=""true"" />", SecurityElement.Escape(setting.Key), SecurityElement.Escape(setting.Value))
             parentNode.AppendChild(newNode)
         Next
 
@@ -77,21 +78,22 @@ Public Class UserThemeSettingCollection
             Dim key As String = iterator.Current.GetAttribute("key", "")
             Dim value As String = iterator.Current.GetAttribute("value", "")
 
-            iterator.Current.MoveToParent()
+            Dim current As XPathNavigator = iterator.Current.Clone()
+            current.MoveToParent()
 
             ' Get settings section.
 
             Dim section As WhitelabelSection
 
             Try
-                section = CType([Enum].Parse(GetType(WhitelabelSection), iterator.Current.Name), WhitelabelSection)
+                section = CType([Enum].Parse(GetType(WhitelabelSection), current.Name), WhitelabelSection)
             Catch ex As ArgumentException
                 Continue While
             End Try
 
-            iterator.Current.MoveToParent()
+            current.MoveToParent()
 
-            Dim theme As String = iterator.Current.GetAttribute("name", "")
+            Dim theme As String = current.GetAttribute("name", "")
 
             userThemeSettings.Add(New UserThemeSetting() With {.Theme = theme, .Section = section, .Key = key, .Value = value})
 
@@ -104,6 +106,12 @@ Public Class UserThemeSettingCollection
             Throw New FileNotFoundException("The supplied theme file path is invalid.", path)
         End If
     End Sub
+
+    Private Shared Function XPathLiteral(ByVal value As String) As String
+        If Not value.Contains("""") Then Return """" & value & """"
+        If Not value.Contains("'") Then Return "'" & value & "'"
+        Return "concat(""" & value.Replace("""", """,'""',""") & """)"
+    End Function
 
     Private Shared Function DefaultXmlSettings() As XmlWriterSettings
         Dim settings As New XmlWriterSettings()
