@@ -34,6 +34,7 @@ Public Class Tree(Of data_type)
 
     ' Return the string representation of the tree.
     Public Overrides Function ToString() As String
+        If Me.m_Root Is Nothing Then Return String.Empty
         Return Me.m_Root.ToString(0)
     End Function
 End Class
