@@ -62,6 +62,11 @@ Public Class Updater
                     Application.Exit()
                     Return
                 End If
+                If forceRequired Then
+                    logger.AddLine(logger.MessageType.LogInfoToServer, "Forced update declined; exiting.")
+                    Environment.Exit(0)
+                    Return
+                End If
             End If
         End If
 
