@@ -498,12 +498,12 @@ Public Class Utils
 
     Public Shared Function AmountAsLong(ByVal amount As String) As ULong
         If amount.Contains("Million") Then
-            Dim result As ULong = CULng(amount.Substring(0, amount.Length - " Million".Length))
-            Return result * 1000000
+            Dim result As Double = CDbl(amount.Substring(0, amount.Length - " Million".Length))
+            Return CULng(result * 1000000)
 
         ElseIf amount.Contains("Thousand") Then
-            Dim result As ULong = CULng(amount.Substring(0, amount.Length - " Thousand".Length))
-            Return result * 1000
+            Dim result As Double = CDbl(amount.Substring(0, amount.Length - " Thousand".Length))
+            Return CULng(result * 1000)
 
         Else
             If String.IsNullOrEmpty(amount) Then
@@ -523,7 +523,7 @@ Public Class Utils
     End Function
 
     Public Shared Function NewOrderID() As String
-        Dim result As String = Date.Now.ToString("yyyyMMddhhmmsss") + _autoNumber.ToString
+        Dim result As String = Date.Now.ToString("yyyyMMddHHmmsss") + _autoNumber.ToString
         _autoNumber += 1
         Return result
     End Function
@@ -714,7 +714,7 @@ Public Class Utils
             Case DayOfWeek.Friday
                 If time > endTime Then
                     'ending time past 10pm
-                    startday = startday.AddMinutes(-(time - endTime).Minutes)
+                    startday = startday.AddMinutes(-(time - endTime).TotalMinutes)
                 End If
                 startday = startday.AddMinutes(-neededMinutes)
             Case DayOfWeek.Sunday
@@ -789,8 +789,9 @@ Public Class Utils
                                 Optional ByVal item As WhiteLabelSupport.DataBaseItem = WhiteLabelSupport.DataBaseItem.CURRENT_LAYOUT,
                                 Optional ByVal isMoneyManager As Boolean = False) As Windows.Forms.DialogResult
 
-        Dim dialog As New frmMessage(title, body, type, txt, item, isMoneyManager)
-        Return dialog.ShowDialog
+        Using dialog As New frmMessage(title, body, type, txt, item, isMoneyManager)
+            Return dialog.ShowDialog
+        End Using
     End Function
 
     Public Shared Sub Msgbox(ByVal body As String, ByVal type As MsgBoxStyle)
@@ -1330,18 +1331,20 @@ Public Class Utils
     End Function
 
     Public Shared _unlocked As Boolean
+    Private Shared _unlockedPanels As New HashSet(Of NDockingPanel)
 
     Public Shared Sub UnlockPanel(ByRef p As NDockingPanel)
         p.Permissions.Editable = True
         p.Permissions.AllowDock = True
+        _unlockedPanels.Add(p)
         _unlocked = True
     End Sub
 
     Public Shared Sub LockPanel(ByRef p As NDockingPanel)
-        If _unlocked Then
+        If _unlockedPanels.Remove(p) Then
             p.Permissions.AllowDock = False
             p.Permissions.Editable = False
-            _unlocked = False
+            _unlocked = _unlockedPanels.Count > 0
         End If
     End Sub
 
