@@ -103,6 +103,9 @@ Public Class Requester
     Public Function FailedItem(index As Integer, Optional remove As Boolean = False) As Request
 
         Dim item As Request = CType(_failedRequests(index), Request)
+        If remove Then
+            ArrayList.Synchronized(_failedRequests).RemoveAt(index)
+        End If
 
         Return item
     End Function
