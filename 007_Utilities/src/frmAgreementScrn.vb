@@ -97,6 +97,9 @@ Public Class frmAgreementScrn
 
             Catch exc As Exception
                 logger.AddLine(logger.MessageType.Exception, "Exception in when opening link in hub agreement: " & exc.Message & vbCrLf & exc.StackTrace)
+            Finally
+                If regKey IsNot Nothing Then regKey.Close()
+                browser.Dispose()
             End Try
             ' Navigation is cancelled for every scheme, so links that are not http or https do
             ' nothing.
