@@ -160,8 +160,8 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
 
         'a new order.  Currenex sends much less here.
         If oNormalOrder Is Nothing Then
-            ' Any exception here is only logged. Execution then continues with whichever fields
-            ' were already set, and oNormalOrder may still be Nothing.
+            ' Any exception here is logged and the function returns Nothing without building or
+            ' registering an order.
             Try
                 ClientId = message.getString(11)
                 CXOrdId = message.getString(37)
@@ -210,6 +210,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
             Catch ex As Exception
 
                 logger.AddLine(logger.MessageType.Errors, "Exception in quickFixEngine/GetOrderType: " & ex.Message & vbCrLf & ex.StackTrace)
+                Return Nothing
 
             End Try
         Else
@@ -595,6 +596,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
         ' IIf evaluates both OppositeSide and bo.Side before choosing, and CInt turns the Object
         ' result back into the side value. Size, expiry and IDs are copied from bo.
         Dim limit As New QFLimitOrder(bo.ClientOrderId, bo.CurrencyPair, bo.DealtCurrency, CInt(IIf(flipSide, Utils.OppositeSide(bo.Side), bo.Side)), bo.Size, Lim1Px, bo.WhenToExpire, bo.DateToExpire, CUInt(bo.ExpirationTimeSpan.TotalMilliseconds))
+        If replaceOrder IsNot Nothing Then oco = replaceOrder.Leg2
         If message.isSetField(7541) Then
             ordtype2 = message.getField(7541)
         Else
