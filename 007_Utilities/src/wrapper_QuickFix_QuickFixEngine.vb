@@ -78,7 +78,7 @@ Partial Public Class QuickFixEngine
     ''' </summary>
     Private Shared Sub AddErrorText(ByRef errorStr As String, ByVal errorVal As QuickFixException.ErrorTypeList)
         Select Case errorVal
-            Case QuickFixException.ErrorTypeList.UnknownOrder
+            Case QuickFixException.ErrorTypeList.BrokerOption
                 errorStr &= My.Resources.Resources.broker_option
             Case QuickFixException.ErrorTypeList.OrderAlreadyPendingCancel
                 errorStr &= My.Resources.Resources.order_already_pending_cancel
@@ -102,12 +102,12 @@ Partial Public Class QuickFixEngine
     ''' Asks for a streaming price, then returns an id made of SenderCompID and a timestamp. The
     ''' counter is incremented first, so the first call uses 1. Its digits are appended to the date
     ''' pattern and appear literally in the output; for example, counter 3 makes the pattern end in
-    ''' "hhmmss3".
+    ''' "HHmmss3".
     ''' </summary>
     Public Function Subscribe(ByVal inst As String, ByVal marketDepth As MarketLevel) As String
         RequestStreamingPrice(inst, marketDepth, False)
         m_subscritionCounter += 1
-        Return SenderCompID & Format(Now, "mmddyy-hhmmss" & CStr(m_subscritionCounter))
+        Return SenderCompID & Format(Now, "MMddyy-HHmmss" & CStr(m_subscritionCounter))
     End Function
 
 #Region "Public Methods..."
@@ -422,7 +422,7 @@ Partial Public Class QuickFixEngine
     Private Shared Function GetUserRequestId() As String
         Dim ret As String
         Randomize()
-        ret = CStr(Rnd())
+        ret = CStr(Rnd()).PadLeft(4, "0"c)
         Return ret.Substring(ret.Length - 4)
     End Function
 
