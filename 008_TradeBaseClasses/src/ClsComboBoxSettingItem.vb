@@ -3,6 +3,7 @@ Imports System.Windows.Forms
 Public Class ClsComboBoxSettingItem
     Inherits ClsSettingItem
     Dim _combobox As ComboBox
+    Dim _values As ArrayList
 
     Public Sub New(ByVal name As String, ByVal val As Object)
         MyBase.New(name, val)
@@ -17,12 +18,13 @@ Public Class ClsComboBoxSettingItem
     Private Sub Init()
         Dim i As Integer
         Dim tmpvalues As ArrayList
-        tmpvalues = CType(_val, Collections.ArrayList)
+        If TypeOf _val Is ArrayList Then _values = CType(_val, Collections.ArrayList)
+        tmpvalues = _values
         _combobox = New ComboBox
         For i = 0 To tmpvalues.Count - 1
-            _combobox.Items.Add(_val(i))
+            _combobox.Items.Add(tmpvalues(i))
         Next i
-        _combobox.Text = _val(0)
+        _combobox.Text = tmpvalues(0)
     End Sub
     Public Overrides Function Control() As Object
         If _combobox.IsDisposed Then
@@ -39,9 +41,13 @@ Public Class ClsComboBoxSettingItem
     End Sub
 
     Public Overrides Sub SetControlValue()
-        ' The value's ToString is shown as typed text, so a value that is not one of the list
-        ' entries still displays.
-        _combobox.Text = _val.ToString()
+        ' A list value shows its first entry; any other value's ToString is shown as typed text,
+        ' so a value that is not one of the list entries still displays.
+        If TypeOf _val Is ArrayList Then
+            _combobox.Text = CType(_val, ArrayList)(0).ToString()
+        Else
+            _combobox.Text = _val.ToString()
+        End If
         If Not _editable Then
             _combobox.Enabled = False
         End If
