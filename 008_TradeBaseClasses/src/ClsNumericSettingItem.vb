@@ -29,9 +29,9 @@ Public Class ClsNumericSettingItem
         End If
         Dim tmp As String = CStr(_val)
         ' Decimal places come from the value's text. For "1.25" the length is 4 and the point is
-        ' at index 1, giving 4 - 1 + 1 = 4.
+        ' at index 1, giving 4 - 1 - 1 = 2.
         If tmp.Contains(".") Then
-            _numeric.DecimalPlaces = tmp.Length - tmp.IndexOf(".") + 1
+            _numeric.DecimalPlaces = tmp.Length - tmp.IndexOf(".") - 1
         End If
     End Sub
 
@@ -43,7 +43,9 @@ Public Class ClsNumericSettingItem
         ' A disposed spinner, such as one whose form was closed, is rebuilt and refilled from the
         ' stored value.
         If _numeric.IsDisposed Then
+            Dim oldMinimum As Decimal = _numeric.Minimum
             Init()
+            _numeric.Minimum = oldMinimum
             SetControlValue()
         End If
         Return _numeric
