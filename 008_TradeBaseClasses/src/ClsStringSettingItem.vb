@@ -23,7 +23,8 @@ Public Class ClsStringSettingItem
             _txtbox.Enabled = False
         End If
         ' Selecting all text on entry lets the user overwrite the value by typing. The handler is
-        ' attached on every SetControlValue call.
+        ' detached before being attached, so it stays attached only once.
+        RemoveHandler _txtbox.Enter, AddressOf SelectText
         AddHandler _txtbox.Enter, AddressOf SelectText
     End Sub
     Public Sub New(ByVal name As String, ByVal val As Object)
