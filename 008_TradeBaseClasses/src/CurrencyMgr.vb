@@ -160,7 +160,7 @@ Public MustInherit Class CurrencyMgr
             If ccy = _indicativeCurrency Then
                 validccypair = ccy
             ElseIf ccy = reversedIndicativeCurrency Then
-                validccypair = reversedIndicativeCurrency
+                validccypair = _indicativeCurrency
             End If
         End If
         Return validccypair
