@@ -298,9 +298,9 @@ Public Class PositionTracker
 
     Public Function GetTradeAllowedStatus(ByVal usedMargin As Double) As Boolean
         ' Returns True only when the stored if-traded status is not OutOfMargin and usedMargin
-        ' is above 1.0. Every other case returns False.
+        ' is below 1.0. Every other case returns False.
         If (_marginInfo.ifTradedMargin <> MarginStatus.OutOfMargin) Then
-            If usedMargin > 1.0 Then
+            If usedMargin < 1.0 Then
                 Return True
             End If
         End If
@@ -472,8 +472,8 @@ Public Class PositionTracker
                 Exit Sub
             End If
             ' This is the fallback result when the pair is unknown or no exit price is
-            ' available. UpdatePosition passes Nothing here, so in that case the term P&L
-            ' becomes Nothing.
+            ' available. UpdatePosition passes the position's current term value here, so in
+            ' that case the term P&L is kept.
             pos.UnrealizedTerm = existingunrealizedterm
             If t_currency IsNot Nothing Then
                 ' Positions are valued at the price that would close them: the bid for a long,
@@ -554,7 +554,7 @@ Public Class PositionTracker
             ' Dividing by the leverage and assigning to a Long rounds the result to a whole
             ' number. With the -60000 from the flip example and a ratio of 50, the result is
             ' -1200.
-            marginNeededDest = openAmtDest / marginRatio
+            If marginRatio <> 0 Then marginNeededDest = openAmtDest / marginRatio
         End If
         Return marginNeededDest
     End Function
@@ -642,6 +642,10 @@ Public Class PositionTracker
         End If
         obj = _summaryinfo(ccy)
 
+        pos.deltaUnrealizedHome = unrealizedhomedelta
+        pos.deltaUnrealizedTerm = unrealizedtermdelta
+        pos.deltaRealizedHome = deltarealizedhome
+        pos.deltaRealizedTerm = deltarealizedterm
         obj.AdjustUnrealized(pos)
         obj.AdjustRealized(pos)
         obj.AdjustAmount(pos, amountdelta, longamountdelta, shortamountdelta)
@@ -886,7 +890,7 @@ Public Class PositionTracker
                 existingterm = l.UnrealizedTerm
                 ' The position's own current home value is passed as the existing value, so
                 ' the running total swaps in the new valuation without being counted twice.
-                GetUnrealizedInfo(l, l.UnrealizedHome, Nothing)
+                GetUnrealizedInfo(l, l.UnrealizedHome, l.UnrealizedTerm)
                 l.deltaUnrealizedHome = l.UnrealizedHome - existingHome
                 l.deltaUnrealizedTerm = Utils.AddNullables(l.UnrealizedTerm, -existingterm)
                 ' Until Initialized is set, only valuations and totals are updated. Positions
@@ -914,8 +918,9 @@ Public Class PositionTracker
     End Sub
     ''' <summary>
     ''' Ticks other than bid or offer affect nothing. Otherwise a held pair is included when the
-    ''' tick is on that pair, or on a pair joining USD with either the home currency or the
-    ''' value Utils.BaseCurrency returns for the held pair, in either order.
+    ''' tick is on that pair, or on a pair joining USD with the home currency, the value
+    ''' Utils.BaseCurrency returns for the held pair, or the held pair's term currency, in
+    ''' either order.
     ''' </summary>
     Private Function RetrieveAffectedCurrencies(ByVal m As MarketDataItem, ByVal t As DataUpdateType) As IEnumerable(Of String)
         'All possible pairs that will affect the position in question.
@@ -926,7 +931,9 @@ Public Class PositionTracker
         For Each ccy As String In CurrencyHash.Keys
             Dim ccyUSD As String = String.Format("{0}/{1}", Utils.BaseCurrency(ccy), "USD")
             Dim USDccy As String = String.Format("{0}/{1}", "USD", Utils.BaseCurrency(ccy))
-            Dim totalpairs As String() = {ccy, homeUSD, USDhome, ccyUSD, USDccy}
+            Dim termUSD As String = String.Format("{0}/{1}", Utils.TermCurrency(ccy), "USD")
+            Dim USDterm As String = String.Format("{0}/{1}", "USD", Utils.TermCurrency(ccy))
+            Dim totalpairs As String() = {ccy, homeUSD, USDhome, ccyUSD, USDccy, termUSD, USDterm}
             If totalpairs.Contains(m.CurrencyPair) Then AffectedPairs.Add(ccy)
         Next
         Return AffectedPairs

@@ -82,4 +82,34 @@ Public Class PositionTrackerTests
         Assert.AreEqual(9200 / equity, ifTraded, 0.0001)
         Assert.AreEqual(MarginStatus.MarginAlert, tracker.GetMarginStatus(ifTraded))
     End Sub
+
+    <Test>
+    Public Sub ACrossPairIsRevaluedWhenItsTermCurrencysUsdRateMoves()
+        DataSource.Initialize()
+        Dim mgr As New TestCurrencyMgr()
+        mgr.Add("EUR/JPY", 130D, 130.02D)
+        mgr.Add("USD/JPY", 110D, 110.02D)
+        Dim tracker As New PositionTracker(mgr, True) With {.AccountBalance = 10000D}
+
+        ' Bought 100000 EUR at 129.00: 100000 JPY, in USD at the USD/JPY mid 110.01.
+        tracker.AddPosition("EUR/JPY", 129D, 100000, 0, 0, 0, 0, Nothing, "EUR/JPY")
+        Assert.AreEqual(100000 / 110.01, tracker.UnrealizedPLHome(), 0.001)
+
+        mgr.GetCurrency("USD/JPY").Bid = 100D
+        mgr.GetCurrency("USD/JPY").Offer = 100.02D
+        tracker.ProcessMarketUpdate(New MarketDataItem With {.CurrencyPair = "USD/JPY", .Bid = 100D}, DataUpdateType.OnBid)
+        Assert.AreEqual(100000 / 100.01, tracker.UnrealizedPLHome(), 0.001)
+    End Sub
+
+    <Test>
+    Public Sub AMarginCheckOnAPairWithoutARatioNeedsNoMargin()
+        DataSource.Initialize()
+        Dim mgr As New TestCurrencyMgr()
+        mgr.Add("EUR/USD", 1.1D, 1.1002D)
+        Dim tracker As New PositionTracker(mgr, True) With {.AccountBalance = 10000D}
+        tracker.AddMarginRatio("EUR/USD", 0)
+
+        Dim price As Double = tracker.GetPriceInHomeCurrency("EUR/USD", QuickFixEngineConstants.SideType.Buy)
+        Assert.AreEqual(0, tracker.GetPercentMarginUsedIfTraded("EUR/USD", 100000, price, QuickFixEngineConstants.SideType.Buy))
+    End Sub
 End Class
