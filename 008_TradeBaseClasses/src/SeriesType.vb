@@ -150,13 +150,13 @@ Public Class SeriesType
     End Property
 
     ''' <summary>
-    ''' Does nothing for a historical series. A datapoint series drops its REFRESH subscription,
+    ''' Does nothing for a historical series. A datapoint series drops its BIGCHANGE subscription,
     ''' a real-time series its top-of-book one, and a bar series both NEWBAR and CHANGEDBAR.
     ''' </summary>
     Public Sub UnRegisterForDataUpdates(ByVal cb As OnDataUpdate)
         If (Not Me.Live) Then Return
         If (Me.TimeType = TimeIncrement.Datapoints) Then
-            _dataSource.UnregisterForData(Me, cb, DataUpdateType.REFRESH)
+            _dataSource.UnregisterForData(Me, cb, DataUpdateType.BIGCHANGE)
         ElseIf Me.TimeType = TimeIncrement.RealTime Then
             _dataSource.UnregisterForData(Me, cb, DataUpdateType.TopOfBook)
         Else
@@ -206,7 +206,11 @@ Public Class SeriesType
         Dim x As Integer
         Dim bar As BarData
         Dim datBar As DateTime
-        For x = 0 To Me.Count - 1
+        Dim lastIndx As Integer = Me.Count - 1
+        If _numHistoricalBars <> MaxBarsAvailable AndAlso Me.Live Then
+            lastIndx = Math.Min(Me.Count, _numHistoricalBars) - 1
+        End If
+        For x = 0 To lastIndx
             datBar = Me.GetData(x, ChartDataType.NDATE)
             bar = New BarData()
             If Me.DateRange.From_date > datBar AndAlso datBar < Me.DateRange.To_date Then
