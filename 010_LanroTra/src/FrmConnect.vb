@@ -881,14 +881,15 @@ Partial Public Class FrmConnect
         End If
         ' We are changing between LTR and RTL, user does not have to see/expreinence these changes
         Me.SuspendLayout()
+        Dim currentFixStack As String = GetFixStack()
         LanguageCtrl1.Apply()
         LanguageCtrl1.InitializeStaticData()
         InitializeStaticData()
         If Not ConfigurationService.Instance.IsDebugMode Then
-            ' Passes the current combo text. A matching entry is selected only when that text
-            ' equals one of the stack names; otherwise SetStackChoices falls back to its default
-            ' entry.
-            SetStackChoices(cmbServer.Text)
+            ' Passes the stack name read before the culture switch. A matching entry is selected
+            ' only when it equals one of the stack names; otherwise SetStackChoices falls back to
+            ' its default entry.
+            SetStackChoices(currentFixStack)
         End If
 
         AdjustForRightToLeftLanguage()
