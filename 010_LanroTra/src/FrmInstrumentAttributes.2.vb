@@ -56,7 +56,7 @@ Partial Public Class FrmInstrumentAttributes
                 ' Load reads it unconditionally.
                 WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.ThemeItem.BLOTTER_USE_THEME, WhiteLabelSupport.WhitelabelSection.blotterWL, False) = Me.cbxNewsUseTheme.Checked
             End If
-            If Me.TabPageApplication.Visible Then
+            If Me.TabControl1.TabPages.Contains(Me.TabPageApplication) Then
                 WhiteLabelSupport.SetApplicationAttributes(Me.TextBoxName.Text)
             End If
             ' Reloading here and then in InitializeApp.o_frmModel pushes the saved values into
