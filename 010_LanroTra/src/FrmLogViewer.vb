@@ -216,12 +216,20 @@ Partial Public Class FrmLogViewer
     ''' that a later Get More does not read that entry a second time.
     ''' </summary>
     Public Sub AddedAuditLogData(ByVal logMsg As String)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String)(AddressOf AddedAuditLogData), New Object() {logMsg})
+            Return
+        End If
         _numCharsShownDataAudit += logMsg.Length
         ParseAuditLogData(logMsg)
         EnableButton()
     End Sub
 
     Public Sub AddedApplicationLogData(ByVal logMsg As String)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String)(AddressOf AddedApplicationLogData), New Object() {logMsg})
+            Return
+        End If
         _numCharsShownDataApplication += logMsg.Length
         ParseApplicationLogData(logMsg)
         EnableButton()
@@ -232,6 +240,10 @@ Partial Public Class FrmLogViewer
     ''' zero. Later entries leave the title alone.
     ''' </summary>
     Public Sub AddedActivityLogData(ByVal logMsg As String)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String)(AddressOf AddedActivityLogData), New Object() {logMsg})
+            Return
+        End If
         Dim firstData As Boolean = False
         If _numCharsShownDataActivity = 0 Then
             firstData = True
@@ -341,7 +353,9 @@ Partial Public Class FrmLogViewer
             EnableButton()
             ' After the sort, row 0 of the view holds the earliest date loaded, and the title
             ' shows it.
-            Me.Text = My.Resources.Resources.datafrom & ": " & auditLogTableView(0)(0).ToString()
+            If auditLogTableView.Count > 0 Then
+                Me.Text = My.Resources.Resources.datafrom & ": " & auditLogTableView(0)(0).ToString()
+            End If
         End If
     End Sub
 
@@ -357,7 +371,9 @@ Partial Public Class FrmLogViewer
             Array.ForEach(lines, parser)
             logTableView.Sort = "datetimeapplication"
             EnableButton()
-            Me.Text = My.Resources.Resources.datafrom & ": " & logTableView(0)(0).ToString()
+            If logTableView.Count > 0 Then
+                Me.Text = My.Resources.Resources.datafrom & ": " & logTableView(0)(0).ToString()
+            End If
         End If
     End Sub
 
@@ -515,9 +531,9 @@ Partial Public Class FrmLogViewer
                 Return
             End If
             Try
-                ' File.Copy is called without overwrite, so an existing target file raises an
-                ' exception. That exception, like any other copy failure, is caught and logged.
-                System.IO.File.Copy(logFile, fileName)
+                ' File.Copy is called with overwrite, since the dialog has already asked the user
+                ' to confirm replacing an existing file. Any copy failure is caught and logged.
+                System.IO.File.Copy(logFile, fileName, True)
             Catch ex As Exception
                 logger.AddLine(logger.MessageType.Error, "frmLogViewer/SaveAsCommand: " & ex.Message & vbCrLf & ex.StackTrace)
             End Try
