@@ -160,8 +160,8 @@ Partial Public Class FrmMain
         Dim newItem As New NCommand
         ' In debug mode each new item gets Ctrl plus a key code equal to 48 plus the number of
         ' items already present. The first theme gets 48 and the second 49. The check runs before
-        ' Add, so at most eleven items, with codes 48 to 58, get a shortcut.
-        If ConfigurationService.Instance.IsDebugMode AndAlso ThemesMenuItem.Commands.Count <= 10 Then
+        ' Add, so at most ten items, with codes 48 to 57, get a shortcut.
+        If ConfigurationService.Instance.IsDebugMode AndAlso ThemesMenuItem.Commands.Count <= 9 Then
             newItem.Properties.Shortcut = New NShortcut(ThemesMenuItem.Commands.Count + 48, Keys.Control)
         End If
         newItem.Properties.Text = s
@@ -307,7 +307,7 @@ Partial Public Class FrmMain
         Catch ex As Exception
             ' Any exception here is logged and swallowed, so an error event can never crash the UI
             ' thread.
-            logger.AddLine(logger.MessageType.Success_oneclick, "Exception in frmMain/ConnectionError: " & ex.Message & vbNewLine & ex.StackTrace)
+            logger.AddLine(logger.MessageType.Excep_connectionerror, "Exception in frmMain/ConnectionError: " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
     End Sub
 
