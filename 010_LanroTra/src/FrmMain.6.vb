@@ -419,8 +419,10 @@ Partial Public Class FrmMain
         End If
         If lblLogo.Item.Image IsNot Nothing Then
             ' Replaces the image loaded from the file with a new Bitmap built from it.
-            Dim logoBitmap As New Bitmap(lblLogo.Item.Image)
+            Dim oldImage As Image = lblLogo.Item.Image
+            Dim logoBitmap As New Bitmap(oldImage)
             lblLogo.Item.Image = logoBitmap
+            oldImage.Dispose()
             lblLogo.Item.ImageSize = New Nevron.GraphicsCore.NSize(logoBitmap.Width, logoBitmap.Height)
             lblLogo.Left = ClientSize.Width - logoBitmap.Width - 3 - 5
             ' The header height adds up the menu strip, the reports toolbar and their vertical
