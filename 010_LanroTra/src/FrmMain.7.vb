@@ -116,9 +116,11 @@ Partial Public Class FrmMain
 
         If _dt IsNot Nothing AndAlso _dt.Visible Then
             _dt.ChangeLanguage()
-        ElseIf _accountInfo IsNot Nothing AndAlso _accountInfo.Visible Then
+        End If
+        If _accountInfo IsNot Nothing AndAlso _accountInfo.Visible Then
             _accountInfo.ChangeLanguage()
-        ElseIf _custStat IsNot Nothing AndAlso _custStat.Visible Then
+        End If
+        If _custStat IsNot Nothing AndAlso _custStat.Visible Then
             _custStat.ChangeLanguage()
         End If
 
@@ -152,7 +154,7 @@ Partial Public Class FrmMain
         ElseIf "Demo".Equals(connection) Then
             connText = My.Resources.demo
         Else
-            connText = connection.Substring(0, 3)
+            connText = If(connection Is Nothing OrElse connection.Length < 3, connection, connection.Substring(0, 3))
 
         End If
 
@@ -262,6 +264,9 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
             End If
         Catch ex As Exception
             Foundation.Logger.AddLine(Foundation.Logger.MessageType.CONSOLE, "Exception in frmMain/ViewNewsInBrowser: " & ex.Message & vbCrLf & ex.StackTrace)
+        Finally
+            If key IsNot Nothing Then key.Close()
+            myProcess.Dispose()
         End Try
 
 
@@ -388,7 +393,7 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
 
             End If
         Else
-            htmlText = System.Uri.EscapeDataString(header)
+            htmlText = header
         End If
 
         If _viewInACivilizedManner Then
@@ -610,6 +615,7 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
 
             liquidToolTipRectangleF.Height = 25
             g.FillRectangle(brush, liquidToolTipRectangleF)
+            brush.Dispose()
         End If
 
         'When Sell out occurs
@@ -622,11 +628,15 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
             liquidToolTipRectangleF.Height += 25
             brush = New SolidBrush(Utilities.Utils.MarginSelloutColorBG)
             g.FillRectangle(brush, liquidToolTipRectangleF)
+            brush.Dispose()
         End If
 
         _selloutInfo = labelText
 
+        If g IsNot Nothing Then g.Dispose()
+        Dim oldImage As Image = NTooltip1.Content.Image
         NTooltip1.Content.Image = bitmap
+        If oldImage IsNot Nothing AndAlso oldImage IsNot bitmap Then oldImage.Dispose()
         NTooltip1.Content.ImageSize = New Nevron.GraphicsCore.NSize(liquidToolTipRectangleF.Width, buttonImageHeight \ 2)
         NTooltip1.Content.ImageTextRelation = CType(2, ImageTextRelation)
 
