@@ -339,7 +339,7 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub AddAlertsFromDB()
         Try
-            Dim alerts As IEnumerator(Of DbData.DB_alerts) = WhiteLabelSupport.o_dbaccess.DbContext.DB_alerts.GetEnumerator()
+            Using alerts As IEnumerator(Of DbData.DB_alerts) = WhiteLabelSupport.o_dbaccess.DbContext.DB_alerts.GetEnumerator()
             Dim theAlert As DbData.DB_alerts
             Dim oAlert As Alert
 
@@ -358,6 +358,7 @@ Partial Public Class FrmMain
                 ' Active arrives as 1.
                 ClsGlobalConfig.GridManager.AddAlert(oAlert, theAlert.enabled)
             End While
+            End Using
         Catch ex As Exception
             logger.AddLine(logger.MessageType.ViewableByAll, "Exception in frmMain/AddAlertsFromDB: " & ex.Message & vbCrLf & ex.StackTrace)
         End Try
