@@ -180,11 +180,17 @@ Partial Public Class FrmMain
             Dim userid As String = ClsGlobalConfig.ClientManager.ActiveClient.Session.userID
             If Utils.MsgboxWait(String.Format(My.Resources.closealluserspositions, userid), MsgBoxStyle.YesNo, My.Resources.closeallpositions, "", 0, False) = DialogResult.Yes Then
                 ' The button stays disabled until a rejected report arrives in
-                ' OnOrderMassCancelReport. The flag is raised before sending, so it is already set
-                ' when that report is handled.
+                ' OnOrderMassCancelReport, or until sending fails. The flag is raised before
+                ' sending, so it is already set when that report is handled.
                 ButtonCloseAll.Enabled = False
                 Processing.ClsGlobalConfig.GridManager.CloseAllSelected = True
-                ClsGlobalConfig.TradeManager.SendMassOrder(userid)
+                Try
+                    ClsGlobalConfig.TradeManager.SendMassOrder(userid)
+                Catch
+                    ButtonCloseAll.Enabled = True
+                    Processing.ClsGlobalConfig.GridManager.CloseAllSelected = False
+                    Throw
+                End Try
             End If
         Catch ex As Exception
             logger.AddLine(logger.MessageType.ProgramError, "Exception in clsDisplayGridManager/ContextMenuClicked_Positions: " & ex.Message & vbCrLf & ex.StackTrace)
