@@ -620,7 +620,7 @@ Partial Class FrmPrefrences
         Me.TableLayoutPanelTrading.Controls.Add(Me.TableLayoutPanel1, 0, 0)
         Me.TableLayoutPanelTrading.Controls.Add(Me.lblMarketSlippageWarning, 0, 4)
         Me.TableLayoutPanelTrading.Controls.Add(Me.nudDiscretion, 1, 1)
-        Me.TableLayoutPanelTrading.Controls.Add(Me.lblSetMaxSlippage, 1, 3)
+        Me.TableLayoutPanelTrading.Controls.Add(Me.lblSetMaxSlippage, 0, 2)
         Me.TableLayoutPanelTrading.Controls.Add(Me.lblDiscretion, 0, 1)
         Me.TableLayoutPanelTrading.Controls.Add(Me.MarketSlippageCtrl1, 0, 3)
         Me.TableLayoutPanelTrading.Location = New System.Drawing.Point(1, 24)
