@@ -208,7 +208,7 @@ Partial Public Class FrmPrefrences
         End If
 
         'Apply language and culture information from Language Ctrl
-        If tabPageLanguage.Visible = True Then
+        If Me.tbcOrderForms.TabPages.Contains(tabPageLanguage) Then
             LanguageCtrl1.Apply()
             RaiseEvent LanguageChanged()
         End If
@@ -242,8 +242,10 @@ Partial Public Class FrmPrefrences
         ' bitmask.
         ClsGlobalConfig.TradeDisplayManager.ChangeChartObjectRegistration()
         'Applying default expiration settings.
-        ClsGlobalConfig.DefaultExpirationType = OurControls.ExpirationCtrl.GetExpiryText(Me.ExpirationCtrl1.ExpirationType)
-        ClsGlobalConfig.DefaultExpirationSeconds = Me.ExpirationCtrl1.ExpirationSeconds()
+        If Me._expirationinitialized Then
+            ClsGlobalConfig.DefaultExpirationType = OurControls.ExpirationCtrl.GetExpiryText(Me.ExpirationCtrl1.ExpirationType)
+            ClsGlobalConfig.DefaultExpirationSeconds = Me.ExpirationCtrl1.ExpirationSeconds()
+        End If
         ClsGlobalConfig.PartialFillsSelectedSetting = Me.ExpirationCtrl1.AllowPartialFills
         'Applying default trade amount settings.
         Dim lot As ULong = lotDefaultOneClickAmt.Value
@@ -381,9 +383,11 @@ Partial Public Class FrmPrefrences
             CheckedListBoxCharts.Items(2).Checked = TradeBaseClasses.Displayer.DisplayVWAP(objectsToDraw)
             CheckedListBoxCharts.Items(3).Checked = TradeBaseClasses.Displayer.DisplayOpenLimitOrders(objectsToDraw)
             CheckedListBoxCharts.Items(4).Checked = TradeBaseClasses.Displayer.DisplayEODMarkers(objectsToDraw)
-            ' The language page is removed from the tabs before General is selected as the
-            ' starting tab.
-            Me.tbcOrderForms.TabPages.Remove(tabPageLanguage)
+            ' Without localisation support, the language page is removed from the tabs before
+            ' General is selected as the starting tab.
+            If Not WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.LocalisationSupport) Then
+                Me.tbcOrderForms.TabPages.Remove(tabPageLanguage)
+            End If
             Me.tbcOrderForms.SelectedTab = Me.tabGeneral()
 
             _client = ClsGlobalConfig.ClientManager.ActiveClient
