@@ -603,6 +603,11 @@ Partial Public Class FrmReports 'RPT_OrderHistory   'LOAD REPORT
     ' again.
     ordersDt.Clear()
 
+    If ohr Is Nothing Then
+      EnableSave(True)
+      Return
+    End If
+
     ' On a server error the reason shows at 0 percent and Save is re-enabled. The method returns
     ' with the orders table already cleared and the viewer not refreshed.
     If ohr IsNot Nothing AndAlso TypeOf ohr.Item Is ordersHistoryResponseError Then
