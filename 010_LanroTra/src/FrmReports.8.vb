@@ -62,17 +62,18 @@ Partial Public Class FrmReports
                 End Try
 
 
-                Dim stream As System.IO.FileStream = System.IO.File.OpenWrite(SaveFileDialog1.FileName)
+                Using stream As System.IO.FileStream = System.IO.File.OpenWrite(SaveFileDialog1.FileName)
 
                 stream.Write(bytes, 0, bytes.Length)
 
 
                 stream.Flush()
                 stream.Close()
+                End Using
             Catch ex As System.Exception
-                ' Any failure while opening or writing the file is only logged, and the user gets
-                ' no message.
+                ' Any failure while opening or writing the file is logged and shown to the user.
                 Foundation.logger.AddLine(Foundation.logger.MessageType.EXCEPTION, "Exception in frmDownloadtrades/Click: " + ex.Message + vbCrLf + ex.StackTrace)
+                MsgBox(ex.Message)
 
             End Try
 
@@ -91,9 +92,9 @@ Partial Public Class FrmReports
     End Sub
 
     Private Sub rbnLocalTime_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles rbnLocalTime.CheckedChanged
-        ' Any change of this radio button clears the flag, so later times are formatted without
-        ' conversion.
-        _displayLocalTime = False
+        ' The flag follows this radio button, so later times are converted to local time only
+        ' while it is checked.
+        _displayLocalTime = rbnLocalTime.Checked
     End Sub
 
     Private Function GetLocalOrGMTTime(ByVal wsTime As Date) As String
