@@ -146,8 +146,10 @@ Module InitializeApp
         ' The splash is Nothing when no logo file exists; otherwise it is disposed here, before
         ' the TLS warning and the login dialog appear.
         If Not splash Is Nothing Then
+            Dim splashImage As System.Drawing.Image = splash.BackgroundImage
             splash.BackgroundImage = Nothing
             splash.Dispose()
+            If splashImage IsNot Nothing Then splashImage.Dispose()
         End If
         If Not tls12Enabled Then
             Dim warning = New Utilities.frmMessage("Compatibility Warning", "Your Windows Version is not up to date, please update to ensure secure communications", MsgBoxStyle.Information)
