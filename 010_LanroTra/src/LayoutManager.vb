@@ -684,6 +684,7 @@ Public Class LayoutManager
 
             Dim result As DialogResult = .ShowDialog(InitializeApp.o_frmModel)
             If result = System.Windows.Forms.DialogResult.Cancel Then
+                .Dispose()
                 Exit Sub
             Else
                 chosen = .InputResult
@@ -697,7 +698,7 @@ Public Class LayoutManager
             If IO.File.Exists(layouts) Then
                 ' An existing file whose name is on the default list can't be overwritten, and the
                 ' user is asked for another name.
-                If IsDefaultFile(chosen) Then
+                If IsDefaultFile(fn.Trim) Then
                     Utilities.Utils.MsgboxWait(My.Resources.invalidlayoutname, MsgBoxStyle.OkOnly, My.Resources.savelayout, "", WhiteLabelSupport.DataBaseItem.CURRENT_LAYOUT, False)
                     SaveAs(closing)
                     Exit Sub
