@@ -24,7 +24,9 @@ Public Class frmAbout
             ' The label shows a Bitmap copy of the loaded image and is resized to its pixel size.
             ' With no logo file, it keeps its designer size.
             Dim bmp = New Bitmap(Me.lblLogo.Image)
+            Dim original = Me.lblLogo.Image
             Me.lblLogo.Image = bmp
+            original.Dispose()
             Me.lblLogo.Height = Me.lblLogo.Image.Height
             Me.lblLogo.Width = Me.lblLogo.Image.Width
         End If
