@@ -295,16 +295,23 @@ Partial Public Class FrmInstrumentAttributes
         Dim fileNames As String()
 
         Dim myd As String
-        'Create a directory in Desktop
-        Dim pathString As String = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), TextBoxName.Text)
-
-        ' newPath is the "My Layouts" folder inside the package. The layout files are copied there
-        ' later.
-        Dim newPath As String = System.IO.Path.Combine(pathString, "My Layouts")
+        Dim pathString As String = ""
+        Dim newPath As String
 
         ' The result label is made visible before any work, so both the error text and the success
         ' text set later are shown.
         lblResult.Visible = True
+
+        ' _section is set before each stage so the catch block can say which step failed. It
+        ' starts as "Package folder" for the folder setup.
+        Dim _section As String = "Package folder"
+        Try
+        'Create a directory in Desktop
+        pathString = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), TextBoxName.Text)
+
+        ' newPath is the "My Layouts" folder inside the package. The layout files are copied there
+        ' later.
+        newPath = System.IO.Path.Combine(pathString, "My Layouts")
 
         ' A fresh folder is created when none exists. An existing folder with the same name is
         ' reused after its files are cleared.
@@ -332,10 +339,7 @@ Partial Public Class FrmInstrumentAttributes
             System.IO.File.SetAttributes(ds.FullName, FileAttributes.Normal)
         End If
 
-        ' _section is set before each stage so the catch block can say which copy failed. It
-        ' starts as "Config file" for the theme step.
-        Dim _section As String = "Config file"
-        Try
+            _section = "Config file"
             'Set the attributes in xml files
             WhiteLabelSupport.SetApplicationAttributes(TextBoxName.Text)
             'copy theme.xml file from current directory
@@ -383,10 +387,10 @@ Partial Public Class FrmInstrumentAttributes
             System.IO.File.Copy(tempStr, fileName, True)
             'Copy Logo to application directory 
             fileName = Utilities.Utils.DataDirectory + System.IO.Path.DirectorySeparatorChar + Foundation.Utils.RemovePath(tempStr, "")
-            ' Only ".bmp" is replaced here. A logo named "logo.png" that already exists keeps its
-            ' name, and the copy below overwrites that file.
+            ' When a file of that name already exists in the data directory, "new" is inserted
+            ' before ".png", so "logo.png" becomes "logonew.png".
             If System.IO.File.Exists(fileName) Then
-                fileName = fileName.Replace(".bmp", "new" & ".bmp")
+                fileName = fileName.Replace(".png", "new" & ".png")
             End If
             ' DestLogo is the path passed first in the event.
             DestLogo = fileName
@@ -401,10 +405,10 @@ Partial Public Class FrmInstrumentAttributes
             RaiseEvent WhiteLabelChangeEvent(DestLogo, DestIcon)
             'copy layout folder to new folder
             'get current directory
+            _section = "Layouts"
             myd = System.IO.Path.Combine(Application.StartupPath, "My Layouts")
             ' The layouts are read from "My Layouts" under Application.StartupPath, not from the
-            ' data directory. Only top-level files are taken. _section is not updated after
-            ' "Logo", so failures from here on are reported under that name.
+            ' data directory. Only top-level files are taken.
             fileNames = System.IO.Directory.GetFiles(myd)
             ' The attribute reset is applied to the source folder itself, not to each file.
             File.SetAttributes(myd, FileAttributes.Normal)
@@ -417,6 +421,7 @@ Partial Public Class FrmInstrumentAttributes
                 newFile = newDir + System.IO.Path.DirectorySeparatorChar + Foundation.Utils.RemovePath(fileName, "")
                 System.IO.File.Copy(tempStr, newFile, True)
             Next
+            _section = "Database"
             tempStr = LocalStorageService.Instance.DatabasePath
             ' The database is always stored under the fixed name modelTraderPlugin.db3, whatever
             ' the source path is called.
