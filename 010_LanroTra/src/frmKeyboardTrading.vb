@@ -98,6 +98,7 @@ Friend Class frmKeyboardTrading
         ApplyMappings("Position", _positionpanelSettings)
         ApplyMappings("Orders", _orderspanelSettings)
         AddExtraMappings()
+        CType(Me.NTreeList1.Nodes(1), NTreeListNode).Selectable = False
         Me.NRichTextLabelWarning.Visible = False
         Me.NButtonOK.Enabled = True
 
@@ -141,6 +142,7 @@ Friend Class frmKeyboardTrading
 
                 If dd IsNot Nothing Then
                     dd(CStr(node.SubItems(0).GetValue())) = CStr(node.SubItems(1).GetValue())
+                    Utilities.Utils.ActionFromKeyboard(CStr(node.SubItems(1).GetValue())) = CStr(node.SubItems(0).GetValue())
                     ' Keys follow tree order. For example, rows M, m and c build "M,m,c,", which
                     ' becomes "M,m,c" after the trim.
                     newsettings &= CStr(node.SubItems(1).GetValue()) & ","
@@ -237,10 +239,11 @@ Friend Class frmKeyboardTrading
             newnode.SubItems.Add(nt)
             newnode.SubItems.Add(ntkey)
             Me.NTreeList1.Nodes.Add(newnode)
-            ' Also fills the shared key-to-action lookup as each row is built. That lookup
-            ' therefore follows whatever is displayed, including restored defaults, even before OK
-            ' is pressed.
-            Utilities.Utils.ActionFromKeyboard(CStr(enumerator.Value)) = CStr(enumerator.Key)
+            ' Also fills the shared key-to-action lookup as each row is built from the stored
+            ' mappings. Restored defaults reach that lookup only when OK is pressed.
+            If dd Is _myCurrencyPanelMapping OrElse dd Is _myPositionPanelMapping OrElse dd Is _myOrdersPanelMapping Then
+                Utilities.Utils.ActionFromKeyboard(CStr(enumerator.Value)) = CStr(enumerator.Key)
+            End If
         End While
     End Sub
 
