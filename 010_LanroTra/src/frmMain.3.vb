@@ -360,7 +360,7 @@ Partial Public Class FrmMain
     End Sub
 
     Private Shared Function GetMenuItem(ByVal item As String) As String
-        If (item.Contains("@")) Then
+        If (item.StartsWith("@")) Then
             item = item.Remove(0, 1)
             item = Utils.GetResourceString(item)
         End If
