@@ -197,7 +197,7 @@ Public Class ClientAllocationCtrl
             ' At click time the checkbox cell still holds its old value, so the event carries the
             ' negation, the state the user is asking for.
             RaiseEvent SelectUser(sender, New SelectUserEventArgs(user, CBool(Not usergrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)))
-        ElseIf e.ColumnIndex = allocation Then
+        ElseIf e.ColumnIndex = allocation AndAlso e.RowIndex <> -1 Then
             HandleChangeAllocation(sender)
         ElseIf e.ColumnIndex = usergrid.Columns("logon" & usergrid.Name).Index Then
             If e.RowIndex = -1 Then
@@ -286,13 +286,14 @@ Public Class ClientAllocationCtrl
     Private Function PopupDialogForNewAllocationAmount(ByVal userName As String, ByVal oldAmount As Decimal) As Decimal
         ' The dialog is told PAMM or LAMM from the radio state and opens 100 pixels left of the
         ' mouse pointer.
-        Dim dialog As New Processing.frmMMDialog(CInt(IIf(rdbPAMM.Checked, MoneyManager.AllocationMode.PAMM, MoneyManager.AllocationMode.LAMM)), userName) With {.Loc = New Point(MousePosition.X - 100, MousePosition.Y)}
-        ' A negative old amount is shown as 0, so -0.5 opens the dialog at 0.
-        dialog.Allocation = CDec(Math.Max(oldAmount, 0))
-        If dialog.ShowDialog() <> DialogResult.OK Then
-            Return -1
-        End If
-        Return dialog.Allocation
+        Using dialog As New Processing.frmMMDialog(CInt(IIf(rdbPAMM.Checked, MoneyManager.AllocationMode.PAMM, MoneyManager.AllocationMode.LAMM)), userName) With {.Loc = New Point(MousePosition.X - 100, MousePosition.Y)}
+            ' A negative old amount is shown as 0, so -0.5 opens the dialog at 0.
+            dialog.Allocation = CDec(Math.Max(oldAmount, 0))
+            If dialog.ShowDialog() <> DialogResult.OK Then
+                Return -1
+            End If
+            Return dialog.Allocation
+        End Using
     End Function
 
     ''' <summary>
@@ -796,6 +797,9 @@ Public Class ClientAllocationCtrl
     End Sub
 
     Private Sub usersGrid_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles usergrid.CellFormatting
+        If e.RowIndex < 0 Then
+            Return
+        End If
         Dim row As DataGridViewRow = usergrid.Rows(e.RowIndex)
         Dim cell As DataGridViewCell = row.Cells(e.ColumnIndex)
         Dim isManualMode As Boolean = rdbManual.Checked
@@ -849,12 +853,14 @@ Public Class ClientAllocationCtrl
         [ERROR]
     End Enum
 
+    Private Shared ReadOnly ItalicCellFont As New Font(FontFamily.GenericSansSerif, 8, FontStyle.Italic, GraphicsUnit.Point)
+
     ''' <summary>
     ''' Formats are applied to the cell's own style, so OK must restore the grid defaults explicitly
     ''' to undo an earlier grey or red state.
     ''' </summary>
     Private Shared Sub FormatUserCell(ByVal cell As DataGridViewCell, ByVal state As CellState)
-        Dim italicFont As New Font(FontFamily.GenericSansSerif, 8, FontStyle.Italic, GraphicsUnit.Point)
+        Dim italicFont As Font = ItalicCellFont
         Dim defaultFont As Font = cell.DataGridView.DefaultCellStyle.Font
         Dim defaultForeColor As Color = cell.DataGridView.DefaultCellStyle.ForeColor
         Dim defaultSelectedForeColor As Color = cell.DataGridView.DefaultCellStyle.SelectionForeColor
@@ -879,7 +885,9 @@ Public Class ClientAllocationCtrl
     ''' On a grid data error the editing control's text is replaced with "0".
     ''' </summary>
     Private Sub UserGridView_CellFormatting(ByVal sender As Object, ByVal e As EventArgs) Handles usergrid.DataError
-        usergrid.EditingControl.Text = "0"
+        If usergrid.EditingControl IsNot Nothing Then
+            usergrid.EditingControl.Text = "0"
+        End If
     End Sub
 
     ''' <summary>
