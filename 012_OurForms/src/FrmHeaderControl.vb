@@ -162,6 +162,8 @@ Public Class FrmHeaderControl
             lblItem.Text = value
             ' The model is looked up by the pair text and subscribed to, so OnDispose can
             ' unsubscribe from it later.
+            If _instrumentModel IsNot Nothing Then RemoveHandler _instrumentModel.ConnectionStatusChangedEvent, AddressOf ConnectionStatusChange
+            If _dataPresenter IsNot Nothing Then _dataPresenter.Dispose()
             _instrumentModel = CType(ClsGlobalConfig.InstrumentModelManager.GetCurrency(value), InstrumentModel)
             AddHandler _instrumentModel.ConnectionStatusChangedEvent, AddressOf ConnectionStatusChange
             ' The presenter gets this view as its target; OnDispose disposes the last one created.
