@@ -1664,40 +1664,50 @@ Partial Public Class FrmOrderTabbed
                     ' Each Buy and Sell pair passes the same order type, so only the order type
                     ' decides which tab opens.
                     Case "Buy Market"
+                        _formHelper.Side = Utilities.QuickFixEngineConstants.SideType.Buy
                         HandleKeyboardAction(Utilities.BaseOrderType.MarketOrder)
 
 
                     Case "Sell Market"
+                        _formHelper.Side = Utilities.QuickFixEngineConstants.SideType.Sell
                         HandleKeyboardAction(Utilities.BaseOrderType.MarketOrder)
 
 
                     Case "Buy Limit"
+                        _formHelper.Side = Utilities.QuickFixEngineConstants.SideType.Buy
                         HandleKeyboardAction(Utilities.BaseOrderType.LimitOrder)
 
 
                     Case "Sell Limit"
+                        _formHelper.Side = Utilities.QuickFixEngineConstants.SideType.Sell
                         HandleKeyboardAction(Utilities.BaseOrderType.LimitOrder)
 
 
                     Case "Buy Stop"
+                        _formHelper.Side = Utilities.QuickFixEngineConstants.SideType.Buy
                         HandleKeyboardAction(Utilities.BaseOrderType.StopOrder)
 
 
                     Case "Sell Stop"
+                        _formHelper.Side = Utilities.QuickFixEngineConstants.SideType.Sell
                         HandleKeyboardAction(Utilities.BaseOrderType.StopOrder)
 
 
                     Case "Buy Trailing Stop"
+                        _formHelper.Side = Utilities.QuickFixEngineConstants.SideType.Buy
                         HandleKeyboardAction("V"c)
 
 
                     Case "Sell Trailing Stop"
+                        _formHelper.Side = Utilities.QuickFixEngineConstants.SideType.Sell
                         HandleKeyboardAction("V"c)
 
                     Case "Buy OCO"
+                        _formHelper.Side = Utilities.QuickFixEngineConstants.SideType.Buy
                         HandleKeyboardAction("W"c)
 
                     Case "Sell OCO"
+                        _formHelper.Side = Utilities.QuickFixEngineConstants.SideType.Sell
                         HandleKeyboardAction("W"c)
 
                 End Select
@@ -1712,11 +1722,10 @@ Partial Public Class FrmOrderTabbed
 
     End Sub
     ''' <summary>
-    ''' Sets the helper's side to Buy and then selects the tab for the order type. The tab change
+    ''' Selects the tab for the order type; callers set the helper's side first. The tab change
     ''' runs TabChanged, which prepares and validates that tab.
     ''' </summary>
     Private Sub HandleKeyboardAction(ByVal ordtype As Char)
-        _formHelper.Side = Utilities.QuickFixEngineConstants.SideType.Buy
         Select Case ordtype
             Case Utilities.BaseOrderType.MarketOrder
                 TabControlAdv1.SelectedTab = TabPageMarket
@@ -1732,10 +1741,11 @@ Partial Public Class FrmOrderTabbed
     End Sub
 
     ''' <summary>
-    ''' Forwards the order type from the helper's keyboard event. The side is then set inside
-    ''' HandleKeyboardAction.
+    ''' Forwards the order type from the helper's keyboard event, after setting the helper's side
+    ''' to the event's side.
     ''' </summary>
     Private Sub KeyboardTrade(ByVal ordtype As Char, ByVal sd As Utilities.QuickFixEngineConstants.SideType)
+        _formHelper.Side = sd
         HandleKeyboardAction(ordtype)
     End Sub
 

@@ -154,6 +154,16 @@ Namespace Global.Processing.Tests.Tickets
         End Sub
 
         <Test>
+        Public Sub KeyboardSellOnAnOpenTicketPlacesASellOrder()
+            Dim form = Open("EUR/USD", Side.Buy, ModeType.Trade)
+            Dim ticket = Model("EUR/USD").ActiveOrderForm
+            ' As the main window hands the Sell Market key to the instrument's open ticket.
+            Dim order = Place(form, Sub() ticket.KeyboardTrade(BaseOrderType.MarketOrder, Side.Sell))
+            Assert.That(order.OrderType, [Is].EqualTo(BaseOrderType.MarketOrder))
+            Assert.That(order.Side, [Is].EqualTo(Side.Sell))
+        End Sub
+
+        <Test>
         Public Sub TicketRefusesAnEmptyAmount()
             Dim form = Open("EUR/USD", Side.Buy, ModeType.Trade)
             Dim count As Integer = Sent.Count
