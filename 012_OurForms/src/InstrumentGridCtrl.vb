@@ -179,7 +179,7 @@ Public Class InstrumentGridCtrl
                 End If
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message)
             End Try
         End If
     End Sub
