@@ -585,6 +585,12 @@ Public Class NotifyForm
 
     End Sub
 
+    Private Sub NotifyForm_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler _myTimer.Elapsed, AddressOf TimerFired
+        _myTimer.Enabled = False
+        _myTimer.Dispose()
+    End Sub
+
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         ' Stops the timer so no tick raises CloseMe a second time; closing the window is left to
         ' the CloseMe handlers.
@@ -677,6 +683,7 @@ Public Class NotifyForm
         ev.Graphics.DrawString(textContent, fontProperties, Brushes.Black, pageBounds)
         ' Moves down one bold line height plus 3 px before the body.
         pageBounds.Y += CInt(fontProperties.GetHeight(ev.Graphics)) + 3 'adds height of line used for subject and a space.
+        fontProperties.Dispose()
         pageBounds.X += 2           'extra margin on left side of text box.
         ' The body box is 75 px narrower than the page bounds, so wrapped text stays off the right
         ' edge.
@@ -713,9 +720,13 @@ Public Class NotifyForm
             Dim myfile As String
             myfile = SaveFileDialog1.FileName
             ' Writes the ticket, then stores its folder so the next save starts there.
-            CreateOrderFile(myfile)
-            'persist path so we can return to it
-            WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.SAVED_LATEST_ORDER_TICKET_DIR, Nothing) = Path.GetDirectoryName(SaveFileDialog1.FileName)
+            Try
+                CreateOrderFile(myfile)
+                'persist path so we can return to it
+                WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.DataBaseItem.SAVED_LATEST_ORDER_TICKET_DIR, Nothing) = Path.GetDirectoryName(SaveFileDialog1.FileName)
+            Catch ex As Exception
+                logger.AddLine(MessageType.CATCH_EXCEPTION, "Exception in NotifyForm/SaveClick: " & ex.Message & vbNewLine & ex.StackTrace)
+            End Try
         End If
         NSaveCommand.Enabled = True
         _doNotClose = False
@@ -752,6 +763,8 @@ Public Class NotifyForm
                     AddHandler PrintDocument1.PrintPage, AddressOf PrintPage
                     PrintDocument1.Print()
                 Finally
+                    RemoveHandler PrintDocument1.PrintPage, AddressOf PrintPage
+                    If _printFont IsNot Nothing Then _printFont.Dispose()
                     _streamToPrint.Close()
                     fi.Delete()
                     NPrintCommand.Enabled = True
