@@ -40,11 +40,12 @@ Public Class frmConfigureAutoProtect
     End Sub
 
     Private Sub SelectInstrumentsButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectInstrumentsButton.Click
-        Dim frm As New FrmInstrumentBrowser()
-        ' The presenter gets the same list the table shows, so any entries it adds or removes are
-        ' what Ok later saves.
-        frm.Presenter = New AutoProtectConfigInstrumentBrowserPresenter(frm, _configs)
-        frm.ShowDialog()
+        Using frm As New FrmInstrumentBrowser()
+            ' The presenter gets the same list the table shows, so any entries it adds or removes are
+            ' what Ok later saves.
+            frm.Presenter = New AutoProtectConfigInstrumentBrowserPresenter(frm, _configs)
+            frm.ShowDialog()
+        End Using
     End Sub
 
     ''' <summary>
