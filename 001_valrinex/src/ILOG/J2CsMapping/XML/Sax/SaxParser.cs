@@ -82,7 +82,7 @@ namespace ILOG.J2CsMapping.XML.Sax
 									}
 									else
 									{
-										attributes.AddAttribute(reader.NamespaceURI, reader.Name, reader.Name, reader.GetType().ToString(), reader.Value);
+										attributes.AddAttribute(reader.NamespaceURI, reader.LocalName, reader.Name, "CDATA", reader.Value);
 									}
 								}
 								// Returns from the attributes to the element node so that the
@@ -92,12 +92,21 @@ namespace ILOG.J2CsMapping.XML.Sax
 								// Self-closing elements produce no EndElement node, so the end
 								// callback is sent here.
 								if (reader.IsEmptyElement)
+								{
 									handler.EndElement(reader.NamespaceURI, reader.LocalName, reader.Name);
+									prefix = (System.String) prefixStack.Pop();
+									while (prefix != null)
+									{
+										handler.EndPrefixMapping(prefix);
+										prefix = (System.String) prefixStack.Pop();
+									}
+								}
 								break;
 							case XmlNodeType.EndElement:
 								handler.EndElement(reader.NamespaceURI, reader.LocalName, reader.Name);
 								// Pops prefixes until it reaches the null marker pushed by the
 								// start tag, calling EndPrefixMapping for each prefix met.
+								prefix = (System.String) prefixStack.Pop();
 								while (prefix != null)
 								{
 									handler.EndPrefixMapping(prefix);
