@@ -1,6 +1,6 @@
 /*
  * Records straight line segments into a GDI+ GraphicsPath. Only the first MoveTo sets the start
- * point that ClosePath draws back to; later MoveTo calls just move the pen. A LineTo before any
+ * point that ClosePath draws back to; later MoveTo calls move the pen and start a new figure. A LineTo before any
  * MoveTo adds no segment but still moves the pen.
  */
 namespace net.awt.geom {
@@ -30,6 +30,8 @@ public class GeneralPath:Path2D.Float
 			startY = this.y;
 			started = true;
 		}
+		else
+			netPath.StartFigure();
 	}
 
 	public void LineTo(double x2, double y2)
