@@ -30,7 +30,8 @@ namespace net.controls{
 		{
 			base.OnPaint(e);
 
-			using (System.Drawing.Graphics dg = e.Graphics) {
+			{
+				System.Drawing.Graphics dg = e.Graphics;
 				// Records the screen's horizontal DPI in a shared static on every paint, so
 				// drawing code sees the value from the latest paint.
 				net.awt.Toolkit.SCREEN_DPI = (int) dg.DpiX;
