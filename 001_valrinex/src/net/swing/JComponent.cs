@@ -143,9 +143,12 @@ namespace net.swing
         {
             // Strips html tags and turns line breaks into CRLF, so "<html>A<br>B</html>" becomes
             // "A\r\nB". One ToolTip instance is created on first use and reused.
-            text = text.Replace("<html>", "");
-            text = text.Replace("</html>", "");
-            text = text.Replace("<br>", "\r\n");
+            if (text != null)
+            {
+                text = text.Replace("<html>", "");
+                text = text.Replace("</html>", "");
+                text = text.Replace("<br>", "\r\n");
+            }
             toolTipText = text;
             if (netToolTip == null)
                 netToolTip = new System.Windows.Forms.ToolTip();
