@@ -50,7 +50,7 @@ public class JSpinner:JComponent
 	private void ValueChanged(object sender, System.EventArgs e)
 	{
 		foreach (ChangeListener l in selectionList)
-			l.StateChanged(new ChangeEvent(e));
+			l.StateChanged(new ChangeEvent(this));
 	}
 
 	public override net.awt.Dimension GetPreferredSize()
