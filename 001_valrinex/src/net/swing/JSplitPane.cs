@@ -108,11 +108,11 @@ namespace net.swing{
 				if (pane.splitter.GetType().Name == "BlinkButton")
 					pane.splitter.GetType().GetMethod("CancelClick").Invoke(pane.splitter, new object[] {});
 				
-				// The position is the second component's current x, or y when stacked, plus the
+				// The position is the divider location saved at the press plus the
 				// mouse offset from the press point.
 				int pos = pane.GetOrientation() == JSplitPane.HORIZONTAL_SPLIT ?
-				pane.secondComp.GetLocation().x + e.GetX() - xstart :
-				pane.secondComp.GetLocation().y + e.GetY() - ystart;
+				origLoc + e.GetX() - xstart :
+				origLoc + e.GetY() - ystart;
 				
 				// Drawing stays off during the relayout and is turned back on in finally, so the
 				// two components repaint once.
