@@ -1,5 +1,5 @@
 /*
- * Change event whose constructor passes null to the base instead of its argument.
+ * Change event whose constructor passes its source argument to the base.
  */
 using System;
 
@@ -10,7 +10,7 @@ namespace net.swing.events
     [Serializable()]
     public class ChangeEvent : ILOG.J2CsMapping.Util.EventObject
     {
-        public ChangeEvent(object e) : base(null)
+        public ChangeEvent(object e) : base(e)
         {
         }
     }
