@@ -482,7 +482,7 @@ namespace valrinex.prochart
 			if (str != null) innerChart.timeAxis.SetMonthFormat(new SimpleDateFormat(str, Strings.locale));
 				
 			str = GetParameter("axisYearFormat");
-			if (str != null) innerChart.timeAxis.SetMonthFormat(new SimpleDateFormat(str, Strings.locale));
+			if (str != null) innerChart.timeAxis.SetYearFormat(new SimpleDateFormat(str, Strings.locale));
 
 			str = GetParameter("newYorkTimePivotPoints");
 			// This setting changes a static field of PivotPoints, so it affects every chart in the
@@ -753,6 +753,7 @@ namespace valrinex.prochart
                             Console.Error.WriteLine(e.StackTrace);
                             mainGC.DrawImage(imageBuffer, 0, 0, this);
                             PaintMessage("Interrupted", mainGC);
+                            imageGC.Dispose();
                             return;
                         }
                         imageGC.Dispose();
@@ -763,8 +764,9 @@ namespace valrinex.prochart
                     }
                     else
                     {
+                        imageGC.Dispose();
                         PChart.Info("no  chart data");
-                        PaintMessage(userMessage, mainGC);
+                        PaintMessage(startupMessage, mainGC);
                     }
                 }
             }
@@ -1461,6 +1463,7 @@ namespace valrinex.prochart
             }
             else
             {
+                if (valueBoxManager != null) valueBoxManager.Stop();
                 valueBoxManager = new ValueBoxManager(this);
             }
             infoStyle = style;
@@ -1909,6 +1912,7 @@ namespace valrinex.prochart
                 end = innerChart.timeAxis.dateTimeValues.Length;
             }
             int start = end - MIN_ZOOM_BARS;
+            if (start < 0) start = 0;
 
             innerChart.timeAxis.clippedStartIndex = new int?(start);
             innerChart.timeAxis.clippedEndIndex = new int?(end);
@@ -2132,6 +2136,7 @@ namespace valrinex.prochart
                 net.awt.Graphics g = GetGraphics();
                 g.SetColor(xorColor);
                 g.FillRect(p.x - 2, p.y - 2, 4, 4);
+                g.Dispose();
             }
         }
         

@@ -36,7 +36,7 @@ namespace valrinex.prochart.chart
 		private SimpleDateFormat monthFormat = new SimpleDateFormat("MMM");
 		private readonly SimpleDateFormat dateRowFormat = new SimpleDateFormat("dd MMM yyyy");
 		private readonly SimpleDateFormat monthRowFormat = new SimpleDateFormat("MMM yyyy");
-		private readonly SimpleDateFormat yearFormat = new SimpleDateFormat("yyyy");
+		private SimpleDateFormat yearFormat = new SimpleDateFormat("yyyy");
 
 		/// <summary>Label spacings to choose from, in minutes; negative values are months.</summary>
 		private static readonly int[] STEPS = {
@@ -66,6 +66,11 @@ namespace valrinex.prochart.chart
 		public void SetMonthFormat(SimpleDateFormat format)
 		{
 			monthFormat = format;
+		}
+
+		public void SetYearFormat(SimpleDateFormat format)
+		{
+			yearFormat = format;
 		}
 
 		public void SetStripeGrids(bool stripes)
