@@ -778,14 +778,14 @@ namespace valrinex.prochart
 				this.chart.conditionsVis = (i & 128) != 0x0;
 				this.chart.priceWindow.patternsVisible = (i & 256) != 0x0;
 				this.chart.priceWindow.showCandlestickPatterns = (i & 256) != 0x0;
-				// Every oscillator window is marked invisible here whatever bit 4 says, while
-				// volume windows follow bit 1; plot areas are then recalculated before the redraw.
+				// Oscillator windows follow bit 4 and volume windows follow bit 1; plot areas are
+				// then recalculated before the redraw.
 				IIterator iter = new IteratorAdapter(this.chart.GetChartWindows().GetEnumerator());
 				while (iter.HasNext())
 				{
 					valrinex.prochart.chart.ChartWindow win = (valrinex.prochart.chart.ChartWindow) iter.Next();
 					if (win is valrinex.prochart.chart.OscillatorWindow)
-						win.isVisible = false;
+						win.isVisible = this.chart.oscVis;
 					if (win is valrinex.prochart.chart.VolumeWindow)
 						win.isVisible = this.chart.volumeVis;
 				}
@@ -2226,8 +2226,8 @@ namespace valrinex.prochart
 		}
 		
 		/// <summary>
-		/// Like AddVerticalLine but anchored to a parsed date; any failure is swallowed without a
-		/// message.
+		/// Like AddVerticalLine but anchored to a parsed date; any failure is logged through
+		/// PChart.Log and the line is not added.
 		/// </summary>
 		internal void  AddFixedVerticalLine(ILOG.J2CsMapping.Util.StringTokenizer st)
 		{
@@ -2248,6 +2248,7 @@ namespace valrinex.prochart
 			}
 			catch (System.Exception pe)
 			{
+				PChart.Log(pe);
 			}
 		}
 		
@@ -2459,15 +2460,14 @@ namespace valrinex.prochart
 		}
 		
 		/// <summary>
-		/// Any candle pattern already in slot i is deleted before the name is checked, so "NONE"
-		/// and a new pattern both start from an empty slot.
+		/// "NONE" runs the confirm-and-remove sequence before deleting the pattern in slot i; a new
+		/// pattern first deletes any pattern already in slot i, so it starts from an empty slot.
 		/// </summary>
 		internal void  AddCandlePattern(ILOG.J2CsMapping.Util.StringTokenizer st, System.String paramString)
 		{
 			
 			int i = System.Int32.Parse(st.NextToken());
 			System.String study = st.NextToken();
-			this.chart.DeleteCandlePattern(i);
 			if (study.Equals("NONE"))
 			{
 				if (panel != null)
@@ -2511,6 +2511,7 @@ namespace valrinex.prochart
 			}
 			else
 			{
+				this.chart.DeleteCandlePattern(i);
 				// Marker colors cycle through these eight by slot index, and alpha 80 makes them
 				// translucent: slot 10 gives 10 % 8 = 2, which is yellow.
 				net.awt.Color[] colors = new net.awt.Color[]{net.awt.Color.blue, net.awt.Color.red, net.awt.Color.yellow, net.awt.Color.pink, net.awt.Color.cyan, net.awt.Color.GREEN, net.awt.Color.magenta, net.awt.Color.orange};
