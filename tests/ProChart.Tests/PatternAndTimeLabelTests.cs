@@ -46,5 +46,18 @@ namespace ProChart.Tests
             // Bars start on 2 Jan 2023; displayed bar 3 is bar 55, 26 Feb 2023.
             Assert.AreEqual("2/26/2023 12:00 AM", panel.innerChart.priceWindow.GetTimestamp(3));
         }
+
+        [Test]
+        public void AfterBarsPastFridaysCloseStartOnMondaysOpen()
+        {
+            ChartPanel panel = ChartFixture.Chart(new double[60]);
+            panel.dataHandler.chartInterval = 3; // five minutes, market hours 09:30 to 16:00
+            panel.dataHandler.SetMarketClosedOnWeekends(true);
+
+            // Friday 6 Jan 2023, 15:55: the next bars are Friday 16:00 and then Monday's open.
+            DateTime?[] times = panel.dataHandler.CreateAfterBarDateTimeValues(2, new DateTime(2023, 1, 6, 15, 55, 0));
+            Assert.AreEqual(new DateTime(2023, 1, 6, 16, 0, 0), times[0]);
+            Assert.AreEqual(new DateTime(2023, 1, 9, 9, 30, 0), times[1]);
+        }
     }
 }

@@ -983,12 +983,17 @@ namespace valrinex.prochart {
 		/// </summary>
 		public virtual void  SetDataUnavailableMessage() {
             // Clearing currentMarketData makes the next accessor call try RebuildAndTransferData
-            // again. In headless mode that is all that happens; otherwise the painter, refresh
-            // state, lock and rebuild flag are all reset before the message is drawn.
+            // again. In headless mode only the lock and rebuild flag are reset as well; otherwise
+            // the painter, refresh state, lock and rebuild flag are all reset before the message
+            // is drawn.
             currentMarketData = null;
             if (panel != null) {
-                if (panel.isHeadless)
+                if (panel.isHeadless) {
+                    if (dataLock.isLocked)
+                        dataLock.ReleaseLock();
+                    dataRebuildInProcess = false;
                     return;
+                }
                 if (waitingForDataPainter != null)
                     waitingForDataPainter.Stop();
 
@@ -1619,6 +1624,7 @@ namespace valrinex.prochart {
 				int i = 0;
 				if (DateUtil.Before(new System.Nullable<System.DateTime>(time.Value), new System.Nullable<System.DateTime>(startDataTime.Value))) {
 					int j = requiredPreBars - 1;
+					i = -1;
 					System.Nullable<System.DateTime> tstamp = ((OHLCV) currentMarketData[j]).time;
 					while (DateUtil.Before(new System.Nullable<System.DateTime>(time.Value), new System.Nullable<System.DateTime>(tstamp.Value))) {
 						j--;
@@ -1668,6 +1674,9 @@ namespace valrinex.prochart {
 							break;
 						case 1: // two minutes
 							dMultiplier = 2;
+							break;
+						case 2: // three minutes
+							dMultiplier = 3;
 							break;
 						case 3: // five minutes
 							dMultiplier = 5;
@@ -1825,7 +1834,7 @@ namespace valrinex.prochart {
                 else
                     chartInterval = customInterval;
                 multiplier = customIntervalMultiple;
-            }
+            } else
             switch (chartInterval) {
                 case 0: break; // one minute
                 case 1: multiplier = 2; break; // two minutes
@@ -1946,6 +1955,9 @@ namespace valrinex.prochart {
 
                         if (newHour > closeHour || (newHour == closeHour && newMin > closeMin)) {
                             localCalendar.Add(ILOGCalendar.DAY_OF_MONTH, 1);
+                            if (marketClosedOnWeekends)
+                                while (localCalendar.Get(ILOGCalendar.DAY_OF_WEEK) == ILOGCalendar.SUNDAY || localCalendar.Get(ILOGCalendar.DAY_OF_WEEK) == ILOGCalendar.SATURDAY)
+                                    localCalendar.Add(ILOGCalendar.DAY_OF_MONTH, 1);
                             localCalendar.Set(ILOGCalendar.HOUR_OF_DAY, openHour);
                             localCalendar.Set(ILOGCalendar.MINUTE, openMin);
                         }
