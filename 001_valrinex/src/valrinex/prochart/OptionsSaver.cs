@@ -26,8 +26,10 @@ namespace valrinex.prochart {
         public virtual void Run() {
             try {
                 Uri saveURL = new Uri(saveURLString);
-                TextReader mReader = new StreamReader(WebRequest.Create(saveURL).GetResponse().GetResponseStream());
-                string line = mReader.ReadLine();
+                using (WebResponse mResponse = WebRequest.Create(saveURL).GetResponse())
+                using (TextReader mReader = new StreamReader(mResponse.GetResponseStream())) {
+                    string line = mReader.ReadLine();
+                }
             }
             catch(Exception error) {
                 Console.Error.WriteLine(error.StackTrace);
