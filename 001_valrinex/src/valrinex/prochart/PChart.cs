@@ -45,6 +45,7 @@ namespace valrinex.prochart
 
 		public StreamingInfoPanel(LayoutManager lm)
 		{
+			this.SetLayout(lm);
 		}
 
 		public abstract void SetChartPanel(ChartPanel p);
