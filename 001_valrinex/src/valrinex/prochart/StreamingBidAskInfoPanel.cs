@@ -189,7 +189,7 @@ namespace valrinex.prochart
             if (chartPanel.alerts.Count > 0)
             {
                 g.DrawImage(alertImage, 15 + fm.StringWidth(symbol) + 5, - 2, this);
-                alertLoc = fm.StringWidth(symbol) + 15 + alertImage.GetWidth(this) / 2;
+                alertLoc = fm.StringWidth(symbol) + 15 + 5 + alertImage.GetWidth(this) / 2;
             }
         }
         
