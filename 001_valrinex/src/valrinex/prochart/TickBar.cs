@@ -25,12 +25,15 @@ namespace valrinex.prochart
 		{
 			chartType = chart.GetChartType();
 			// Every series is indexed by the length of the opens array, so each series must be at
-			// least that long; with no loaded bars the index is -1.
-			open = chart.timeAxis.dataHandler.GetOpens()[chart.timeAxis.dataHandler.GetOpens().Length - 1];
-			high = chart.timeAxis.dataHandler.GetHighs()[chart.timeAxis.dataHandler.GetOpens().Length - 1];
-			low = chart.timeAxis.dataHandler.GetLows()[chart.timeAxis.dataHandler.GetOpens().Length - 1];
-			close = chart.timeAxis.dataHandler.GetClosePrices()[chart.timeAxis.dataHandler.GetOpens().Length - 1];
-			volume = chart.timeAxis.dataHandler.GetVolumes()[chart.timeAxis.dataHandler.GetOpens().Length - 1];
+			// least that long; with no loaded bars the defaults stay and the first tick sets the open.
+			if (chart.timeAxis.dataHandler.GetOpens().Length > 0)
+			{
+				open = chart.timeAxis.dataHandler.GetOpens()[chart.timeAxis.dataHandler.GetOpens().Length - 1];
+				high = chart.timeAxis.dataHandler.GetHighs()[chart.timeAxis.dataHandler.GetOpens().Length - 1];
+				low = chart.timeAxis.dataHandler.GetLows()[chart.timeAxis.dataHandler.GetOpens().Length - 1];
+				close = chart.timeAxis.dataHandler.GetClosePrices()[chart.timeAxis.dataHandler.GetOpens().Length - 1];
+				volume = chart.timeAxis.dataHandler.GetVolumes()[chart.timeAxis.dataHandler.GetOpens().Length - 1];
+			}
 			numberFormat.SetMaximumFractionDigits(2);
 		}
 		
