@@ -108,21 +108,26 @@ namespace valrinex.prochart
 			FontMetrics fontMetrics = g.GetFontMetrics();
 			int maxheight = 0;
 			int maxwidth = 0;
+			int fontHeight = fontMetrics.GetMaxAscent() + 2;
+			int h = fontHeight;
 			while (stringTokenizer.HasMoreTokens())
 			{
 				string current = stringTokenizer.NextToken();
-				// Here only '*' marks a rating line, sized as six star widths. Every line adds
-				// ascent plus 2 to the height, and the box gets 6 pixels of width and 2 of height
-				// as padding.
-				if (current.IndexOf("*") != (- 1))
+				// Rating lines are recognised and laid out as in Draw, one star per character. The
+				// height follows the lowest line drawn, and the box gets 6 pixels of width and 2 of
+				// height as padding.
+				if (current.IndexOf("*") != (- 1) || current.IndexOf("xx") != (- 1))
 				{
-					maxwidth = System.Math.Max(maxwidth, starImage.GetWidth(null) * 6);
+					maxwidth = System.Math.Max(maxwidth, (starImage.GetWidth(null) + 2) * current.Length - 2);
+					maxheight = System.Math.Max(maxheight, h + 1);
+					h += starImage.GetHeight(null);
 				}
 				else
 				{
 					maxwidth = System.Math.Max(maxwidth, fontMetrics.StringWidth(current));
+					maxheight = System.Math.Max(maxheight, h);
+					h += fontHeight;
 				}
-				maxheight += fontMetrics.GetMaxAscent() + 2;
 			}
 			
 			return new Dimension(maxwidth + 6, maxheight + 2);
