@@ -23,23 +23,29 @@ namespace valrinex.prochart
 			this.where = where;
 			// Calling again while the thread waits restarts the 500 ms count rather than starting
 			// a second thread.
-			waitTime = 0L;
-			wasStopped = false;
-			if (runThread == null)
+			lock (this)
 			{
-				runThread = new Thread(new ThreadStart(Run));
-				runThread.Start();
+				waitTime = 0L;
+				wasStopped = false;
+				if (runThread == null)
+				{
+					runThread = new Thread(new ThreadStart(Run));
+					runThread.Start();
+				}
 			}
 		}
 		public void StopThread()
 		{
-			runThread = null;
-			SetVisible(false);
-			wasStopped = true;
+			lock (this)
+			{
+				wasStopped = true;
+				runThread = null;
+				SetVisible(false);
+			}
 		}
 		public virtual void Run()
 		{
-			while (runThread != null && waitTime < 500L)
+			while (runThread == Thread.CurrentThread && waitTime < 500L)
 			{
 				try
 				{
@@ -52,16 +58,19 @@ namespace valrinex.prochart
 				}
 				waitTime += 50L;
 			}
-			if (wasStopped)
-				return;
-			runThread = null;
-			if (where.y < Y_OFFSET)
-				where.y = Y_OFFSET;
-			net.awt.FontMetrics metrics = GetParent().GetGraphics().GetFontMetrics();
-			SetSize(metrics.StringWidth(text) + 6, metrics.GetMaxAscent() + 6);
-			where.x = Math.Min(parentContainer.GetSize().width - (metrics.StringWidth(text) + 6), where.x);
-			SetLocation(where.x, where.y - Y_OFFSET);
-			SetVisible(true);
+			lock (this)
+			{
+				if (wasStopped || runThread != Thread.CurrentThread)
+					return;
+				runThread = null;
+				if (where.y < Y_OFFSET)
+					where.y = Y_OFFSET;
+				net.awt.FontMetrics metrics = GetParent().GetGraphics().GetFontMetrics();
+				SetSize(metrics.StringWidth(text) + 6, metrics.GetMaxAscent() + 6);
+				where.x = Math.Min(parentContainer.GetSize().width - (metrics.StringWidth(text) + 6), where.x);
+				SetLocation(where.x, where.y - Y_OFFSET);
+				SetVisible(true);
+			}
 		}
 		[MethodImpl(MethodImplOptions.Synchronized)]
 		public override void Update(net.awt.Graphics g)
