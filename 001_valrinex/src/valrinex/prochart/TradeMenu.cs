@@ -177,6 +177,9 @@ public class TradeMenu : net.awt.events.ActionListener {
 			p.Translate(lastLocation.x, lastLocation.y);
 			d.SetLocation(p);
 			d.SetVisible(true);
+			// The quantity panel is taken out first, so closing the dialog does not dispose it.
+			d.GetContentPane().Remove(quantityPanel);
+			d.Dispose();
 			UpdateQuantity();
 			popupMenu.Show(parentComp, lastLocation.x, lastLocation.y);
 		} else {
