@@ -31,7 +31,11 @@ public class WaitingForDataPainter : net.lang.Runnable, Paintable {
 
 	public virtual void Run() {
 		while (myThread != null) {
-			panel.SetPaintable(this); //get rid of the img buf
+			lock (this) {
+				if (myThread == null)
+					return;
+				panel.SetPaintable(this); //get rid of the img buf
+			}
 			panel.Repaint();
 			paintCount++;
 			try {
@@ -44,8 +48,10 @@ public class WaitingForDataPainter : net.lang.Runnable, Paintable {
 	}
 
 	public void Stop() {
-		myThread = null;
-		panel.SetPaintable(null);
+		lock (this) {
+			myThread = null;
+			panel.SetPaintable(null);
+		}
 	}
 
 	/// <summary>
