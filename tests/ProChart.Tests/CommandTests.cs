@@ -51,5 +51,24 @@ namespace ProChart.Tests
             Assert.IsInstanceOf<RSI>(second.innerChart.GetOscillator(1));
             Assert.AreEqual(template, second.GetTemplateString());
         }
+
+        [Test]
+        public void SavedVolumeConditionIsRestoredOnAnotherChart()
+        {
+            ChartPanel first = ChartFixture.Chart(Closes());
+            valrinex.prochart.alerts.ConditionSet set = new valrinex.prochart.alerts.ConditionSet();
+            set.InitializeFromSaveString(first, "CDS;Volume;" + first.commandProcessor.GetColorSaveString(net.awt.Color.blue) + ";");
+            // A condition made on the volume window compares the volume with the close.
+            set.AddCondition(new valrinex.prochart.alerts.Condition(first.innerChart.volumeWindow, new valrinex.prochart.alerts.MeasurablePrice(first.dataHandler)));
+            first.innerChart.conditionSets.Add(set);
+
+            ChartPanel second = ChartFixture.Chart(Closes());
+            second.DoCommand(first.GetSaveString());
+
+            Assert.AreEqual(1, second.innerChart.conditionSets.Count);
+            valrinex.prochart.alerts.ConditionSet restored = (valrinex.prochart.alerts.ConditionSet)second.innerChart.conditionSets[0];
+            Assert.AreEqual("Volume", restored.GetName());
+            Assert.IsInstanceOf<valrinex.prochart.alerts.MeasurableVolume>(((valrinex.prochart.alerts.Condition)restored.GetConditions().Next()).measurable1);
+        }
     }
 }

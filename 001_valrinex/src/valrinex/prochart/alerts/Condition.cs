@@ -203,6 +203,10 @@ namespace valrinex.prochart.alerts
 			{
 				mainBuff.Append("L");
 			}
+			else if (m is MeasurableVolume)
+			{
+				mainBuff.Append("M");
+			}
 			else if (m is MeasurablePrice)
 			{
 				mainBuff.Append("P");
@@ -286,6 +290,7 @@ namespace valrinex.prochart.alerts
 			if (a.Equals("P")) return new MeasurablePrice(chartPanel.dataHandler);
 				else if (a.Equals("D")) return new MeasurableDate(chartPanel.dataHandler);
 				else if (a.Equals("B")) return new MeasurableCurrentBar();
+				else if (a.Equals("M")) return new MeasurableVolume(chartPanel.dataHandler);
 				else if (a.Equals("C"))
 			{
 				string p = configTk.NextToken();
@@ -432,6 +437,7 @@ namespace valrinex.prochart.alerts
 				for (IIterator it3 = new IteratorAdapter(chartPanel.innerChart.GetChartWindows().GetEnumerator()); it3.HasNext(); )
 				{
 					ChartWindow cw = (ChartWindow)it3.Next();
+					if (cw.studies.Count == 0) continue;
 					Study s = (Study)cw.studies[0];
 					if (studyName.Equals(s.GetReproducibleName()))
 					{
