@@ -86,7 +86,7 @@ namespace valrinex.prochart.alerts
 		{
 			IIterator i = new IteratorAdapter(conditions.GetEnumerator());
 			while (i.HasNext())
-				if (!((Condition) (i.Next())).IsAssociatedWithStudy(s))
+				if (((Condition) (i.Next())).IsAssociatedWithStudy(s))
 					return true;
 			return false;
 		}
