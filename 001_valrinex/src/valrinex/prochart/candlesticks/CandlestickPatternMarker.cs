@@ -152,7 +152,7 @@ namespace valrinex.prochart.candlesticks
 				{
 					int where = ((System.Nullable<int>) i.Next()).Value;
 					where -= preBars;
-					if (where > 0)
+					if (where >= 0)
 					{
 						double value = highs[where];
 						net.awt.Point p = transform.TopDownPoint(height, where, value);
