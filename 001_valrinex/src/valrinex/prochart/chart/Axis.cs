@@ -525,8 +525,9 @@ namespace valrinex.prochart.chart
 				
 				case BOTTOM: 
 				case TOP: 
-					// Vertical grid lines stop 10 pixels short of endPoint.y. This branch reuses
-					// the increment left by the earlier drawing steps.
+					// Vertical grid lines stop 10 pixels short of endPoint.y. The grid count
+					// divides the width here.
+					increment = GetIncrement(endPoint.x, startPoint.x, numGrids);
 					for (i = from; i < numGrids; i++)
 					{
 						if (dashedGrids)
@@ -1673,7 +1674,7 @@ namespace valrinex.prochart.chart
 
 			// Logarithms need positive data, so returning false makes Scale switch log scaling off
 			// and scale linearly.
-			if (maxVals <= 0 || minVals <= 0)
+			if ((maxVals <= 0 || minVals <= 0) && !(maxVals == System.Double.NegativeInfinity && minVals == System.Double.NegativeInfinity))
 				// we can't do log scaling when there are zero's or negative numbers in
 				// the
 				// data set
@@ -2257,16 +2258,17 @@ namespace valrinex.prochart.chart
 		{
 			// Restores the normal grid pen before the second grid pass.
 			SetGridGc(sciLogTempGc);
-			// With both grid kinds on, the grid count returns to one per decade and positions stop
+			// After minor grids, the grid count returns to one per decade and positions stop
 			// using the minor offsets.
-			if (sciLogUseMinorGrids && sciLogUseMajorGrids && gridVis)
+			if (sciLogUseMinorGrids)
 			{
 				doingMinorGrids = false;
 				SetGridGc(sciLogTempGc);
 				numGrids = sciLogSaveNumGrids;
 			}
 			// Second grid pass, drawn over the minor grids.
-			DrawGrids(g);
+			if (gridVis && sciLogUseMajorGrids)
+				DrawGrids(g);
 			// Cleared so the next Draw starts again from sciLogScaling.
 			internalSciLogScaling = false;
 		}
