@@ -780,9 +780,11 @@ namespace valrinex.prochart.chart
 			
 			for( int i = 0; i < s1.Length; i++ )
 			{
-				// The width is the widest row measured in the medium font, plus padding on both
-				// sides.
-				requiredWidth = System.Math.Max(requiredWidth, fm.StringWidth(s1[i]) + padding * 2);
+				// The width is the widest row measured in the font it is drawn in, plus padding on
+				// both sides.
+				if ((i == 0) && (isPriceWindow)) g.SetFont(styleConstants.GetLargeTextFont());
+				else g.SetFont(styleConstants.GetMediumTextFont());
+				requiredWidth = System.Math.Max(requiredWidth, g.GetFontMetrics().StringWidth(s1[i]) + padding * 2);
 			}
 			
 			loc = AdjustLoc(loc, requiredWidth, requiredHeight);
@@ -825,11 +827,11 @@ namespace valrinex.prochart.chart
 		internal net.awt.Point AdjustLoc(net.awt.Point loc, int requiredWidth, int requiredHeight)
 		{
 			net.awt.Point temp_loc = new net.awt.Point(loc);
-			// The box normally starts 20 pixels right of the mouse. If loc.x + width passes the
+			// The box normally starts 20 pixels right of the mouse. If loc.x + 20 + width passes the
 			// right edge, it flips to the left. For example, right edge 750, x 700 and width 120
-			// give 820 > 750, so x = 700-140 = 560.
+			// give 840 > 750, so x = 700-140 = 560.
 			temp_loc.x = loc.x + 20;
-			if (loc.x + requiredWidth > GetRightEdge()) {
+			if (loc.x + 20 + requiredWidth > GetRightEdge()) {
 				temp_loc.x = (loc.x - (requiredWidth + 20));
 			}
 			// The box is kept inside the left edge and is vertically centered on the plot area in
