@@ -135,6 +135,7 @@ namespace valrinex.prochart.chart
                 else endIndex = dataHandler.GetDisplayCount() + dataHandler.GetAfterBars().Length;
 
                 int count = endIndex - startIndex;
+                if (count == 0) return;
                 // If maxX times (urX - llX) comes to 600 and 100 bars are in range, spacePerBar is
                 // 6; fractional results are truncated toward zero.
                 spacePerBar = (int)(globals.maxX * (plotarea.urX - plotarea.llX) / count);
