@@ -262,6 +262,7 @@ namespace valrinex.prochart.chart
         }
 
         //------------------ Data array stuff now.
+	[MethodImpl(MethodImplOptions.Synchronized)]
 	public void AddDatum(Datum d)
 	{
 		data.Add(d);
