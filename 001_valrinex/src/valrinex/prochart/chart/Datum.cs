@@ -270,7 +270,9 @@ namespace valrinex.prochart.chart
 		public override String ToString()
 		{
             // Uses the same millisecond-to-tick conversion as GetTimestamp.
-            return (new System.DateTime((long)x * TimeSpan.TicksPerMillisecond) + ", close:" + close + ", open:" + open + ", high:" + high + ", low:" + low);
+            // An x outside DateTime's range is shown as the raw number.
+            object when = (x >= 0 && x < DateTime.MaxValue.Ticks / TimeSpan.TicksPerMillisecond) ? (object)new System.DateTime((long)x * TimeSpan.TicksPerMillisecond) : x;
+            return (when + ", close:" + close + ", open:" + open + ", high:" + high + ", low:" + low);
 		}
 	}
 }
