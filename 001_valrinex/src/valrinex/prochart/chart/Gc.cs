@@ -298,6 +298,7 @@ namespace valrinex.prochart.chart
             // cummulativeWidth holds the vertical offset of the current line from starty; each
             // line moves it by the step ascent + ascent/5 + 1, which is 13 for an ascent of 10.
             int cummulativeWidth = 0;
+            if (str == null) return;
             StringTokenizer st = new StringTokenizer(str, LINE_BREAK);
             int lineCount = st.CountTokens();
 
