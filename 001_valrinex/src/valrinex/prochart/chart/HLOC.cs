@@ -1,8 +1,8 @@
 /*
  * Draws each bar as a vertical line from low to high, with a close tick to the right and an open
  * tick to the left. Draw loads the trimmed high, low, open and close arrays and saves the fill
- * color when up and down coloring is on. The base SimpleBar then calls DoBar for each index, and
- * the saved color is restored afterward. DoBar skips bars that have no open or close and picks the
+ * and line colors when up and down coloring is on. The base SimpleBar then calls DoBar for each index, and
+ * the saved colors are restored afterward. DoBar skips bars that have no open or close and picks the
  * bar's color by comparing close with open.
  */
 using System;
@@ -97,11 +97,12 @@ namespace valrinex.prochart.chart
 			lows = dataHandler.GetTrimmedLows();
 			opens = dataHandler.GetTrimmedOpens();
 			prices = dataHandler.GetTrimmedClosePrices();
+			net.awt.Color saveLineColor = null;
 			if (useUpDownColors)
 			{
-				// Only the fill color is saved, and both line and fill are restored to it
-				// afterward.
+				// The fill and line colors are saved, and each is restored afterward.
 				saveColor = gc.GetFillColor();
+				saveLineColor = gc.GetLineColor();
 			}
 			numberOfPoints = dataHandler.GetDisplayCount();
 			
@@ -109,7 +110,7 @@ namespace valrinex.prochart.chart
 			
 			if (useUpDownColors)
 			{
-				gc.SetLineColor(saveColor);
+				gc.SetLineColor(saveLineColor);
 				gc.SetFillColor(saveColor);
 			}
 		}
