@@ -70,5 +70,25 @@ namespace ProChart.Tests
             Assert.AreEqual("Volume", restored.GetName());
             Assert.IsInstanceOf<valrinex.prochart.alerts.MeasurableVolume>(((valrinex.prochart.alerts.Condition)restored.GetConditions().Next()).measurable1);
         }
+
+        [Test]
+        public void KagiLineReversesOnARiseOfOneReversalAboveTheLow()
+        {
+            double[] closes = new double[152];
+            for (int i = 0; i < closes.Length; i++)
+                closes[i] = 97;
+            // Displayed bars start at 52: a fall to 96, then a rise to 99, which is more than
+            // the reversal of 2 above the low of 96.
+            closes[52] = 100;
+            closes[53] = 96;
+            closes[54] = 99;
+            ChartPanel panel = ChartFixture.Chart(closes);
+            panel.DoCommand("CHS;K;0;2");
+            valrinex.prochart.chart.Kagi kagi = (valrinex.prochart.chart.Kagi)panel.innerChart.nonTimeWindow.pf;
+            kagi.Calculate();
+
+            CollectionAssert.AreEqual(new double?[] { 100, 96 }, kagi.columnStarts);
+            CollectionAssert.AreEqual(new double?[] { 96, 99 }, kagi.columnEnds);
+        }
     }
 }

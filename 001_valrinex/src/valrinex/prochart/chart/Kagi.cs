@@ -5,7 +5,7 @@
  * columnEnds, and the close that triggered each reversal supplies a timestamp for the time axis.
  * Draw plots line i as a vertical at column i, joins consecutive lines, and switches between a
  * thick up-colored stroke and a thin down-colored stroke where a line crosses the previous line's
- * end level.
+ * start level.
  */
 using System;
 using System.Collections;
@@ -106,7 +106,7 @@ namespace valrinex.prochart.chart
             bool isUpLine;
             // On a rising start, the second close becomes the running extreme and the threshold
             // sits one reversal below it; otherwise the threshold sits one reversal above the
-            // first close.
+            // second close.
             if (nextVal > currentVal)
             {
                 nextTestVal = nextVal - reversalAmt;
@@ -114,7 +114,7 @@ namespace valrinex.prochart.chart
             }
             else
             {
-                nextTestVal = currentVal + reversalAmt;
+                nextTestVal = nextVal + reversalAmt;
                 isUpLine = false;
             }
             // this one is always after time 0 for calculation reasons, but we
@@ -176,6 +176,8 @@ namespace valrinex.prochart.chart
             // close on an up line, and at the smaller on a down line. This makes columnEnds as
             // long as columnStarts.
             double endVal = values[values.Length - 1];
+            if (endVal == System.Double.NegativeInfinity)
+                endVal = nextVal;
             if (isUpLine)
             {
                 columnEnds.Add((Double?)System.Math.Max(endVal, nextVal));
@@ -264,19 +266,19 @@ namespace valrinex.prochart.chart
                 {
                     // this draws the previous line
                     // via "previous" points
-                    g.DrawLine(start0.x, start0.y, start.x, start.y);
+                    g.DrawLine(end0.x, end0.y, start.x, start.y);
 					
-                    // On a rising line, the part up to the previous line's end level keeps the
+                    // On a rising line, the part up to the previous line's start level keeps the
                     // current stroke; the part above that level switches to the thick stroke and
                     // the up color.
                     if (start.y > end.y)
                     {
-                        if (end.y < end0.y)
+                        if (end.y < start0.y)
                         {
-                            g.DrawLine(start.x, start.y, end.x, end0.y);
+                            g.DrawLine(start.x, start.y, end.x, start0.y);
                             ((net.awt.Graphics2D)g).SetStroke(thickStroke);
                             g.SetColor(upLineColor);
-                            g.DrawLine(start.x, end0.y, end.x, end.y);
+                            g.DrawLine(start.x, start0.y, end.x, end.y);
                         }
                         else
                         {
@@ -285,15 +287,15 @@ namespace valrinex.prochart.chart
                     }
                     else
                     {
-                        // On a falling line, the part down to the previous line's end level keeps
+                        // On a falling line, the part down to the previous line's start level keeps
                         // the current stroke; the part below that level switches to the thin
                         // stroke and the down color.
-                        if (end.y > end0.y)
+                        if (end.y > start0.y)
                         {
-                            g.DrawLine(start.x, start.y, end.x, end0.y);
+                            g.DrawLine(start.x, start.y, end.x, start0.y);
                             ((net.awt.Graphics2D)g).SetStroke(thinStroke);
                             g.SetColor(downLineColor);
-                            g.DrawLine(start.x, end0.y, end.x, end.y);
+                            g.DrawLine(start.x, start0.y, end.x, end.y);
                         }
                         else
                         {
