@@ -314,7 +314,12 @@ namespace valrinex.prochart.chart
             Collections.ToArray(colors, colorsArray);
             for (int i = 0; i < strArray.Length; i++)
             {
-                rectWidth = Math.Max(rectWidth, fm.StringWidth(strArray[i])) + padding * 2;
+                // Each row is measured in the font it is drawn in below.
+                if (!(i == 0 && isPriceWindow))
+                    g.SetFont(styleConstants.GetMediumTextFont());
+                else
+                    g.SetFont(styleConstants.GetLargeTextFont());
+                rectWidth = Math.Max(rectWidth, g.GetFontMetrics().StringWidth(strArray[i]) + padding * 2);
             }
             loc = AdjustLoc(loc, rectWidth, rectHeight);
             PColor bgColor = styleConstants.textBackgroundColor;
