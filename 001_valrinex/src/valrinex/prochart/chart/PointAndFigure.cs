@@ -115,10 +115,6 @@ public class PointAndFigure:Configurable
 						defaultBoxSize = 0.05;
 					}
 				}
-				else
-				{
-					defaultBoxSize = 0.05;
-				}
 				// Scans all usable bars for the overall high and low; for example a high of 120
 				// and a low of 100 with the 0.05 default give a box size of 1.0.
 				double h = Double.MinValue;
