@@ -192,6 +192,8 @@ namespace valrinex.prochart.chart
 			// The colour and style are re-read on every draw, so style changes take effect on the
 			// next repaint without rebuilding the representation.
 			this.priceColor = this.styleConstants.priceColor;
+			if (this.priceDataRepresentation == null)
+				this.SetChartType(chartType);
 			this.priceDataRepresentation.styleConstants = this.styleConstants;
 			Gc gc = this.priceDataRepresentation.gc;
 
