@@ -136,6 +136,42 @@ namespace ProChart.Tests
         }
 
         [Test]
+        public void RenkoDownBoxIsDrawnOverItsOwnPriceSpan()
+        {
+            double[] closes = new double[152];
+            for (int i = 0; i < closes.Length; i++)
+                closes[i] = 97.5;
+            // Displayed bars start at 52: a fall from 100 to 97.5 adds one down box, 98 to 100.
+            closes[52] = 100;
+            ChartPanel panel = ChartFixture.Chart(closes);
+            panel.DoCommand("CHS;R;0;2");
+            panel.RedrawChart();
+
+            Bitmap shot = Paint(panel);
+            // The only box fills the plot width, so the rows that are black across most of the
+            // width are the box.
+            int top = -1, bottom = -1;
+            for (int y = 0; y < shot.Height; y++)
+            {
+                int count = 0;
+                for (int x = 0; x < shot.Width; x++)
+                    if (shot.GetPixel(x, y).ToArgb() == Color.Black.ToArgb())
+                        count++;
+                if (count > shot.Width / 2)
+                {
+                    if (top < 0) top = y;
+                    bottom = y;
+                }
+            }
+            Assert.GreaterOrEqual(top, 0, "no box drawn");
+            valrinex.prochart.chart.Transform xfm = panel.innerChart.nonTimeWindow.GetGeometryTransform();
+            int maxY = panel.innerChart.GetGlobals().maxY;
+            double pricePerPixel = Math.Abs(xfm.YValue(maxY - top) - xfm.YValue(maxY - top - 1));
+            Assert.AreEqual(100, xfm.YValue(maxY - top), 2 * pricePerPixel);
+            Assert.AreEqual(98, xfm.YValue(maxY - bottom), 2 * pricePerPixel);
+        }
+
+        [Test]
         public void ExportDataAsCsvWritesTheBarsToTheChosenFile()
         {
             string dir = Path.Combine(Path.GetTempPath(), "chartcsv" + Guid.NewGuid().ToString("N"));

@@ -198,8 +198,8 @@ namespace valrinex.prochart.chart
 
                 double y = isUpType ? ((Renko.UpBox)colObj).value_ren : ((Renko.DownBox)colObj).value_ren;
 
-                net.awt.Point point = xfm.Point(k, y);
-                // Flips y against the window height; each box is then filled from its stored level
+                net.awt.Point point = xfm.Point(k, isUpType ? y : y + boxSize);
+                // Flips y against the window height; each box is then filled from its upper level
                 // down by one box height.
                 point.y = windowHeight - point.y;
 
