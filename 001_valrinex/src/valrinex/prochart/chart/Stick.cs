@@ -130,6 +130,7 @@ namespace valrinex.prochart.chart
                     }
                     break;
             }
+			net.awt.Color saveLineColor = gc.lineColor;
 			if (useUpDownColors)
 			{
 				saveColor = gc.GetFillColor();
@@ -140,7 +141,7 @@ namespace valrinex.prochart.chart
 			
 			if (useUpDownColors)
 			{
-				gc.SetLineColor(saveColor);
+				gc.SetLineColor(saveLineColor);
 				gc.SetFillColor(saveColor);
 			}
 		}
