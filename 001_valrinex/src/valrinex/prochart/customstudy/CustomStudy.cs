@@ -295,11 +295,11 @@ namespace valrinex.prochart.customstudy
 				// need the hour & minute of market open for comparing w/calendar?
 				System.Nullable<System.DateTime> marketOpenTIme = dataHandler.GetMarketOpenTime();
 				calendar.SetTime(marketOpenTIme);
-				int hour = calendar.Get(ILOGCalendar.HOUR);
+				int hour = calendar.Get(ILOGCalendar.HOUR_OF_DAY);
 				int minute = calendar.Get(ILOGCalendar.MINUTE);
 				
 				calendar.SetTime(timestamps[barIndex]);
-				if (calendar.Get(ILOGCalendar.HOUR) == hour && calendar.Get(ILOGCalendar.MINUTE) == minute)
+				if (calendar.Get(ILOGCalendar.HOUR_OF_DAY) == hour && calendar.Get(ILOGCalendar.MINUTE) == minute)
 					return true;
 			}
 			catch (System.IndexOutOfRangeException)
@@ -320,11 +320,11 @@ namespace valrinex.prochart.customstudy
 				// need the hour & minute of market close for comparing w/calendar?
 				System.Nullable<System.DateTime> marketCloseTime = dataHandler.GetMarketCloseTime();
 				calendar.SetTime(marketCloseTime);
-				int hour = calendar.Get(ILOGCalendar.HOUR);
+				int hour = calendar.Get(ILOGCalendar.HOUR_OF_DAY);
 				int minute = calendar.Get(ILOGCalendar.MINUTE);
 				
 				calendar.SetTime(timestamps[barIndex]);
-				if (calendar.Get(ILOGCalendar.HOUR) == hour && calendar.Get(ILOGCalendar.MINUTE) == minute)
+				if (calendar.Get(ILOGCalendar.HOUR_OF_DAY) == hour && calendar.Get(ILOGCalendar.MINUTE) == minute)
 					return true;
 			}
 			catch (System.IndexOutOfRangeException)
