@@ -133,7 +133,7 @@ namespace valrinex.prochart.data
 				dataConsumer.SetDataUnavailableMessage();
 			}
 			// Clearing the reference lets UpdateTradeData forward trades again.
-			dataRetrievalThread = null;
+			Interlocked.CompareExchange(ref dataRetrievalThread, null, Thread.CurrentThread);
 		}
 
 		public void BarCloseUpdate()
@@ -252,7 +252,10 @@ namespace valrinex.prochart.data
 			System.Uri url = new System.Uri(baseUrl + "s=" + symbol.ToUpper() + "&i=" + GetIntervalString() + "&d=" + GetDurationString() + "&p=" + GetPreBars());
 			Console.Out.WriteLine("url:" + url);
 			System.Net.WebRequest urlConn = System.Net.WebRequest.Create(url);
-			TextReader @in = new StreamReader(urlConn.GetResponse().GetResponseStream());
+			System.Net.WebResponse urlResp = urlConn.GetResponse();
+			TextReader @in = new StreamReader(urlResp.GetResponseStream());
+			try
+			{
 
 			symbolDesc = @in.ReadLine();
 
@@ -314,6 +317,12 @@ namespace valrinex.prochart.data
 				dataConsumer.SetPendingData(L);
 			}
 			lastVal = (OHLCV) L[L.Count - 1];
+			}
+			finally
+			{
+				@in.Close();
+				urlResp.Close();
+			}
 		}
 
 		/// <summary>
@@ -401,16 +410,10 @@ namespace valrinex.prochart.data
 
 				case 11:
 					result = "m120";
-
-					result = "m180";
-
-					result = "m240";
 					break;
 
 				case 12:
 					result = "m180";
-
-					result = "m240";
 					break;
 
 				case 13:
