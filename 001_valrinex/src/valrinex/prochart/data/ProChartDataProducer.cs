@@ -22,7 +22,7 @@ namespace valrinex.prochart.data
 {
     public class TickLaggard:Runnable
     {
-        private bool running = false;
+        private volatile bool running = true;
         internal bool firstTime = true;
 
         internal TickLaggard(ProChartDataProducer dp)
@@ -36,7 +36,6 @@ namespace valrinex.prochart.data
         {
             // The first tick waits 10 seconds and later ones 1 second.
             firstTime = true;
-            running = true;
             while (running)
             {
                 try
@@ -87,7 +86,8 @@ namespace valrinex.prochart.data
 
     public class TickHammer:Runnable
     {
-        private bool running = false;
+        private volatile bool running = true;
+        private Random random = new Random();
 
         internal TickHammer(ProChartDataProducer dp)
         {
@@ -101,12 +101,11 @@ namespace valrinex.prochart.data
         /// </summary>
         public virtual void  Run()
         {
-            running = true;
             while (running)
             {
                 DateTime? curTime = System.DateTime.Now;
                 if (dataProducer.lastVal != null)
-                    dataProducer.UpdateTradeData(curTime, dataProducer.lastVal.close + (new Random().NextDouble() - 0.5), 100, 100, 0);
+                    dataProducer.UpdateTradeData(curTime, dataProducer.lastVal.close + (random.NextDouble() - 0.5), 100, 100, 0);
             }
         }
         internal ProChartDataProducer dataProducer = null;
@@ -165,8 +164,8 @@ namespace valrinex.prochart.data
 
         /// <summary>
         /// Reads one line at a time until the stream ends or StopListening or Finish clears
-        /// readThread. A read error is ignored and the loop tries again. End of stream returns
-        /// without calling Finish.
+        /// readThread. A read error ends the loop as the end of stream does; Finish is then called
+        /// unless readThread was already cleared. A malformed line is skipped.
         /// </summary>
         public virtual void  Run()
         {
@@ -178,14 +177,33 @@ namespace valrinex.prochart.data
                 {
                     s = ins0.ReadLine();
                     if (s == null)
-                        return ;
+                        break;
                     NotifyListeners(s);
+                }
+                catch (System.IO.IOException /*e*/)
+                {
+                    break;
+                }
+                catch (System.FormatException /*e*/)
+                {
+                }
+                catch (System.ArgumentOutOfRangeException /*e*/)
+                {
+                }
+                catch (System.OverflowException /*e*/)
+                {
+                }
+            }
+            if (readThread != null)
+            {
+                try
+                {
+                    Finish();
                 }
                 catch (System.IO.IOException /*e*/)
                 {
                 }
             }
-            Finish();
         }
 
         public void NotifyListeners(String s)
@@ -256,6 +274,7 @@ namespace valrinex.prochart.data
         public void UnsubscribeSymbol(String s)
         {
             xout.WriteLine("u:" + s.ToUpper());
+            xout.Flush();
         }
 
         public void StopListening()
