@@ -83,7 +83,7 @@ namespace valrinex.prochart.mail
         }
         public virtual String GetContentType()
         {
-            return "image/gif";
+            return "image/png";
         }
 
         public Byte[] GetImageBytes()
@@ -102,7 +102,7 @@ namespace valrinex.prochart.mail
 
         public virtual String GetName()
         {
-            return "chart.gif";
+            return "chart.png";
         }
 
         public virtual System.IO.Stream GetOutputStream()
