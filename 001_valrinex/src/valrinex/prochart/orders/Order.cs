@@ -4,8 +4,8 @@
  * notification object whose constructor at once starts a new thread, and that thread walks
  * orderChangeListeners in registration order calling ChangeOrder or CancelOrder. Listeners
  * therefore run off the caller's thread, and two notifications can run at the same time against
- * the same list. Changing the list while a thread enumerates it makes the ArrayList enumerator
- * throw on that thread.
+ * the same list. Each thread walks a copy taken under the list's lock, so a listener added or
+ * removed meanwhile does not disturb it.
  */
 using valrinex.prochart.chart;
 using net.lang;
@@ -30,11 +30,17 @@ namespace valrinex.prochart.orders
 		}
 		public void  AddOrderChangeListener(OrderChangeListener ocl)
 		{
-			Collections.Add(this.orderChangeListeners, ocl);
+			lock (this.orderChangeListeners)
+			{
+				Collections.Add(this.orderChangeListeners, ocl);
+			}
 		}
 		public void  RemoveOrderChangeListener(OrderChangeListener ocl)
 		{
-			Collections.Remove(this.orderChangeListeners, ocl);
+			lock (this.orderChangeListeners)
+			{
+				Collections.Remove(this.orderChangeListeners, ocl);
+			}
 		}
 		protected internal void  OnOrderChange()
 		{
@@ -60,7 +66,12 @@ namespace valrinex.prochart.orders
 			
 			public virtual void  Run()
 			{
-				IIterator it = new ILOG.J2CsMapping.Collections.IteratorAdapter(orderToChange.orderChangeListeners.GetEnumerator());
+				System.Collections.ArrayList listeners;
+				lock (orderToChange.orderChangeListeners)
+				{
+					listeners = new System.Collections.ArrayList(orderToChange.orderChangeListeners);
+				}
+				IIterator it = new ILOG.J2CsMapping.Collections.IteratorAdapter(listeners.GetEnumerator());
 				while (it.HasNext())
 				{
 					OrderChangeListener ocl = (OrderChangeListener) it.Next();
@@ -82,7 +93,12 @@ namespace valrinex.prochart.orders
 			
 			public virtual void  Run()
 			{
-				IIterator it = new ILOG.J2CsMapping.Collections.IteratorAdapter(orderToCancel.orderChangeListeners.GetEnumerator());
+				System.Collections.ArrayList listeners;
+				lock (orderToCancel.orderChangeListeners)
+				{
+					listeners = new System.Collections.ArrayList(orderToCancel.orderChangeListeners);
+				}
+				IIterator it = new ILOG.J2CsMapping.Collections.IteratorAdapter(listeners.GetEnumerator());
 				while (it.HasNext())
 				{
 					OrderChangeListener ocl = (OrderChangeListener) it.Next();
