@@ -206,15 +206,18 @@ namespace valrinex.prochart.sampledata
 				if (@in == null)
 					@in = new StreamReader(System.Net.WebRequest.Create(url).GetResponse().GetResponseStream());
 				ArrayList data = new ArrayList(); //Data Structure is OHLCVO
-				string nextLine = @in.ReadLine();
-				while (nextLine != null)
+				using (@in)
 				{
-					// Lines of five characters or fewer are skipped. ParseLine can still return
-					// null for a separator or an unparsable line, and that null is added to the
-					// list.
-					if (nextLine.Length > 5) // sometimes there might have an empty line in the .txt file
-						data.Add(ParseLine(nextLine));
-					nextLine = @in.ReadLine();
+					string nextLine = @in.ReadLine();
+					while (nextLine != null)
+					{
+						// Lines of five characters or fewer are skipped. ParseLine can still return
+						// null for a separator or an unparsable line, and that null is added to the
+						// list.
+						if (nextLine.Length > 5) // sometimes there might have an empty line in the .txt file
+							data.Add(ParseLine(nextLine));
+						nextLine = @in.ReadLine();
+					}
 				}
 				if (dataHandler != null)
 				{
@@ -512,6 +515,11 @@ namespace valrinex.prochart.sampledata
 					if (ins0 != null)
 					{
 						OHLCV curBar = ParseLine(ins0);
+						if (curBar == null)
+						{
+							ins0 = tickInputStream.ReadLine();
+							continue;
+						}
 						int tradeType = tradeTypes[(int) (new System.Random().NextDouble() * 3.0)];
 						dataHandler.UpdateTick(curBar.time, curBar.low, curBar.high, curBar.close, curBar.volume, true, true, true);
 						int sizeAsk = (int) (new System.Random().NextDouble() * 100.0);
