@@ -104,6 +104,8 @@ namespace valrinex.prochart.sampledata
 
 		internal int[] tradeTypes = new int[] { 0, 1, 3 };
 
+		private readonly System.Random random = new System.Random();
+
 		/// <summary>
 		/// Count of prepend-resource lines already consumed. It persists across fetches so each
 		/// fetch continues where the last one stopped.
@@ -310,15 +312,15 @@ namespace valrinex.prochart.sampledata
 			{
 			}
 			// Codes below 100 step back that many days, with an extra step whenever the
-			// day-of-week field reads 0. For example, duration 3 moves back three days plus one
-			// more for each step that lands on 0.
+			// day-of-week field reads Saturday or Sunday. For example, duration 3 moves back three
+			// days plus one more for each step that lands on a weekend day.
 			if (duration_0 < 100)
 			{
 				for (int i = 0; i < duration_0; ++i)
 				{
 					fromDate.Add(ILOGCalendar.DAY_OF_MONTH, -1);
 					int day = fromDate.Get(ILOGCalendar.DAY_OF_WEEK);
-					while (day == 0)
+					while (day == ILOGCalendar.SATURDAY || day == ILOGCalendar.SUNDAY)
 					{
 						fromDate.Add(ILOGCalendar.DAY_OF_MONTH, -1);
 						day = fromDate.Get(ILOGCalendar.DAY_OF_WEEK);
@@ -520,14 +522,14 @@ namespace valrinex.prochart.sampledata
 							ins0 = tickInputStream.ReadLine();
 							continue;
 						}
-						int tradeType = tradeTypes[(int) (new System.Random().NextDouble() * 3.0)];
+						int tradeType = tradeTypes[(int) (random.NextDouble() * 3.0)];
 						dataHandler.UpdateTick(curBar.time, curBar.low, curBar.high, curBar.close, curBar.volume, true, true, true);
-						int sizeAsk = (int) (new System.Random().NextDouble() * 100.0);
-						int sizeBid = (int) (new System.Random().NextDouble() * 100.0);
+						int sizeAsk = (int) (random.NextDouble() * 100.0);
+						int sizeBid = (int) (random.NextDouble() * 100.0);
 						// The bid is the low minus a random amount below barScaleFactor and the
 						// ask is the high plus one, with random sizes 0 to 99 and the bar close as
 						// last.
-						dataHandler.UpdateStreamingInfo(streamingInfoFormat.Format(curBar.time), curBar.low - new System.Random().NextDouble() * barScaleFactor, sizeAsk, curBar.high + new System.Random().NextDouble() * barScaleFactor, sizeBid, curBar.close, 0.0, (int) curBar.volume);
+						dataHandler.UpdateStreamingInfo(streamingInfoFormat.Format(curBar.time), curBar.low - random.NextDouble() * barScaleFactor, sizeAsk, curBar.high + random.NextDouble() * barScaleFactor, sizeBid, curBar.close, 0.0, (int) curBar.volume);
 						ins0 = tickInputStream.ReadLine();
 					}
 				}

@@ -78,6 +78,8 @@ namespace valrinex.prochart.sampledata {
 
         internal int[] tradeTypes = new int[] {  0, 1, 3 };
 
+        private readonly Random random = new Random();
+
         /// <summary>
         /// Parser built by ParseDouble on first use and then shared by all instances.
         /// </summary>
@@ -171,18 +173,22 @@ namespace valrinex.prochart.sampledata {
         /// </summary>
         private void RetrieveData() {
             lock (this) {
+                TextReader input = null;
+                WebResponse response = null;
                 try {
                     // The start date, interval and preBars go into the query. The date is
                     // URL-encoded because its format contains a space and colons.
                     String requestString = "http://www.chartdata.example/prochartlive/getDemoData.jsp?d=" + ILOG.J2CsMapping.Net.URLEncoding.UrlEncode(inFormat.Format(GetStartDate(duration, interval)), null) + "&i=" + interval + "&p=" + preBars;
                     Uri requestUrl = new Uri(requestString);
-                    TextReader input = null;
                     String cachedDataFileName = "cached_data.txt";
                     String sampleRequestString = "http://www.chartdata.example/prochartlive/getData.jsp?d=2006-09-14+09%3A30%3A00&i=0&p=52";
                     // Only a request equal to the fixed sample string is served from the bundled
                     // file. Every other request goes to the web service.
                     if (requestString.Equals(sampleRequestString)) input = new StreamReader(GetType().Assembly.GetFile(cachedDataFileName));
-                    if (input == null) input = new StreamReader(WebRequest.Create(requestUrl).GetResponse().GetResponseStream());
+                    if (input == null) {
+                        response = WebRequest.Create(requestUrl).GetResponse();
+                        input = new StreamReader(response.GetResponseStream());
+                    }
                     ArrayList data = new ArrayList();
                     String nextLine = input.ReadLine();
                     while (nextLine != null) {
@@ -197,6 +203,9 @@ namespace valrinex.prochart.sampledata {
                 } catch (Exception e) {
                     Console.Error.WriteLine(e.StackTrace);
                     dataHandler.SetDataUnavailableMessage();
+                } finally {
+                    if (input != null) input.Close();
+                    if (response != null) response.Close();
                 }
             }
         }
@@ -260,7 +269,7 @@ namespace valrinex.prochart.sampledata {
                 for (int i = 0; i < duration_0; i++) {
                     cal.Add(Calendar.DATE, -1);
                     int x = cal.Get(Calendar.DAY_OF_WEEK);
-                    while (x == 0 || x == 0) {
+                    while (x == Calendar.SATURDAY || x == Calendar.SUNDAY) {
                         cal.Add(Calendar.DATE, -1);
                         x = cal.Get(Calendar.DAY_OF_WEEK);
                     }
@@ -416,15 +425,17 @@ namespace valrinex.prochart.sampledata {
                     // but sends no more ticks.
                     if (nextTickLine != null) {
                         OHLCV newVal = ParseLine(nextTickLine);
-                        int tradeType = tradeTypes[new Random().Next(3)];
-                        // Passes the low, high, close and volume of the replayed line; open is not
-                        // sent.
-                        dataHandler.UpdateTick(newVal.time, newVal.low, newVal.high, newVal.close, newVal.volume, true, true, true);
-                        int bidSize = new Random().Next(100);
-                        int askSize = new Random().Next(100);
-                        // Bid is the low minus a random amount below barScaleFactor, and ask is
-                        // the high plus such an amount. Both sizes are random from 0 to 99.
-                        dataHandler.UpdateStreamingInfo(streamingInfoFormat.Format(newVal.time), newVal.low - (new Random().NextDouble()) * barScaleFactor, bidSize, newVal.high + (new Random().NextDouble()) * barScaleFactor, askSize, newVal.close, 0.0, (int) newVal.volume);
+                        if (newVal != null) {
+                            int tradeType = tradeTypes[random.Next(3)];
+                            // Passes the low, high, close and volume of the replayed line; open is not
+                            // sent.
+                            dataHandler.UpdateTick(newVal.time, newVal.low, newVal.high, newVal.close, newVal.volume, true, true, true);
+                            int bidSize = random.Next(100);
+                            int askSize = random.Next(100);
+                            // Bid is the low minus a random amount below barScaleFactor, and ask is
+                            // the high plus such an amount. Both sizes are random from 0 to 99.
+                            dataHandler.UpdateStreamingInfo(streamingInfoFormat.Format(newVal.time), newVal.low - (random.NextDouble()) * barScaleFactor, bidSize, newVal.high + (random.NextDouble()) * barScaleFactor, askSize, newVal.close, 0.0, (int) newVal.volume);
+                        }
                         nextTickLine = tickInputStream.ReadLine();
                     }
                 }
