@@ -89,6 +89,8 @@ namespace valrinex.prochart.sampledata
 			ArrayList bars = new ArrayList();
 			string filename = inDirectory + GetFilename(interval);
 			TextReader input = new StreamReader(filename);
+			try
+			{
 			string tmp = input.ReadLine();
 			bool done = false;
 			OHLCV bar;
@@ -98,7 +100,7 @@ namespace valrinex.prochart.sampledata
 			{
 				bar = ParseLine(tmp);
 				// Times are compared in whole milliseconds, ticks divided by 10,000.
-				if (bar.time.Value.Ticks / 10000L < startDate.Value.Ticks / 10000L)
+				if (bar != null && bar.time.Value.Ticks / 10000L < startDate.Value.Ticks / 10000L)
 					done = true;
 				Collections.Add(bars, bar);
 				tmp = input.ReadLine();
@@ -111,6 +113,11 @@ namespace valrinex.prochart.sampledata
 				Collections.Add(bars, ParseLine(tmp));
 				x++;
 				tmp = input.ReadLine();
+			}
+			}
+			finally
+			{
+				input.Close();
 			}
 			// Reversing makes the list start with the last line read.
 			ArrayList rev = new ArrayList();
@@ -131,12 +138,14 @@ namespace valrinex.prochart.sampledata
 			ArrayList lines = new ArrayList();
 			string filename = inDirectory + GetFilename(interval);
 			TextReader input = new StreamReader(filename);
+			try
+			{
 			string tmp = input.ReadLine();
 			bool done = false;
 			while (tmp != null && !done)
 			{
 				OHLCV bar = ParseLine(tmp);
-				if (bar.time.Value.Ticks / 10000L < startDate.Value.Ticks / 10000L)
+				if (bar != null && bar.time.Value.Ticks / 10000L < startDate.Value.Ticks / 10000L)
 					done = true;
 				Collections.Add(lines, tmp);
 				tmp = input.ReadLine();
@@ -147,6 +156,11 @@ namespace valrinex.prochart.sampledata
 				Collections.Add(lines, tmp);
 				x++;
 				tmp = input.ReadLine();
+			}
+			}
+			finally
+			{
+				input.Close();
 			}
 			ArrayList rev = new ArrayList();
 			object[] objs = Collections.ToArray(lines);
