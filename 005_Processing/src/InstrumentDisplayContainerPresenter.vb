@@ -129,8 +129,8 @@ Public Class InstrumentDisplayContainerPresenter : Implements IPresenter
     ''' </summary>
     Public Sub AddTile(ByVal ccy As String)
         AttachTile(TileFor(ccy))
-        If _view.Count = 0 Then
-            ' No active tile, reset status bar to blank and initialize DefaultAmount
+        If _view.Count = 1 Then
+            ' First tile added, make it the active one
             If _enableSetActive Then SetFirstTileActive()
         End If
     End Sub

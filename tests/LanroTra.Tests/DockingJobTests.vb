@@ -20,9 +20,9 @@ Namespace Global.LanroTra.Tests
             Post.Invoke(Nothing, {handle, [Enum].ToObject(MsgType, msg), New IntPtr(wParam), New IntPtr(lParam)})
         End Sub
 
-        ''' <summary>A press and release of the button in the middle of the control.</summary>
-        Public Sub ClickOn(c As Control, Optional right As Boolean = False)
-            Dim at As Integer = (c.Height \ 2) << 16 Or (c.Width \ 2)
+        ''' <summary>A press and release of the button in the middle of the control, or at its x when given.</summary>
+        Public Sub ClickOn(c As Control, Optional right As Boolean = False, Optional x As Integer = -1)
+            Dim at As Integer = (c.Height \ 2) << 16 Or If(x < 0, c.Width \ 2, x)
             Send(c, If(right, &H204, &H201), If(right, 2, 1), at)
             Send(c, If(right, &H205, &H202), 0, at)
         End Sub
@@ -95,7 +95,7 @@ Namespace Global.LanroTra.Tests
             ' The chart opens its menu on a press inside its plot, which it knows once it has drawn.
             Dim plot = Panel(second).GetChartPanel()
             Assert.That(TestEnvironment.WaitFor(Function() plot.innerChart.GetRightEdge() > 0), [Is].True)
-            Input.ClickOn(plot.netControl, True)
+            Input.ClickOn(plot.netControl, True, (plot.innerChart.GetLeftEdge() + plot.innerChart.GetRightEdge()) \ 2)
             Dim menu As ContextMenuStrip = Nothing
             Assert.That(TestEnvironment.WaitFor(Function()
                                                     menu = Panel(second).GetContextMenu()
