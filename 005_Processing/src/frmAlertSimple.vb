@@ -9,14 +9,14 @@ Imports TradeBaseClasses
 ''' Currency before showing the form, because Load reads them. Picking a pair or condition runs
 ''' SetValue, which prefills the value from the live bid or offer. When no price is known yet,
 ''' SetValue subscribes and disables OK until OnSubscription sees data. Every subscription is
-''' tracked in _subscribedCurrs and released by CloseMe.
+''' tracked in _subscribedCurrs and released when the form closes.
 ''' </summary>
 Public Class frmAlertSimple
     Inherits BaseForm
 
     ''' <summary>
     ''' Pairs this form has subscribed to; checked before subscribing so each pair is subscribed
-    ''' once, and walked by CloseMe to unsubscribe them all.
+    ''' once, and walked when the form closes to unsubscribe them all.
     ''' </summary>
     Private _subscribedCurrs As New ArrayList
     ''' <summary>
@@ -343,16 +343,15 @@ Public Class frmAlertSimple
     End Sub
 
     ''' <summary>
-    ''' Unsubscribes every pair this form subscribed to, then closes the form.
+    ''' Closes the form; FormClosed then unsubscribes every pair this form subscribed to.
     ''' </summary>
     Private Sub CloseMe(ByVal keepSubscribed As Boolean)
-        For Each ccy As String In _subscribedCurrs
-            ClsGlobalConfig.InstrumentModelManager.UnSubscribe(ccy, _onDataDel)
-        Next
-        _subscribedCurrs.Clear()
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' However the form is closed, every pair this form subscribed to is unsubscribed.
+    ''' </summary>
     Private Sub frmAlertSimple_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyClass.FormClosed
         For Each ccy As String In _subscribedCurrs
             ClsGlobalConfig.InstrumentModelManager.UnSubscribe(ccy, _onDataDel)
