@@ -140,7 +140,7 @@ namespace valrinex.prochart.studies {
                     }
                     // Scaled by 10 rather than averaged over the window; the risk-free rate enters
                     // once for each bar of the window, e.g. 0.03 * 21 = 0.63 with the defaults.
-                    alphaResult[m] = 10.0 * (sumReturns - (riskFreeRateOfReturn * barLength + (sumIndexReturns - (riskFreeRateOfReturn * barLength) * betas[m])));
+                    alphaResult[m] = 10.0 * (sumReturns - (riskFreeRateOfReturn * barLength + (sumIndexReturns - riskFreeRateOfReturn * barLength) * betas[m]));
                 }
                 return alphaResult;
             } else 
