@@ -71,9 +71,10 @@ namespace valrinex.prochart.studies
 			{
 				averages = Utilities.GetWildersAverages(GetPrices(), length);
 			}
+			double[] shownAverages = averages;
 			if (offset != 0)
-				averages = Utilities.OffsetArray(averages, offset);
-			SetIndicatorValues(indicatorNames[0], averages);
+				shownAverages = Utilities.OffsetArray(averages, offset);
+			SetIndicatorValues(indicatorNames[0], shownAverages);
 			double[] prices = GetPrices();
 			double[] deviations = new double[prices.Length];
 			// Deviations before bar length stay zero, so the bands equal the average there.
