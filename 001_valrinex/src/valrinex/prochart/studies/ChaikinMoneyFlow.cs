@@ -43,7 +43,7 @@ namespace valrinex.prochart.studies
                 double vol = vols[i];
                 // Example: high 10, low 8 and close 9.5 give (1.5 - 0.5) / 2 = 0.5, so half the
                 // bar's volume counts as inflow.
-                double mult = ((closes[i] - lows[i]) - (highs[i] - closes[i])) / dist;
+                double mult = dist == 0 ? 0.0 : ((closes[i] - lows[i]) - (highs[i] - closes[i])) / dist;
 
                 ads[i] = mult * vol;
             }
