@@ -75,7 +75,7 @@ public class ChandeMomentum : valrinex.prochart.studies.Oscillator
                 {
                     // Example: an up sum of 6 and a down sum of 2 give (6 - 2) / (6 + 2) * 100 =
                     // 50. All gains give 100 and all losses give -100.
-                    result[i] = (up[i] - down[i]) / (up[i] + down[i]) * 100.0;
+                    result[i] = (up[i] + down[i]) == 0 ? Double.NegativeInfinity : (up[i] - down[i]) / (up[i] + down[i]) * 100.0;
                 }
                 catch (System.Exception)
                 {
