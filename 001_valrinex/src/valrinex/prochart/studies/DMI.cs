@@ -382,8 +382,7 @@ namespace valrinex.prochart.studies {
 		
 		/// <summary>
 		/// Marks the study not valid for tick intervals. An exception in any Do* step goes to
-		/// standard error, and the code continues with whatever the fields then hold, either from
-		/// this call or from an earlier one.
+		/// standard error, and Calculate then returns without publishing or trimming the series.
 		/// </summary>
 		public override void  Calculate() {
 			isValidForTickInterval = false;
@@ -405,6 +404,7 @@ namespace valrinex.prochart.studies {
 			}
 			catch (System.Exception ex) {
 				System.Console.Error.WriteLine(ex.StackTrace);
+				return;
 			}
 			// The DI arrays are published at full length before they are trimmed, while the ADX
 			// arrays were already trimmed inside DoADX.
