@@ -50,8 +50,8 @@ namespace valrinex.prochart.studies {
         }
 
         public override int GetPreBars() {
-            // Requests enough history for the longer of the two lengths.
-            return Math.Max((int)kLength, (int)dLength);
+            // Requests enough history for %K to fill before %D averages it.
+            return (int)kLength + (int)dLength;
         }
 
         /// <summary>

@@ -73,8 +73,8 @@ namespace valrinex.prochart.studies
 
         public override int GetPreBars()
         {
-            // Requests history for the longer of the k window and the d window.
-            return Math.Max(kLength, dLength);
+            // Requests enough history for %K and both averages to fill.
+            return kLength + dLength + slowLength;
         }
     }
     /*
