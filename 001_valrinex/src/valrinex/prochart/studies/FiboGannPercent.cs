@@ -90,7 +90,7 @@ public class FiboGannPercent : valrinex.prochart.studies.ZigZagPercent
             "(C 1)", 
             "(C 2)", 
             "(Alt 1a)", 
-            "(Alt 1)b", 
+            "(Alt 1b)", 
             "(Alt 2a)", 
             "(Alt 2b)", 
             "(DC)"
@@ -421,7 +421,7 @@ public class FiboGannPercent : valrinex.prochart.studies.ZigZagPercent
             net.awt.Point[] xyArr = transform.PointList(xArr, yArr);
             gc.DrawPolyline(g, xyArr);
             {
-                for (int i = 2; i < xyArr.Length; i++)
+                for (int i = 1; i < xyArr.Length; i++)
                 {
                     // Pickable coordinates are stored as GetMaxY() minus the transformed y, the
                     // same flip that DrawDiamonds applies, so all hit tests share one convention.
