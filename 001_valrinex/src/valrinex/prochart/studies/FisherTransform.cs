@@ -60,6 +60,7 @@ namespace valrinex.prochart.studies {
 				else
 					v1 = .66 * (((prices[i] - minLow) / (maxHigh - minLow)) - .5) + .67 * (valOne);
 				
+				v1 = System.Math.Max(-.999, System.Math.Min(.999, v1));
 				valOne = v1;
 				// On the first computed bar, fisher[i - 1] is still 0. Example: v1 = 0.33 gives
 				// 0.5 * ln(1.33 / 0.67), about 0.343.
