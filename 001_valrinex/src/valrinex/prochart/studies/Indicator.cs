@@ -206,7 +206,7 @@ namespace valrinex.prochart.studies
 			if (defaultProperties.style != style)
                 sb.Append("s" + style + ";");
 			if (defaultProperties.useUpDownColors != useUpDownColors)
-                sb.Append("ud1;");
+                sb.Append("ud" + (useUpDownColors ? "1" : "0") + ";");
 			// A null colour is never written, because GetColor fills it in from the palette when
 			// it is needed.
 			if (color != null && (defaultProperties.color == null || !(defaultProperties.color.Equals(color))))
@@ -720,6 +720,7 @@ namespace valrinex.prochart.studies
 						while (i < displayValues.Length && displayValues[i] == System.Double.NegativeInfinity)
 							i++;
 						v = new ArrayList();
+						i--;
 					}
 				}
 			}
@@ -1086,7 +1087,7 @@ namespace valrinex.prochart.studies
 					firstX = 0;
 				int lastX;
 				if (dta.clippedEndIndex != null)
-					lastX = dta.clippedEndIndex.Value - 1;
+					lastX = dta.clippedEndIndex.Value;
 				else
 					lastX = span2.Length;
 				Polygon p = new Polygon();
