@@ -31,13 +31,6 @@ public class LarryWilliams : valrinex.prochart.studies.Oscillator
         double[] prices = GetPrices();
         double[] lows = GetLows();
         double[] highs = GetHighs();
-        {
-            int i = highs.Length - 100;
-            for (; i < highs.Length; i++)
-            {
-                highs[i] = lows[i] = prices[i];
-            }
-        }
         double[] lw = new double[prices.Length];
         {
             // Bars before index length stay 0. Example: highest high 50, lowest low 40 and close
