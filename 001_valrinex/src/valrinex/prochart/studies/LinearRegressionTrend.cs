@@ -45,9 +45,9 @@ public class LinearRegressionTrend:Study {
 	Regress(xVals,yVals);
 	pricesInChannel=yVals;
 	double[] retVal=new double[GetDisplayCount()];
-	// The per-bar step is endVal minus the intercept, divided by the bar count: intercept 10,
-	// endVal 20 and 10 bars give a step of 1.
-	double startVal=((endVal)-(intercept))/retVal.Length;
+	// The per-bar step is endVal minus the intercept, divided by one less than the bar count: intercept 10,
+	// endVal 20 and 11 bars give a step of 1.
+	double startVal=((endVal)-(intercept))/Math.Max(retVal.Length-1,1);
 	for(int i=0;i<retVal.Length;i++) {
 	    retVal[i]=intercept+startVal*i;
 	}
