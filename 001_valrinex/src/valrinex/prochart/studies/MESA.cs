@@ -45,7 +45,8 @@ namespace valrinex.prochart.studies {
                 // The phase comes from the ratio of the two sums, shifted by pi/2, and by a
                 // further pi when the cosine sum is negative, so the angle can cover the full
                 // circle.
-                tanVal = Math.Atan(reals[i] / imags[i]) + Math.PI / 2;
+                else
+                    tanVal = Math.Atan(reals[i] / imags[i]) + Math.PI / 2;
                 if (imags[i] < 0) {
                     tanVal = tanVal + Math.PI;
                 }
