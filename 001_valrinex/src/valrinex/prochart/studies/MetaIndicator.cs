@@ -76,6 +76,7 @@ namespace valrinex.prochart.studies
 			// The name is built from names[type] and the meta indicators already in parentStudy,
 			// so the type must be a valid index into names.
 			SetName(GetQualifiedName(calculationType_0));
+			color = null;
 			InitStyles();
 		}
 		
@@ -219,7 +220,6 @@ namespace valrinex.prochart.studies
 				
 				case TMA: 
 					displayValues = Utilities.GetTEMA(parentIndicator.displayValues, maLength);
-					displayValues = Utilities.GetRegressionValues(parentIndicator.displayValues, maLength);
 					break;
 				
 				
