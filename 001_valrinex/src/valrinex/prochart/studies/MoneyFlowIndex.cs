@@ -30,7 +30,7 @@ namespace valrinex.prochart.studies {
             double[] typicalPrices = new double[prices.Length];
             int j = 0;
             for (; j < typicalPrices.Length; j++) {
-                typicalPrices[j] = (opens[j] + highs[j] + lows[j] + prices[j]) / 3.0;
+                typicalPrices[j] = (highs[j] + lows[j] + prices[j]) / 3.0;
             }
 
             double[] posNegFlow = new double[typicalPrices.Length];
@@ -42,13 +42,13 @@ namespace valrinex.prochart.studies {
                 double neg = 0;
                 double vol = vols[i];
                 double typIndex = typicalPrices[i];
-                // Each comparison adds the current bar's volume times its typical price to pos
+                // Each comparison adds the compared bar's volume times its typical price to pos
                 // when the typical price rose from the bar before, and to neg otherwise.
                 for (int k = 0; k <= length; k++) {
                     if (typicalPrices[i - k] > typicalPrices[i - k - 1])
-                        pos = pos + vol * typIndex;
+                        pos = pos + vols[i - k] * typicalPrices[i - k];
                     else
-                        neg = neg + vol * typIndex;
+                        neg = neg + vols[i - k] * typicalPrices[i - k];
                 }
                 // A zero negative flow leaves the bar at 0, and so does a ratio of exactly 1.
                 // Example: pos 3 and neg 1 give 100 - 100 / 4 = 75.
