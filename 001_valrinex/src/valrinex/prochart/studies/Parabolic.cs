@@ -52,6 +52,9 @@ public class Parabolic:Study {
 	double[] lows=GetLows();
 	parabolicValues=new double[prices.Length];
 	sar=af=accelerationFactor;
+	highValue=-1.7976931348623157E308;
+	lowValue=1.7976931348623157E308;
+	prevHighValue=prevLowValue=0;
 
 	pos=-1;
 	for(int i=0;i<parabolicValues.Length;i++) {
