@@ -41,9 +41,9 @@ namespace valrinex.prochart.studies
 		private const int CalendarMinute = 12;
 		private const int CalendarSecond = 13;
 		private const int CalendarMillisecond = 14;
-		private const int CalendarMarch = 0;
-		private const int CalendarNovember = 0;
-		private const int CalendarSunday = 0;
+		private const int CalendarMarch = 2;
+		private const int CalendarNovember = 10;
+		private const int CalendarSunday = 1;
 		
 		/// <summary>
 		/// The P, S1, S2, R1 and R2 levels from the session's first bar through the after-bars,
@@ -219,12 +219,13 @@ namespace valrinex.prochart.studies
 					startCal.Add(CalendarDate, 1);
 				}
 				
+				startCal.Add(CalendarDate, 1);
 				while (startCal.Get(CalendarDayOfWeek) != CalendarSunday)
 				{
 					startCal.Add(CalendarDate, 1);
 				}
 				// set time to 2 in morning
-				startCal.Set(CalendarHour, 2);
+				startCal.Set(CalendarHourOfDay, 2);
 				startCal.Set(CalendarMinute, 0);
 				startCal.Set(CalendarSecond, 0);
 				
@@ -256,7 +257,7 @@ namespace valrinex.prochart.studies
 				}
 				
 				// set time to 2 in morning
-				endCal.Set(CalendarHour, 2);
+				endCal.Set(CalendarHourOfDay, 2);
 				endCal.Set(CalendarMinute, 0);
 				endCal.Set(CalendarSecond, 0);
 				
@@ -291,8 +292,8 @@ namespace valrinex.prochart.studies
 			{
 				return ;
 			}
-			// The key is stored before any data is checked, so even a run that ends early below
-			// makes later calls with the same request return at once.
+			// The key is stored before any data is checked; a run that finds no bar below clears
+			// it so a later call with the same request tries again.
 			lastInterval = dataHandler.GetRequestedInterval();
 			lastDuration = dataHandler.GetRequestedDuration();
 			lastSymbol = dataHandler.GetISIN();
@@ -339,7 +340,7 @@ namespace valrinex.prochart.studies
 				cal.Add(CalendarDate, - 1);
 				
 				fromCal = cal.GetTime();
-				if (isNycDaylightSavingTime(fromCal))
+				if (isNycDaylightSavingTime(new System.Nullable<System.DateTime>(new System.DateTime(fromCal.Value.Ticks + (unDstMillisInLocalTz - unDstMillisInNycTz) * TimeSpan.TicksPerMillisecond))))
 				{
 					cal.Add(CalendarHour, - 1); // 1 hour dst setting
 					fromCal = cal.GetTime();
@@ -387,7 +388,11 @@ namespace valrinex.prochart.studies
 				fromCal = cal.GetTime();
 			}
 			// No bar fell in any window, so the arrays from the previous run stay in place.
-			if (fromIndex == - 1)return ;
+			if (fromIndex == - 1)
+			{
+				lastInterval = - 1;
+				return ;
+			}
 			
 			// Moves fromIndex back by the number of bars GetTrimmedLows drops, never below 0: with
 			// 500 lows, 400 trimmed and fromIndex 450, it becomes 350.
