@@ -65,17 +65,17 @@ public class RSquared : valrinex.prochart.studies.Oscillator
                     double coVariance = GetWindowCoVariance(prices, i);
                     double yVariance = GetWindowVariance(prices, i);
                     double rsqrd = 0;
-                    if (xVariance != yVariance && xVariance * yVariance != 0.00000)
+                    if (xVariance * yVariance != 0.00000)
                     {
                         if (xVariance == 0 || yVariance == 0)
                             rsqrd = 0;
                         else
                             rsqrd = coVariance * coVariance / (xVariance * yVariance);
                     }
-                    // Values above 1 are reported as 0, which keeps the output inside the fixed 0
-                    // to 1 axis.
+                    // Values above 1, which only rounding gives for a perfect fit, are reported as
+                    // 1, which keeps the output inside the fixed 0 to 1 axis.
                     if (rsqrd > 1)
-                        rsqrd = 0;
+                        rsqrd = 1;
                     rsquared[i] = rsqrd;
                 }
                 catch (System.Exception)
@@ -112,8 +112,8 @@ public class RSquared : valrinex.prochart.studies.Oscillator
         double yMean = GetWindowMean(yVals, start);
         double xyMean = GetWindowMean(xyVals, start);
         // Covariance is the mean of the products minus the product of the means, over the same
-        // window as the means.
-        return xyMean - xMean * yMean;
+        // window as the means, rescaled to the sample divisor that the variances use.
+        return (xyMean - xMean * yMean) * length / (length - 1);
     }
 
     private double GetWindowMean(double[] yVals, int start)
