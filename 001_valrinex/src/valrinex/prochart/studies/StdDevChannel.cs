@@ -62,23 +62,28 @@ namespace valrinex.prochart.studies
         {
             double mean = 0.0;
             int j = 0;
+            int n = 0;
             for (; j < yVals.Length; j++)
             {
-                mean += yVals[j];
+                if (yVals[j] != Double.NegativeInfinity)
+                {
+                    mean += yVals[j];
+                    n++;
+                }
             }
-            mean /= (Double)yVals.Length;
+            mean /= (Double)n;
             double sumSquares = 0.0;
             for (int i = 0; i < yVals.Length; i++)
             {
                 // Entries equal to negative infinity are left out of the squared sum. Dividing by
-                // the full count gives the population form of the deviation, not the sample form.
+                // the count of the other entries gives the population form of the deviation, not the sample form.
                 if (yVals[i] != Double.NegativeInfinity)
                 {
                     double hold = yVals[i] - mean;
                     sumSquares += hold * hold;
                 }
             }
-            return Math.Sqrt(sumSquares / (Double)yVals.Length);
+            return Math.Sqrt(sumSquares / (Double)n);
         }
 
     }
