@@ -63,11 +63,16 @@ namespace valrinex.prochart.studies
         {
             double mean = 0.0;
             int j = 0;
+            int count = 0;
             for (; j < yVals.Length; j++)
             {
-                mean += yVals[j];
+                if (yVals[j] != Double.NegativeInfinity)
+                {
+                    mean += yVals[j];
+                    count++;
+                }
             }
-            mean /= (Double)yVals.Length;
+            mean /= (Double)count;
             double sumSquares = 0.0;
             int i = 0;
             double hold;
