@@ -96,8 +96,8 @@ namespace valrinex.prochart.studies {
         }
 
         public override int GetPreBars() {
-            // Requests history for the RSI lookback plus the signal average.
-            return rsiLength + dLength;
+            // Requests history for the RSI lookback, the stochastic lookback and the signal average.
+            return rsiLength + rsiLength + dLength;
         }
     }
 }
