@@ -96,11 +96,11 @@ namespace valrinex.prochart.studies
         }
 
         /// <summary>
-        /// At least 8 bars are required by the condition lookbacks, or length if that is larger.
+        /// The condition lookbacks need 8 bars, and the sum then spans length bars from there, so length plus 7 bars are required.
         /// </summary>
         public override int GetPreBars()
         {
-            return Math.Max(length, 8);
+            return length + 7;
         }
     }
 }
