@@ -55,6 +55,8 @@ namespace valrinex.prochart.studies {
 			// that HighestHighs and LowestLows leave below length.
 			for (int i = length;i < buyingPower.Length;i++) {
 				try {
+					if (buyingPower[i] + sellingPower[i] == 0)
+						throw new System.DivideByZeroException();
 					ttf[i] = ((buyingPower[i] - sellingPower[i]) / (0.5 * (buyingPower[i] + sellingPower[i]))) * 100;
 				}
 				catch (System.Exception ex) {
