@@ -45,7 +45,7 @@ namespace valrinex.prochart.studies {
             double[] trueLows = Utilities.TrueLows(prices, lows);
             double[] trueRange = Utilities.TrueRange(trueHighs, trueLows);
             double[] buyingPressures = new double[prices.Length];
-            int j = 0;
+            int j = 1;
             for (; j < prices.Length; j++) {
                 buyingPressures[j] = prices[j] - trueLows[j];
             }
