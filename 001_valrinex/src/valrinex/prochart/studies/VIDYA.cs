@@ -64,7 +64,7 @@ namespace valrinex.prochart.studies {
         for (int i = length; i < cmo.Length; i++) {
           // (ups − downs)/(ups + downs)·100 lies between −100 and 100. The next loop takes its
           // absolute value divided by 100, so 0 means balanced moves and 1 means one-sided ones.
-          cmo[i] = ((sumUps[i] - sumDowns[i]) / (sumUps[i] + sumDowns[i])) * 100;
+          cmo[i] = (sumUps[i] + sumDowns[i]) == 0 ? 0 : ((sumUps[i] - sumDowns[i]) / (sumUps[i] + sumDowns[i])) * 100;
         }
       
         for (int i = 0; i < cmo.Length; i++) {
@@ -72,17 +72,17 @@ namespace valrinex.prochart.studies {
         }
       
         double[] vidya = new double[cmo.Length];
-        for (int i = 0; i < pds + 1; i++) {
+        for (int i = 0; i < pds + 1 && i < vidya.Length; i++) {
           vidya[i] = p[i];
         }
         vidya[0] = p[0];
       
         // With pds 20, smoothing = 2/21 ≈ 0.095. A fully one-sided window (cmo 1) gives p[i] a
-        // weight of 0.095 and p[i−1] a weight of 0.905, while a balanced window gives p[i−1] all
+        // weight of 0.095 and vidya[i−1] a weight of 0.905, while a balanced window gives vidya[i−1] all
         // the weight.
         double smoothing = 2.0 / (pds + 1);
         for (int i = 1; i < vidya.Length; i++) {
-          vidya[i] = smoothing * cmo[i] * p[i] + (1-smoothing * cmo[i]) * p[i-1];
+          vidya[i] = smoothing * cmo[i] * p[i] + (1-smoothing * cmo[i]) * vidya[i-1];
         }
 
         SetIndicatorValues(indicatorNames[0], vidya);
