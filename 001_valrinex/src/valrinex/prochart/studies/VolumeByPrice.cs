@@ -84,6 +84,8 @@ public class VolumeByPrice:Study {
 	    Calculate();
 	    priorStart=startIndex;
 	    priorEnd=endIndex;
+	    if(!drawOK)
+		return;
 	}
 
 	GeometryTransform gPlotTransform=GetTransform();
@@ -125,12 +127,12 @@ public class VolumeByPrice:Study {
 	    lows=TrimArray(lows,GetDisplayCount());
 	}
 	if(windowStart!=-1 && windowEnd!=-1) {
-	    double []nPricesa=new double[windowEnd-windowStart];
-	    double []nVolumea=new double[windowEnd-windowStart];
+	    double []nPricesa=new double[Math.Min(windowEnd,prices.Length)-windowStart];
+	    double []nVolumea=new double[nPricesa.Length];
 	    double []hs=new double[nVolumea.Length];
 	    double []ls=new double[nVolumea.Length];
-	    // The copy also stops at the end of the data, so if the window runs past it the tail of
-	    // the new arrays stays zero.
+	    // The new arrays and the copy also stop at the end of the data, so a window running past
+	    // it adds no bars.
 	    for(int i=windowStart,j=0;i<windowEnd && i<prices.Length;i++,j++) {
 		nPricesa[j]=prices[i];
 		nVolumea[j]=volume[i];
@@ -162,7 +164,7 @@ public class VolumeByPrice:Study {
 	// buckets give size 2, so 20 maps to bucket 5 and 15 to bucket 2.
 	double binSize=(maxPrice-minPrice)/(numberOfBins-1);
 	for(int i=0;i<prices.Length;i++) {
-	    int whichBin=(int)Math.Floor((prices[i]-minPrice)/binSize);
+	    int whichBin=binSize>0?(int)Math.Floor((prices[i]-minPrice)/binSize):0;
 	    histogramValues[whichBin]+=volumes[i];
 	}
 	// CalculateMaxMinPrices replaces these right after with the window's high and low extremes.
