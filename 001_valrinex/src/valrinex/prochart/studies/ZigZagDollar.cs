@@ -45,9 +45,9 @@ public class ZigZagDollar:Study {
 	arrLengths.Add(0);
 	arrValues.Add(pivotVal);
 	double lastPeakVal=pivotVal;
-	int lastPeakIndex=pivotIndex;
+	int lastPeakIndex=0;
 	double lastTroughVal=pivotVal;
-	int lastTroughIndex=pivotIndex;
+	int lastTroughIndex=0;
 	// counter is the offset from the first displayed bar, matching the indexes of displayValues.
 	int counter=1;
 	for(int i=pivotIndex+1;i<prices.Length;i++,counter++) {
@@ -87,7 +87,7 @@ public class ZigZagDollar:Study {
 	    }
 	}
 	double lastZig=prices[prices.Length-1];
-	if(lastTroughIndex<=lastZig) {
+	if(lastTroughIndex>lastPeakIndex) {
 	    arrLengths.Add(lastTroughIndex);
 	    arrValues.Add(lastTroughVal);
 	} else {
