@@ -51,8 +51,8 @@ namespace valrinex.prochart.studies
 			{
 				direction = UP;
 			}
-			double upThreshold = firstPrice + reversalAmount;
-			double downThreshold = firstPrice - reversalAmount;
+			double upThreshold = firstPrice * (1d + reversalAmount);
+			double downThreshold = firstPrice * (1d - reversalAmount);
 			pointIndexes.Add(0);
 			pointValues.Add(prices[start]);
 			double highPrice = prices[start];

@@ -85,11 +85,10 @@ namespace valrinex.prochart.studies.patterns {
                 // the first movement is up
                 baseStatus = UP;
             }
-            // The first band is firstPrice plus or minus reversalAmount. After a breakout the band
-            // becomes a fraction of the price: with 0.05 and a high of 100, the next low trigger
-            // is 95.
-            double high = firstPrice + reversalAmount;
-            double low = firstPrice - reversalAmount;
+            // The band is a fraction of the price, from the first price on: with 0.05 and a high
+            // of 100, the next low trigger is 95.
+            double high = firstPrice * (1.0 + reversalAmount);
+            double low = firstPrice * (1.0 - reversalAmount);
             tBaseSinceLastStable.Add(new int?(0));
             pBaseSinceLastStable.Add(prices[firstVisibleBar]);
             // now the base has a pivot of the current bar
