@@ -859,15 +859,23 @@ namespace valrinex.prochart.studies.patterns
         public virtual void Run()
         {
             WaitingForDataPainter wfdPainter = new WaitingForDataPainter(panel);
-            while (this.patterns.Count > 0)
+            while (true)
             {
-                net.lang.Runnable r = (net.lang.Runnable)this.patterns[0];
-                this.patterns.RemoveAt(0);
+                net.lang.Runnable r;
+                lock (this.patterns)
+                {
+                    if (this.patterns.Count == 0)
+                    {
+                        calcThread = null;
+                        break;
+                    }
+                    r = (net.lang.Runnable)this.patterns[0];
+                    this.patterns.RemoveAt(0);
+                }
                 // The job is removed before it runs, so a job that adds more work does not see
                 // itself again.
                 r.Run();
             }
-            calcThread = null;
             wfdPainter.Stop();
         }
 
@@ -877,11 +885,14 @@ namespace valrinex.prochart.studies.patterns
         /// </summary>
         public void AddPattern(net.lang.Runnable r)
         {
-            this.patterns.Add(r);
-            if (calcThread == null)
+            lock (this.patterns)
             {
-                calcThread = new System.Threading.Thread(new System.Threading.ThreadStart(Run));
-                calcThread.Start();
+                this.patterns.Add(r);
+                if (calcThread == null)
+                {
+                    calcThread = new System.Threading.Thread(new System.Threading.ThreadStart(Run));
+                    calcThread.Start();
+                }
             }
         }
 
