@@ -56,9 +56,9 @@ namespace valrinex.prochart.studies
 			pointIndexes.Add(0);
 			pointValues.Add(prices[start]);
 			double highPrice = prices[start];
-			int highIndex = start;
+			int highIndex = 0;
 			double lowPrice = prices[start];
-			int lowIndex = start;
+			int lowIndex = 0;
 			// index walks the full array while displayIndex counts from zero at start, and points
 			// are stored by displayIndex so they line up with the values array built below.
 			for (int index = start + 1, displayIndex = 1; index < prices.Length; displayIndex++, index++)

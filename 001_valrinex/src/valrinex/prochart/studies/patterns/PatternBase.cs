@@ -94,9 +94,9 @@ namespace valrinex.prochart.studies.patterns {
             // now the base has a pivot of the current bar
             // this doesn't get counted towards the base until it is passed
             double stablePoint = prices[firstVisibleBar];
-            int stablePointT = firstVisibleBar;
+            int stablePointT = 0;
             double swingExtreme = prices[firstVisibleBar];
-            int swingExtremeT = firstVisibleBar;
+            int swingExtremeT = 0;
             // start after the first bar
             int i = firstVisibleBar + 1;
             // realT counts bars from the first visible one, so stored times are chart positions
