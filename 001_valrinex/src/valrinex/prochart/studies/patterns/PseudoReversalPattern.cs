@@ -102,9 +102,12 @@ namespace valrinex.prochart.studies.patterns {
 			// is compared.
 			int max = gc.GetGlobals().maxY;
 			GeometryTransform gt = this.GetTransform();
+			int prev = 0;
 			for (int i = 1;i<this.pipLocations.Length;i++) {
-				hat.Point p1 = gt.Point(this.transformedPipLocations[i - 1],this.pipPrices[i - 1]);
+				if (this.pipLocations[i]==null) continue;
+				hat.Point p1 = gt.Point(this.transformedPipLocations[prev],this.pipPrices[i - 1]);
 				hat.Point p2 = gt.Point(this.transformedPipLocations[i],this.pipPrices[i]);
+				prev = i;
 				
 				// predY is the segment's height at the mouse x, extended along its slope, and a
 				// gap under 10 pixels counts as a hit.
