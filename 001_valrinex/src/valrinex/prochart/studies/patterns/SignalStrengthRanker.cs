@@ -211,11 +211,11 @@ namespace valrinex.prochart.studies.patterns
 				ind = ((Indicator) slowStochastic.GetIndicators()[0]);
 				Indicator ind2 = ((Indicator) slowStochastic.GetIndicators()[1]);
 				
-				// Uses levels 0.8, 0.75 and 0.7, with both lines below each one. A cross in either
-				// direction scores, so lines at 0.72 that cross score 2.
+				// Uses levels 0.8, 0.75 and 0.7, with both lines above each one. A cross in either
+				// direction scores, so lines at 0.77 that cross score 2.
 				double[] xs = new double[]{ 0.8, 0.75, 0.7 };
 				for (int i=0; i<xs.Length; i++)
-					if (ind.ValueAtIndex(index) < xs[i] && ind2.ValueAtIndex(index) < xs[i]) 
+					if (ind.ValueAtIndex(index) > xs[i] && ind2.ValueAtIndex(index) > xs[i]) 
 					{
 						if (ind.ValueAtIndex(index) > ind2.ValueAtIndex(index))
 						{
