@@ -275,17 +275,17 @@ namespace valrinex.prochart.studies.patterns
 										if (lastChannel.completeAt != - 1)
 										{
 											// A completed formation is kept, and the new one is
-											// appended at the end of the list.
-											Collections.Add(channels, wedge);
+											// inserted at index 0 as the latest.
+											channels.Insert(0, wedge);
 										}
 										else
 										{
 											// An emerging formation is dropped only if the new
 											// window starts inside its projection; either way the
-											// new one is appended.
+											// new one is inserted at index 0.
 											if (wedge.start < lastChannel.extensionEnd)
 												Collections.Remove(channels, lastChannel);
-											Collections.Add(channels, wedge);
+											channels.Insert(0, wedge);
 										}
 										
 										// Only one new formation is added per incremental pass.
@@ -1319,7 +1319,8 @@ namespace valrinex.prochart.studies.patterns
 		public override bool IsBuyPattern()
 		{
 			// Based on the formation with the latest end, not on the one at index 0.
-			return IsBuyPattern(GetLastPattern());
+			Wedge w = GetLastPattern();
+			return w != null && IsBuyPattern(w);
 		}
 		
 		public double LastPatternBreakoutAt()
