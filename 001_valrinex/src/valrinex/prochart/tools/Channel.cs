@@ -173,9 +173,9 @@ namespace valrinex.prochart.tools
 		
 		protected internal void  GenerateSecondTrendline()
 		{
-			// No first trendline was created, so the pending command parameters are cleared and
-			// nothing is added.
-			if (highlightedTrendline == null)
+			// No first trendline was created, or no preview was painted, so the pending command
+			// parameters are cleared and nothing is added.
+			if (highlightedTrendline == null || lastHairlineStart == null || lastHairlineEnd == null)
 			{
 				panel.commandProcessor.pendingParams = null;
 				return ;
@@ -280,7 +280,7 @@ namespace valrinex.prochart.tools
 			
 			double xDelta = lastHairlineEnd.x - lastHairlineStart.x;
 			double yDelta = lastHairlineEnd.y - lastHairlineStart.y;
-			parallelHairlineSlope = yDelta / xDelta;
+			parallelHairlineSlope = (xDelta == 0) ? 0 : yDelta / xDelta;
 			parallelHairlineDelta = (int) yDelta;
 			
 			// The end is placed so that the parallel line passes through the cursor. With ends
