@@ -135,7 +135,10 @@ namespace valrinex.prochart.tools {
         // Finds the chart window under the press point and converts the point to a data value in
         // that window; its Y becomes the click value offered to the dialog.
         ChartWindow w = panel.innerChart.GetWindow(panel.innerChart.GetWindow(e.GetPoint()));
-        double thresh = panel.DatumForPoint(e.GetPoint(), w.GetWindowID()).GetY();  
+        if (w == null) return 2;
+        var datum = panel.DatumForPoint(e.GetPoint(), w.GetWindowID());
+        if (datum == null) return 2;
+        double thresh = datum.GetY();  
          
         c.SetClickVal(thresh);
         c.AddNewCondition(w, selected);
