@@ -293,14 +293,14 @@ return "Fibonacci";
 }
 public virtual void  SetOpenForEditing(bool open)
 {
-isMoving=true;
+isMoving=open;
 if(panel == null)
 {
 panel=chart.timeAxis.dataHandler.panel;
 }
 if(panel != null)
 {
-panel.SetPaintable(this);
+panel.SetPaintable(open ? this : null);
 panel.Repaint();
 }
 }
@@ -756,7 +756,7 @@ return 2;
 net.awt.Point p=e.GetPoint();
 window=chart.GetWindow(p);
 p=Trendline.LimitPoint(p, chart, window);
-panel.GetAssistedPoint(p);
+p=panel.GetAssistedPoint(p);
 mouseMovePoint=p;
 return 0;
 }
