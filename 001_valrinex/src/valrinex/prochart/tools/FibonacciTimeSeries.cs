@@ -240,11 +240,14 @@ namespace valrinex.prochart.tools
 			
 			//Draw the lines
 			pixelLocations = new int[finalStamps.Length];
-			// pixelLocations is rebuilt on every draw; a skipped offset leaves its slot at 0.
+			// pixelLocations is rebuilt on every draw; a skipped offset has its slot set to Int32.MinValue.
 			for (int i = 0; i < finalStamps.Length; i++)
 			{
 				if (finalStamps[i] == null)
+				{
+					pixelLocations[i] = System.Int32.MinValue;
 					continue;
+				}
 				
 				System.Nullable<DateTime> temp = finalStamps[i];
 				// Each timestamp goes back to an index through GetIndexForTime; only the x of the
@@ -305,7 +308,7 @@ namespace valrinex.prochart.tools
 			
 			for (int i = 0; i < pixelLocations.Length; i++)
 			{
-				if (System.Math.Abs(p.x - pixelLocations[i]) < 5)
+				if (pixelLocations[i] != System.Int32.MinValue && System.Math.Abs(p.x - pixelLocations[i]) < 5)
 				{
 					return true;
 				}
@@ -476,7 +479,7 @@ namespace valrinex.prochart.tools
 			// Contains uses; pixelLocations must have been filled by a draw first.
 			for (int i = 0; i < pixelLocations.Length; i++)
 			{
-				if (System.Math.Abs(pixelLocations[i] - start.x) < 10)
+				if (pixelLocations[i] != System.Int32.MinValue && System.Math.Abs(pixelLocations[i] - start.x) < 10)
 					isMoving = true;
 			}
 			if (!isMoving)
