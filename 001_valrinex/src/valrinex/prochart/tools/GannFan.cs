@@ -180,8 +180,8 @@ namespace valrinex.prochart.tools
 
 		/// <summary>
 		/// With no startPoint, the origin comes from the anchor through the window transform and
-		/// right from the last time index. Otherwise the existing startPoint and right are reused,
-		/// so UpdateConfiguration rebuilds the lines from the last pixel origin. Each end pixel is
+		/// right from the last time index. Otherwise the existing startPoint and right are reused;
+		/// UpdateConfiguration clears startPoint so the lines are rebuilt from the anchor. Each end pixel is
 		/// turned back into a datum, so every trendline holds price and time rather than pixels.
 		/// </summary>
 		private void GenerateTrendlines()
@@ -190,7 +190,7 @@ namespace valrinex.prochart.tools
 			if (startPoint == null)
 			{
 				GeometryTransform transform = panel.GetWindowTransform(window);
-				startPoint = transform.Point(anchor.GetX(), anchor.GetY());
+				startPoint = transform.TopDownPoint(panel.GetSize().height, this.chart.GetIndexForTime(anchor.GetTimestamp()), anchor.GetY());
 				Point p = transform.Point(this.chart.timeAxis.dateTimeValues.Length - 1, 0.0);
 				right = p.x;
 			}
@@ -311,6 +311,7 @@ namespace valrinex.prochart.tools
 			System.Nullable<int> style = (System.Nullable<int>)configuration.GetValue(Strings.GetString("GannFan.lineStyle"));
 			this.style = style.Value;
 			this.lineWidth = ((LineWidth)configuration.GetValue(Strings.GetString("GannFan.lineWidth"))).IntValue();
+			startPoint = null;
 			GenerateTrendlines();
 		}
 		public virtual void Move(Point from, Point to)
