@@ -398,6 +398,9 @@ public class PanTool : MouseActionProcessor, Paintable {
             panel.SynchronizeScrollbar();
         }
         inAdjuster = false;
+        adjustTimeAxis = false;
+        adjustAxisBounds = false;
+        adjustUpperAxis = true;
         return 1;
     }
 
