@@ -179,7 +179,7 @@ namespace valrinex.prochart.tools
 		private void DrawMovingTrendline(Graphics g, Point p)
 		{
 			// Before the first press there is no reference point and nothing is drawn.
-			if(this.firstMousePress == null)
+			if(this.firstMousePress == null || p == null)
 				return;
 			// Example: first press at y=200 and pointer at y=230 gives dif=30, so a parent drawn
 			// from (50,150) to (300,120) appears at (50,180) to (300,150), keeping its length and
