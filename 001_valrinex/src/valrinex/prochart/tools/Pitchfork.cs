@@ -208,6 +208,8 @@ namespace valrinex.prochart.tools
 			{
 				if (mouseX < leftSide || mouseX > rightSide)
 					return  int.MaxValue;
+				if (displayListVector == null)
+					return  int.MaxValue;
 				double closest =  int.MaxValue;
 				System.Collections.IEnumerator lists = displayListVector.GetEnumerator();
 				while (lists.MoveNext())
@@ -266,10 +268,10 @@ namespace valrinex.prochart.tools
 		{
 			if (pitchfork1 == null)
 			{
-				panel.SetPaintable(this);
 				firstMousePress = panel.GetAssistedPoint(e.GetPoint());
 				if (firstMousePress == null)
 					return 2;
+				panel.SetPaintable(this);
 				window = this.chart.GetWindow(firstMousePress);
 				pitchfork1 = firstMousePress;
 				return 0;
@@ -369,6 +371,8 @@ namespace valrinex.prochart.tools
 		/// </summary>
 		private void  MidPitchfork(net.awt.Point p)
 		{
+			if (p == null)
+				return ;
 			// adding boundaries for the pitchfork.
 			if (p.x > this.chart.GetRightEdge())
 			{
