@@ -37,6 +37,10 @@ namespace valrinex.prochart.tools
 		/// Last drag position; release uses its y as the new boundary height.
 		/// </summary>
 		internal Point secondMousePress;
+		/// <summary>
+		/// Cursor that was showing before the hover cursor was set; null while not hovering.
+		/// </summary>
+		private Cursor savedCursor;
 		
 		// explicitly dictate ignored method calls to the driving many-method event handler
 		/// <returns>whether this mouse action processor is a drawing tool. This processor is not a drawing tool.</returns>
@@ -132,13 +136,16 @@ namespace valrinex.prochart.tools
 					// The first matching edge wins: the bar snaps exactly onto it, and the index i
 					// identifies which boundary a later release moves.
 					drawLocation = plotareaUpperEdge;
+					if(savedCursor == null)
+						savedCursor = cursor;
 					panel.SetPaintable(this);
 					panel.SetCursor(Cursor.GetPredefinedCursor(1));
 					plotAdjusterIndex = i;
 					return true;
 				}
 			}
-			panel.SetCursor(cursor);
+			panel.SetCursor(savedCursor != null ? savedCursor : cursor);
+			savedCursor = null;
 			// The tool releases the paintable only if it holds it, so another tool's painting is
 			// left alone, and the repaint erases the bar.
 			if((object) panel.GetPaintable() == (object) this)
@@ -159,6 +166,7 @@ namespace valrinex.prochart.tools
 			// so the next hover starts fresh.
 			chart.AdjustPlotareas(this.plotAdjusterIndex, secondMousePress.y);
 			this.plotAdjusterIndex = -1;
+			this.secondMousePress = null;
 		}
 		
 		/// <param name="g">the graphics object to draw with.</param> 
