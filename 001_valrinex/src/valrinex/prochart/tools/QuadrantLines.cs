@@ -49,11 +49,11 @@ namespace valrinex.prochart.tools
 			this.anchorTwo = anchorTwo;
 			this.color = color;
 			this.high = high;
-			// anchorOne's y is taken as the midpoint, so the shift is half the span and low
+			// anchorOne's y is taken as the midpoint, so the shift is a quarter of the span and low
 			// mirrors high around it. For example, high 120 with the anchor at 110 gives
-			// doubleShift 10 and low 100.
-			this.doubleShift = high - anchorOne.GetY();
-			this.low = high - (doubleShift * 2.0);
+			// doubleShift 5 and low 100.
+			this.doubleShift = (high - anchorOne.GetY()) / 2.0;
+			this.low = high - (doubleShift * 4.0);
 			this.extendRight = extendRight;
 			this.useLabels = useLabels;
 		}
