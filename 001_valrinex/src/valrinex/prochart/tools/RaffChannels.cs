@@ -303,7 +303,7 @@ namespace valrinex.prochart.tools
 				highs = chart.GetDataHandler().GetTrimmedHighs();
 				lows = chart.GetDataHandler().GetTrimmedLows();
 				anchorBar = chart.BarAtLocation(e.GetX());
-				if (anchorBar > prices.Length || anchorBar < 0)
+				if (anchorBar >= prices.Length || anchorBar < 0)
 				{
 					return MouseActionProcessor_Fields.DONE;
 				}
@@ -648,7 +648,7 @@ namespace valrinex.prochart.tools
 		/// </seealso>
 		public virtual void  SetOpenForEditing(bool open)
 		{
-			isMoving = true;
+			isMoving = open;
 			// Falls back to the panel reached through the chart's time axis when none was set,
 			// then becomes the panel's paintable so Paint shows the editing markers.
 			if (panel == null)
