@@ -74,11 +74,10 @@ namespace valrinex.prochart.tools
 			// Storing the corners in the inherited anchor points lets Paint draw the drag preview
 			// from the current pixels.
 			anchorPointTwo = endPoint;
-			// Both branches take the smaller y as the top and absolute differences as the size, so
-			// either vertical order gives the same box; x starts at startPoint, which AddToChart
-			// makes the earlier time.
+			// Both branches take the smaller x and y as the top left and absolute differences as
+			// the size, so either anchor order gives the same box.
 			if (doFill)
-				g.FillRect(startPoint.x, System.Math.Min(startPoint.y, endPoint.y), System.Math.Abs(endPoint.x - startPoint.x), System.Math.Abs(endPoint.y - startPoint.y));
+				g.FillRect(System.Math.Min(startPoint.x, endPoint.x), System.Math.Min(startPoint.y, endPoint.y), System.Math.Abs(endPoint.x - startPoint.x), System.Math.Abs(endPoint.y - startPoint.y));
 			else
 			{
 				float[] dashArray = null;
@@ -90,7 +89,7 @@ namespace valrinex.prochart.tools
 					dashArray = Trendline.dotArray;
 				net.awt.Stroke wideStroke = new net.awt.BasicStroke((float) lineWidth, 0, 0, 10f, dashArray, 0f);
 				((net.awt.Graphics2D)g).SetStroke(wideStroke);
-				g.DrawRect(startPoint.x, System.Math.Min(startPoint.y, endPoint.y), System.Math.Abs(endPoint.x - startPoint.x), System.Math.Abs(endPoint.y - startPoint.y));
+				g.DrawRect(System.Math.Min(startPoint.x, endPoint.x), System.Math.Min(startPoint.y, endPoint.y), System.Math.Abs(endPoint.x - startPoint.x), System.Math.Abs(endPoint.y - startPoint.y));
 			}
 		}
 		
@@ -235,8 +234,7 @@ namespace valrinex.prochart.tools
 				anchorOne.SetY(doIt);
 			}
 			System.DateTime doIt2;
-			// Compares the timestamps in milliseconds and swaps them so anchorOne is the earlier,
-			// which Draw relies on to start the box at startPoint.
+			// Compares the timestamps in milliseconds and swaps them so anchorOne is the earlier.
 			if ((System.Int64) anchorOne.GetTimestamp().Value.Ticks / 10000 > (System.Int64) anchorTwo.GetTimestamp().Value.Ticks / 10000)
 			{
 				doIt2 = anchorOne.GetTimestamp().Value;
