@@ -167,6 +167,8 @@ namespace valrinex.prochart.tools
 			// window's coordinates.
 			window = chart.GetWindow(p);
 			dat1 = panel.DatumForPoint(p, window);
+			if(dat1 == null)
+				return ;
 			dat2 =(Datum) (dat1.Clone());
 			DateTime?[] timeValues = this.chart.timeAxis.dateTimeValues;
 			// DateTime ticks are 100-nanosecond units, so dividing by 10000 gives milliseconds:
