@@ -349,7 +349,8 @@ namespace valrinex.prochart.tools {
                 this.GenerateTrendlines(datOne, datTwo, this.color);
             }
             else {
-                this.GenerateTrendlines(datOne, datTwo, this.commandProcessor.GetNextTrendColor());
+                this.color = this.commandProcessor.GetNextTrendColor();
+                this.GenerateTrendlines(datOne, datTwo, this.color);
             }
         }
         private void GenerateTrendlines(valrinex.prochart.chart.Datum datOne, valrinex.prochart.chart.Datum datTwo, net.awt.Color color_0) {
