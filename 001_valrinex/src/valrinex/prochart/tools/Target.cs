@@ -71,7 +71,7 @@ namespace valrinex.prochart.tools
 				return MouseActionProcessor_Constants.ACTION_CONSUMED;
 			}
 
-			AddToChart(secondMousePress);
+			AddToChart(panel.GetAssistedPoint(e.GetPoint()));
 			panel.ClearMarks();
 			return MouseActionProcessor_Constants.ACTION_COMPLETE;
 		}
@@ -124,7 +124,7 @@ namespace valrinex.prochart.tools
 				Trendline aLine = new Trendline(start, end, style, color, panel, window);
 				// Labels count from 1, so the line at y3 is Target 1.
 				aLine.descriptionString = "Target " + (i + 1);
-				panel.innerChart.AddForegroundDrawObject(aLine, 0);
+				panel.innerChart.AddForegroundDrawObject(aLine, window);
 			}
 		}
 
