@@ -181,7 +181,7 @@ namespace valrinex.prochart.tools
 			g.DrawString(userText, p.x + 6, p.y + 4);
 			topSide = p.y - 5;
 			bottomSide = p.y + 5;
-			rightSide = p.x + h + 4;
+			rightSide = p.x + h + 8;
 			leftSide = p.x;
 		}
 	
