@@ -345,7 +345,7 @@ namespace valrinex.prochart.tools
 				
 				//Set the anchors
 				anchorBar = this.chart.BarAtLocation(e.GetX());
-				if (anchorBar > highs.Length || anchorBar < 0)
+				if (anchorBar >= highs.Length || anchorBar < 0)
 					return 1;
 			}
 			else
