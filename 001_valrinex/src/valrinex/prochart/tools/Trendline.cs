@@ -450,7 +450,7 @@ namespace valrinex.prochart.tools
 				{
 					// need to draw start point computed from anchorTwo to the
 					// right edge of the chart.					
-					if (b > axis.GetAxisEnd()) return; //still off chart...	
+					if (b > axis.GetAxisEnd()) { g.Dispose(); return; } //still off chart...	
 					double maxY = axis.GetAxisEnd();
 					double x = (maxY - b)/m;
 					secondPoint = new Datum(x, maxY, null);
@@ -460,7 +460,7 @@ namespace valrinex.prochart.tools
 				{
 					// need to draw start point computed from anchorTwo to the
 					// left edge of the chart.
-					if (b < axis.GetAxisStart()) return; // off chart
+					if (b < axis.GetAxisStart()) { g.Dispose(); return; } // off chart
 					double minY = axis.GetAxisStart();
 					double x = (minY - b)/m;
 					secondPoint = new Datum(x, minY, null);
@@ -534,7 +534,7 @@ namespace valrinex.prochart.tools
 			// A span of zero bars ends the draw here, before displayList is set and before any
 			// label or alert icon is drawn.
 			int barSpan = (int) System.Math.Abs(endDraw.GetX() - startDraw.GetX());
-			if (barSpan == 0) return;
+			if (barSpan == 0) { g.Dispose(); return; }
 			displayList = new int[] {lp1.y, lp2.y};
 			// The clipped context is released here except for a fibo retracement, which keeps
 			// drawing its label and icon through it.
@@ -607,8 +607,10 @@ namespace valrinex.prochart.tools
 					}
 				}
 				// The icon is centered on the computed point.
+				if (type != FIBO || !isFiboRetracement) g = tempG;
 				g.DrawImage(alertImage, lp.x - alertImage.GetWidth(panel)/2, lp.y - alertImage.GetHeight(panel)/2, panel);
 			}
+			if (type == FIBO && isFiboRetracement) g.Dispose();
 		}
 
 		/// <returns>
@@ -1284,6 +1286,10 @@ namespace valrinex.prochart.tools
 			catch (System.IndexOutOfRangeException)
 			{
 			}
+			finally
+			{
+				g.Dispose();
+			}
 		}
 
 		/// <summary>
@@ -1343,6 +1349,7 @@ namespace valrinex.prochart.tools
 				{
 					Transform t = GetTransform();
 					double yValue = t.YValue(this.chart.GetGlobals().maxY - p1.y);
+					g.Dispose();
 					g = oldG;
 					string temp = format.Format(yValue);
 					g.SetColor(this.chart.styleConstants.textBackgroundColor);
@@ -1354,6 +1361,7 @@ namespace valrinex.prochart.tools
 					g.DrawRect(p2.x + 2, p2.y - 3, fm.StringWidth(temp) + 3, fm.GetMaxAscent() + 3);
 					g.DrawString(temp, p2.x + 3, p2.y + fm.GetMaxAscent() - 2);
 				}
+				if (g != oldG) g.Dispose();
 			}
 		}
 
@@ -1465,7 +1473,7 @@ namespace valrinex.prochart.tools
 			// and endDraw (20, 110) the slope is 1, so index 15 gives 105.
 			double slope = (endDraw.GetY() - startDraw.GetY())/(endDraw.GetX() - startDraw.GetX());
 			double b = startDraw.GetY();
-			double roundedCount = System.Math.Floor(startDraw.GetX());
+			double roundedCount = startDraw.GetX();
 			double value = b + slope*(index - roundedCount);
 			return value;
 		}
