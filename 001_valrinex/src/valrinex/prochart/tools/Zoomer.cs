@@ -161,13 +161,18 @@ namespace valrinex.prochart.tools
 			if(firstMousePress == null)
 				return ;
 			panel.isZoomed = true;
-			// Only the right edge is clamped here; ZoomAxisTo gets the smaller and larger x, so
+			// Both edges are clamped here; ZoomAxisTo gets the smaller and larger x, so
 			// the box can be drawn in either direction.
 			if(p.x > this.chart.GetRightEdge())
             {
 				p.x = this.chart.GetRightEdge();
 			}
-			chart.ZoomAxisTo((int)Math.Min(p.x, firstMousePress.x), (int) Math.Max(p.x, firstMousePress.x));
+			else if(p.x < this.chart.GetLeftEdge())
+			{
+				p.x = this.chart.GetLeftEdge();
+			}
+			int startX = Math.Max(firstMousePress.x, this.chart.GetLeftEdge());
+			chart.ZoomAxisTo((int)Math.Min(p.x, startX), (int) Math.Max(p.x, startX));
 			panel.Repaint();
 			if(panel.GetGUIConnector() != null)
 			{
