@@ -1756,7 +1756,7 @@ namespace valrinex.prochart
                     if (warn)
                     {
                         int choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Alert.deleteWarning"), Strings.GetString("Alert.deleteWarning.frameTitle"), 0);
-                        if (choice == 1) return;
+                        if (choice != 0) return;
                     }
                     RemoveConditionSet(c);
                     RedrawChart();
@@ -2078,7 +2078,7 @@ namespace valrinex.prochart
                     if (((Trendline)(object)highlightedItem).HasCheckedConditions())
                     {
                         int choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarning.frameTitle"), 0);
-                        if (choice == 1) return false;
+                        if (choice != 0) return false;
                         IIterator conditionIterator = ((Trendline)(object)highlightedItem).GetAlertConditions();
                         while (conditionIterator.HasNext())
                         {
@@ -2091,7 +2091,7 @@ namespace valrinex.prochart
                     if (((FixedVerticalLine)(object)highlightedItem).conditionOwner != null)
                     {
                         int choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarning.frameTitle"), 0);
-                        if (choice == 1) return false;
+                        if (choice != 0) return false;
                         RemoveCondition(((FixedVerticalLine)(object)highlightedItem).conditionOwner);
                     }
                 }
@@ -2684,7 +2684,7 @@ namespace valrinex.prochart
                 if (((Trendline)(object)p).HasCheckedConditions())
                 {
                     choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarningFrameTitle"), 0);
-                    if (choice == 1) return;
+                    if (choice != 0) return;
                 }
                 IIterator conditionIterator = ((Trendline)(object)p).GetAlertConditions();
                 while (conditionIterator.HasNext())
@@ -2697,7 +2697,7 @@ namespace valrinex.prochart
                 if (((FixedVerticalLine)(object)p).conditionOwner != null)
                 {
                     choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarningFrameTitle"), 0);
-                    if (choice == 1) return;
+                    if (choice != 0) return;
                 }
                 RemoveCondition(((FixedVerticalLine)(object)p).conditionOwner);
             }
@@ -2706,7 +2706,7 @@ namespace valrinex.prochart
                 if (ConditionSetInAlert((ConditionSet)(object)p))
                 {
                     choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarningFrameTitle"), 0);
-                    if (choice == 1) return;
+                    if (choice != 0) return;
                 }
                 RemoveConditionSet((ConditionSet)(object)p);
             }

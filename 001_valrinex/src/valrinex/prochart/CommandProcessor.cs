@@ -443,7 +443,7 @@ namespace valrinex.prochart
 						if (hasAlert)
 						{
 							int o = net.swing.JOptionPane.ShowConfirmDialog(panel, Strings.GetString("Alert.deleteWarning"), Strings.GetString("Alert.deleteWarning.frameTitle"), net.swing.JOptionPane.YES_NO_OPTION);
-							if (o == net.swing.JOptionPane.NO_OPTION)
+							if (o != net.swing.JOptionPane.YES_OPTION)
 								return ;
 						}
 						else
@@ -451,7 +451,7 @@ namespace valrinex.prochart
 							if (conds.Count > 0)
 							{
 								int o = net.swing.JOptionPane.ShowConfirmDialog(panel, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Alert.deleteWarning.frameTitle"), net.swing.JOptionPane.YES_NO_OPTION);
-								if (o == net.swing.JOptionPane.NO_OPTION)
+								if (o != net.swing.JOptionPane.YES_OPTION)
 									return ;
 							}
 						}

@@ -390,12 +390,12 @@ namespace valrinex.prochart.ui
 			{
 				if (e.Source == deleteButton)
 				{
-					// A set currently in alert needs confirmation; an answer of 1 returns without
-					// deleting and leaves the dialog open.
+					// A set currently in alert needs confirmation; any answer other than 0 returns
+					// without deleting and leaves the dialog open.
 					if (chartPanel.ConditionSetInAlert(myConditions))
 					{
 						int n = net.swing.JOptionPane.ShowConfirmDialog(chartPanel, valrinex.prochart.Strings.GetString("Alert.deleteWarning"), valrinex.prochart.Strings.GetString("Alert.deleteWarningFrameTitle"), 0);
-						if (n == 1)
+						if (n != 0)
 							return;
 					}
 					chartPanel.RemoveConditionSet(myConditions);
@@ -1009,11 +1009,11 @@ namespace valrinex.prochart.ui
 				if (e.GetStateChange() == 2)
 					return;
 				object source = e.Source;
-				// offset is 1 in a PriceWindow and 0 elsewhere; only a menu index above it fills
-				// and shows a sub menu.
+				// offset is 4 in a PriceWindow and 0 elsewhere; only a menu index past the price
+				// entries fills and shows a sub menu.
 				int offset = 0;
 				if (chartWindow is valrinex.prochart.chart.PriceWindow)
-					offset = 1;
+					offset = 4;
 				if (source == measurableOneMenu)
 				{
 					measurableOneField.SetVisible(false);
@@ -1178,7 +1178,7 @@ namespace valrinex.prochart.ui
 						// to the typed value at once and kept in modifiedLine, so saving or
 						// closing reuses it instead of drawing a second line; typing 105 moves
 						// both anchors to Y 105.
-						if (selectedLine != null && ((valrinex.prochart.tools.Trendline)selectedLine).conditionSetOwner != null)
+						if (selectedLine is valrinex.prochart.tools.Trendline && ((valrinex.prochart.tools.Trendline)selectedLine).conditionSetOwner != null)
 						{
 							valrinex.prochart.tools.Trendline tl = (valrinex.prochart.tools.Trendline)selectedLine;
 							tl.AddCheckedCondition(condition);
@@ -1313,7 +1313,7 @@ namespace valrinex.prochart.ui
 							// Same parsing and value line rule as for the first operand.
 							double d = System.Convert.ToDouble(outer_ConditionSetDialog.numberFormat.Parse(measurableTwoField.GetText()));
 							condition.measurable2 = new valrinex.prochart.alerts.MeasurableValue(d);
-							if (selectedLine != null && ((valrinex.prochart.tools.Trendline)selectedLine).conditionSetOwner != null)
+							if (selectedLine is valrinex.prochart.tools.Trendline && ((valrinex.prochart.tools.Trendline)selectedLine).conditionSetOwner != null)
 							{
 								valrinex.prochart.tools.Trendline tl = (valrinex.prochart.tools.Trendline)selectedLine;
 								tl.AddCheckedCondition(condition);
