@@ -587,7 +587,7 @@ public class MetaIndicatorPanel : JPanel, ListSelectionListener, ItemListener, A
             it = new IteratorAdapter(outer_MetaIndicatorPanel.parentStudy.GetMetaIndicators().GetEnumerator());
             while (it.HasNext()) {
                 object o = it.Next();
-                if (o != this) {
+                if (o != metaIndicator) {
                     indicatorOneChooser.AddItem(o);
                     indicatorTwoChooser.AddItem(o);
                 }
