@@ -82,10 +82,12 @@ namespace valrinex.prochart.ui
 		{
 			try
 			{
-				Stream fos = f.Create();
-				fos.Write(imageBytes, 0, imageBytes.Length);
-				fos.Flush();
-				fos.Close();
+				using (Stream fos = f.Create())
+				{
+					fos.Write(imageBytes, 0, imageBytes.Length);
+					fos.Flush();
+					fos.Close();
+				}
 			}
 			catch (System.Exception e)
 			{
