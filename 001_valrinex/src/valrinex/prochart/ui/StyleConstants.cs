@@ -138,6 +138,7 @@ namespace valrinex.prochart.ui
 					g.FillRect(0, y, d.width, colorStep);
 				y = y + colorStep;
 			}
+			g.Dispose();
 			return image;
 		}
 	}
