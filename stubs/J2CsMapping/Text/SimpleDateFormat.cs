@@ -199,6 +199,11 @@ namespace ILOG.J2CsMapping.Text
             return pattern;
         }
 
+        public string ToPattern()
+        {
+            return pattern;
+        }
+
         public string Format(DateTime? date)
         {
             return Format(date.Value);

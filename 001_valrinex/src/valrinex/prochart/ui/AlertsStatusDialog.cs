@@ -295,7 +295,7 @@ namespace valrinex.prochart.ui
         {
             private const int MediumDateStyle = 2;
             private AlertsStatusDialog outer_AlertsStatusDialog;
-            internal ILOG.J2CsMapping.Text.SimpleDateFormat sdf = new ILOG.J2CsMapping.Text.SimpleDateFormat(ILOG.J2CsMapping.Text.SimpleDateFormat.GetDateInstance(MediumDateStyle).ToLocalizedPattern() + " HH:mm");
+            internal ILOG.J2CsMapping.Text.SimpleDateFormat sdf = new ILOG.J2CsMapping.Text.SimpleDateFormat(ILOG.J2CsMapping.Text.SimpleDateFormat.GetDateInstance(MediumDateStyle).ToPattern() + " HH:mm");
             internal ILOG.J2CsMapping.Text.DummyFormat numberFormat = ILOG.J2CsMapping.Text.DummyFormat.GetInstance();
 
             public AlertsRenderer(AlertsStatusDialog alertsStatusDialog)

@@ -1376,14 +1376,14 @@ namespace valrinex.prochart.ui
 			}
 
 			/// <summary>
-			/// Date spinner starting at d, showing the localized pattern from GetDateInstance(2)
+			/// Date spinner starting at d, showing the pattern from GetDateInstance(2), in standard letters,
 			/// followed by hours and minutes on a 24-hour clock.
 			/// </summary>
 			public net.swing.JSpinner GetDateSpinner(System.DateTime? d)
 			{
 				net.swing.SpinnerDateModel model = new net.swing.SpinnerDateModel();
 				net.swing.JSpinner spinner = new net.swing.JSpinner(model);
-				spinner.SetEditor(new net.swing.JSpinner.DateEditor(spinner, ILOG.J2CsMapping.Text.SimpleDateFormat.GetDateInstance(2).ToLocalizedPattern() + " HH:mm"));
+				spinner.SetEditor(new net.swing.JSpinner.DateEditor(spinner, ILOG.J2CsMapping.Text.SimpleDateFormat.GetDateInstance(2).ToPattern() + " HH:mm"));
 				spinner.SetValue(d);
 				return spinner;
 			}

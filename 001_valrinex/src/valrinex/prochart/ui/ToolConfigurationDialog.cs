@@ -181,9 +181,9 @@ using net.swing.border;
 		internal JSpinner GetDateSpinner(System.Nullable<System.DateTime> d) {
 			SpinnerDateModel model = new SpinnerDateModel();
 			JSpinner dateSpinner = new JSpinner(model);
-			// The editor shows the localized date pattern from SimpleDateFormat followed by hours
-			// and minutes.
-			dateSpinner.SetEditor(new JSpinner.DateEditor(dateSpinner, SimpleDateFormat.GetDateInstance(2).ToLocalizedPattern() + " HH:mm"));
+			// The editor shows the locale's date pattern from SimpleDateFormat, in standard pattern
+			// letters, followed by hours and minutes.
+			dateSpinner.SetEditor(new JSpinner.DateEditor(dateSpinner, SimpleDateFormat.GetDateInstance(2).ToPattern() + " HH:mm"));
 			dateSpinner.SetValue(d);
 			return dateSpinner;
 		}

@@ -138,10 +138,10 @@ namespace valrinex.prochart.ui
             private const int MediumDateStyle = 2;
             private VisualAlert outer_VisualAlert;
             /// <summary>
-            /// The localized medium date pattern with " HH:mm" appended, giving the date followed
+            /// The medium date pattern, in standard letters, with " HH:mm" appended, giving the date followed
             /// by a 24-hour time. GetStringForMeasurable uses it for vertical-line anchors.
             /// </summary>
-            internal ILOG.J2CsMapping.Text.SimpleDateFormat sdf = new ILOG.J2CsMapping.Text.SimpleDateFormat(ILOG.J2CsMapping.Text.SimpleDateFormat.GetDateInstance(MediumDateStyle).ToLocalizedPattern() + " HH:mm");
+            internal ILOG.J2CsMapping.Text.SimpleDateFormat sdf = new ILOG.J2CsMapping.Text.SimpleDateFormat(ILOG.J2CsMapping.Text.SimpleDateFormat.GetDateInstance(MediumDateStyle).ToPattern() + " HH:mm");
 
             internal ConditionPanel(VisualAlert visualAlert, valrinex.prochart.alerts.Condition condition)
             {
