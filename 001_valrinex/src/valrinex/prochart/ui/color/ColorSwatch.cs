@@ -49,7 +49,7 @@ namespace valrinex.prochart.ui.color
 			if (p.x < swatchSize)
 				{
 				p.x = System.Math.Min(this.GetSize().width, p.x);
-				p.y = System.Math.Min(this.GetSize().height, p.y);
+				p.y = System.Math.Min(System.Math.Min(this.GetSize().height, swatchSize), p.y);
 				p.x = System.Math.Max(p.x, 0);
 				p.y = System.Math.Max(p.y, 0);
 				// In the field, red grows with x, green grows with y, and blue is red's
