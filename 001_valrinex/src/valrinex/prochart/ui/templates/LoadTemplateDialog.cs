@@ -28,11 +28,19 @@ namespace valrinex.prochart.ui.templates
 				{
 					System.IO.FileStream fstream = System.IO.File.OpenRead(dir.FullName + System.IO.Path.DirectorySeparatorChar + str2 + ".tmp");
 					System.IO.TextReader br = new System.IO.StreamReader((System.IO.Stream) fstream);
-					System.String original = br.ReadLine();
-					// The second line is the decimal CRC32 value written at save time. A missing
-					// or non-numeric line throws, and the catch below returns false.
-					long crc = System.Int64.Parse(br.ReadLine(), System.Globalization.NumberStyles.Integer);
-					br.Close();
+					System.String original;
+					long crc;
+					try
+					{
+						original = br.ReadLine();
+						// The second line is the decimal CRC32 value written at save time. A missing
+						// or non-numeric line throws, and the catch below returns false.
+						crc = System.Int64.Parse(br.ReadLine(), System.Globalization.NumberStyles.Integer);
+					}
+					finally
+					{
+						br.Close();
+					}
 					//test CRC here
 					net.util.zip.CRC32 testCrc = new net.util.zip.CRC32();
 					testCrc.Update(ILOG.J2CsMapping.Util.StringUtil.GetBytes(original));
