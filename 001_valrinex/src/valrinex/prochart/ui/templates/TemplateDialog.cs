@@ -149,7 +149,7 @@ namespace valrinex.prochart.ui.templates
 			actionButton.AddActionListener(this);
 			
 			// allow Esc to cancel the dialog
-            KeyStroke stroke = KeyStroke.GetKeyStroke(0, 0);
+            KeyStroke stroke = KeyStroke.GetKeyStroke(27, 0); // 27 is the Escape key code
             AbstractAction escapeAction = new AnonymousClassAbstractAction(this);
 
             // Binds the keystroke to the "ESCAPE" action, which the action map below ties to
