@@ -200,11 +200,11 @@ namespace DbData
             try
             {
                 // select the 'add' element that contains the key
-                XmlElement elem = (XmlElement)node.SelectSingleNode(string.Format("//add[@key='{0}']", key));
+                XmlElement elem = (XmlElement)node.SelectSingleNode(string.Format("//appSettings/add[@key='{0}']", key));
 
 
-                // The lookup path begins at the document root (//add), so an add element with this
-                // key anywhere in the file is updated; only a key found nowhere is appended under
+                // The lookup path is the one ReadSetting uses (//appSettings/add), so the entry that
+                // reads return is updated; only a key not found there is appended under
                 // appSettings.
                 if (elem != null)
                 {
@@ -233,9 +233,9 @@ namespace DbData
         #endregion
 
         /// <summary>
-        /// Any exception is only logged, such as a missing section or a dbWindowsCredentials value
-        /// Convert.ToBoolean cannot parse (for example an empty string from an absent key). Every
-        /// step after the failing one is skipped, including filling the product list.
+        /// Any exception is only logged, such as a missing section; a dbWindowsCredentials value
+        /// that cannot be parsed (for example an empty string from an absent key) leaves the box
+        /// as it is. Every step after a failing one is skipped, including filling the product list.
         /// </summary>
         private void DbCtrl_Load(object sender, EventArgs e)
         {
@@ -251,7 +251,9 @@ namespace DbData
                 else Product = ReadSetting("appSettings", "dbProduct");
 
 
-                UseWindowsCredentials = Convert.ToBoolean(ReadSetting("appSettings", "dbWindowsCredentials"));
+                bool useWindowsCredentials;
+                if (bool.TryParse(ReadSetting("appSettings", "dbWindowsCredentials"), out useWindowsCredentials))
+                    UseWindowsCredentials = useWindowsCredentials;
                 User = ReadSetting("appSettings", "dbUserName");
                 Password = ReadSetting("appSettings", "dbPassword");
                 StartDataBase = ReadSetting("appSettings", "dbName");
@@ -304,7 +306,8 @@ namespace DbData
             // handler runs.
             Save();
             
-            okClicked();
+            if (okClicked != null)
+                okClicked();
         }
         
 
