@@ -174,13 +174,17 @@ namespace DbData
         /// </summary>
         private Boolean TableExists(SQLiteConnection theDatabase, string tableName)
         {
-            SQLiteCommand myCommand = new SQLiteCommand(theDatabase);
-            myCommand.CommandText = @"SELECT name FROM sqlite_master WHERE name=@name";
-            myCommand.Parameters.AddWithValue("@name", tableName);
-            SQLiteDataReader myReader = myCommand.ExecuteReader();
-            if (myReader.HasRows)
+            using (SQLiteCommand myCommand = new SQLiteCommand(theDatabase))
             {
-                return true;
+                myCommand.CommandText = @"SELECT name FROM sqlite_master WHERE name=@name";
+                myCommand.Parameters.AddWithValue("@name", tableName);
+                using (SQLiteDataReader myReader = myCommand.ExecuteReader())
+                {
+                    if (myReader.HasRows)
+                    {
+                        return true;
+                    }
+                }
             }
             return false;
         }
@@ -214,19 +218,22 @@ namespace DbData
             // not those recorded during this call.
             string statement2 = "Select * from DB_executedStatements";
             sqlCom.CommandText = statement2;
-            DbDataReader sqlreader = sqlCom.ExecuteReader();
             IList<string> statements = new List<String>();
-            while (sqlreader.Read())
+            using (DbDataReader sqlreader = sqlCom.ExecuteReader())
             {
-                statements.Add((string)sqlreader["statement"]);
+                while (sqlreader.Read())
+                {
+                    statements.Add((string)sqlreader["statement"]);
+                }
             }
+            sqlCom.Dispose();
 
             // statements to open db xml stream reader
             string ns = a.EntryPoint.DeclaringType.Namespace;
             String file = ns + "." + dbInfo.ALTERDBFILE;
-            Stream mystream = a.GetManifestResourceStream(file);
-            XmlTextReader dbXmlStream = new XmlTextReader(mystream);
-            while (dbXmlStream.Read())
+            using (Stream mystream = a.GetManifestResourceStream(file))
+            using (XmlTextReader dbXmlStream = new XmlTextReader(mystream))
+            while (!dbXmlStream.EOF)
             {
                 // Every element named statement is used regardless of nesting, and its text must
                 // match a recorded statement exactly, so even changed whitespace makes it run
@@ -260,6 +267,10 @@ namespace DbData
                         sqlCom.Dispose();
                     }
                 }
+                else
+                {
+                    dbXmlStream.Read();
+                }
             }
         }
 
@@ -284,6 +295,7 @@ namespace DbData
             {
                 Foundation.logger.AddLine(Foundation.logger.MessageType.Unknown, ("Exception in DbInfo.cs/AddExecutedStatement: " + e.Message + "\\r\\n" + e.StackTrace));
             }
+            sqlCom.Dispose();
         }
     }
 }
