@@ -612,6 +612,7 @@ namespace valrinex.prochart.control
 			}
 			s.AddAdjustmentListener(this);
 			scrollBarPanel.Add(s, BorderLayout.CENTER);
+			guiConnector.scrollbar = s;
 			
 			scrollBar = s;
 		}
@@ -743,6 +744,7 @@ namespace valrinex.prochart.control
 				}
 				catch (System.Exception  ex)
 				{
+					Util.Log(ex);
 				}
 			}
 			chart.DoCommand(cmd);
@@ -1252,16 +1254,18 @@ namespace valrinex.prochart.control
 		}
 		
 		/// <summary>
-		/// Reads the first segment's third, fourth and fifth ';'-tokens as ISIN, chart type and
-		/// interval, so that segment needs at least seven tokens. If the interval and ISIN both
-		/// match the current chart, every later segment is replayed. Otherwise only study segments
-		/// (OSC or STA) are applied after the chart type.
+		/// Skips a leading DUR segment, then reads the first other segment's third, fourth and fifth
+		/// ';'-tokens as ISIN, chart type and interval, so that segment needs at least seven
+		/// tokens. If the interval and ISIN both match the current chart, every later segment is
+		/// replayed. Otherwise only study segments (OSC or STA) are applied after the chart type.
 		/// </summary>
 		public void  ApplyVikingChartTemplateString(string s)
 		{
 			ClearTemplate();
 			StringTokenizer st = new StringTokenizer(s, "#");
 			string line = st.NextToken();
+			if (line.StartsWith("DUR"))
+				line = st.NextToken();
 			StringTokenizer st2 = new StringTokenizer(line, ";");
 			st2.NextToken();
 			st2.NextToken();
