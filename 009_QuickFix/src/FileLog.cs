@@ -66,7 +66,16 @@ namespace QuickFix
             m_messages = new FileStream(m_messagesFileName, FileMode.Append);
             if (m_messages == null)
                 throw new ConfigError("Could not open messages file: " + m_messagesFileName);
-            m_event = new FileStream(m_eventFileName, FileMode.Append);
+            try
+            {
+                m_event = new FileStream(m_eventFileName, FileMode.Append);
+            }
+            catch
+            {
+                m_messages.Close();
+                m_messages = null;
+                throw;
+            }
             if (m_event == null)
                 throw new ConfigError("Could not open messages file: " + m_eventFileName);
         }
