@@ -48,9 +48,9 @@ namespace QuickFix
 
             try 
             {
-                // With a fixed path the log is returned without being stored in m_globalLog.
+                // With a fixed path the log is built from that path and stored in m_globalLog.
                 if (m_path != null && m_path.Length > 0)
-                    return new FileLog(m_path, createGlobal);
+                    return (m_globalLog = new FileLog(m_path, createGlobal));
 
                 string path;
                 Dictionary settings = m_settings.get();
