@@ -353,6 +353,7 @@ namespace QuickFix
                 Utility.file_unlink(m_headerFileName);
                 Utility.file_unlink(m_seqNumsFileName);
                 Utility.file_unlink(m_sessionFileName);
+                m_offsets.Clear();
             }
 
             // Set up the cache
