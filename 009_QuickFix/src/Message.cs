@@ -267,6 +267,7 @@ namespace QuickFix
             // Called at the start of setString and setStringHeader, so parsing always starts from
             // an empty header, body and trailer.
             m_field = 0;
+            m_validStructure = true;
             m_header.clear();
             base.clear();
             m_trailer.clear();
@@ -535,7 +536,8 @@ namespace QuickFix
             sb.Append(toXMLFields(this.getTrailer(), 4));
             sb.AppendLine("  </trailer>");
             sb.Append("</message>");
-            return sb.ToString();
+            str = sb.ToString();
+            return str;
         }
 
         /// <summary>
