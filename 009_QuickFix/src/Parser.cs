@@ -72,7 +72,7 @@ namespace QuickFix
                 {
                     // pos is now where the body should end. If the buffer holds multi-byte
                     // characters, its UTF-8 byte count exceeds its character count. In that case,
-                    // pos is recomputed from the length minus that difference before the search
+                    // pos is reduced by that difference before the search
                     // for the checksum field.
                     pos += length;
                     int CountedBytes = System.Text.Encoding.UTF8.GetByteCount(m_buffer.ToString());
@@ -90,7 +90,7 @@ namespace QuickFix
                             if (CountedBytes > m_buffer.Length)
                             {
                                 int encFactor = CountedBytes - m_buffer.Length;
-                                pos = length - encFactor;
+                                pos -= encFactor;
                             }
                         }
                     } 
