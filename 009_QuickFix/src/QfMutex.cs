@@ -21,9 +21,9 @@ namespace QuickFix
 
         public void qflock()
         {
-            // A timeout leaves m_locked false and returns without the lock, so the caller cannot
+            // A timeout returns without the lock, so the caller cannot
             // tell from the call whether it holds the lock.
-            if (!m_locked)
+            if (!Monitor.IsEntered(m_mutex))
             {
                 if (Monitor.TryEnter(m_mutex, 300))
                     m_locked = true;
@@ -32,7 +32,7 @@ namespace QuickFix
 
         public void qfunlock()
         {
-            if (m_locked)
+            if (Monitor.IsEntered(m_mutex))
             {
                 Monitor.Exit(m_mutex);
                 m_locked = false;
