@@ -138,6 +138,7 @@ namespace QuickFix
                     X509Store store = new X509Store( StoreName.My, StoreLocation.CurrentUser );
                     store.Open(OpenFlags.ReadOnly);
                     X509Certificate2Collection certs = store.Certificates;
+                    store.Close();
 
                     // Filter the certificates to only those selected in the config
                     var filteredCerts = new X509CertificateCollection();
