@@ -37,7 +37,7 @@ namespace QuickFix
         }
 
         /// <summary>
-        /// Converts the text with the system default encoding and writes length bytes; it returns
+        /// Converts the text with the system default encoding and writes every byte; it returns
         /// msg.Length on success and -1 if the write throws.
         /// </summary>
         public override int sockWrite(Socket fd, string msg, int length)
@@ -47,7 +47,8 @@ namespace QuickFix
             {
                 try
                 {
-                    m_sslStream.Write(System.Text.Encoding.Default.GetBytes(msg), 0, length);
+                    byte[] msgBytes = System.Text.Encoding.Default.GetBytes(msg);
+                    m_sslStream.Write(msgBytes, 0, msgBytes.Length);
                 }
                 catch (Exception e)
                 {

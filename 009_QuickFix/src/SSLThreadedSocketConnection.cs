@@ -55,9 +55,10 @@ namespace QuickFix
             try
             {
                 // Encodes with the system default code page rather than the ASCII used by the
-                // plain connection, and writes msg.Length bytes; the result is true unless Write
+                // plain connection, and writes every encoded byte; the result is true unless Write
                 // throws.
-                m_sslStream.Write(System.Text.Encoding.Default.GetBytes(msg), 0, msg.Length);
+                byte[] msgBytes = System.Text.Encoding.Default.GetBytes(msg);
+                m_sslStream.Write(msgBytes, 0, msgBytes.Length);
             }
             catch (Exception asex)
             {
@@ -76,7 +77,8 @@ namespace QuickFix
             {
                 try
                 {
-                    m_sslStream.Write(System.Text.Encoding.Default.GetBytes(msg), 0, length);
+                    byte[] msgBytes = System.Text.Encoding.Default.GetBytes(msg);
+                    m_sslStream.Write(msgBytes, 0, msgBytes.Length);
                 }
 
                 catch (Exception)
