@@ -208,6 +208,7 @@ namespace QuickFix
                             certs.Add(cert);
                         }
                     }
+                    store.Close();
                     // Print label if certificate is not found.
                     if (certs.Count == 0)
                     {
