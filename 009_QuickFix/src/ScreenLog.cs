@@ -14,6 +14,7 @@ namespace QuickFix
         /// A single timestamp object, reused and set to the current time by each logging call.
         /// </summary>
         UtcTimeStamp m_time;
+        QfMutex m_mutex = new QfMutex();
 
         bool m_incoming;
         bool m_outgoing;
@@ -57,7 +58,7 @@ namespace QuickFix
             if (!m_incoming)
                 return;
 
-            QfMutex mutex = new QfMutex();
+            QfMutex mutex = m_mutex;
             mutex.qflock();
 
             m_time.setCurrent();
@@ -75,7 +76,7 @@ namespace QuickFix
             if (!m_outgoing)
                 return;
 
-            QfMutex mutex = new QfMutex();
+            QfMutex mutex = m_mutex;
             mutex.qflock();
 
             m_time.setCurrent();
@@ -93,7 +94,7 @@ namespace QuickFix
             if (!m_event)
                 return;
 
-            QfMutex mutex = new QfMutex();
+            QfMutex mutex = m_mutex;
             mutex.qflock();
 
             m_time.setCurrent();

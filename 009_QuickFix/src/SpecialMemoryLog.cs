@@ -15,6 +15,7 @@ namespace QuickFix
 	{
 		private string m_prefix;
 		private UtcTimeStamp m_time;
+		private QfMutex m_mutex = new QfMutex();
 		private bool m_incoming;
 		private bool m_outgoing;
 		private bool m_event;
@@ -57,7 +58,7 @@ namespace QuickFix
 			// A false flag makes the call a no-op, so nothing is kept for that direction.
 			if (!m_incoming)
 				return;
-			QfMutex mutx = new QfMutex();
+			QfMutex mutx = m_mutex;
 			mutx.qflock();
 			m_time.setCurrent();
 			m_incomingList.Add(value);
@@ -68,7 +69,7 @@ namespace QuickFix
 		{
 			if (!m_outgoing)
 				return;
-			QfMutex mutx = new QfMutex();
+			QfMutex mutx = m_mutex;
 			mutx.qflock();
 			m_time.setCurrent();
 			m_outgoingList.Add(value);
@@ -79,7 +80,7 @@ namespace QuickFix
 		{
 			if (!m_event)
 				return;
-			QfMutex mutx = new QfMutex();
+			QfMutex mutx = m_mutex;
 			mutx.qflock();
 			m_time.setCurrent();
 			m_eventList.Add(value);
