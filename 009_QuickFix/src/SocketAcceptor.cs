@@ -14,6 +14,7 @@ namespace QuickFix
 		private IDictionary<Int32, List<SessionID>> m_portToSessions = null;
 		private IDictionary<Socket, SocketConnection> m_connections = null;
 		private SessionSettings m_settings;
+		private double m_stopStartSeconds = 0;
 
 		public SocketAcceptor(Application application, MessageStoreFactory factory, SessionSettings settings)
 			: base(application, factory, settings)
@@ -70,11 +71,11 @@ namespace QuickFix
 				foreach (SessionID id in sessions)
 				{
                     if (s.get(id).has(SessionSettings.SOCKET_ACCEPT_PORT))
-                        port = (int)s.get().getLong(SessionSettings.SOCKET_ACCEPT_PORT);
+                        port = (int)s.get(id).getLong(SessionSettings.SOCKET_ACCEPT_PORT);
                     if (s.get(id).has(SessionSettings.SOCKET_REUSE_ADDRESS))
-                        reuse = s.get().getBool(SessionSettings.SOCKET_REUSE_ADDRESS);
+                        reuse = s.get(id).getBool(SessionSettings.SOCKET_REUSE_ADDRESS);
                     if (s.get(id).has(SessionSettings.SOCKET_NODELAY))
-                        noDelay = s.get().getBool(SessionSettings.SOCKET_NODELAY);
+                        noDelay = s.get(id).getBool(SessionSettings.SOCKET_NODELAY);
 					List<SessionID> list = null;
                     if (m_portToSessions.ContainsKey(port))
 						m_portToSessions[port].Add(id);
@@ -152,9 +153,13 @@ namespace QuickFix
 
             if (isStopped())
             {
-                firstTicks = DateTime.Now.Ticks;
-                TimeSpan processStartTime = new TimeSpan(firstTicks);
-                processStartSeconds = processStartTime.TotalSeconds;
+                if (m_stopStartSeconds == 0)
+                {
+                    firstTicks = DateTime.Now.Ticks;
+                    TimeSpan processStartTime = new TimeSpan(firstTicks);
+                    m_stopStartSeconds = processStartTime.TotalSeconds;
+                }
+                processStartSeconds = m_stopStartSeconds;
                 if (!isLoggedOn())
                 {
                         return false;
@@ -168,6 +173,8 @@ namespace QuickFix
                 	   return false;
                 }
             }
+            else
+                m_stopStartSeconds = 0;
             
             m_pServer.block(this, true);
             return true;
@@ -191,7 +198,7 @@ namespace QuickFix
                                                             server.getMonitor());
 
                 String msg = "Accepted connection from "
-                    + sSock.AddressFamily.ToString() + " on port " + port;
+                    + sSock.RemoteEndPoint.ToString() + " on port " + port;
                 Session.lookupSession(sessions[0]).getLog().onEvent(msg);
 			}
 		}
