@@ -95,6 +95,7 @@ namespace QuickFix
 			// Attempt to send (in case we aren't signaled)
 			if (!processQueue())
 			{
+				signal();
 				mutex.qfunlock();
 				return false;
 			}
