@@ -105,10 +105,10 @@ namespace QuickFix
             {
                 if ( noDelay )
                 {
-                    // noDelay turns on both the socket Debug option and NoDelay, which disables
+                    // noDelay turns on the TCP NoDelay option, which disables
                     // Nagle batching.
-                    s.SetSocketOption( SocketOptionLevel.Socket,
-                             SocketOptionName.Debug, true);
+                    s.SetSocketOption( SocketOptionLevel.Tcp,
+                             SocketOptionName.NoDelay, true);
                     s.NoDelay = true;
                 }
 
