@@ -50,6 +50,8 @@ namespace QuickFix
         /// socket.
         /// </summary>
         protected IDictionary<Socket, SocketConnection> m_pendingConnections;
+        private long startTime = 0;
+        private double nStartTime = 0.0f;
         
         public SocketInitiator(Application application, MessageStoreFactory factory, SessionSettings settings )
             : base( application, factory, settings )
@@ -202,10 +204,8 @@ namespace QuickFix
         /// </summary>
         public override bool onPoll()
         {
-            long startTime = 0;
             long nowTime = 0;
 
-            double nStartTime = 0.0f;
             double nNowTime = 0.0f;
             if (isStopped())
             {
@@ -230,6 +230,8 @@ namespace QuickFix
                 if ((nNowTime - 5.0f) >= nStartTime)
                     return false;
             }
+            else
+                startTime = 0;
 
             m_connector.block(this);
             return true;
