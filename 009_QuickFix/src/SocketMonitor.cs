@@ -63,6 +63,10 @@ namespace QuickFix
         /// Sockets closed by drop(), held until the next block() reports each one through onError.
         /// </summary>
         private Queue<Socket> m_dropped;
+        /// <summary>
+        /// Sockets passed to signal(), put on the write list when the interrupt socket is read.
+        /// </summary>
+        private Queue<Socket> m_signalled = new Queue<Socket>();
 
         /// <summary>
         /// Reusable argument lists for Socket.Select, which strips out the sockets that are not
@@ -110,8 +114,14 @@ namespace QuickFix
 
         public void Release()
         {
-            // Closes every socket in the read list, the interrupt socket included, then the
-            // signalling side; a socket held only in the connect or write list is not closed here.
+            // Closes every socket in the read list, the interrupt socket included, and every
+            // socket still connecting, then the signalling side.
+            foreach (Socket it in m_connectSockets)
+            {
+                if (it != null && ( it).Connected)
+                    (it).Shutdown(SocketShutdown.Both);
+                it.Close();
+            }
             foreach (Socket it in m_readSockets)
             {
                 if (it != null && ( it).Connected)
@@ -164,7 +174,8 @@ namespace QuickFix
         {
             if (m_readSockets.Contains(s) || m_writeSockets.Contains(s) || m_connectSockets.Contains(s))
             {
-                s.Shutdown(SocketShutdown.Both);
+                if (s.Connected)
+                    s.Shutdown(SocketShutdown.Both);
                 s.Close();
                 m_readSockets.Remove(s);
                 m_writeSockets.Remove(s);
@@ -232,11 +243,13 @@ namespace QuickFix
         }
 
         /// <summary>
-        /// Can be called from another thread to wake a block() that is waiting in Select. The
-        /// socket argument is not used, and send failures are swallowed.
+        /// Can be called from another thread to wake a block() that is waiting in Select, which
+        /// then watches the socket for writing. Send failures are swallowed.
         /// </summary>
         public void signal( Socket socket )
         {
+            lock (m_signalled)
+                m_signalled.Enqueue(socket);
             byte[] socket_buff = System.Text.Encoding.UTF8.GetBytes( "l\t" );
 
             try
@@ -366,11 +379,16 @@ namespace QuickFix
             {
                 Socket r = (Socket)readSet[i];
 
-                // The interrupt socket is not passed to the strategy; it goes into the write list
-                // instead, and addWrite accepts it because it is always in the read list.
+                // The interrupt socket is not passed to the strategy; the signal bytes waiting on
+                // it are read and discarded, and the signalled sockets go into the write list.
                 if (r == m_interrupt)
                 {
-                    addWrite(r);
+                    int available = r.Available;
+                    if (available > 0)
+                        r.Receive(new byte[available]);
+                    lock (m_signalled)
+                        while (m_signalled.Count > 0)
+                            addWrite(m_signalled.Dequeue());
                     continue;
                 }
 
@@ -380,24 +398,29 @@ namespace QuickFix
 
         void processWriteSet( ref Strategy strategy, ArrayList writeSet)
         {
-            foreach( Socket s in writeSet )
+            for (int i = 0; i < writeSet.Count; i++)
             {
-                // Only sockets that are still connecting are handled here: each moves to the read
-                // list and the strategy is told. Writable sockets from m_writeSockets get no
-                // callback in this method.
+                Socket s = (Socket)writeSet[i];
+                // Sockets that are still connecting move to the read list and the strategy is
+                // told. Writable sockets from m_writeSockets are passed to onWrite.
                 if ( m_connectSockets.Contains( s ) )
                 {
                     m_connectSockets.Remove(s);
                     m_readSockets.Add(s);
                     strategy.onConnect(this, s);
                 }
+                else if ( m_writeSockets.Contains( s ) )
+                {
+                    strategy.onWrite(this, s);
+                }
             }
         }
 
         void processExceptSet( ref Strategy strategy, ArrayList exceptSet)
         {
-            foreach (Socket s in exceptSet)
+            for (int i = 0; i < exceptSet.Count; i++)
             {
+                Socket s = (Socket)exceptSet[i];
                 strategy.onError(this, s);
             }
         }
