@@ -57,8 +57,8 @@ namespace QuickFix
 
 			if (noDelay)
 			{
-				socket.SetSocketOption( SocketOptionLevel.Socket,
-					SocketOptionName.Debug, true );
+				socket.SetSocketOption( SocketOptionLevel.Tcp,
+					SocketOptionName.NoDelay, true );
 				socket.NoDelay = noDelay;
 			}
 
@@ -79,7 +79,7 @@ namespace QuickFix
 			{
 				if (info.m_noDelay)
 				{
-					newSocket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.Debug, true);
+					newSocket.SetSocketOption(SocketOptionLevel.Tcp, SocketOptionName.NoDelay, true);
 					newSocket.NoDelay = info.m_noDelay;
 				}
                 m_monitor.addConnect(newSocket);
