@@ -159,11 +159,11 @@ namespace QuickFix
 
                         if (settings.has(SessionSettings.SOCKET_REUSE_ADDRESS))
                         {
-                            reuseAddress = s.get().getBool(SessionSettings.SOCKET_REUSE_ADDRESS);
+                            reuseAddress = settings.getBool(SessionSettings.SOCKET_REUSE_ADDRESS);
                         }
                         if (settings.has(SessionSettings.SOCKET_NODELAY))
                         {
-                            noDelay = s.get().getBool(SessionSettings.SOCKET_NODELAY);
+                            noDelay = settings.getBool(SessionSettings.SOCKET_NODELAY);
                         }
 
                         // A null result becomes a RuntimeError, which the catch below wraps again
@@ -176,10 +176,8 @@ namespace QuickFix
                         }
                         if (noDelay)
                         {
-                            // The Debug option is set as a marker; socketAcceptorThread reads it
-                            // back to turn on NoDelay for every connection accepted on this
-                            // socket.
-                            socket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.Debug, 1);
+                            // socketAcceptorThread reads NoDelay back to turn it on for every
+                            // connection accepted on this socket.
                             socket.NoDelay = true;
                         }
 
@@ -239,8 +237,8 @@ namespace QuickFix
                 }
             }
 
-            // threads refers to the same dictionary as m_threads, not a copy.
-            IDictionary<Socket, Thread> threads = m_threads;
+            // threads is a copy of m_threads, so later additions do not disturb the walk below.
+            IDictionary<Socket, Thread> threads = new Dictionary<Socket, Thread>(m_threads);
             mutex.qfunlock();
 
             foreach (KeyValuePair<Socket, Thread> i in threads)
@@ -310,16 +308,14 @@ namespace QuickFix
             Socket socket = info.m_socket;
             Int32 port = info.m_port;
 
-            int debug = 0;
-            // Reads back the marker that onInitialize set when SOCKET_NODELAY was on.
-            debug = (int)socket.GetSocketOption(SocketOptionLevel.Socket, SocketOptionName.Debug);
+            // Reads back the NoDelay that onInitialize set when SOCKET_NODELAY was on.
+            bool noDelay = socket.NoDelay;
             Socket newsocket;
             while (!pAcceptor.isStopped() && null != (newsocket = Utility.socket_accept(socket)))
             {
 
-                if (debug > 0)
+                if (noDelay)
                 {
-                    newsocket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.Debug, 1);
                     newsocket.NoDelay = true;
                 }
                 // Each connection receives every session configured for this port, and
@@ -331,7 +327,7 @@ namespace QuickFix
 
                 QfMutex mutex = new QfMutex();
                 mutex.qflock();
-                string account = "Accepted connection from " + socket.AddressFamily.ToString() +
+                string account = "Accepted connection from " + newsocket.RemoteEndPoint.ToString() +
                   " on port " + port.ToString();
                 pAcceptor.onEvent(account);
 

@@ -233,11 +233,12 @@ public class ThreadedSocketInitiator : Initiator
             }
 
             // Kill all threads if they haven't closed already
-            IDictionary<Socket, Thread> cpy = m_threads;
-            // cpy is the same dictionary as m_threads, so the Clear below empties m_threads
-            // itself. Each socket is shut down both ways and closed first, so its reader's read
-            // fails and the thread can end within the 500 ms join; a connection that has just
-            // ended may already be shut down, which is not an error here.
+            IDictionary<Socket, Thread> cpy = new Dictionary<Socket, Thread>(m_threads);
+            // cpy is a copy of m_threads, so later additions do not disturb the walk below, and
+            // the Clear below empties m_threads itself. Each socket is shut down both ways and
+            // closed first, so its reader's read fails and the thread can end within the 500 ms
+            // join; a connection that has just ended may already be shut down, which is not an
+            // error here.
             foreach (KeyValuePair<Socket, Thread> iter in cpy)
             {
                 try { iter.Key.Shutdown(System.Net.Sockets.SocketShutdown.Both); } catch (SocketException) { }
@@ -246,7 +247,7 @@ public class ThreadedSocketInitiator : Initiator
                     iter.Value.Join(500);
             }
 
-            cpy.Clear();
+            m_threads.Clear();
             m.qfunlock();
         }
     }
