@@ -261,7 +261,7 @@ namespace QuickFix
 			if (size <= 0)
 				throw new SocketRecvFailed(size);
 
-			string msg = System.Text.Encoding.UTF8.GetString(m_buffer, 0, size);
+			string msg = System.Text.Encoding.GetEncoding("ISO-8859-1").GetString(m_buffer, 0, size);
 
 			m_parser.addToStream(msg, size);
 		}
@@ -294,7 +294,9 @@ namespace QuickFix
 				return m_parser.readFixMessage(ref msg);
 			}
 			catch (MessageParseError)
-			{ }
+			{
+				msg = string.Empty;
+			}
 
 			return true; //Return true on error to try parse again.
 		}

@@ -218,7 +218,7 @@ public class ThreadedSocketConnection : Responder
 
                 // Only the first bytesRead bytes are decoded, because the buffer is reused on
                 // every call.
-                string msg = System.Text.UTF8Encoding.UTF8.GetString(m_buffer, 0, bytesRead);
+                string msg = System.Text.Encoding.GetEncoding("ISO-8859-1").GetString(m_buffer, 0, bytesRead);
                 m_parser.addToStream(msg, bytesRead);
             }
             else if (nEvent == 0)
@@ -264,8 +264,8 @@ public class ThreadedSocketConnection : Responder
     private static int buff_size = 16 * 1024;
 
     /// <summary>
-    /// Returns the parser's answer; on a MessageParseError it logs the error and returns true, so
-    /// processStream goes on to ask for the next message.
+    /// Returns the parser's answer; on a MessageParseError it logs the error and returns false, so
+    /// processStream stops until the next read.
     /// </summary>
     private bool readMessage(ref string msg)
     {
@@ -275,9 +275,12 @@ public class ThreadedSocketConnection : Responder
         }
         catch (MessageParseError ex)
         {
-            m_pSession.getLog().onEvent(ex.Message);
+            if (null != m_pSession)
+                m_pSession.getLog().onEvent(ex.Message);
+            else
+                m_log.onEvent(ex.Message);
         }
-        return true;
+        return false;
     }
     
     private void processStream()
@@ -348,7 +351,11 @@ public class ThreadedSocketConnection : Responder
         // Even after registration, the session is refused when its ID is not among the accepted
         // ones, and processStream then disconnects.
         if (!m_sessions.Contains(m_pSession.getSessionID()))
+        {
+            Session.unregisterSession(m_pSession.getSessionID());
+            m_pSession = null;
             return false;
+        }
         
         // Binding the responder lets the session send its outgoing messages through this
         // connection.
