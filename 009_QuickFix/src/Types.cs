@@ -138,7 +138,15 @@ namespace QuickFix
             }
             else
             {
-                return (QfDateTime)time2 - (QfDateTime)time1 < timeDiff;
+                UtcTimeOnly from = new UtcTimeOnly((QfDateTime)time1);
+
+                Int64 sessionTime = (QfDateTime)from - (QfDateTime)start;
+                if (sessionTime < 0)
+                {
+                    sessionTime = 86400 - (System.Math.Abs(sessionTime));
+                }
+
+                return (QfDateTime)time2 - (QfDateTime)time1 < (timeDiff - sessionTime);
             }
         }
 
@@ -156,8 +164,8 @@ namespace QuickFix
                 return false;
             }
 
-            Int32 jcd1 = time1.getJulianDate() - time1.getWeekDay();
-            Int32 jcd2 = time2.getJulianDate() - time2.getWeekDay();
+            Int32 jcd1 = time1.getJulianDate() - ((time1.getWeekDay() - startDay + 7) % 7);
+            Int32 jcd2 = time2.getJulianDate() - ((time2.getWeekDay() - startDay + 7) % 7);
             return jcd1 == jcd2;
         }
 
