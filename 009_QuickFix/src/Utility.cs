@@ -49,11 +49,18 @@ namespace QuickFix
 		{
 			// Port 0 asks the OS for any free port, which is read back from the bound endpoint.
 			Socket acceptor = socket_createAcceptor(0, true);
-			int port = ((IPEndPoint)acceptor.LocalEndPoint).Port;
-			Socket connector = socket_createConnector();
-			connector.Connect("127.0.0.1", port);
-			Socket aSock = acceptor.Accept();
-			return new KeyValuePair<Socket, Socket>(connector, aSock);
+			try
+			{
+				int port = ((IPEndPoint)acceptor.LocalEndPoint).Port;
+				Socket connector = socket_createConnector();
+				connector.Connect("127.0.0.1", port);
+				Socket aSock = acceptor.Accept();
+				return new KeyValuePair<Socket, Socket>(connector, aSock);
+			}
+			finally
+			{
+				acceptor.Close();
+			}
 		}
 
 		public static Socket socket_createAcceptor(int port, bool reuse)
