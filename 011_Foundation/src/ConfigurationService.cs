@@ -15,7 +15,7 @@ namespace Foundation
     public class ConfigurationService
     {
         private const string DEFAULT_UPDATE_SERVER_URL = "https://www.tradingclient.example/";
-        private const string BETA_SERVER_URL = "http://dret.fxplatform.example/";
+        private const string BETA_SERVER_URL = "https://dret.fxplatform.example/";
         private const string WHITELABEL_RELATIVE_PATH = "download/config/wl/20/";
         public const string STACK_CONF_FILENAME = "stack.conf";
         public const string E2EE_2FA_CONF_FILENAME = "2E.conf";
@@ -99,7 +99,10 @@ namespace Foundation
             // "0".
             RegistryKey registryKey = Registry.LocalMachine;
             registryKey = registryKey.OpenSubKey(@"SOFTWARE\Obmelor\Viking");
-            registryDebugModeEnabled = registryKey != null && !registryKey.GetValue("debugLevel", "0").Equals("0");
+            using (registryKey)
+            {
+                registryDebugModeEnabled = registryKey != null && !registryKey.GetValue("debugLevel", "0").Equals("0");
+            }
             registryDebugModeChecked = true;
             return registryDebugModeEnabled;
         }
