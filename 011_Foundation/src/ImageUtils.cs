@@ -19,8 +19,8 @@ namespace Foundation
                 throw new ArgumentException("Input file not found.");
             }
 
-            Image inputImage = Image.FromFile(inputImageFile);
             string outputFile;
+            using (Image inputImage = Image.FromFile(inputImageFile))
             using (Bitmap bitmap = new Bitmap(inputImage.Width, inputImage.Height, PixelFormat.Format24bppRgb))
             {
                 // Matching the source resolution makes DrawImageUnscaled draw at the same pixel
