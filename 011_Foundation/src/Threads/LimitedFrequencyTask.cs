@@ -2,8 +2,8 @@
  * Runs a delegate at most once per interval, measured in milliseconds, with a default of 200. A
  * call made after the interval has passed runs the delegate at once on the caller's thread. A call
  * inside the interval schedules one trailing run on a System.Timers timer thread for when the
- * interval ends, and further calls before then are dropped. The state is plain fields with no
- * locking.
+ * interval ends, and further calls before then are dropped. The state is plain fields guarded by a
+ * single lock.
  */
 using System.Timers;
 
@@ -20,6 +20,7 @@ namespace Foundation.Threads
 		private long _lastExecutedTime;
 		
 		private Timer _timer;
+		private readonly object _lock = new object();
 
 		public LimitedFrequencyTask(Task task, long interval)
 		{
@@ -34,6 +35,8 @@ namespace Foundation.Threads
 
 		public void Execute()
 		{
+			lock (_lock)
+			{
 			var time = TimeUtils.CurrentTimeMillis() - _lastExecutedTime;
 
 			if (time >= Interval)
@@ -56,6 +59,7 @@ namespace Foundation.Threads
 			_timer.AutoReset = false;
 			_timer.Elapsed += TimerListener;
 			_timer.Start();
+			}
 		}
 
 		private void RunTask()
@@ -66,8 +70,11 @@ namespace Foundation.Threads
 
 		private void TimerListener(object source, ElapsedEventArgs e)
 		{
+			lock (_lock)
+			{
 			RunTask();
 			_timer.Stop(); // Turn off this timer... prevent it from repeating
+			}
 		}
 	}
 }
