@@ -17,6 +17,10 @@ namespace Foundation
 
         public static DateTimeOffset DateTimeOffsetFor(DateTime dateTime, TimeZoneInfo timeZone)
         {
+            if (dateTime.Kind != DateTimeKind.Unspecified)
+            {
+                dateTime = TimeZoneInfo.ConvertTime(dateTime, timeZone);
+            }
             return new DateTimeOffset(dateTime, timeZone.GetUtcOffset(dateTime));
         }
     }
