@@ -39,8 +39,9 @@ namespace Foundation
         {
             // A single file overwrites the target. A directory copy creates the target tree, and
             // copying a file over one that already exists fails that step.
+            var directoryResult = FileOperationResult.Success;
             return IsDirectory(fromPath)
-                       ? PerformFileOperation(() => CopyDirectory(fromPath, toPath))
+                       ? WorstResult(new List<FileOperationResult> { PerformFileOperation(() => directoryResult = CopyDirectory(fromPath, toPath)), directoryResult })
                        : PerformFileOperation(() => File.Copy(fromPath, toPath, true));
         }
 
