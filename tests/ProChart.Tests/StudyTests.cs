@@ -51,5 +51,18 @@ namespace ProChart.Tests
             Assert.AreEqual(1.0, rsi.GetAxisHigh(), 1e-9);
             Assert.AreEqual(0.24, rsi.GetAxisLow(), 1e-9);
         }
+
+        [Test]
+        public void LarryWilliamsUsesTheBarsHighsAndLows()
+        {
+            ChartPanel panel = ChartFixture.Chart(Ramp(152, 100, 1));
+            panel.DoCommand("OSC;1;LarryWilliams;10");
+            Oscillator lw = panel.innerChart.GetOscillator(1);
+            lw.Calculate();
+            // Rising closes, high = close + 1, low = close - 1: over 11 bars the high is 1 above
+            // the close and the range is 12, so every bar gives -100 / 12.
+            Assert.AreEqual(-100.0 / 12, ((Indicator)lw.GetIndicators()[0]).displayValues[99], 1e-9);
+        }
+
     }
 }
