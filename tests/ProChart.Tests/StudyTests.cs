@@ -64,5 +64,19 @@ namespace ProChart.Tests
             Assert.AreEqual(-100.0 / 12, ((Indicator)lw.GetIndicators()[0]).displayValues[99], 1e-9);
         }
 
+        [Test]
+        public void MoneyFlowIndexWeighsEachBarsOwnFlow()
+        {
+            double[] closes = new double[152];
+            for (int i = 0; i < closes.Length; i++)
+                closes[i] = i % 2 == 0 ? 110 : 100;
+            ChartPanel panel = ChartFixture.Chart(closes);
+            panel.DoCommand("OSC;1;MoneyFlowIndex;14");
+            Oscillator mfi = panel.innerChart.GetOscillator(1);
+            mfi.Calculate();
+            // Last bar falls to 100: 7 rises at 110 and 8 falls at 100 give 100 - 100 / (1 + 770 / 800).
+            Assert.AreEqual(100 - 100 / (1 + 770.0 / 800), ((Indicator)mfi.GetIndicators()[0]).displayValues[99], 1e-9);
+        }
+
     }
 }
