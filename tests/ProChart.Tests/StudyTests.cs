@@ -78,5 +78,21 @@ namespace ProChart.Tests
             Assert.AreEqual(100 - 100 / (1 + 770.0 / 800), ((Indicator)mfi.GetIndicators()[0]).displayValues[99], 1e-9);
         }
 
+        [Test]
+        public void TripleExponentialMetaIndicatorShowsTheTripleAverage()
+        {
+            double[] closes = new double[152];
+            for (int i = 0; i < closes.Length; i++)
+                closes[i] = 100 + i % 7;
+            ChartPanel panel = ChartFixture.Chart(closes);
+            panel.DoCommand("STA;0;SimpleMovingAverage;5;0;0");
+            Study sma = panel.innerChart.GetStudy(0);
+            sma.Calculate();
+            MetaIndicator meta = new MetaIndicator(sma, MetaIndicator.TMA);
+            meta.maLength = 10;
+            meta.Calculate();
+            double[] parent = ((Indicator)sma.GetIndicators()[0]).displayValues;
+            Assert.AreEqual(Utilities.GetTEMA(parent, 10)[99], meta.displayValues[99], 1e-9);
+        }
     }
 }
