@@ -94,5 +94,16 @@ namespace ProChart.Tests
             double[] parent = ((Indicator)sma.GetIndicators()[0]).displayValues;
             Assert.AreEqual(Utilities.GetTEMA(parent, 10)[99], meta.displayValues[99], 1e-9);
         }
+
+        [Test]
+        public void ZigZagDollarOfASteadyRiseIsOneStraightLine()
+        {
+            ChartPanel panel = ChartFixture.Chart(Ramp(152, 100, 1));
+            panel.DoCommand("STA;0;ZigZagDollar;1;0");
+            Study zz = panel.innerChart.GetStudy(0);
+            zz.Calculate();
+            // Displayed closes 152..251 rise without a reversal: the line runs from 152 to 251.
+            Assert.AreEqual(204.0, ((Indicator)zz.GetIndicators()[0]).displayValues[52], 1e-9);
+        }
     }
 }
