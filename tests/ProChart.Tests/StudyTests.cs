@@ -105,5 +105,16 @@ namespace ProChart.Tests
             // Displayed closes 152..251 rise without a reversal: the line runs from 152 to 251.
             Assert.AreEqual(204.0, ((Indicator)zz.GetIndicators()[0]).displayValues[52], 1e-9);
         }
+
+        [Test]
+        public void RSquaredOfAStraightLineIsOne()
+        {
+            ChartPanel panel = ChartFixture.Chart(Ramp(152, 1.1, 0.0003));
+            panel.DoCommand("OSC;1;RSquared;14");
+            Oscillator r2 = panel.innerChart.GetOscillator(1);
+            r2.Calculate();
+            double[] v = ((Indicator)r2.GetIndicators()[0]).displayValues;
+            for (int i = 0; i < v.Length; i++) Assert.AreEqual(1.0, v[i], 1e-6, "bar " + i);
+        }
     }
 }
