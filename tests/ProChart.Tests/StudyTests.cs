@@ -116,5 +116,16 @@ namespace ProChart.Tests
             double[] v = ((Indicator)r2.GetIndicators()[0]).displayValues;
             for (int i = 0; i < v.Length; i++) Assert.AreEqual(1.0, v[i], 1e-6, "bar " + i);
         }
+
+        [Test]
+        public void VidyaFollowsARisingPriceWithALag()
+        {
+            ChartPanel panel = ChartFixture.Chart(Ramp(152, 100, 1));
+            panel.DoCommand("STA;0;VIDYA;14;20;0");
+            Study vidya = panel.innerChart.GetStudy(0);
+            vidya.Calculate();
+            // Smoothing 2/21 on a rise of 1 a bar settles 9.5 below the close of 251.
+            Assert.AreEqual(241.5, ((Indicator)vidya.GetIndicators()[0]).displayValues[99], 0.01);
+        }
     }
 }
