@@ -127,5 +127,14 @@ namespace ProChart.Tests
             // Smoothing 2/21 on a rise of 1 a bar settles 9.5 below the close of 251.
             Assert.AreEqual(241.5, ((Indicator)vidya.GetIndicators()[0]).displayValues[99], 0.01);
         }
+
+        [Test]
+        public void PivotPointsSeeNewYorkSummerTimeInJuly()
+        {
+            System.Reflection.MethodInfo dst = typeof(PivotPoints).GetMethod("isNycDaylightSavingTime",
+                System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
+            Assert.IsTrue((bool)dst.Invoke(new PivotPoints(), new object[] { new DateTime(2023, 7, 14, 12, 0, 0) }));
+            Assert.IsFalse((bool)dst.Invoke(new PivotPoints(), new object[] { new DateTime(2023, 1, 13, 12, 0, 0) }));
+        }
     }
 }
