@@ -210,5 +210,20 @@ namespace ProChart.Tests
             CollectionAssert.AreEqual(new string[] { "101", "102", "100", "101" }, new string[] { last[1], last[2], last[3], last[4] });
             Assert.AreEqual(6, last.Length);
         }
+
+        [Test]
+        public void TargetLinesStartAtTheThirdPressInThePriceWindow()
+        {
+            ChartPanel panel = app.GetChartPanel();
+            panel.SetSnapStyle(ChartPanel.SNAP_NONE);
+            panel.DoCommand("TGT");
+            int x = panel.innerChart.GetLeftEdge() + 100, y = panel.innerChart.GetWindowTopEdge(1) + 60;
+            panel.MousePressed(Mouse(x, y));
+            panel.MousePressed(Mouse(x + 50, y + 40));
+            panel.MousePressed(Mouse(x + 100, y + 120));
+            valrinex.prochart.tools.Trendline first = (valrinex.prochart.tools.Trendline)panel.innerChart.priceWindow.foregroundDrawObjects[0];
+            Assert.AreEqual("Target 1", first.descriptionString);
+            Assert.AreEqual(panel.DatumForPoint(new net.awt.Point(x + 100, y + 120), 1).GetY(), first.anchorOne.GetY(), 1e-9);
+        }
     }
 }
