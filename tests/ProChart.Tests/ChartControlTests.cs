@@ -225,5 +225,27 @@ namespace ProChart.Tests
             Assert.AreEqual("Target 1", first.descriptionString);
             Assert.AreEqual(panel.DatumForPoint(new net.awt.Point(x + 100, y + 120), 1).GetY(), first.anchorOne.GetY(), 1e-9);
         }
+
+        [Test]
+        public void ConfiguringAGannFanAfterAZoomKeepsItsAngles()
+        {
+            ChartPanel panel = app.GetChartPanel();
+            panel.DoCommand("GFA");
+            int x = panel.innerChart.GetRightEdge() - 200;
+            panel.MousePressed(Mouse(x, panel.innerChart.GetWindowTopEdge(1) + 150));
+            valrinex.prochart.tools.GannFan fan = (valrinex.prochart.tools.GannFan)panel.innerChart.priceWindow.foregroundDrawObjects[0];
+            panel.ZoomIn(3);
+            Paint(panel);
+            fan.UpdateConfiguration(fan.GetConfiguration());
+            valrinex.prochart.chart.GeometryTransform t = panel.GetWindowTransform(1);
+            int h = panel.GetSize().height;
+            for (int i = 0; i < fan.trendlines.Count; i++)
+            {
+                valrinex.prochart.tools.Trendline line = (valrinex.prochart.tools.Trendline)fan.trendlines[i];
+                net.awt.Point a = t.TopDownPoint(h, panel.innerChart.GetIndexForTime(line.anchorOne.GetTimestamp()), line.anchorOne.GetY());
+                net.awt.Point b = t.TopDownPoint(h, panel.innerChart.GetIndexForTime(line.anchorTwo.GetTimestamp()), line.anchorTwo.GetY());
+                Assert.AreEqual(valrinex.prochart.tools.GannFan.angles[i], (double)(a.y - b.y) / (b.x - a.x), 0.05 * valrinex.prochart.tools.GannFan.angles[i], "line " + i);
+            }
+        }
     }
 }
