@@ -90,5 +90,19 @@ namespace ProChart.Tests
             CollectionAssert.AreEqual(new double?[] { 100, 96 }, kagi.columnStarts);
             CollectionAssert.AreEqual(new double?[] { 96, 99 }, kagi.columnEnds);
         }
+
+        [Test]
+        public void SavedQuadrantLinesAreRestoredWithQuarterLinesHalfwayToHighAndLow()
+        {
+            ChartPanel panel = ChartFixture.Chart(Closes());
+            // Anchors at the midpoint 104, high 108.
+            panel.DoCommand("QUA;2023 0301 00:00;104;2023 0315 00:00;104;108;0;0;" + panel.commandProcessor.GetColorSaveString(net.awt.Color.blue) + ";");
+            valrinex.prochart.tools.QuadrantLines q = (valrinex.prochart.tools.QuadrantLines)panel.innerChart.priceWindow.foregroundDrawObjects[0];
+            q.BuildTrendlines();
+            double[] levels = new double[q.trendlines.Count];
+            for (int i = 0; i < levels.Length; i++)
+                levels[i] = ((valrinex.prochart.tools.Trendline)q.trendlines[i]).anchorOne.GetY();
+            CollectionAssert.AreEqual(new double[] { 104, 106, 102, 108, 100 }, levels);
+        }
     }
 }
