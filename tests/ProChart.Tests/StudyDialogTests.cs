@@ -41,5 +41,24 @@ namespace ProChart.Tests
             Assert.Less(shown.Width, 600);
             Assert.AreEqual(10, sma.GetPropertyValues()[0]);
         }
+
+        /// <summary>
+        /// Editing a saved time alert whose vertical line is on the chart: turning it into a
+        /// price-against-value condition gives the value operand instead of an invalid cast.
+        /// </summary>
+        [Test]
+        public void TimeAlertOnAVerticalLineCanBeChangedToAValueCondition()
+        {
+            ChartPanel panel = ChartFixture.Chart(new double[152]);
+            ConditionSetDialog dialog = new ConditionSetDialog(panel, new net.swing.JFrame("Chart"), false);
+            valrinex.prochart.tools.FixedVerticalLine line = new valrinex.prochart.tools.FixedVerticalLine(new System.DateTime(2023, 3, 1), net.awt.Color.black, 0, 1, panel.innerChart, "Time");
+            valrinex.prochart.alerts.Condition condition = new valrinex.prochart.alerts.Condition(panel.innerChart.priceWindow, line);
+            condition.measurable1 = new valrinex.prochart.alerts.MeasurableDate();
+            ConditionSetDialog.ConditionEditorPanel editor = (ConditionSetDialog.ConditionEditorPanel)dialog.GetConditionEditor(condition);
+            editor.measurableOneMenu.SetSelectedItem(Strings.GetString("ConditionSetDialog.price"));
+            editor.measurableTwoMenu.SetSelectedItem(Strings.GetString("ConditionSetDialog.value"));
+            Assert.IsInstanceOf<valrinex.prochart.alerts.MeasurableValue>(condition.measurable2);
+            dialog.Dispose();
+        }
     }
 }
