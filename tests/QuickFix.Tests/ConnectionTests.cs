@@ -266,5 +266,56 @@ namespace QuickFix.Tests
             }
             return text.ToString();
         }
+
+        [Test]
+        public void ThreadedInitiatorTakesAHeadlineInUtf8()
+        {
+            TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            int port = ((IPEndPoint)listener.LocalEndpoint).Port;
+            Encoding latin1 = Encoding.GetEncoding(28591);
+            // A server that writes its text in UTF-8 counts BodyLength and CheckSum over the bytes.
+            Message news = new Message();
+            Message.Header header = news.getHeader();
+            header.setField(new BeginString("FIX.4.4"));
+            header.setField(new MsgType("B"));
+            header.setField(new SenderCompID("SERVER"));
+            header.setField(new TargetCompID("CLIENT"));
+            header.setField(new IntField(Tags.MsgSeqNum, 2));
+            header.setField(new SendingTime(DateTime.UtcNow));
+            news.setField(148, latin1.GetString(Encoding.UTF8.GetBytes("Z\u00fcrich")));
+            Thread server = new Thread(() =>
+            {
+                try
+                {
+                    using (TcpClient connection = listener.AcceptTcpClient())
+                    {
+                        Stream stream = connection.GetStream();
+                        ReadMessage(stream);
+                        byte[] bytes = latin1.GetBytes(LogonReply().toString() + news.toString());
+                        stream.Write(bytes, 0, bytes.Length);
+                        ReadMessage(stream);
+                    }
+                }
+                catch (Exception) { }
+            });
+            server.IsBackground = true;
+            server.Start();
+
+            Recorder client = new Recorder();
+            ThreadedSocketInitiator initiator = new ThreadedSocketInitiator(client, new MemoryStoreFactory(),
+                Setup.Settings(true, port), null, new DefaultMessageFactory());
+            initiator.start();
+            try
+            {
+                Recorder.WaitFor(() => client.App.Count == 1, "the news");
+                Assert.AreEqual("Z\u00fcrich", Encoding.UTF8.GetString(latin1.GetBytes(client.App[0].getField(148))));
+            }
+            finally
+            {
+                initiator.stop();
+                listener.Stop();
+            }
+        }
     }
 }
