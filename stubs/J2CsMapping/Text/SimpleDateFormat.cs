@@ -194,11 +194,6 @@ namespace ILOG.J2CsMapping.Text
                 tokens.Add(new Token { literal = literal.ToString() });
         }
 
-        public string ToLocalizedPattern()
-        {
-            return pattern;
-        }
-
         public string ToPattern()
         {
             return pattern;
