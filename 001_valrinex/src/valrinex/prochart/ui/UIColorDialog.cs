@@ -8,7 +8,7 @@
  * string.
  */
 using System;
-using Egroup = ILOG.J2CsMapping.Collections.Collections;
+using Collections = ILOG.J2CsMapping.Collections.Collections;
 using StringTokenizer = ILOG.J2CsMapping.Util.StringTokenizer;
 using VeUICheckBoxMenuItem = valrinex.uicomp.VeUICheckBoxMenuItem;
 using VeUIHotKeyPanel = valrinex.uicomp.VeUIHotKeyPanel;
@@ -212,7 +212,7 @@ namespace valrinex.prochart.ui
 				FontComponent fc = new FontComponent(this, fontLabels[i]);
 				fontPanel.Add(fc);
 				maxFontLabelWidth = System.Math.Max(maxFontLabelWidth, fc.labelWidth);
-				Egroup.Add(labels, fc);
+				Collections.Add(labels, fc);
 			}
 			ILOG.J2CsMapping.Collections.IIterator labelIt = new ILOG.J2CsMapping.Collections.IteratorAdapter(labels.GetEnumerator());
 			while (labelIt.HasNext())
@@ -249,7 +249,7 @@ namespace valrinex.prochart.ui
 			{
 				JLabel label = new JLabel(Strings.GetString("UIColorDialog." + fieldLabels[i]));
 				
-				Egroup.Add(labels, label);
+				Collections.Add(labels, label);
 				
 				// Widths are collected so that every label in the column gets the widest one,
 				// which keeps the colour buttons aligned.
