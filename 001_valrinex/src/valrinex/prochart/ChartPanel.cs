@@ -272,16 +272,16 @@ namespace valrinex.prochart
             // Each name bound in the input map must match the key given to GetActionMap().Put, or
             // the keystroke does nothing.
             GetInputMap(1).Put(net.swing.KeyStroke.GetKeyStroke(1, 0),"zoomIn");
-            GetActionMap().Put("zoomIn", new Anonymous_C3(this));
+            GetActionMap().Put("zoomIn", new ZoomInAction(this));
            
             GetInputMap(1).Put(net.swing.KeyStroke.GetKeyStroke(2, 0),"zoomOut");
-            GetActionMap().Put("zoomOut", new Anonymous_C2(this));
+            GetActionMap().Put("zoomOut", new ZoomOutAction(this));
 
             GetInputMap(1).Put(net.swing.KeyStroke.GetKeyStroke(3, 0),"panRight");
-            GetActionMap().Put("panRight", new Anonymous_C1(this));
+            GetActionMap().Put("panRight", new PanRightAction(this));
     
             GetInputMap(1).Put(net.swing.KeyStroke.GetKeyStroke(4, 0),"panLeft");
-            GetActionMap().Put("panLeft", new Anonymous_C0(this));
+            GetActionMap().Put("panLeft", new PanLeftAction(this));
         }
 
 
@@ -290,7 +290,7 @@ namespace valrinex.prochart
 		/// its default factor of 15.
 		/// </summary>
 		[Serializable()]
-		public sealed class Anonymous_C3 : net.swing.AbstractAction
+		public sealed class ZoomInAction : net.swing.AbstractAction
 		{
             private readonly ChartPanel outer_ChartPanel;
 
@@ -299,7 +299,7 @@ namespace valrinex.prochart
 				outer_ChartPanel.ZoomIn();
 			}
 
-			public Anonymous_C3(ChartPanel chartPanel)
+			public ZoomInAction(ChartPanel chartPanel)
 			{
 				this.outer_ChartPanel = chartPanel;
 			}
@@ -311,7 +311,7 @@ namespace valrinex.prochart
 		/// when the whole range is already shown.
 		/// </summary>
 		[Serializable()]
-		public sealed class Anonymous_C2 : net.swing.AbstractAction
+		public sealed class ZoomOutAction : net.swing.AbstractAction
 		{
             private readonly ChartPanel outer_ChartPanel;
 
@@ -320,7 +320,7 @@ namespace valrinex.prochart
 				outer_ChartPanel.ZoomOut();
 			}
 
-			public Anonymous_C2(ChartPanel chartPanel)
+			public ZoomOutAction(ChartPanel chartPanel)
 			{
 				this.outer_ChartPanel = chartPanel;
 			}
@@ -332,7 +332,7 @@ namespace valrinex.prochart
 		/// already at the end.
 		/// </summary>
 		[Serializable()]
-		public sealed class Anonymous_C1 : net.swing.AbstractAction
+		public sealed class PanRightAction : net.swing.AbstractAction
 		{
             private readonly ChartPanel outer_ChartPanel;
 
@@ -341,7 +341,7 @@ namespace valrinex.prochart
 				outer_ChartPanel.PanRight();
 			}
 
-			public Anonymous_C1(ChartPanel chartPanel)
+			public PanRightAction(ChartPanel chartPanel)
 			{
 				this.outer_ChartPanel = chartPanel;
 			}
@@ -353,7 +353,7 @@ namespace valrinex.prochart
 		/// value is above 0.
 		/// </summary>
 		[Serializable()]
-		public sealed class Anonymous_C0 : net.swing.AbstractAction
+		public sealed class PanLeftAction : net.swing.AbstractAction
 		{
             private readonly ChartPanel outer_ChartPanel;
 
@@ -362,7 +362,7 @@ namespace valrinex.prochart
 				outer_ChartPanel.PanLeft();
 			}
 
-			public Anonymous_C0(ChartPanel chartPanel)
+			public PanLeftAction(ChartPanel chartPanel)
 			{
 				this.outer_ChartPanel = chartPanel;
 			}

@@ -79,7 +79,7 @@ namespace valrinex.prochart.ui
 			this.chartPanel = panel;
 			myConditions = new valrinex.prochart.alerts.ConditionSet();
 			BuildUI(createMode);
-			AddWindowListener(new valrinex.prochart.ui.ConditionSetDialog.Anonymous_C0(this));
+			AddWindowListener(new valrinex.prochart.ui.ConditionSetDialog.ClosingListener(this));
 		}
 
 		/// <summary>
@@ -486,7 +486,7 @@ namespace valrinex.prochart.ui
 		/// Window closing handler that points value operands of the saved set at chart lines again,
 		/// then refreshes alerts, the status table and the chart.
 		/// </summary>
-		sealed public class Anonymous_C0 : net.awt.events.WindowAdapter
+		sealed public class ClosingListener : net.awt.events.WindowAdapter
 		{
 			public override void WindowClosing(net.awt.events.WindowEvent e)
 			{
@@ -521,7 +521,7 @@ namespace valrinex.prochart.ui
 				__Enclosing.chartPanel.RedrawChart();
 			}
 
-			public Anonymous_C0(ConditionSetDialog enclosing)
+			public ClosingListener(ConditionSetDialog enclosing)
 			{
 				this.__Enclosing = enclosing;
 			}

@@ -56,7 +56,7 @@ namespace valrinex.prochart.ui
             this.alert = a;
             // Must run before SetAlert, because the ConditionPanels built there read symbol.
             this.symbol = this.alert.chartPanel.dataHandler.GetISIN();
-            this.AddWindowListener(new Anonymous_C0(this));
+            this.AddWindowListener(new ClosingListener(this));
             this.SetAlert(a);
         }
 
@@ -230,7 +230,7 @@ namespace valrinex.prochart.ui
         /// Window listener that sends the close box through the overridden SetVisible(false), so
         /// closing the window also clears the alert's visual-alert state.
         /// </summary>
-        public sealed class Anonymous_C0 : WindowAdapter
+        public sealed class ClosingListener : WindowAdapter
         {
             private readonly VisualAlert outer_VisualAlert;
 
@@ -239,7 +239,7 @@ namespace valrinex.prochart.ui
                 this.outer_VisualAlert.SetVisible(false);
             }
 
-            public Anonymous_C0(VisualAlert visualAlert)
+            public ClosingListener(VisualAlert visualAlert)
             {
                 this.outer_VisualAlert = visualAlert;
             }
