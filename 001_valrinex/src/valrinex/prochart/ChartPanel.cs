@@ -271,16 +271,16 @@ namespace valrinex.prochart
 
             // Each name bound in the input map must match the key given to GetActionMap().Put, or
             // the keystroke does nothing.
-            GetInputMap(1).Put(net.swing.KeyStroke.GetKeyStroke(1, 0),"zoomIn");
+            GetInputMap(WHEN_IN_FOCUSED_WINDOW).Put(net.swing.KeyStroke.GetKeyStroke(KeyEvent.VK_EQUALS, 0),"zoomIn");
             GetActionMap().Put("zoomIn", new ZoomInAction(this));
            
-            GetInputMap(1).Put(net.swing.KeyStroke.GetKeyStroke(2, 0),"zoomOut");
+            GetInputMap(WHEN_IN_FOCUSED_WINDOW).Put(net.swing.KeyStroke.GetKeyStroke(KeyEvent.VK_MINUS, 0),"zoomOut");
             GetActionMap().Put("zoomOut", new ZoomOutAction(this));
 
-            GetInputMap(1).Put(net.swing.KeyStroke.GetKeyStroke(3, 0),"panRight");
+            GetInputMap(WHEN_IN_FOCUSED_WINDOW).Put(net.swing.KeyStroke.GetKeyStroke(KeyEvent.VK_RIGHT, 0),"panRight");
             GetActionMap().Put("panRight", new PanRightAction(this));
     
-            GetInputMap(1).Put(net.swing.KeyStroke.GetKeyStroke(4, 0),"panLeft");
+            GetInputMap(WHEN_IN_FOCUSED_WINDOW).Put(net.swing.KeyStroke.GetKeyStroke(KeyEvent.VK_LEFT, 0),"panLeft");
             GetActionMap().Put("panLeft", new PanLeftAction(this));
         }
 
@@ -496,7 +496,7 @@ namespace valrinex.prochart
 			AddMouseWheelListener(this);
 			AddKeyListener(this);
 			// Forced, so base.SetCursor applies the default cursor whatever cursor is current.
-			SetCursor(net.awt.Cursor.GetPredefinedCursor(0), true);
+			SetCursor(net.awt.Cursor.GetPredefinedCursor(net.awt.Cursor.DEFAULT_CURSOR), true);
 		
 			// The command processor is created before the draw defaults are read, because
 			// defaultColor is stored on it.
@@ -986,7 +986,7 @@ namespace valrinex.prochart
             System.Threading.Thread thread = actionThread;
             actionThread = null;
             thread.Abort();
-            SetCursor(net.awt.Cursor.GetPredefinedCursor(0), true);
+            SetCursor(net.awt.Cursor.GetPredefinedCursor(net.awt.Cursor.DEFAULT_CURSOR), true);
         }
 
         public void AddConditionSet(ConditionSet cs)
@@ -1755,7 +1755,7 @@ namespace valrinex.prochart
                     }
                     if (warn)
                     {
-                        int choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Alert.deleteWarning"), Strings.GetString("Alert.deleteWarning.frameTitle"), 0);
+                        int choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Alert.deleteWarning"), Strings.GetString("Alert.deleteWarning.frameTitle"), net.swing.JOptionPane.YES_NO_OPTION);
                         if (choice != 0) return;
                     }
                     RemoveConditionSet(c);
@@ -2077,7 +2077,7 @@ namespace valrinex.prochart
                 {
                     if (((Trendline)(object)highlightedItem).HasCheckedConditions())
                     {
-                        int choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarning.frameTitle"), 0);
+                        int choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarning.frameTitle"), net.swing.JOptionPane.YES_NO_OPTION);
                         if (choice != 0) return false;
                         IIterator conditionIterator = ((Trendline)(object)highlightedItem).GetAlertConditions();
                         while (conditionIterator.HasNext())
@@ -2090,7 +2090,7 @@ namespace valrinex.prochart
                 {
                     if (((FixedVerticalLine)(object)highlightedItem).conditionOwner != null)
                     {
-                        int choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarning.frameTitle"), 0);
+                        int choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarning.frameTitle"), net.swing.JOptionPane.YES_NO_OPTION);
                         if (choice != 0) return false;
                         RemoveCondition(((FixedVerticalLine)(object)highlightedItem).conditionOwner);
                     }
@@ -2667,7 +2667,7 @@ namespace valrinex.prochart
                 {
                     currentPickable = null;
                 }
-                SetCursor(net.awt.Cursor.GetPredefinedCursor(0));
+                SetCursor(net.awt.Cursor.GetPredefinedCursor(net.awt.Cursor.DEFAULT_CURSOR));
             }
         }
         
@@ -2683,7 +2683,7 @@ namespace valrinex.prochart
             {
                 if (((Trendline)(object)p).HasCheckedConditions())
                 {
-                    choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarningFrameTitle"), 0);
+                    choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarningFrameTitle"), net.swing.JOptionPane.YES_NO_OPTION);
                     if (choice != 0) return;
                 }
                 IIterator conditionIterator = ((Trendline)(object)p).GetAlertConditions();
@@ -2696,7 +2696,7 @@ namespace valrinex.prochart
             {
                 if (((FixedVerticalLine)(object)p).conditionOwner != null)
                 {
-                    choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarningFrameTitle"), 0);
+                    choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarningFrameTitle"), net.swing.JOptionPane.YES_NO_OPTION);
                     if (choice != 0) return;
                 }
                 RemoveCondition(((FixedVerticalLine)(object)p).conditionOwner);
@@ -2705,7 +2705,7 @@ namespace valrinex.prochart
             {
                 if (ConditionSetInAlert((ConditionSet)(object)p))
                 {
-                    choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarningFrameTitle"), 0);
+                    choice = net.swing.JOptionPane.ShowConfirmDialog(this, Strings.GetString("Condition.deleteWarning"), Strings.GetString("Condition.deleteWarningFrameTitle"), net.swing.JOptionPane.YES_NO_OPTION);
                     if (choice != 0) return;
                 }
                 RemoveConditionSet((ConditionSet)(object)p);

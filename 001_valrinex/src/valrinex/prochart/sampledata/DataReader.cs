@@ -133,7 +133,7 @@ namespace valrinex.prochart.sampledata
 		{
 			duration = duration_0;
 			// 200 is the custom-range code; any other duration drops a previously set range.
-			if (duration_0 != 200)
+			if (duration_0 != IDataProducer_Constants.CUSTOM)
 			{
 				customStartDate = default(System.Nullable<DateTime>);
 				customEndDate = default(System.Nullable<DateTime>);

@@ -128,7 +128,7 @@ namespace valrinex.prochart.sampledata {
         /// </summary>
         public virtual void SetDuration(int duration_0) {
             this.duration = duration_0;
-            if (!(duration_0 == 200)) {
+            if (!(duration_0 == valrinex.prochart.IDataProducer_Constants.CUSTOM)) {
                 customStartDate = null;
                 customEndDate = null;
             }

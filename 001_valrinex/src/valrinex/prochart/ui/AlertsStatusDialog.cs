@@ -55,7 +55,7 @@ namespace valrinex.prochart.ui
             centerPanel.Add(new JLabel(Strings.GetString("AlertStatusDialog.helpMessage")), net.awt.BorderLayout.SOUTH);
             content.Add(centerPanel, net.awt.BorderLayout.CENTER);
             this.SetContentPane(content);
-            this.SetDefaultCloseOperation(2);
+            this.SetDefaultCloseOperation(WindowConstants_Constants.HIDE_ON_CLOSE);
             this.SetLocation(this.chartPanel.GetLocationOnScreen());
             this.Pack();
             // Walks up the panel's parent chain and stops at the first JDesktopPane. If none is
@@ -69,7 +69,7 @@ namespace valrinex.prochart.ui
             if (p != null)
                 ((JDesktopPane) p).Add(this);
             this.SetVisible(true);
-            this.alertsTable.SetSelectionMode(0);
+            this.alertsTable.SetSelectionMode(ListSelectionModel_Constants.SINGLE_SELECTION);
             // The selection listener is attached only after the dialog has been made visible.
             this.alertsTable.GetSelectionModel().AddListSelectionListener(this);
             this.alertsTable.SetPreferredSize(new net.awt.Dimension(600, 180));

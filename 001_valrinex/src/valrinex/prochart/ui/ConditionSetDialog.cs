@@ -238,7 +238,7 @@ namespace valrinex.prochart.ui
 			conditionsInUseList = new net.swing.DefaultListModel();
 			conditionsList = new net.swing.JList(conditionsInUseList);
 			conditionsList.AddListSelectionListener(this);
-			conditionsList.SetSelectionMode(0);
+			conditionsList.SetSelectionMode(net.swing.ListSelectionModel_Constants.SINGLE_SELECTION);
 			net.swing.JScrollPane scroller = new net.swing.JScrollPane(conditionsList, 0, 0);
 			scroller.SetBorder(net.swing.BorderFactory.CreateEmptyBorder(2, 2, 2, 2));
 			scroller.SetPreferredSize(new net.awt.Dimension(150, 130));
@@ -394,7 +394,7 @@ namespace valrinex.prochart.ui
 					// without deleting and leaves the dialog open.
 					if (chartPanel.ConditionSetInAlert(myConditions))
 					{
-						int n = net.swing.JOptionPane.ShowConfirmDialog(chartPanel, valrinex.prochart.Strings.GetString("Alert.deleteWarning"), valrinex.prochart.Strings.GetString("Alert.deleteWarningFrameTitle"), 0);
+						int n = net.swing.JOptionPane.ShowConfirmDialog(chartPanel, valrinex.prochart.Strings.GetString("Alert.deleteWarning"), valrinex.prochart.Strings.GetString("Alert.deleteWarningFrameTitle"), net.swing.JOptionPane.YES_NO_OPTION);
 						if (n != 0)
 							return;
 					}
@@ -1006,7 +1006,7 @@ namespace valrinex.prochart.ui
 			/// </summary>
 			public virtual void ItemStateChanged(net.awt.events.ItemEvent e)
 			{
-				if (e.GetStateChange() == 2)
+				if (e.GetStateChange() == net.awt.events.ItemEvent.DESELECTED)
 					return;
 				object source = e.Source;
 				// offset is 4 in a PriceWindow and 0 elsewhere; only a menu index past the price

@@ -167,7 +167,7 @@ namespace valrinex.prochart.ui
 			((JCheckBoxMenuItem) trendlineItems[0]).SetState(t.extendRight);
 			((JCheckBoxMenuItem) trendlineItems[1]).SetState(t.extendLeft);
 			((JCheckBoxMenuItem) trendlineItems[2]).SetState(t.useLabel);
-            ((JCheckBoxMenuItem)trendlineItems[3]).SetState(t.lineStyle == 2);
+            ((JCheckBoxMenuItem)trendlineItems[3]).SetState(t.lineStyle == valrinex.prochart.tools.Trendline.LINE);
 			configuringItems = false;
 		}
 		
@@ -179,9 +179,9 @@ namespace valrinex.prochart.ui
 			t.extendLeft = ((JCheckBoxMenuItem) trendlineItems[1]).GetState();
 			t.useLabel = ((JCheckBoxMenuItem) trendlineItems[2]).GetState();
             if (((JCheckBoxMenuItem)trendlineItems[3]).GetState())
-                t.lineStyle = 2;
+                t.lineStyle = valrinex.prochart.tools.Trendline.LINE;
             else
-                t.lineStyle = 3;
+                t.lineStyle = valrinex.prochart.tools.Trendline.DOT;
 
             // The GUI connector, when present, is told about the change.
             if (panel.GetGUIConnector() != null)

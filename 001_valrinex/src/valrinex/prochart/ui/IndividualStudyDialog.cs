@@ -513,7 +513,7 @@ namespace valrinex.prochart.ui
 				else
 				{
 					indicatorEditor.SetIndicator(ind);
-					if (ind.GetStyle() == 6)
+					if (ind.GetStyle() == valrinex.prochart.studies.Indicator.FILL_SPAN)
 					{
 						indicatorEditor.SetVisible(false);
 					}

@@ -25,7 +25,7 @@ namespace valrinex.prochart.ui
         /// </summary>
         public MailImageDialog(net.awt.image.BufferedImage img_0) : base(new JFrame(Strings.GetString("MailImageDialog.frameTitle")))
         {
-            this.SetDefaultCloseOperation(3);
+            this.SetDefaultCloseOperation(WindowConstants_Constants.DISPOSE_ON_CLOSE);
             // Image to be attached; it is passed unchanged to the Mailer on send.
             this.img = img_0;
             JPanel panel1 = new JPanel();

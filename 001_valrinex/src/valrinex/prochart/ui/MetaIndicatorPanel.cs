@@ -106,11 +106,11 @@ public class MetaIndicatorPanel : JPanel, ListSelectionListener, ItemListener, A
         IIterator it = new IteratorAdapter(s.GetMetaIndicators().GetEnumerator());
         while (it.HasNext()) {
             MetaIndicator ind = (MetaIndicator) it.Next();
-            if (ind.calculationType == 7) {
+            if (ind.calculationType == MetaIndicator.HORIZONTAL_LINE) {
                 HorizontalLinePropertiesPanel hlip = new HorizontalLinePropertiesPanel(this, ind);
                 indicatorsInUseListModel.AddElement(hlip);
             }
-            else if (ind.calculationType == 8) {
+            else if (ind.calculationType == MetaIndicator.FILL_SPAN) {
                 FillSpanPropertiesPanel fspip = new FillSpanPropertiesPanel(this, ind);
                 indicatorsInUseListModel.AddElement(fspip);
             }
@@ -252,7 +252,7 @@ public class MetaIndicatorPanel : JPanel, ListSelectionListener, ItemListener, A
             indicatorStyleComboBox.AddItem(metaIndicatorStyles[i]);
         }
         indicatorChooser.Add(indicatorStyleComboBox, BorderLayout.NORTH);
-        indicatorsInUseList.SetSelectionMode(0);
+        indicatorsInUseList.SetSelectionMode(ListSelectionModel_Constants.SINGLE_SELECTION);
         JScrollPane indicatorsScrollPane = new JScrollPane(indicatorsInUseList, 0, 0);
         indicatorsScrollPane.SetBorder(BorderFactory.CreateEmptyBorder(2, 2, 2, 2));
         indicatorsScrollPane.SetPreferredSize(new Dimension(100, 100));

@@ -22,9 +22,9 @@ namespace valrinex.prochart.ui
 
 		new public static Color subtleTextColor = new Color(Convert.ToInt32("a9a9a9", 16));
 
-		new public static Font smallTextFont = new Font("Arial", 0, 10);
-		new public static Font mediumTextFont = new Font("Arial", 0, 11);
-		new public static Font largeTextFont = new Font("Arial", 1, 14);
+		new public static Font smallTextFont = new Font("Arial", Font.PLAIN, 10);
+		new public static Font mediumTextFont = new Font("Arial", Font.PLAIN, 11);
+		new public static Font largeTextFont = new Font("Arial", Font.BOLD, 14);
 
 		new public Color textColor = Color.black;
 		new public Color downColor = Color.red.Darker();

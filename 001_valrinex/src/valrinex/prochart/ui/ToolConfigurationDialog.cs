@@ -96,7 +96,7 @@ using net.swing.border;
 			SetContentPane(pane);
 			SetModal(true);
 			Pack();
-			SetDefaultCloseOperation(3);
+			SetDefaultCloseOperation(WindowConstants_Constants.DISPOSE_ON_CLOSE);
 		}
 		
 		private AWTComponent GetWidget(System.Object o) {

@@ -327,7 +327,7 @@ namespace valrinex.prochart.ui
 			}
 			catch (System.Exception)
 			{
-				return new Font("Arial", 0, 12);
+				return new Font("Arial", Font.PLAIN, 12);
 			}
 		}
 		

@@ -154,7 +154,7 @@ namespace valrinex.prochart.ui.templates
 
             // Binds the keystroke to the "ESCAPE" action, which the action map below ties to
             // escapeAction.
-            InputMap inputMap = GetRootPane().GetInputMap(1);
+            InputMap inputMap = GetRootPane().GetInputMap(JComponent.WHEN_IN_FOCUSED_WINDOW);
             inputMap.Put(stroke, "ESCAPE");
             GetRootPane().GetActionMap().Put("ESCAPE", escapeAction);
 			
