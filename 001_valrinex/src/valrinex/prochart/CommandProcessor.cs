@@ -89,7 +89,7 @@ namespace valrinex.prochart
 		/// oscillator colors. Save strings can refer to a color by its slot number, so changing
 		/// this array changes how saved color indexes are read back.
 		/// </summary>
-		public net.awt.Color[] defaultColors = new net.awt.Color[]{new net.awt.Color((int) (0)), new net.awt.Color((int) (0x4F1E80)), new net.awt.Color((int) (0xFF)), new net.awt.Color((int) (0x006600)), new net.awt.Color((int) (0xE65C00)), new net.awt.Color((int) (0x00FFFF)), new net.awt.Color((int) (0x9400D3)), new net.awt.Color((int) (0x990099)), new net.awt.Color((int) (0xFF0000)), new net.awt.Color((int) (0xFF0099)), new net.awt.Color((int) (0xFF00FF)), new net.awt.Color((int) (0xFF8C00)), new net.awt.Color((int) (0xFFFF00)), new net.awt.Color((int) (0xFFFF99)), new net.awt.Color((int) (0xFFFFCC)), new net.awt.Color((int) (0xFFFFFF)), new net.awt.Color((int) (0)), new net.awt.Color((int) (0xFF0000)), new net.awt.Color((int) (0x99))};
+		public net.awt.Color[] defaultColors = new net.awt.Color[]{new net.awt.Color(0), new net.awt.Color(0x4F1E80), new net.awt.Color(0xFF), new net.awt.Color(0x006600), new net.awt.Color(0xE65C00), new net.awt.Color(0x00FFFF), new net.awt.Color(0x9400D3), new net.awt.Color(0x990099), new net.awt.Color(0xFF0000), new net.awt.Color(0xFF0099), new net.awt.Color(0xFF00FF), new net.awt.Color(0xFF8C00), new net.awt.Color(0xFFFF00), new net.awt.Color(0xFFFF99), new net.awt.Color(0xFFFFCC), new net.awt.Color(0xFFFFFF), new net.awt.Color(0), new net.awt.Color(0xFF0000), new net.awt.Color(0x99)};
 		/// <summary>
 		/// Set at the end of DoCommand to the tokenizer of the last command, holding whatever
 		/// tokens that command's handler didn't consume.
@@ -1422,7 +1422,7 @@ namespace valrinex.prochart
 			System.Collections.ArrayList cs = new System.Collections.ArrayList();
 			while (st.HasMoreTokens())
 			{
-				System.String s = (System.String) (st.NextToken());
+				System.String s = st.NextToken();
 				cs.Add(new net.awt.Color(System.Convert.ToInt32(s.Substring(2), 16)));
 			}
 			net.awt.Color[] colors = new net.awt.Color[cs.Count];
@@ -1693,7 +1693,7 @@ namespace valrinex.prochart
 				int lineStyle = System.Int32.Parse(st.NextToken());
 				// Datum takes milliseconds, so DateTime ticks (100 ns each) are divided by 10000;
 				// every draw-object helper below converts dates the same way.
-				valrinex.prochart.tools.Trendline t = new valrinex.prochart.tools.Trendline(new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / (long) (10000L), d2, null), lineStyle, c, panel, i);
+				valrinex.prochart.tools.Trendline t = new valrinex.prochart.tools.Trendline(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), lineStyle, c, panel, i);
 				t.lineStyle = lineStyle;
 				// Each flag is on only for the value 1; any other number turns it off.
 				if (st.HasMoreTokens())
@@ -1747,7 +1747,7 @@ namespace valrinex.prochart
 				// "0x"-or-index form read by GetColorFromSaveString, so a hex value in this
 				// position fails to parse.
 				int color = System.Int32.Parse(st.NextToken());
-				valrinex.prochart.tools.Pitchfork p = new valrinex.prochart.tools.Pitchfork(new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / (long) (10000L), d2, null), new valrinex.prochart.chart.Datum(date3.Value.Ticks / (long) (10000L), d3, null), lineStyle, defaultColors[color], panel, i);
+				valrinex.prochart.tools.Pitchfork p = new valrinex.prochart.tools.Pitchfork(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), new valrinex.prochart.chart.Datum(date3.Value.Ticks / 10000L, d3, null), lineStyle, defaultColors[color], panel, i);
 				
 				if (st.HasMoreTokens())
 				{
@@ -1783,7 +1783,7 @@ namespace valrinex.prochart
 				bool lower = st.NextToken().Equals("1");
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
 				
-				valrinex.prochart.tools.RaffChannels rf = new valrinex.prochart.tools.RaffChannels(new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / (long) (10000L), d2, null), c, width, upper, lower);
+				valrinex.prochart.tools.RaffChannels rf = new valrinex.prochart.tools.RaffChannels(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), c, width, upper, lower);
 				if (st.HasMoreTokens())
 				{
 					rf.descriptionString = st.NextToken();
@@ -1821,7 +1821,7 @@ namespace valrinex.prochart
 				bool lower = st.NextToken().Equals("1");
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
 				
-				valrinex.prochart.tools.StandardErrorChannel rf = new valrinex.prochart.tools.StandardErrorChannel(new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / (long) (10000L), d2, null), c, width, upper, lower);
+				valrinex.prochart.tools.StandardErrorChannel rf = new valrinex.prochart.tools.StandardErrorChannel(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), c, width, upper, lower);
 				if (st.HasMoreTokens())
 				{
 					rf.descriptionString = st.NextToken();
@@ -1857,7 +1857,7 @@ namespace valrinex.prochart
 				bool bottom = st.NextToken().Equals("1");
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
 				
-				valrinex.prochart.tools.TironeLevels rf = new valrinex.prochart.tools.TironeLevels(new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / (long) (10000L), d2, null), c, extent, top, bottom);
+				valrinex.prochart.tools.TironeLevels rf = new valrinex.prochart.tools.TironeLevels(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), c, extent, top, bottom);
 				if (st.HasMoreTokens())
 				{
 					rf.descriptionString = st.NextToken();
@@ -1891,7 +1891,7 @@ namespace valrinex.prochart
 				bool top = st.NextToken().Equals("1");
 				bool bottom = st.NextToken().Equals("1");
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
-				valrinex.prochart.tools.QuadrantLines rf = new valrinex.prochart.tools.QuadrantLines(new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / (long) (10000L), d2, null), c, extent, top, bottom);
+				valrinex.prochart.tools.QuadrantLines rf = new valrinex.prochart.tools.QuadrantLines(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), c, extent, top, bottom);
 				if (st.HasMoreTokens())
 				{
 					rf.descriptionString = st.NextToken();
@@ -1920,10 +1920,10 @@ namespace valrinex.prochart
 			{
 				System.Nullable<System.DateTime> date1 = ParseDate(st.NextToken());
 				double d1 = ParseDouble(st.NextToken());
-				valrinex.prochart.chart.Datum start = new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null);
+				valrinex.prochart.chart.Datum start = new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null);
 				System.Nullable<System.DateTime> date2 = ParseDate(st.NextToken());
 				double d2 = ParseDouble(st.NextToken());
-				valrinex.prochart.chart.Datum end = new valrinex.prochart.chart.Datum(date2.Value.Ticks / (long) (10000L), d2, null);
+				valrinex.prochart.chart.Datum end = new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null);
 				valrinex.prochart.chart.Datum early = end;
 				// For type 4 the extra point is read straight after the end point, so both the
 				// point and the anchor flag must be present or parsing fails.
@@ -1931,7 +1931,7 @@ namespace valrinex.prochart
 				{
 					System.Nullable<System.DateTime> eDate = ParseDate(st.NextToken());
 					double th = ParseDouble(st.NextToken());
-					early = new valrinex.prochart.chart.Datum(eDate.Value.Ticks / (long) (10000L), th, null);
+					early = new valrinex.prochart.chart.Datum(eDate.Value.Ticks / 10000L, th, null);
 				}
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
 				bool er = st.NextToken().Equals("1");
@@ -1994,7 +1994,7 @@ namespace valrinex.prochart
 				// token follows; when one does, the object is told its new window before it is
 				// added to it.
 				int wind = 1;
-				valrinex.prochart.tools.SpeedLines t = new valrinex.prochart.tools.SpeedLines(new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / (long) (10000L), d2, null), c, out_Renamed, labels, panel, wind);
+				valrinex.prochart.tools.SpeedLines t = new valrinex.prochart.tools.SpeedLines(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), c, out_Renamed, labels, panel, wind);
 				if (st.HasMoreTokens())
 				{
 					t.descriptionString = st.NextToken();
@@ -2037,7 +2037,7 @@ namespace valrinex.prochart
 				}
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
 				int w = System.Int32.Parse(st.NextToken());
-				valrinex.prochart.tools.GannFan gann = new valrinex.prochart.tools.GannFan(new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null), c, w, val, date2, panel);
+				valrinex.prochart.tools.GannFan gann = new valrinex.prochart.tools.GannFan(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), c, w, val, date2, panel);
 				this.chart.AddForegroundDrawObject(gann, 1);
 				panel.RedrawChart();
 			}
@@ -2060,7 +2060,7 @@ namespace valrinex.prochart
 				System.Collections.ArrayList dates = new System.Collections.ArrayList();
 				System.Nullable<System.DateTime> d = ParseDate(st.NextToken());
 				
-				dates.Add(d.Value.Ticks / (long) (10000L));
+				dates.Add(d.Value.Ticks / 10000L);
 				// With 9 tokens left (seven dates, window, width) all seven dates are read and
 				// then window and width; with only window and width left the date loop is skipped.
 				if (st.CountTokens() > 5)
@@ -2070,7 +2070,7 @@ namespace valrinex.prochart
 						if (st.HasMoreTokens())
 						{
 							d = ParseDate(st.NextToken());
-							dates.Add(d.Value.Ticks / (long) (10000L));
+							dates.Add(d.Value.Ticks / 10000L);
 						}
 					}
 				}
@@ -2107,7 +2107,7 @@ namespace valrinex.prochart
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
 				int fill = System.Int32.Parse(st.NextToken());
 				System.String desc = st.NextToken();
-				valrinex.prochart.tools.Oval r = new valrinex.prochart.tools.Oval(new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / (long) (10000L), d2, null), panel, i);
+				valrinex.prochart.tools.Oval r = new valrinex.prochart.tools.Oval(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), panel, i);
 				r.color = c;
 				r.doFill = fill == 1;
 				r.descriptionString = desc;
@@ -2147,7 +2147,7 @@ namespace valrinex.prochart
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
 				int fill = System.Int32.Parse(st.NextToken());
 				System.String desc = st.NextToken();
-				valrinex.prochart.tools.Rectangle r = new valrinex.prochart.tools.Rectangle(new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / (long) (10000L), d2, null), panel, i);
+				valrinex.prochart.tools.Rectangle r = new valrinex.prochart.tools.Rectangle(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), panel, i);
 				r.color = c;
 				r.doFill = fill == 1;
 				r.descriptionString = desc;
@@ -2188,7 +2188,7 @@ namespace valrinex.prochart
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
 				int fill = System.Int32.Parse(st.NextToken());
 				System.String desc = st.NextToken();
-				valrinex.prochart.tools.Triangle t = new valrinex.prochart.tools.Triangle(new valrinex.prochart.chart.Datum(date1.Value.Ticks / (long) (10000L), d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / (long) (10000L), d2, null), new valrinex.prochart.chart.Datum(date3.Value.Ticks / (long) (10000L), d3, null), panel, i, c, fill, desc);
+				valrinex.prochart.tools.Triangle t = new valrinex.prochart.tools.Triangle(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), new valrinex.prochart.chart.Datum(date3.Value.Ticks / 10000L, d3, null), panel, i, c, fill, desc);
 				if (st.HasMoreTokens())
 				{
 					t.lineWidth = System.Int32.Parse(st.NextToken());
@@ -2281,7 +2281,7 @@ namespace valrinex.prochart
 				{
 					c = GetColorFromSaveString(st.NextToken());
 				}
-				valrinex.prochart.tools.TextMarker m = new valrinex.prochart.tools.TextMarker(new valrinex.prochart.chart.Datum(date.Value.Ticks / (long) (10000L), d, null), i, s, panel, winNum);
+				valrinex.prochart.tools.TextMarker m = new valrinex.prochart.tools.TextMarker(new valrinex.prochart.chart.Datum(date.Value.Ticks / 10000L, d, null), i, s, panel, winNum);
 				m.color = c;
 				this.chart.AddForegroundDrawObject(m, winNum);
 			}
@@ -2313,7 +2313,7 @@ namespace valrinex.prochart
 				}
 				// A first token of 0 passes true to the marker and any other value false, the same
 				// mapping BSA uses. The optional text is set after the marker is added.
-				valrinex.prochart.tools.BuySellMarker f = new valrinex.prochart.tools.BuySellMarker(new valrinex.prochart.chart.Datum(date.Value.Ticks / (long) (10000L), d, null), buy == 0, panel);
+				valrinex.prochart.tools.BuySellMarker f = new valrinex.prochart.tools.BuySellMarker(new valrinex.prochart.chart.Datum(date.Value.Ticks / 10000L, d, null), buy == 0, panel);
 				f.SetWindow(window);
 				f.SetChartPanel(panel);
 				this.chart.AddForegroundDrawObject(f, window);
@@ -2343,7 +2343,7 @@ namespace valrinex.prochart
 				double d = ParseDouble(st.NextToken());
 				
 				int window = System.Int32.Parse(st.NextToken());
-				valrinex.prochart.tools.UpDownMarker f = new valrinex.prochart.tools.UpDownMarker(new valrinex.prochart.chart.Datum(date.Value.Ticks / (long) (10000L), d, null), buy == 0, window, panel);
+				valrinex.prochart.tools.UpDownMarker f = new valrinex.prochart.tools.UpDownMarker(new valrinex.prochart.chart.Datum(date.Value.Ticks / 10000L, d, null), buy == 0, window, panel);
 				f.SetChartPanel(panel);
 				this.chart.AddForegroundDrawObject(f, window);
 			}
