@@ -211,8 +211,7 @@ namespace valrinex.prochart
 		protected internal Point GetAnchorLocation()
 		{
 			GeometryTransform xfm = GetTransform();
-			Point p = xfm.Point(GetAnchorIndex(), this.m_datum.GetY());
-			return p;
+			return xfm.Point(GetAnchorIndex(), this.m_datum.GetY());
 		}
 		
 		protected internal Point GetRightEdge()

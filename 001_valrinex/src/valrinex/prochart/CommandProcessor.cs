@@ -3034,8 +3034,7 @@ namespace valrinex.prochart
 				t = "0" + t;
 			if (u.Length == 1)
 				u = "0" + u;
-			System.String str = "0x" + s + t + u;
-			return str;
+			return "0x" + s + t + u;
 		}
 		
 		/// <summary>
@@ -3092,8 +3091,7 @@ namespace valrinex.prochart
 				t = "0" + t;
 			if (u.Length == 1)
 				u = "0" + u;
-			System.String str = "0x" + s + t + u;
-			return str;
+			return "0x" + s + t + u;
 		}
 		
 		/// <summary>
@@ -3341,8 +3339,7 @@ namespace valrinex.prochart
 			
 			try
 			{
-				System.Nullable<System.DateTime> d = new System.Nullable<System.DateTime>(dateParser.Parse(ins0));
-				return d;
+				return new System.Nullable<System.DateTime>(dateParser.Parse(ins0));
 			}
 			catch (ILOG.J2CsMapping.Util.ParseException e)
 			{

@@ -1240,8 +1240,7 @@ namespace valrinex.prochart {
 			// After-bar times continue from endDataTime, one step per slot, for as many slots as
 			// the command processor reserves on the right.
 			int afterBars = panel.commandProcessor.GetAfterBars();
-			System.Nullable<System.DateTime>[] afterBarDateTimeValues = CreateAfterBarDateTimeValues(afterBars, endDataTime);
-			return afterBarDateTimeValues;
+			return CreateAfterBarDateTimeValues(afterBars, endDataTime);
 		}
 
 		/// <summary> Returns the size of the marketdata vector

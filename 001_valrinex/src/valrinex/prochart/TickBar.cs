@@ -59,7 +59,6 @@ namespace valrinex.prochart
 		
 		public void  Draw(net.awt.Graphics g)
 		{
-			bool hahahah = false;
 		}
 		
 		internal OHLCV MakeBar(System.Nullable<System.DateTime> time)
@@ -84,14 +83,12 @@ namespace valrinex.prochart
 		{
 			// The timestamp is DateTime.Now in milliseconds, because Ticks counts 100-nanosecond
 			// units.
-			Datum hello = new Datum((double) (System.DateTime.Now.Ticks / 10000), high, low, open, close);
-			return hello;
+			return new Datum((double) (System.DateTime.Now.Ticks / 10000), high, low, open, close);
 		}
 		
 		internal Datum VolumeDataFromCurrentValues()
 		{
-			Datum hello = new Datum((double) (System.DateTime.Now.Ticks / 10000), volume, (Globals) null);
-			return hello;
+			return new Datum((double) (System.DateTime.Now.Ticks / 10000), volume, (Globals) null);
 		}
 	}
 }

@@ -586,8 +586,7 @@ namespace valrinex.prochart.chart
 		/// instead of throwing, because the division is done on doubles.
 		/// </summary>
 		protected internal double VPixels(int pixels, int height) {
-			double var = (double)pixels/(double)height;
-			return var;
+			return (double)pixels/(double)height;
 		}
 
 		/// <summary>

@@ -114,8 +114,7 @@ namespace valrinex.prochart.chart
             // millisecond; e.g. x = 1500.7 gives 1500 * 10,000 = 15,000,000 ticks, which is 1.5
             // seconds after DateTime's zero tick. X must give a tick count within DateTime's
             // range, or the DateTime constructor throws.
-            System.Nullable<System.DateTime> timestamp = new System.Nullable<System.DateTime>(new System.DateTime((long)x * TimeSpan.TicksPerMillisecond));
-            return timestamp;
+            return new System.Nullable<System.DateTime>(new System.DateTime((long)x * TimeSpan.TicksPerMillisecond));
         }
 		
 		/// <summary> Returns the opening value of this datum

@@ -294,8 +294,7 @@ namespace valrinex.prochart.chart {
 				return retString;
 			}
 			catch (System.Exception) {
-				System.String[] retString = new System.String[0];
-				return retString;
+				return new System.String[0];
 			}
 		}
 

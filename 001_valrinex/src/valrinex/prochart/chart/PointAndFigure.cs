@@ -453,8 +453,7 @@ public class PointAndFigure:Configurable
 			}
 			catch (Exception /*e*/)
 			{
-				String[] r = new String[0];
-				return r;
+				return new String[0];
 			}
 		}
 

@@ -228,9 +228,7 @@ namespace valrinex.prochart.chart
 		
 		private GeometryTransform BuildDataTransform()
 		{
-			GeometryTransform xfm = new GeometryTransform(plotarea, timeAxis, yAxis);
-			
-			return xfm;
+			return new GeometryTransform(plotarea, timeAxis, yAxis);
 		}
 		
         public override ToolConfiguration GetConfiguration()
@@ -309,8 +307,7 @@ namespace valrinex.prochart.chart
             }
             catch (System.Exception)
             {
-                String[] strs = new String[0];
-                return strs;
+                return new String[0];
             }
         }
 

@@ -138,8 +138,7 @@ namespace valrinex.prochart.customstudy
 		public System.String GetSaveString()
 		{
 			// Writes only the opening tag; the script, notes and indicators are not included.
-			System.String saveString = "<CUSTOMSTUDY>\n";
-			return saveString;
+			return "<CUSTOMSTUDY>\n";
 		}
 		
 		public  override void  SetParamString(System.String ins0)

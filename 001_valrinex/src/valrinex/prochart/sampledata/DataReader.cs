@@ -178,8 +178,7 @@ namespace valrinex.prochart.sampledata
 
 		public virtual System.Nullable<DateTime>[] GetCustomDuration()
 		{
-			System.Nullable<DateTime>[] result = new System.Nullable<DateTime>[] { customStartDate, customEndDate };
-			return result;
+			return new System.Nullable<DateTime>[] { customStartDate, customEndDate };
 		}
 
 		/// <summary>

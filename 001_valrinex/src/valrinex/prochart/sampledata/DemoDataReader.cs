@@ -163,8 +163,7 @@ namespace valrinex.prochart.sampledata {
         }
 
         public virtual DateTime?[] GetCustomDuration() {
-            DateTime?[] res = ((DateTime?[]) (new DateTime?[] { customStartDate, customEndDate }));
-            return res;
+            return new DateTime?[] { customStartDate, customEndDate };
         }
 
         /// <summary>

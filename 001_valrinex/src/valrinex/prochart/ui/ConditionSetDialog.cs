@@ -249,8 +249,7 @@ namespace valrinex.prochart.ui
 
 		internal net.swing.JPanel GetConditionEditor(valrinex.prochart.alerts.Condition condition)
 		{
-			net.swing.JPanel p = new valrinex.prochart.ui.ConditionSetDialog.ConditionEditorPanel(this, condition);
-			return p;
+			return new valrinex.prochart.ui.ConditionSetDialog.ConditionEditorPanel(this, condition);
 		}
 
 		/// <summary>

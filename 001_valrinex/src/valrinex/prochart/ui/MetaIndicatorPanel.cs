@@ -225,16 +225,13 @@ public class MetaIndicatorPanel : JPanel, ListSelectionListener, ItemListener, A
         for (int i = 1; i < metaIndicatorStyles.Length; i++)
             if (s.Equals(metaIndicatorStyles[i])) {
 				if (i < HORIZ_LINE_INDEX) {
-					PropertiesPanel p = new MovingAveragePropertiesPanel(this, new MetaIndicator(parentStudy, metaIndicatorMATypes[i]));
-					return p;
+					return new MovingAveragePropertiesPanel(this, new MetaIndicator(parentStudy, metaIndicatorMATypes[i]));
 				}
 				else if (i == HORIZ_LINE_INDEX) {
-					PropertiesPanel p = new HorizontalLinePropertiesPanel(this, new MetaIndicator(parentStudy, metaIndicatorMATypes[i]));
-					return p;
+					return new HorizontalLinePropertiesPanel(this, new MetaIndicator(parentStudy, metaIndicatorMATypes[i]));
 				}
                 else if (i == FILL_SPAN_INDEX) {
-                    PropertiesPanel p = new FillSpanPropertiesPanel(this, new MetaIndicator(parentStudy, metaIndicatorMATypes[i]));
-                    return p;
+                    return new FillSpanPropertiesPanel(this, new MetaIndicator(parentStudy, metaIndicatorMATypes[i]));
                 }
             }
         return new PropertiesPanel();

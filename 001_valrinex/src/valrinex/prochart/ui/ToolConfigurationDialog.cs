@@ -266,8 +266,7 @@ using net.swing.border;
 					JPanel panel = (JPanel) c;
 					AWTComponent[] components = panel.GetComponents();
 					JSpinner dateSpinner = (JSpinner) components[1];
-					System.Nullable<System.DateTime> timestamp = ((System.Nullable<System.DateTime>) dateSpinner.GetValue());
-					return timestamp;
+					return ((System.Nullable<System.DateTime>) dateSpinner.GetValue());
 				} catch (System.Exception e) {
 					PChart.Log(e);
 					return o;

@@ -290,8 +290,7 @@ namespace valrinex.prochart.ui
 				// unknown name, a null obj or a non-Color value all end in the catch and yield
 				// black.
 				System.Reflection.FieldInfo field = typeof(StyleConstants).GetField(name);
-				Color o = (Color) field.GetValue(obj);
-				return o;
+				return (Color) field.GetValue(obj);
 			}
 			catch (System.Exception)
 			{
@@ -322,8 +321,7 @@ namespace valrinex.prochart.ui
 				// getSmallTextFont. Any failure returns a 12-point Arial font with style 0
 				// instead.
 				System.Reflection.MethodInfo method = ILOG.J2CsMapping.Reflect.Helper.GetMethod(obj.GetType(), "get" + name, null);
-				Font f = (Font) ILOG.J2CsMapping.Reflect.Helper.Invoke(method, obj, (System.Object[]) null);
-				return f;
+				return (Font) ILOG.J2CsMapping.Reflect.Helper.Invoke(method, obj, (System.Object[]) null);
 			}
 			catch (System.Exception)
 			{

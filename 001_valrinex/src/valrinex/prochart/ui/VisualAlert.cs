@@ -190,8 +190,7 @@ namespace valrinex.prochart.ui
                     return Strings.GetString("AlertDialog.value");
                 else if (value_ren is valrinex.prochart.studies.Indicator)
                 {
-                    string s = ((valrinex.prochart.studies.Indicator) value_ren).GetParentStudy().GetName() + "," + ((valrinex.prochart.studies.Indicator) value_ren).GetName();
-                    return s;
+                    return ((valrinex.prochart.studies.Indicator) value_ren).GetParentStudy().GetName() + "," + ((valrinex.prochart.studies.Indicator) value_ren).GetName();
                 }
                 else if (value_ren is valrinex.prochart.tools.Trendline)
                 {

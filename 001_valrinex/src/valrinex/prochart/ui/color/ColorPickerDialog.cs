@@ -173,8 +173,7 @@ namespace valrinex.prochart.ui.color
 			if (G.Length == 1) G = "0" + G;
 			if (B.Length == 1) B = "0" + B;
 			
-			System.String c = "0x" + R + G + B;
-			return c;
+			return "0x" + R + G + B;
 		}
 		
 		public sealed class AnonymousClassJComponent:JComponent

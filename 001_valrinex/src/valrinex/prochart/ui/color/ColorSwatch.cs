@@ -60,8 +60,7 @@ namespace valrinex.prochart.ui.color
 				int b = 255 - r;
 				try
 					{
-					Color tmp = new Color(r, g, b);
-					return tmp;
+					return new Color(r, g, b);
 					}
 				catch (System.Exception ex)
 					{
@@ -76,8 +75,7 @@ namespace valrinex.prochart.ui.color
 			// Points on the strip give a grey that lightens downward: y = 64 on a 128-pixel-high
 			// component gives 127.
 			int gray = (int)(255.0 * (((float)p.y) / ((float)this.GetSize().height)));
-			Color tmpGray = new Color(gray, gray, gray);
-			return tmpGray;
+			return new Color(gray, gray, gray);
 			}
 		
 		internal net.awt.Point RGBToPoint(Color c)
@@ -95,8 +93,7 @@ namespace valrinex.prochart.ui.color
 				// Greys go to the middle of the strip (x = 136) at a height proportional to their
 				// level, matching PointToRGB's strip branch.
 				int gy = (int)(((float)swatchSize) * ((float)r / 255.0));
-				net.awt.Point p = new net.awt.Point(swatchSize + 8, gy);
-				return p;
+				return new net.awt.Point(swatchSize + 8, gy);
 				}
 			
 			// Other colours map back through red and green only, since in the field blue is fixed
