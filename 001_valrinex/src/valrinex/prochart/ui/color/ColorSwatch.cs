@@ -124,8 +124,7 @@ namespace valrinex.prochart.ui.color
 					{
 					for (int gr = 0, j = 0; gr < 255; gr += step, j += w)
 						{
-						Color tmp = new Color(r, gr, 255 - r);
-						offGraphics.SetColor(tmp);
+						offGraphics.SetColor(new Color(r, gr, 255 - r));
 						offGraphics.FillRect(i, j, w, w);
 						}
 					}
