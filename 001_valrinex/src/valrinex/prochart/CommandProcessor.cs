@@ -1934,7 +1934,7 @@ namespace valrinex.prochart
 					early = new valrinex.prochart.chart.Datum(eDate.Value.Ticks / 10000L, th, null);
 				}
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
-				bool er = st.NextToken().Equals("1");
+				bool extendRight = st.NextToken().Equals("1");
 				bool labels = st.NextToken().Equals("1");
 				bool anchor = true;
 				if (type == 4)
@@ -1942,7 +1942,7 @@ namespace valrinex.prochart
 				valrinex.prochart.tools.Fibonacci f = new valrinex.prochart.tools.Fibonacci(start, end, early, panel);
 				f.color = c;
 				f.style = type;
-				f.extendRight = er;
+				f.extendRight = extendRight;
 				f.useLabels = labels;
 				f.anchorLines = anchor;
 				// Up to FiboValues().Length level overrides are read in order. The window token is
@@ -1988,13 +1988,13 @@ namespace valrinex.prochart
 				System.Nullable<System.DateTime> date2 = ParseDate(st.NextToken());
 				double d2 = ParseDouble(st.NextToken());
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
-				bool out_Renamed = st.NextToken().Equals("1");
+				bool extendRight = st.NextToken().Equals("1");
 				bool labels = st.NextToken().Equals("1");
 				// Window 1 is both the constructor default and the add target unless a window
 				// token follows; when one does, the object is told its new window before it is
 				// added to it.
 				int wind = 1;
-				valrinex.prochart.tools.SpeedLines t = new valrinex.prochart.tools.SpeedLines(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), c, out_Renamed, labels, panel, wind);
+				valrinex.prochart.tools.SpeedLines t = new valrinex.prochart.tools.SpeedLines(new valrinex.prochart.chart.Datum(date1.Value.Ticks / 10000L, d1, null), new valrinex.prochart.chart.Datum(date2.Value.Ticks / 10000L, d2, null), c, extendRight, labels, panel, wind);
 				if (st.HasMoreTokens())
 				{
 					t.descriptionString = st.NextToken();
@@ -2366,9 +2366,9 @@ namespace valrinex.prochart
 				net.awt.Color c = GetColorFromSaveString(st.NextToken());
 				System.Nullable<System.DateTime> start = ParseDate(st.NextToken());
 				
-				System.Nullable<System.DateTime> nd = ParseDate(st.NextToken());
+				System.Nullable<System.DateTime> end = ParseDate(st.NextToken());
 				
-				valrinex.prochart.tools.Cycle cycle = new valrinex.prochart.tools.Cycle(start, nd, type, c, panel);
+				valrinex.prochart.tools.Cycle cycle = new valrinex.prochart.tools.Cycle(start, end, type, c, panel);
 				cycle.SetChartPanel(panel);
 				if (st.HasMoreTokens())
 				{

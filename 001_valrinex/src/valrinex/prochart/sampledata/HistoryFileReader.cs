@@ -91,28 +91,28 @@ namespace valrinex.prochart.sampledata
 			TextReader input = new StreamReader(filename);
 			try
 			{
-			string tmp = input.ReadLine();
+			string line = input.ReadLine();
 			bool done = false;
 			OHLCV bar;
 			// Reading stops at, and keeps, the first bar older than startDate, so the file must
 			// list the newest bars first.
-			while (tmp != null && !done)
+			while (line != null && !done)
 			{
-				bar = ParseLine(tmp);
+				bar = ParseLine(line);
 				// Times are compared in whole milliseconds, ticks divided by 10,000.
 				if (bar != null && bar.time.Value.Ticks / 10000L < startDate.Value.Ticks / 10000L)
 					done = true;
 				Collections.Add(bars, bar);
-				tmp = input.ReadLine();
+				line = input.ReadLine();
 			}
 			// With preBars 52, the stopping bar plus up to 51 further lines give up to 52 bars
 			// older than startDate.
 			int x = 1;
-			while (tmp != null && x < preBars)
+			while (line != null && x < preBars)
 			{
-				Collections.Add(bars, ParseLine(tmp));
+				Collections.Add(bars, ParseLine(line));
 				x++;
-				tmp = input.ReadLine();
+				line = input.ReadLine();
 			}
 			}
 			finally
@@ -140,22 +140,22 @@ namespace valrinex.prochart.sampledata
 			TextReader input = new StreamReader(filename);
 			try
 			{
-			string tmp = input.ReadLine();
+			string line = input.ReadLine();
 			bool done = false;
-			while (tmp != null && !done)
+			while (line != null && !done)
 			{
-				OHLCV bar = ParseLine(tmp);
+				OHLCV bar = ParseLine(line);
 				if (bar != null && bar.time.Value.Ticks / 10000L < startDate.Value.Ticks / 10000L)
 					done = true;
-				Collections.Add(lines, tmp);
-				tmp = input.ReadLine();
+				Collections.Add(lines, line);
+				line = input.ReadLine();
 			}
 			int x = 1;
-			while (tmp != null && x < preBars)
+			while (line != null && x < preBars)
 			{
-				Collections.Add(lines, tmp);
+				Collections.Add(lines, line);
 				x++;
-				tmp = input.ReadLine();
+				line = input.ReadLine();
 			}
 			}
 			finally

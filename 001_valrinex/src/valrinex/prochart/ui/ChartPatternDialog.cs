@@ -191,8 +191,8 @@ namespace valrinex.prochart.ui
         {
             if (e != null)
             {
-                Object unk = e.Source;
-                if (unk == doneButton)
+                Object source = e.Source;
+                if (source == doneButton)
                 {
                     UpdateCurrentPattern();
                     SetVisible(false);

@@ -172,7 +172,7 @@ namespace valrinex.prochart.ui.color
 		{
 			int width = (iconSize + padding) * colorPalette.Length;
 			int mouseX = e.GetX() - 10;
-			int tmp = selectedIndex;
+			int previousIndex = selectedIndex;
 			// This amounts to mouseX / 11 truncated. With 19 colours, x = 43 gives 33 / 209 * 19 =
 			// 3. A press left of the first icon gives a small negative fraction that truncates to
 			// 0. A press on the label gives an index at or past the palette length.
@@ -180,9 +180,9 @@ namespace valrinex.prochart.ui.color
 			Repaint();
 			if (selectedIndex >= colorPalette.Length)
 			{
-				// tmp holds the selection from before the click, so the dialog opens on that
-				// colour.
-				LaunchCustomColorDialog(tmp);
+				// previousIndex holds the selection from before the click, so the dialog opens on
+				// that colour.
+				LaunchCustomColorDialog(previousIndex);
 			}
 			else
 			{
