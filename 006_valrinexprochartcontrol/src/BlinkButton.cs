@@ -97,7 +97,7 @@ namespace valrinex.prochart.control
 		
 		public virtual bool IsActivable()
 		{
-			return (System.Object) activeIcon != null;
+			return activeIcon != null;
 		}
 		
 		public Icon GetDefaultIcon()

@@ -830,7 +830,7 @@ namespace valrinex.prochart.control
 			// The tool is unpinned before the draw command starts; SetEditMode and SetDeleteMode
 			// pin it instead.
 			chart.SetToolIsPinned(false);
-			chart.DoCommand((string) ILOG.J2CsMapping.Collections.Generics.Collections.Get(drawToolCommands, toolName));
+			chart.DoCommand(ILOG.J2CsMapping.Collections.Generics.Collections.Get(drawToolCommands, toolName));
 		}
 		public ChartAction GetDrawToolAction(string toolName)
 		{

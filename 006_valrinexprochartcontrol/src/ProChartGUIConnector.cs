@@ -249,7 +249,7 @@ namespace valrinex.prochart.control {
         public virtual int GetScrollbarMaximum() {
             // Invoke runs GetMaximum on the control's thread, blocks until it returns, and unboxes
             // the resulting object to int.
-            return (int)((int)this.scrollbar.netControl.Invoke(new ProChartGUIConnector.ScrollbarGetMaximum(this.scrollbar.GetMaximum)));
+            return (int)this.scrollbar.netControl.Invoke(new ProChartGUIConnector.ScrollbarGetMaximum(this.scrollbar.GetMaximum));
         }
         
         /**
@@ -277,11 +277,11 @@ namespace valrinex.prochart.control {
         }
         
         public virtual int GetScrollbarValue() {
-            return (int)((int)this.scrollbar.netControl.Invoke(new ProChartGUIConnector.ScrollbarGetValue(this.scrollbar.GetValue)));
+            return (int)this.scrollbar.netControl.Invoke(new ProChartGUIConnector.ScrollbarGetValue(this.scrollbar.GetValue));
         }
         
         public virtual int GetScrollbarVisibleAmount() {
-            return (int)((int)this.scrollbar.netControl.Invoke(new ProChartGUIConnector.ScrollbarGetVisibleAmount(this.scrollbar.GetVisibleAmount)));
+            return (int)this.scrollbar.netControl.Invoke(new ProChartGUIConnector.ScrollbarGetVisibleAmount(this.scrollbar.GetVisibleAmount));
         }
         
         /// <summary>
