@@ -142,7 +142,7 @@ namespace valrinex.prochart.control
 
 			// The scrollbar starts with value 0, visible amount 100 and maximum 100, so it begins
 			// by spanning its whole range.
-			scrollBar = new PrependScrollBar(1, chart);
+			scrollBar = new PrependScrollBar(Adjustable_Constants.HORIZONTAL, chart);
 			scrollBar.SetVisibleAmount(100);
 			scrollBar.SetValue(0);
 			scrollBar.SetMaximum(100);
@@ -846,18 +846,18 @@ namespace valrinex.prochart.control
 			int v = chart.GetChartType();
 			switch (v)
 			{
-				case 0: return ChartType.Candle;
-				case 1: return ChartType.Dot;
-				case 2: return ChartType.Bar;
-				case 3: return ChartType.Line;
-				case 5: return ChartType.Histogram;
-				case 4: return ChartType.Step;
-				case 6: return ChartType.Invisible;
-				case 7: return ChartType.HeikenAshi;
-				case 8: return ChartType.PointFigure;
-				case 9: return ChartType.Renko;
-				case 10: return ChartType.Kagi;
-				case 11: return ChartType.LineBreak;
+				case FinanceChart.CANDLE: return ChartType.Candle;
+				case FinanceChart.DOT: return ChartType.Dot;
+				case FinanceChart.BAR: return ChartType.Bar;
+				case FinanceChart.LINE: return ChartType.Line;
+				case FinanceChart.HISTO: return ChartType.Histogram;
+				case FinanceChart.STEP: return ChartType.Step;
+				case FinanceChart.INVISIBLE: return ChartType.Invisible;
+				case FinanceChart.HEIKEN_ASHI: return ChartType.HeikenAshi;
+				case FinanceChart.POINT_FIGURE: return ChartType.PointFigure;
+				case FinanceChart.RENKO: return ChartType.Renko;
+				case FinanceChart.KAGI: return ChartType.Kagi;
+				case FinanceChart.LINE_BREAK: return ChartType.LineBreak;
 				default: return default(ChartType);
 			}
 		}
@@ -953,16 +953,16 @@ namespace valrinex.prochart.control
 			// false gives 3&~2 = 1.
 			int v = chart.GetInfoDisplayStyle();
 			if (vis)
-				v = v | 2;
+				v = v | ChartPanel.VALUE_BOXES;
 			else
-				v = v & ~ 2;
+				v = v & ~ ChartPanel.VALUE_BOXES;
 			chart.DoCommand("INF;" + v);
 		}
 		
 		public bool AreValueBoxesVisible()
 		{
 			int v = chart.GetInfoDisplayStyle();
-			return (v & 2) != 0;
+			return (v & ChartPanel.VALUE_BOXES) != 0;
 		}
 		
 		public void  ToggleValueBoxesVisible()
@@ -980,16 +980,16 @@ namespace valrinex.prochart.control
 			// true gives 3, and style 3 with vis false gives 2.
 			int v = chart.GetInfoDisplayStyle();
 			if (vis)
-				v = v | 1;
+				v = v | ChartPanel.ACTIVE_POINTERS;
 			else
-				v = v & ~ 1;
+				v = v & ~ ChartPanel.ACTIVE_POINTERS;
 			chart.DoCommand("INF;" + v);
 		}
 		
 		public bool AreActivePointersVisible()
 		{
 			int v = chart.GetInfoDisplayStyle();
-			return (v & 1) != 0;
+			return (v & ChartPanel.ACTIVE_POINTERS) != 0;
 		}
 		
 		public void  ToggleActivePointersVisible()
@@ -1188,7 +1188,7 @@ namespace valrinex.prochart.control
 			// front as a "DUR;start;end#" segment, which DoCommand knows how to strip.
 			string s = chart.GetSaveString();
 			int dur = chart.GetChartPanel().dataHandler.GetRequestedDuration();
-			if (dur == 200)
+			if (dur == IDataProducer_Constants.CUSTOM)
 			{
 				DateTime?[] d = GetCustomDuration();
 				SimpleDateFormat sdf = new SimpleDateFormat("yyyy MMdd HH:mm");
@@ -1333,7 +1333,7 @@ namespace valrinex.prochart.control
 			// duration code is 200.
 			string s = chart.GetTemplateString();
 			int dur = chart.GetChartPanel().dataHandler.GetRequestedDuration();
-			if (dur == 200)
+			if (dur == IDataProducer_Constants.CUSTOM)
 			{
 				DateTime?[] d = GetCustomDuration();
 				SimpleDateFormat sdf = new SimpleDateFormat("yyyy MMdd HH:mm");
@@ -1346,7 +1346,7 @@ namespace valrinex.prochart.control
 		{
 			string s = chart.GetChartPanel().GetDefaultTemplateString();
 			int dur = chart.GetChartPanel().dataHandler.GetRequestedDuration();
-			if (dur == 200)
+			if (dur == IDataProducer_Constants.CUSTOM)
 			{
 				DateTime?[] d = GetCustomDuration();
 				SimpleDateFormat sdf = new SimpleDateFormat("yyyy MMdd HH:mm");

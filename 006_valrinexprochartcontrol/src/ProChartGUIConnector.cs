@@ -11,6 +11,7 @@ using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using valrinex.prochart.alerts;
+using valrinex.prochart.chart;
 using valrinex.prochart.studies;
 using valrinex.prochart.studies.patterns;
 using valrinex.prochart.tools;
@@ -263,7 +264,7 @@ namespace valrinex.prochart.control {
             int chartMax = this.chart.GetChartPanel().dataHandler.displayCount + this.chart.GetChartPanel().commandProcessor.GetAfterBars();
             // For chart types numbered 8 and above, the maximum is instead the length of the time
             // axis dateTimeValues array.
-            if (this.chart.GetChartPanel().innerChart.GetChartType() >= 8) {
+            if (this.chart.GetChartPanel().innerChart.GetChartType() >= FinanceChart.POINT_FIGURE) {
                 chartMax = this.chart.GetChartPanel().innerChart.timeAxis.dateTimeValues.Length;
             }
             // Queues a new maximum only when it differs from the current one, so unchanged data
