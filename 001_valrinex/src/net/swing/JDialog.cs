@@ -93,16 +93,16 @@ namespace net.swing
             int resultOfClick = closeOperation;
             switch(resultOfClick)
             {
-                case 1: 
+                case WindowConstants_Constants.DO_NOTHING_ON_CLOSE: 
                     e.Cancel = true;
                     break;
 			
-                case 2: 
+                case WindowConstants_Constants.HIDE_ON_CLOSE: 
                     e.Cancel = true;
                     SetVisible(false);
                     break;	
 			
-                case 3:  
+                case WindowConstants_Constants.DISPOSE_ON_CLOSE:  
                     break;
             }
         }

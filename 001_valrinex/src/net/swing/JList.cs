@@ -66,15 +66,15 @@ public class JList:JComponent
 		// leaves the mode unchanged.
 		switch (mode)
 		{
-			case 0: 
+			case ListSelectionModel_Constants.SINGLE_SELECTION: 
 				netList.SelectionMode = System.Windows.Forms.SelectionMode.One;
 				break;
 			
-			case 1: 
+			case ListSelectionModel_Constants.SINGLE_INTERVAL_SELECTION: 
 				netList.SelectionMode = System.Windows.Forms.SelectionMode.MultiSimple;
 				break;
 			
-			case 2: 
+			case ListSelectionModel_Constants.MULTIPLE_INTERVAL_SELECTION: 
 				netList.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended;
 				break;
 			}

@@ -41,9 +41,9 @@ namespace net.swing{
 		{
 			// Orientation 1 gives a horizontal bar and 2 a vertical one; any other value yields no
 			// control.
-			if (orientation == 1) // horizontal
+			if (orientation == Adjustable_Constants.HORIZONTAL) // horizontal
 				return new System.Windows.Forms.HScrollBar();
-			else if (orientation == 2) // vertical
+			else if (orientation == Adjustable_Constants.VERTICAL) // vertical
 				return new System.Windows.Forms.VScrollBar();
 			else
 				return null;

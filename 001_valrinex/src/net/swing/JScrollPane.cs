@@ -51,9 +51,9 @@ public class JScrollPane:JPanel, ScrollPaneConstants
 			// A policy of 1, or a view smaller than the client area, stretches that dimension to
 			// the visible area. A larger view keeps its preferred size, so AutoScroll can show
 			// bars. For example, a 500x200 view in a 300x250 client area becomes 500x250.
-			if (hsbPolicy == 1 || d.width < netPanel.ClientSize.Width)
+			if (hsbPolicy == ScrollPaneConstants_Constants.HORIZONTAL_SCROLLBAR_NEVER || d.width < netPanel.ClientSize.Width)
 				d.width = netPanel.ClientSize.Width;
-			if (vsbPolicy == 1 || d.height < netPanel.ClientSize.Height)
+			if (vsbPolicy == ScrollPaneConstants_Constants.VERTICAL_SCROLLBAR_NEVER || d.height < netPanel.ClientSize.Height)
 				d.height = netPanel.ClientSize.Height;
 			
 			bool flag = netPanel.AutoScroll;

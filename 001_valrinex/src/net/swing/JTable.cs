@@ -89,7 +89,7 @@ public class JTable:JComponent, net.swing.table.TableColumnModel, ListSelectionM
 			switch (mode)
 			{
 				
-				case 0:
+				case ListSelectionModel_Constants.SINGLE_SELECTION:
 					netGrid.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect;
 					netGrid.MultiSelect = false;
 					break;
