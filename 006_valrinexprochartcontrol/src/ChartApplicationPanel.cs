@@ -843,8 +843,7 @@ namespace valrinex.prochart.control
 		/// </summary>
 		public ChartType GetChartType()
 		{
-			int v = chart.GetChartType();
-			switch (v)
+			switch (chart.GetChartType())
 			{
 				case FinanceChart.CANDLE: return ChartType.Candle;
 				case FinanceChart.DOT: return ChartType.Dot;
@@ -961,8 +960,7 @@ namespace valrinex.prochart.control
 		
 		public bool AreValueBoxesVisible()
 		{
-			int v = chart.GetInfoDisplayStyle();
-			return (v & ChartPanel.VALUE_BOXES) != 0;
+			return (chart.GetInfoDisplayStyle() & ChartPanel.VALUE_BOXES) != 0;
 		}
 		
 		public void  ToggleValueBoxesVisible()
@@ -988,8 +986,7 @@ namespace valrinex.prochart.control
 		
 		public bool AreActivePointersVisible()
 		{
-			int v = chart.GetInfoDisplayStyle();
-			return (v & ChartPanel.ACTIVE_POINTERS) != 0;
+			return (chart.GetInfoDisplayStyle() & ChartPanel.ACTIVE_POINTERS) != 0;
 		}
 		
 		public void  ToggleActivePointersVisible()
@@ -1298,8 +1295,7 @@ namespace valrinex.prochart.control
 		{
 			// The snap-to style integer is cast straight to DrawAssistType, and SetDrawAssistType
 			// sends the same integer back through the HIL command.
-			int a = chart.GetSnapToStyle();
-			return (DrawAssistType)a;
+			return (DrawAssistType)chart.GetSnapToStyle();
 		}
 		
 		public void  SetDrawAssistType(DrawAssistType drawAssistType)
@@ -1444,8 +1440,7 @@ namespace valrinex.prochart.control
 		{
 			var bos = new System.IO.MemoryStream();
 			ExportData(bos);
-		    var bis = new System.IO.MemoryStream(bos.ToArray());
-			return bis;
+			return new System.IO.MemoryStream(bos.ToArray());
 		}
 		
 		/// <summary>

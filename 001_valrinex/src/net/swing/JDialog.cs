@@ -90,8 +90,7 @@ namespace net.swing
 
         private  void  FormClosing(Object sender, System.ComponentModel.CancelEventArgs e)
         {
-            int resultOfClick = closeOperation;
-            switch(resultOfClick)
+            switch(closeOperation)
             {
                 case WindowConstants_Constants.DO_NOTHING_ON_CLOSE: 
                     e.Cancel = true;
