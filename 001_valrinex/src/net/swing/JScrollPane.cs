@@ -56,13 +56,13 @@ public class JScrollPane:JPanel, ScrollPaneConstants
 			if (vsbPolicy == ScrollPaneConstants_Constants.VERTICAL_SCROLLBAR_NEVER || d.height < netPanel.ClientSize.Height)
 				d.height = netPanel.ClientSize.Height;
 			
-			bool flag = netPanel.AutoScroll;
-			if (flag)
+			bool autoScroll = netPanel.AutoScroll;
+			if (autoScroll)
 				netPanel.AutoScroll = false;
 			view.SetSize(d);
-			if (flag)
+			if (autoScroll)
 			{
-				netPanel.AutoScroll = flag;
+				netPanel.AutoScroll = autoScroll;
 				view.SetSize(d);
 			}
 		}
