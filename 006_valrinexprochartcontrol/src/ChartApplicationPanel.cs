@@ -798,8 +798,7 @@ namespace valrinex.prochart.control
 		/// </summary>
 		public void AddUpperStudy(string className)
 		{
-		    var nextIndex = FindNextAvailableStudyIndex();
-		    chart.DoCommand("STA;" + nextIndex + ";" + className + ";-1");
+		    chart.DoCommand("STA;" + FindNextAvailableStudyIndex() + ";" + className + ";-1");
 		}
 		public ChartAction GetAddUpperStudyAction(string className)
 		{
