@@ -1447,12 +1447,12 @@ namespace valrinex.prochart.control
 		/// and no header line. Quoting keeps locale-formatted numbers that contain commas inside a
 		/// single field. The target stream is closed when writing finishes.
 		/// </summary>
-		private void  ExportData(System.IO.Stream xout)
+		private void  ExportData(System.IO.Stream output)
 		{
 			try
 			{
 				System.Collections.ArrayList data = chart.GetChartPanel().dataHandler.CopyCurrentMarketData();
-				System.IO.TextWriter writer = new System.IO.StreamWriter(xout);
+				System.IO.TextWriter writer = new System.IO.StreamWriter(output);
 
 				SimpleDateFormat time = SimpleDateFormat.GetDateTimeInstance();
 				// Prices and volume use number formats for Strings.locale, so the decimal and
@@ -1474,8 +1474,8 @@ namespace valrinex.prochart.control
 					writer.WriteLine(line.ToString());
 				}
                 writer.Flush();
-                xout.Flush();
-				xout.Close();
+                output.Flush();
+				output.Close();
 			}
 			catch (System.Exception  ex)
 			{
