@@ -288,8 +288,7 @@ namespace net {
                     int w = 0;
                     // Image mode measures bitmap widths only. The prototype is not considered in
                     // this branch.
-                    foreach (object o in netCombo.Items) {
-                        object item = o;
+                    foreach (object item in netCombo.Items) {
                         System.Drawing.Image i = ((net.awt.image.BufferedImage)((ImageIcon)item).GetImage()).netBitmap;
                         w = Math.Max(w, i.Width);
                     }
@@ -310,8 +309,7 @@ namespace net {
                             SizeF s = g.MeasureString(prototype.ToString(), netCombo.Font);
                             w = Math.Max(w, (int)s.Width);
                         }
-                        foreach (object o in netCombo.Items) {
-                            object item = o;
+                        foreach (object item in netCombo.Items) {
                             SizeF s = g.MeasureString(item.ToString(), netCombo.Font);
                             // Truncation drops the fraction. For example, a widest text of 72.6
                             // pixels with insets of 2 and 2 gives 72 + 30 + 4 = 106.
