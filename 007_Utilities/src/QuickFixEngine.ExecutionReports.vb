@@ -113,13 +113,13 @@ Partial Public Class QuickFixEngine
                 tradeObj.CounterParty = noPartyIDs_2.getField(QuickFix.PartyID.FIELD)
                 ' Each pass reads sub-group 1 again, so Trader ends as that first sub-group's
                 ' PartySubID. A sub-group count of 0 skips the loop and leaves Trader unset.
-                For intLoopCounter = 1 To CInt(noPartyIDs_1.getInt(802))
+                For intLoopCounter = 1 To noPartyIDs_1.getInt(802)
                     noPartyIDs_1.getGroup(1, noSubPartyIDs)
                     tradeObj.Trader = noSubPartyIDs.getField(QuickFix.Fields.PartySubID.FIELD)
                 Next
             ElseIf noPartyIDs_2.getInt(452) = 13 Then
                 tradeObj.CounterParty = noPartyIDs_1.getField(QuickFix.PartyID.FIELD)
-                For intLoopCounter = 1 To CInt(noPartyIDs_2.getInt(802))
+                For intLoopCounter = 1 To noPartyIDs_2.getInt(802)
                     noPartyIDs_2.getGroup(1, noSubPartyIDs)
                     tradeObj.Trader = noSubPartyIDs.getField(QuickFix.Fields.PartySubID.FIELD)
                 Next

@@ -301,13 +301,11 @@ Partial Public Class QuickFixEngine
         message.addGroup(NoRelatedSymGroup)
 
         'We subscribe for incremental updates, not full snapshots. This reduces the data sent over the wire.
-        Dim refreshType As MDUpdateType = New MDUpdateType(MDUpdateType.INCREMENTAL_REFRESH)
-        message.setField(refreshType)
+        message.setField(New MDUpdateType(MDUpdateType.INCREMENTAL_REFRESH))
 
         If unSubscribe Then
             'We submit the subscription.
-            Dim requestType As SubscriptionRequestType = New SubscriptionRequestType(SubscriptionRequestType.DISABLE_PREVIOUS_SNAPSHOT_PLUS_UPDATE_REQUEST)
-            message.setField(requestType)
+            message.setField(New SubscriptionRequestType(SubscriptionRequestType.DISABLE_PREVIOUS_SNAPSHOT_PLUS_UPDATE_REQUEST))
 
             'When unsubscribing, a reference to the original subscription request is needed so we know exactly what subscription to unsubscribe from
             If activeSubscriptions.ContainsKey(Symbol) Then
@@ -329,15 +327,14 @@ Partial Public Class QuickFixEngine
             Dim uniqueID = Symbol.Replace("/", _uniqueid.ToString)
 
             'We submit the subscription.
-            Dim requestType As SubscriptionRequestType = New SubscriptionRequestType(SubscriptionRequestType.SNAPSHOT_PLUS_UPDATES)
-            message.setField(requestType)
+            message.setField(New SubscriptionRequestType(SubscriptionRequestType.SNAPSHOT_PLUS_UPDATES))
 
             'Set MDReqID and store it for later unsubscribe if needed
             message.setField(New MDReqID(uniqueID))
 
             ' Overwrites any earlier id for the symbol, so only the latest subscription can later
             ' be unsubscribed.
-            activeSubscriptions.Item(Symbol) = uniqueID.ToString
+            activeSubscriptions.Item(Symbol) = uniqueID
 
         End If
 

@@ -102,13 +102,11 @@ Partial Public Class QuickFixEngine
                     ' Business rejects and order-cancel rejects are turned into error objects and
                     ' raised through QFEErrorEvent. The private constructor wires that event to
                     ' OnError.
-                    Dim qfe = ParseBusinessMessageReject(message)
-                    RaiseEvent QFEErrorEvent(qfe)
+                    RaiseEvent QFEErrorEvent(ParseBusinessMessageReject(message))
                 Case "Y"
                     ParseMarketDataRequestReject(message)
                 Case "9"
-                    Dim e = ParseOrderCancelReject(message)
-                    RaiseEvent QFEErrorEvent(e)
+                    RaiseEvent QFEErrorEvent(ParseOrderCancelReject(message))
                 Case "h"
                     ParseTradingSession(message)
                 Case "U14"

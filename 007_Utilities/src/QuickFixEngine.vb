@@ -382,8 +382,7 @@ Partial Public Class QuickFixEngine
                     ' that is shorter or laid out differently makes Substring or CInt throw before
                     ' the ticket is stored.
                     Dim timeParts As String() = logonText.Substring(9).Split(":".ToCharArray())
-                    Dim lastLogonTime As DateTime = New DateTime(CInt(logonText.Substring(0, 4)), CInt(logonText.Substring(4, 2)), CInt(logonText.Substring(6, 2)), CInt(timeParts(0)), CInt(timeParts(1)), CInt(timeParts(2)), DateTimeKind.Utc)
-                    _lastlogon = lastLogonTime
+                    _lastlogon = New DateTime(CInt(logonText.Substring(0, 4)), CInt(logonText.Substring(4, 2)), CInt(logonText.Substring(6, 2)), CInt(timeParts(0)), CInt(timeParts(1)), CInt(timeParts(2)), DateTimeKind.Utc)
                 Else
                     ' A ticketed logon with no Text clears LastLogon, so a stale time from an
                     ' earlier logon is not reported.
