@@ -329,7 +329,7 @@ Partial Public Class QuickFixEngine
         For a As Integer = 1 To CInt(noPartyRoles)
             message.GetGroup(a, groupPartyId)
             strPartyId = groupPartyId.GetField(QuickFix.PartyID.FIELD)
-            If groupPartyId.IsSetField(452) Then strPartyRole = groupPartyId.GetField(QuickFix.PartyRole.FIELD)
+            If groupPartyId.IsSetField(QuickFix.PartyRole.FIELD) Then strPartyRole = groupPartyId.GetField(QuickFix.PartyRole.FIELD)
         Next
         If message.IsSetField(QuickFix.Currency.FIELD) Then strCurrency = message.GetField(QuickFix.Currency.FIELD)
         If message.IsSetField(QuickFix.MarginRatio.FIELD) Then strMarginRatio = message.GetField(QuickFix.MarginRatio.FIELD)
@@ -364,7 +364,7 @@ Partial Public Class QuickFixEngine
         For a As Integer = 1 To CInt(strPartyIDs)
             message.GetGroup(a, groupPartyId)
             strPartyID = groupPartyId.GetField(QuickFix.PartyID.FIELD)
-            If groupPartyId.IsSetField(452) Then strPartyRole = groupPartyId.GetField(QuickFix.PartyRole.FIELD)
+            If groupPartyId.IsSetField(QuickFix.PartyRole.FIELD) Then strPartyRole = groupPartyId.GetField(QuickFix.PartyRole.FIELD)
         Next
         If message.IsSetField(QuickFix.Currency.FIELD) Then strCurrency = message.GetField(QuickFix.Currency.FIELD)
         ' Quantity is parsed with the USA culture, allowing a sign and a decimal point, so

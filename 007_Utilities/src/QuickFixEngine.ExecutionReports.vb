@@ -97,11 +97,11 @@ Partial Public Class QuickFixEngine
 
         ' Any side other than BUY, including a missing one, becomes "SELL".
         tradeObj.Action = CStr(IIf(numSides.getSide.getValue.Equals(QuickFix.Side.BUY), "BUY", "SELL"))
-        tradeObj.TradeReportId = message.getField(571)
+        tradeObj.TradeReportId = message.getField(QuickFix.TradeReportID.FIELD)
 
         ' Parties are resolved only when the side has exactly two party groups (field 453).
         ' Otherwise Trader and CounterParty stay unset.
-        If numSides.getInt(453) = 2 Then
+        If numSides.getInt(QuickFix.NoPartyIDs.FIELD) = 2 Then
 
             numSides.getGroup(1, noPartyIDs_1)
             numSides.getGroup(2, noPartyIDs_2)
@@ -109,7 +109,7 @@ Partial Public Class QuickFixEngine
             ' The group with role 13 supplies the trader from its sub IDs, and the other group's
             ' PartyID becomes the counterparty. Group 1 is checked before group 2, so if both have
             ' role 13, group 1 wins.
-            If noPartyIDs_1.getInt(452) = 13 Then
+            If noPartyIDs_1.getInt(QuickFix.PartyRole.FIELD) = 13 Then
                 tradeObj.CounterParty = noPartyIDs_2.getField(QuickFix.PartyID.FIELD)
                 ' Each pass reads sub-group 1 again, so Trader ends as that first sub-group's
                 ' PartySubID. A sub-group count of 0 skips the loop and leaves Trader unset.
@@ -117,18 +117,18 @@ Partial Public Class QuickFixEngine
                     noPartyIDs_1.getGroup(1, noSubPartyIDs)
                     tradeObj.Trader = noSubPartyIDs.getField(QuickFix.Fields.PartySubID.FIELD)
                 Next
-            ElseIf noPartyIDs_2.getInt(452) = 13 Then
+            ElseIf noPartyIDs_2.getInt(QuickFix.PartyRole.FIELD) = 13 Then
                 tradeObj.CounterParty = noPartyIDs_1.getField(QuickFix.PartyID.FIELD)
                 For intLoopCounter = 1 To noPartyIDs_2.getInt(802)
                     noPartyIDs_2.getGroup(1, noSubPartyIDs)
                     tradeObj.Trader = noSubPartyIDs.getField(QuickFix.Fields.PartySubID.FIELD)
                 Next
-            ElseIf noPartyIDs_1.getInt(452) = 1 Then
+            ElseIf noPartyIDs_1.getInt(QuickFix.PartyRole.FIELD) = 1 Then
                 ' With group 1 holding role 1, Trader is group 2's PartyID and CounterParty is
                 ' group 1's first PartySubID; MakerReverse may then swap them.
                 SetCounterPartyTrader(tradeObj, noPartyIDs_2, noPartyIDs_1)
                 MakerReverse(tradeObj)
-            ElseIf noPartyIDs_2.getInt(452) = 1 Then
+            ElseIf noPartyIDs_2.getInt(QuickFix.PartyRole.FIELD) = 1 Then
                 SetCounterPartyTrader(tradeObj, noPartyIDs_1, noPartyIDs_2)
                 MakerReverse(tradeObj)
             Else
@@ -142,7 +142,7 @@ Partial Public Class QuickFixEngine
         ' Ccy (field 15) is compared below with the first three characters of Pair to set
         ' Direction.
         tradeObj.Vs = message.getField(120)
-        tradeObj.Ccy = message.getField(15)
+        tradeObj.Ccy = message.getField(QuickFix.Currency.FIELD)
         ' Every trade built here is marked "Spot", with an empty ExcelTradeId and, further down,
         ' an empty Broker.
         tradeObj.TradeType = "Spot"
@@ -492,7 +492,7 @@ Partial Public Class QuickFixEngine
                 ' below.
                 Case QuickFix.OrdStatus.CANCELED, QuickFix.OrdStatus.REJECTED, QuickFix.OrdStatus.EXPIRED
                     orderClosed = True
-                    baseOrder.TransactTime = message.getHeader.getUtcTimeStamp(52)
+                    baseOrder.TransactTime = message.getHeader.getUtcTimeStamp(QuickFix.SendingTime.FIELD)
                     baseOrder.RejectedAccount = GetRejectedAccount(message)
                 Case QuickFix.OrdStatus.FILLED, QuickFix.OrdStatus.PARTIALLY_FILLED
                     AddFills(baseOrder, message, isStatusReport)
@@ -536,7 +536,7 @@ Partial Public Class QuickFixEngine
             If er.Order IsNot Nothing Then
                 If String.IsNullOrEmpty(_routedUserName) Then
                     If String.IsNullOrEmpty(er.Order.trader) Then
-                        er.Order.trader = message.getHeader.getString(56)
+                        er.Order.trader = message.getHeader.getString(QuickFix.TargetCompID.FIELD)
                     End If
                 Else
                     er.Order.trader = _routedUserName

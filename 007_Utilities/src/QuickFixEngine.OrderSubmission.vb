@@ -161,7 +161,7 @@ Partial Public Class QuickFixEngine
             ' In VB a Nothing string compares equal to String.Empty, so an unset routed user name
             ' also skips tag 553.
             If (_routedUserName <> String.Empty) Then
-                message.setField(553, _routedUserName)
+                message.setField(QuickFix.Username.FIELD, _routedUserName)
             End If
             If _SocketInitiator.isLoggedOn Then
                 QuickFix.Session.sendToTarget(message, _SessionId)
@@ -448,8 +448,8 @@ Partial Public Class QuickFixEngine
             ' fields written again.
             Dim orderTypeValue As String = message.getField(QuickFix.OrdType.FIELD)
             If orderTypeValue = "V" Then
-                If message.isSetField(99) Then
-                    message.removeField(99)
+                If message.isSetField(QuickFix.StopPx.FIELD) Then
+                    message.removeField(QuickFix.StopPx.FIELD)
                 End If
                 If message.isSetField(7589) Then
                     message.removeField(7589)

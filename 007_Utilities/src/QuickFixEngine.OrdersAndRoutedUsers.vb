@@ -95,8 +95,8 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
     Private Shared Function GetComplexOrderStatus(ByVal message As QuickFix.Message, ByVal cumQty As Integer, Optional ByVal totQty As Double = -1) As String
         ' Any negative totQty, including the -1 default, means "read the total from tag 38".
         ' Callers in this code never pass a total, so tag 38 must be present.
-        If totQty < 0 Then totQty = message.getDouble(38)
-        Dim orderStatus As String = message.getString(39)
+        If totQty < 0 Then totQty = message.getDouble(QuickFix.OrderQty.FIELD)
+        Dim orderStatus As String = message.getString(QuickFix.OrdStatus.FIELD)
 
         ' Only New, Partially filled, Filled and "D" are rewritten; every other status (cancelled,
         ' rejected and so on) is returned as received. With tag 38 = 1,000,000: cumQty 0 gives
@@ -154,8 +154,8 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
         ' new-order branch below.
         If Not isOrderHistoryReport Then oNormalOrder = FindActiveOrder(message)
 
-        If message.isSetField(15) Then
-            DealtCcy = message.getString(15)
+        If message.isSetField(QuickFix.Currency.FIELD) Then
+            DealtCcy = message.getString(QuickFix.Currency.FIELD)
         End If
 
         'a new order.  Currenex sends much less here.
@@ -164,7 +164,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
             ' registering an order.
             Try
                 ClientId = message.getString(11)
-                CXOrdId = message.getString(37)
+                CXOrdId = message.getString(QuickFix.OrderID.FIELD)
                 Dim ccy As String = String.Empty
                 If message.isSetField(17) Then ccy = message.getString(17)
                 ' "UNKNOWN" identifiers are blanked. The order ID then falls back to the tag 17
@@ -175,8 +175,8 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 Fx_symbol = message.getString(QuickFix.Symbol.FIELD)
                 ' Tag 54 and tag 38 are strings converted implicitly to the side enum and to
                 ' UInt64. A non-numeric or fractional quantity throws into the Catch above.
-                sd = CInt(message.getString(54))
-                cumqty = message.getString(38)
+                sd = CInt(message.getString(QuickFix.Side.FIELD))
+                cumqty = message.getString(QuickFix.OrderQty.FIELD)
                 TimeInForce = message.getString(QuickFix.TimeInForce.FIELD)
                 If message.isSetField(7558) Then 'user set this as GFM time.  Currenex sends GFM as integer millisecons.
                     Dim expiry As Integer = CInt(message.getString(7558))
@@ -221,11 +221,11 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
             cumqty = oNormalOrder.Size
             ' Only an ORDER_STATUS exec type replaces the tracked size with tag 38. Other reports
             ' keep the size stored on the active order.
-            If message.isSetField(150) Then
-                statReport = message.getField(150)
+            If message.isSetField(QuickFix.ExecType.FIELD) Then
+                statReport = message.getField(QuickFix.ExecType.FIELD)
                 If statReport = QuickFix.ExecType.ORDER_STATUS Then
-                    If message.isSetField(38) Then
-                        cumqty = message.getString(38)
+                    If message.isSetField(QuickFix.OrderQty.FIELD) Then
+                        cumqty = message.getString(QuickFix.OrderQty.FIELD)
                     End If
                 End If
             End If
@@ -272,7 +272,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 Dim stopPx As Double
                 Dim limitPx As Double
                 Dim trailPx As Double
-                If message.isSetField(99) Then
+                If message.isSetField(QuickFix.StopPx.FIELD) Then
                     trailPx = GetStopPrice(message)
                 End If
                 limitPx = message.getDouble(7587)
@@ -326,7 +326,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
             Case "Z"
                 Dim limitPx, peakSize As Double
                 limitPx = GetLimitPrice(message)
-                peakSize = message.getDouble(210)
+                peakSize = message.getDouble(QuickFix.MaxShow.FIELD)
                 ' Iceberg order. The peak size from tag 210 is required and throws if missing.
                 oQF = New QFIceBergOrder(ClientId, Fx_symbol, DealtCcy, sd, cumqty, limitPx, peakSize, TimeInForce, expiredate)
 
@@ -389,7 +389,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 myOtherLeg.trader = user
                 ' The IF leg's status is copied straight from tag 39, without the
                 ' cumulative-quantity recalculation that the OCO legs get.
-                myOrderR.OrdStatus = message.getField(39)
+                myOrderR.OrdStatus = message.getField(QuickFix.OrdStatus.FIELD)
                 oQF = New QFIfDone(myOrderR, myOtherLeg, executionSide, TimeInForce, expiredate, expireMs)
 
                 ' A partial or full fill of the IF leg is recorded at once as a single fill at
@@ -427,7 +427,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
 
                 ' The total from tag 38 becomes the size of both OCO legs below, replacing the
                 ' size that GetOCOorder copied from the IF leg.
-                allAmount = CULng(message.getField(38))
+                allAmount = CULng(message.getField(QuickFix.OrderQty.FIELD))
                 ' On a replacement the IF type and dealt currency come from the tracked order, and
                 ' that order is passed to GetOCOorder to fill in any OCO fields the message leaves
                 ' out.
@@ -447,7 +447,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 ifdoOCO.Leg1.Size = allAmount
                 ifdoOCO.Leg2.Size = allAmount
 
-                oifdoleg.OrdStatus = message.getString(39)
+                oifdoleg.OrdStatus = message.getString(QuickFix.OrdStatus.FIELD)
 
                 oQF = New QFIfDoneOCO(oifdoleg, ifdoOCO, executionSide, TimeInForce, expiredate, expireMs)
 
@@ -471,7 +471,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 Dim size As UInt64
                 Dim myOco As QFOrderCancelOrder
                 myOco = GetOCOorder(oNormalOrder, message, False)
-                size = CULng(message.getField(38))
+                size = CULng(message.getField(QuickFix.OrderQty.FIELD))
 
                 myOco.Leg1.Size = size
                 myOco.Leg2.Size = size
@@ -521,9 +521,9 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
         Dim userName As String
         Dim noPartyIds As Integer? = message.TryGetIntField(453)
         If noPartyIds.HasValue AndAlso noPartyIds.Value = 1 Then
-            userName = message.getGroup(1, 453).getField(448)
+            userName = message.getGroup(1, QuickFix.NoPartyIDs.FIELD).getField(QuickFix.PartyID.FIELD)
         Else
-            userName = message.getHeader().getString(56)
+            userName = message.getHeader().getString(QuickFix.TargetCompID.FIELD)
         End If
         Return userName
     End Function
@@ -533,7 +533,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
     ''' as "-0.0005" throws FormatException. A missing tag also throws.
     ''' </summary>
     Private Function GetDiscretionaryOffsetRate(ByVal message As QuickFix.Message) As Decimal
-        Dim decOffsetRate As Decimal = Decimal.Parse(message.getString(389), System.Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+        Dim decOffsetRate As Decimal = Decimal.Parse(message.getString(QuickFix.DiscretionOffsetValue.FIELD), System.Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
 
         Return decOffsetRate
     End Function
@@ -683,7 +683,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
         Dim group As New QuickFix.Group(7591, 1)
         For c As Integer = 1 To noUserNames
             msg.getGroup(c, group)
-            userList.Add(group.getField(553))
+            userList.Add(group.getField(QuickFix.Username.FIELD))
         Next
         RaiseEvent RoutedUserListEvent(userList)
     End Sub
@@ -692,7 +692,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
     ''' thrown.
     ''' </summary>
     Private Function ParseOpenRoutedUserSessionReject(ByVal msg As QuickFix.Message) As QuickFixException
-        Dim reason As String = msg.getField(58)
+        Dim reason As String = msg.getField(QuickFix.Text.FIELD)
         Dim msgType As String = msg.getField(109)
 
         Return New QuickFixException(QuickFixException.ErrorTypeList.UserListReject, QuickFixException.ErrorTypeList.NoError, reason, "", Nothing)
@@ -702,10 +702,10 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
     ''' Dispatches on the user request type in tag 924.
     ''' </summary>
     Private Sub ParseRoutedUserResponse(ByVal msg As QuickFix.Message)
-        Dim requestType As Integer = msg.getInt(924)
+        Dim requestType As Integer = msg.getInt(QuickFix.UserRequestType.FIELD)
         Select Case requestType
             Case QuickFix.UserRequestType.LOGONUSER
-                _routedUserName = msg.getString(553)
+                _routedUserName = msg.getString(QuickFix.Username.FIELD)
                 _sessionTicket = msg.getString(927)
                 ' A ticket with a space raises the logon event at once and clears the stored name.
                 ' Any other ticket switches the status and subscribes to properties, and

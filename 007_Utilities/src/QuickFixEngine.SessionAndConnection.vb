@@ -93,7 +93,7 @@ Partial Public Class QuickFixEngine
                 Case "BF"
                     ' When tag 924 is present the routed-user parser handles the message;
                     ' otherwise the plain user parser does.
-                    If message.isSetField(924) Then
+                    If message.isSetField(QuickFix.UserRequestType.FIELD) Then
                         ParseRoutedUserResponse(message)
                     Else
                         ParseUserResponse(message)
@@ -654,7 +654,7 @@ Partial Public Class QuickFixEngine
         Dim strNotes As String = String.Empty
         Dim strRoutedUserName As String = String.Empty
         If (msg.isSetField(QuickFix.Text.FIELD)) Then strNotes = msg.getField(QuickFix.Text.FIELD)
-        If (msg.isSetField(553)) Then strRoutedUserName = msg.getField(553)
+        If (msg.isSetField(QuickFix.Username.FIELD)) Then strRoutedUserName = msg.getField(QuickFix.Username.FIELD)
         logger.AddLine(logger.MessageType.FixMessage, "Margin notificaition failed for user " & strRoutedUserName & ", reason= " & strNotes)
     End Sub
 

@@ -347,30 +347,30 @@ Partial Public Class QuickFixEngine
         ' Tag 52 is the header's sending time, so the shared ServerTime is refreshed by every
         ' admin message, heartbeats included. Being Shared, it holds the latest value from any
         ' engine instance.
-        ServerTime = message.getHeader().getUtcTimeStamp(52)
+        ServerTime = message.getHeader().getUtcTimeStamp(QuickFix.SendingTime.FIELD)
 
         ' For a Logout ("5"), the reason is kept only when the Text field is present. Otherwise
         ' _closeReason keeps whatever an earlier logoff stored.
-        If message.getHeader().getString(35) = "5" Then
+        If message.getHeader().getString(QuickFix.MsgType.FIELD) = "5" Then
             If message.isSetField(QuickFix.Text.FIELD) Then
                 _closeReason = message.getField(QuickFix.Text.FIELD)
                 Foundation.logger.AddLine(Foundation.logger.MessageType.QuickFix, "FIX logoff message received")
             End If
-        ElseIf message.getHeader().getString(35) = "3" Then
+        ElseIf message.getHeader().getString(QuickFix.MsgType.FIELD) = "3" Then
             ' Tag 58 is read only when it is set, like the Text handling in the logout and logon
             ' branches.
-            Dim rejectText As String = If(message.isSetField(58), message.getField(58), String.Empty)
+            Dim rejectText As String = If(message.isSetField(QuickFix.Text.FIELD), message.getField(QuickFix.Text.FIELD), String.Empty)
             If rejectText = "Invalid MsgType" Then
                 ' A session-level reject whose text is "Invalid MsgType" and whose referenced
                 ' message type (tag 372) is "U13" is reported through ReceivedUserPropertiesEvent
                 ' with Nothing and True. It passes the raw _routedUserName field, which stays
                 ' empty when not routed, rather than the RoutedUserName property that falls back
                 ' to the sender.
-                If message.getField(372) = "U13" Then
+                If message.getField(QuickFix.RefMsgType.FIELD) = "U13" Then
                     RaiseEvent ReceivedUserPropertiesEvent(Nothing, True, _routedUserName)
                 End If
             End If
-        ElseIf message.getHeader().getString(35) = "A" Then
+        ElseIf message.getHeader().getString(QuickFix.MsgType.FIELD) = "A" Then
             ' A logon carrying field 925 is treated as holding the session ticket. Without it, the
             ' session is dropped only when _cofVer is empty.
             If message.isSetField(925) Then
