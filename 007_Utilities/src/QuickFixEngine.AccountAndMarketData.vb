@@ -24,7 +24,7 @@ Partial Public Class QuickFixEngine
     Private Sub ParseMarginNotification(ByVal msg As Message)
         ' GetString throws if tag 7999 is absent, and Char.Parse throws unless the tag holds
         ' exactly one character, so every margin notification must carry it.
-        Dim notificationType As Char = Char.Parse(msg.GetString(7999))
+        Dim notificationType As Char = Char.Parse(msg.GetString(QuickFixEngineConstants.Fields.serverAlertType))
         Dim sAlertContent As String = String.Empty
         Dim sNotification As String = String.Empty
         Dim accName As String = String.Empty
@@ -44,7 +44,7 @@ Partial Public Class QuickFixEngine
         Else
             ' CType converts a string to the enum through its numeric value. Tag 7593 must
             ' therefore hold a number; non-numeric text throws.
-            Dim notifyType As QuickFixEngineConstants.notificationTypes = CType(msg.GetField(7593), QuickFixEngineConstants.notificationTypes)
+            Dim notifyType As QuickFixEngineConstants.notificationTypes = CType(msg.GetField(QuickFixEngineConstants.Fields.notificationType), QuickFixEngineConstants.notificationTypes)
             Select Case notifyType
                 Case QuickFixEngineConstants.notificationTypes.AccountUpdated : sNotification = My.Resources.Resources.accountupdated
                 Case QuickFixEngineConstants.notificationTypes.MarginGroupUpdated : sNotification = My.Resources.Resources.margingroupupdated
@@ -64,7 +64,7 @@ Partial Public Class QuickFixEngine
                     Dim commissionCurrency As String = msg.GetField(QuickFix.Currency.FIELD)
                     Dim tradeDate As Date = msg.GetUtcDateOnly(QuickFix.TradeDate.FIELD)
                     ' Tag 8017 goes through the same numeric conversion as tag 7593.
-                    Dim commissionType As QuickFixEngineConstants.TempCommissionType = CType(msg.GetField(8017), QuickFixEngineConstants.TempCommissionType)
+                    Dim commissionType As QuickFixEngineConstants.TempCommissionType = CType(msg.GetField(QuickFixEngineConstants.Fields.CommissionType), QuickFixEngineConstants.TempCommissionType)
                     RaiseEvent ReceivedCommissionUpdateEvent(accName, commissionCurrency, SettlCurrBid, lastQuantity, tradeDate, sNotification, commissionType, 0D)
                     Exit Sub
             End Select
@@ -256,8 +256,8 @@ Partial Public Class QuickFixEngine
         Dim value As String
         Dim key As String
         Dim propertyGroup As Group
-        Dim nopro As String = message.GetField(8014)
-        propertyGroup = New Group(8014, 1)
+        Dim nopro As String = message.GetField(QuickFixEngineConstants.Fields.NumProperties)
+        propertyGroup = New Group(QuickFixEngineConstants.Fields.NumProperties, 1)
         Dim NumProperties As Dictionary(Of String, String) = New Dictionary(Of String, String)
         ' CInt of the count text sets the range. "3" reads groups 1 to 3; "0" gives an empty
         ' dictionary, which is still raised.
@@ -266,9 +266,9 @@ Partial Public Class QuickFixEngine
             ' others are kept.
             Try
                 message.GetGroup(i, propertyGroup)
-                key = propertyGroup.GetField(8015)
-                If propertyGroup.IsSetField(8016) Then
-                    value = propertyGroup.GetField(8016)
+                key = propertyGroup.GetField(QuickFixEngineConstants.Fields.PropertyName)
+                If propertyGroup.IsSetField(QuickFixEngineConstants.Fields.PropertyValue) Then
+                    value = propertyGroup.GetField(QuickFixEngineConstants.Fields.PropertyValue)
                 Else
                     value = ""
                 End If
@@ -284,7 +284,7 @@ Partial Public Class QuickFixEngine
         Dim endofreport As Boolean
         ' AndAlso stops tag 912 being read when it is absent. Any value other than "Y" is treated
         ' as not the end.
-        If message.IsSetField(912) AndAlso message.GetString(912) = "Y" Then
+        If message.IsSetField(QuickFixEngineConstants.Fields.LastRptRequested) AndAlso message.GetString(QuickFixEngineConstants.Fields.LastRptRequested) = "Y" Then
             endofreport = True
         Else
             endofreport = False

@@ -148,7 +148,7 @@ Partial Public Class QuickFixEngine
         tradeObj.TradeType = "Spot"
         tradeObj.ExcelTradeId = String.Empty
 
-        tradeObj.TradeId = message.getField(17)
+        tradeObj.TradeId = message.getField(QuickFixEngineConstants.Fields.ExecID)
 
         dateString = message.getField(QuickFix.TransactTime.FIELD)
         ' TransactTime is cut by position: characters 1-4 give the year, 5-6 the month, 7-8 the
@@ -307,7 +307,7 @@ Partial Public Class QuickFixEngine
             Case "Y"c
                 ' For "Y", Leg1's status is always taken from field 7547 before any parsing,
                 ' whichever path follows.
-                ordstatus = message.getString(7547)
+                ordstatus = message.getString(QuickFixEngineConstants.Fields.IFDIfOrdStatus)
                 bo.Leg1.OrdStatus = ordstatus
                 If isStatusReport Then
                     ParsePrimitive(message, bo.Leg1, isStatusReport, False, False)
@@ -317,8 +317,8 @@ Partial Public Class QuickFixEngine
                     ' When field 7545 is missing, executedLeg stays 0, so any value other than 1
                     ' sends the message to Leg2.
                     executedLeg = 0
-                    If message.isSetField(7545) Then
-                        executedLeg = message.getInt(7545)
+                    If message.isSetField(QuickFixEngineConstants.Fields.IFDFillSide) Then
+                        executedLeg = message.getInt(QuickFixEngineConstants.Fields.IFDFillSide)
                     End If
 
                     If executedLeg = 1 Then
@@ -328,7 +328,7 @@ Partial Public Class QuickFixEngine
                     End If
                 End If
             Case "X"c
-                ordstatus = message.getString(7547)
+                ordstatus = message.getString(QuickFixEngineConstants.Fields.IFDIfOrdStatus)
                 If isStatusReport Then 'Bracket
                     ParsePrimitive(message, bo.Leg1, isStatusReport, False, False)
                     ParsePrimitive(message, bo.Leg2, isStatusReport, True, False)
@@ -340,12 +340,12 @@ Partial Public Class QuickFixEngine
                 Else
                     'If this is leg2, look at the leg2 status.
                     executedLeg = 0
-                    If message.isSetField(7545) Then
-                        executedLeg = message.getInt(7545)
+                    If message.isSetField(QuickFixEngineConstants.Fields.IFDFillSide) Then
+                        executedLeg = message.getInt(QuickFixEngineConstants.Fields.IFDFillSide)
                     End If
 
                     If executedLeg = 1 Then
-                        bo.Leg1.OrdStatus = message.getString(7547)
+                        bo.Leg1.OrdStatus = message.getString(QuickFixEngineConstants.Fields.IFDIfOrdStatus)
                         ParsePrimitive(message, bo.Leg1, isStatusReport, False, False)
                     Else
                         ParsePrimitive(message, bo.Leg2, False, True, False)
@@ -361,7 +361,7 @@ Partial Public Class QuickFixEngine
                 Else
                     ' Field 7546 is read without an isSetField check, and the cast requires a "W"
                     ' order to be a QFOrderCancelOrder; otherwise these lines throw.
-                    executedLeg = message.getInt(7546)
+                    executedLeg = message.getInt(QuickFixEngineConstants.Fields.OCOLegId)
                     CType(bo, QFOrderCancelOrder).ExecutedLeg = executedLeg
                     ParseOCOMessageFields(message, bo, False)
                 End If
@@ -383,19 +383,19 @@ Partial Public Class QuickFixEngine
     End Function
 
     Private Function GetIFDStopPrice(ByVal message As QuickFix.Message) As Double
-        Return Double.Parse(message.getString(7570), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+        Return Double.Parse(message.getString(QuickFixEngineConstants.Fields.IFDIfStopRate), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
     End Function
 
     Private Function GetIFDThenStopPrice(ByVal message As QuickFix.Message) As Double
-        Return Double.Parse(message.getField(7537), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+        Return Double.Parse(message.getField(QuickFixEngineConstants.Fields.IFDThenPrStopRate), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
     End Function
 
     Private Function GetIFDThenLimitPrice(ByVal message As QuickFix.Message) As Double
-        Return Double.Parse(message.getField(7538), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+        Return Double.Parse(message.getField(QuickFixEngineConstants.Fields.IFDThenPrLimitRate), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
     End Function
 
     Private Function GetEffectiveStopPrice(ByVal message As QuickFix.Message) As Double
-        Return Double.Parse(message.getString(7589), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+        Return Double.Parse(message.getString(QuickFixEngineConstants.Fields.EffectiveStopRate), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
     End Function
 
     ''' <summary>
@@ -609,13 +609,13 @@ Partial Public Class QuickFixEngine
             bo.LimitPrice = GetLimitPrice(message)
         End If
 
-        If message.isSetField(7587) Then
-            bo.TrailBy = message.getDouble(7587)
+        If message.isSetField(QuickFixEngineConstants.Fields.TrailBy) Then
+            bo.TrailBy = message.getDouble(QuickFixEngineConstants.Fields.TrailBy)
         End If
-        If message.isSetField(7588) Then
-            bo.MaxSlippage = message.getDouble(7588)
+        If message.isSetField(QuickFixEngineConstants.Fields.MaxSlippage) Then
+            bo.MaxSlippage = message.getDouble(QuickFixEngineConstants.Fields.MaxSlippage)
         End If
-        If message.isSetField(7589) Then
+        If message.isSetField(QuickFixEngineConstants.Fields.EffectiveStopRate) Then
             bo.EffectiveStopRate = GetEffectiveStopPrice(message)
         End If
 
@@ -666,13 +666,13 @@ Partial Public Class QuickFixEngine
     ''' </summary>
     Private Shared Function GetPrice(ByVal isoco As Boolean, ByVal isLeg2 As Boolean, ByVal isStatusReport As Boolean, ByVal message As QuickFix.Message) As Double
         If isLeg2 AndAlso Not isoco AndAlso isStatusReport Then
-            Return Double.Parse(message.getField(7554), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+            Return Double.Parse(message.getField(QuickFixEngineConstants.Fields.IFDThenAvgPx), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
         ElseIf isoco AndAlso isStatusReport Then
             Dim fieldNum As Integer
             If isLeg2 Then
-                fieldNum = 7550
+                fieldNum = QuickFixEngineConstants.Fields.OCOLeg2AvgPx
             Else
-                fieldNum = 7548
+                fieldNum = QuickFixEngineConstants.Fields.OCOLeg1AvgPx
             End If
             Return Double.Parse(message.getField(fieldNum), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
         ElseIf isStatusReport Then
@@ -689,8 +689,8 @@ Partial Public Class QuickFixEngine
     ''' </summary>
     Private Shared Function GetValueDate(ByVal isStatusReport As Boolean, ByVal message As QuickFix.Message) As DateTime
         If Not isStatusReport Then
-            If message.isSetField(64) Then
-                Return message.getUtcDateOnly(64)
+            If message.isSetField(QuickFixEngineConstants.Fields.FutSettDate) Then
+                Return message.getUtcDateOnly(QuickFixEngineConstants.Fields.FutSettDate)
             End If
         Else
             Return Now
@@ -709,15 +709,15 @@ Partial Public Class QuickFixEngine
         If isOco Then
             Try
                 If isLeg2 Then
-                    Return message.getDouble(7551)
+                    Return message.getDouble(QuickFixEngineConstants.Fields.OCOLeg2CumQty)
                 Else
-                    Return message.getDouble(7549)
+                    Return message.getDouble(QuickFixEngineConstants.Fields.OCOLeg1CumQty)
                 End If
             Catch ex As Exception
                 er = ex
             End Try
         ElseIf isLeg2 Then
-            Return message.getDouble(7555)
+            Return message.getDouble(QuickFixEngineConstants.Fields.IFDThenCumQty)
         ElseIf isStatusReport Then
             Return message.getDouble(QuickFix.CumQty.FIELD)
         Else

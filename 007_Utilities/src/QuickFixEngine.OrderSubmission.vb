@@ -348,11 +348,11 @@ Partial Public Class QuickFixEngine
         If SubscriptionType = MarketLevel.TopOfBook Then
             'just push top of book
             message.setField(New MarketDepth(1))
-            message.setField(7560, "N")
+            message.setField(QuickFixEngineConstants.Fields.AttibutedPrices, "N")
         Else
             'push all recognizable liquidify 
             message.setField(New MarketDepth(0))
-            message.setField(7560, "Y")
+            message.setField(QuickFixEngineConstants.Fields.AttibutedPrices, "Y")
         End If
 
 
@@ -451,8 +451,8 @@ Partial Public Class QuickFixEngine
                 If message.isSetField(QuickFix.StopPx.FIELD) Then
                     message.removeField(QuickFix.StopPx.FIELD)
                 End If
-                If message.isSetField(7589) Then
-                    message.removeField(7589)
+                If message.isSetField(QuickFixEngineConstants.Fields.EffectiveStopRate) Then
+                    message.removeField(QuickFixEngineConstants.Fields.EffectiveStopRate)
                 End If
 
             ElseIf orderTypeValue = "R" Then
@@ -493,18 +493,18 @@ Partial Public Class QuickFixEngine
     ''' </summary>
     Public Sub SetIFDMessageFields(ByRef order As QFBaseOrderType, ByRef message As Message)
         If TypeOf order Is QFStopLimit Then
-            message.setField(7569, "4")
-            message.setDouble(7570, order.StopPrice)
+            message.setField(QuickFixEngineConstants.Fields.IFDIfType, "4")
+            message.setDouble(QuickFixEngineConstants.Fields.IFDIfStopRate, order.StopPrice)
             message.setDouble(Price.FIELD, order.LimitPrice)
-            message.setField(7534, CInt(order.StopSide).ToString)
+            message.setField(QuickFixEngineConstants.Fields.StopSide, CInt(order.StopSide).ToString)
         ElseIf TypeOf order Is QFStopLoss Then
-            message.setField(7569, "3")
-            message.setDouble(7570, order.StopPrice)
-            message.setField(7534, CInt(order.StopSide))
+            message.setField(QuickFixEngineConstants.Fields.IFDIfType, "3")
+            message.setDouble(QuickFixEngineConstants.Fields.IFDIfStopRate, order.StopPrice)
+            message.setField(QuickFixEngineConstants.Fields.StopSide, CInt(order.StopSide))
         ElseIf TypeOf order Is QFLimitOrder Then
             message.setField(New Price(order.LimitPrice))
         Else
-            message.setField(7569, "C")
+            message.setField(QuickFixEngineConstants.Fields.IFDIfType, "C")
         End If
 
     End Sub
@@ -532,13 +532,13 @@ Partial Public Class QuickFixEngine
                 Case BaseOrderType.STOP_ORDER_TYPE
                     message.setField(New OrdType(BaseOrderType.STOP_ORDER_TYPE))
                     message.setField(New StopPx(o.StopPrice))
-                    message.setField(7534, CInt(o.StopSide))
+                    message.setField(QuickFixEngineConstants.Fields.StopSide, CInt(o.StopSide))
 
                 Case BaseOrderType.STOPLimit
                     message.setField(New OrdType(BaseOrderType.STOPLimit))
                     message.setField(New StopPx(o.StopPrice))
                     message.setField(New Price(o.LimitPrice))
-                    message.setField(7534, CInt(o.StopSide))
+                    message.setField(QuickFixEngineConstants.Fields.StopSide, CInt(o.StopSide))
                 Case BaseOrderType.TRAILING_ORDER_TYPE
                     message.setField(New OrdType(BaseOrderType.TRAILING_ORDER_TYPE))
                     Dim trailAbsoultePips As Double = o.TrailBy
@@ -551,7 +551,7 @@ Partial Public Class QuickFixEngine
                     Dim inite As Double = o.EffectiveStopRate
                     If inite <> Utils.UNSET_VALUE Then _
                         message.setField(New InitialTriggerRate(inite))
-                    message.setField(7534, CInt(o.StopSide))
+                    message.setField(QuickFixEngineConstants.Fields.StopSide, CInt(o.StopSide))
 
                 Case BaseOrderType.ICEBERG_ORDER
                     ' The cast throws InvalidCastException when OrderType says iceberg but the
@@ -570,27 +570,27 @@ Partial Public Class QuickFixEngine
                 ' its type, with limit price as the fallback.
                 Case BaseOrderType.IF_DONE
                     message.setField(New OrdType(BaseOrderType.IF_DONE))
-                    message.setField(7535, o.Leg2.OrderType)
-                    message.setField(7536, CInt(o.Leg2.Side))
+                    message.setField(QuickFixEngineConstants.Fields.IFDThenType, o.Leg2.OrderType)
+                    message.setField(QuickFixEngineConstants.Fields.IFDThenSide, CInt(o.Leg2.Side))
                     SetIFDMessageFields(CType(o.Leg1, QFBaseOrderType), message)
                     If TypeOf o.Leg2 Is QFStopLimit Then
-                        message.setDouble(7537, o.Leg2.StopPrice)
-                        message.setField(7539, CInt(o.Leg2.StopSide))
-                        message.setDouble(7538, o.Leg2.LimitPrice)
+                        message.setDouble(QuickFixEngineConstants.Fields.IFDThenPrStopRate, o.Leg2.StopPrice)
+                        message.setField(QuickFixEngineConstants.Fields.IFDThenPrStopSide, CInt(o.Leg2.StopSide))
+                        message.setDouble(QuickFixEngineConstants.Fields.IFDThenPrLimitRate, o.Leg2.LimitPrice)
                     ElseIf TypeOf o.Leg2 Is QFOrderCancelOrder Then
                         SetOCOMessageFields(CType(o.Leg2, QFBaseOrderType), message, False)
                     ElseIf TypeOf o.Leg2 Is QFStopLoss Then
-                        message.setDouble(7537, o.Leg2.StopPrice)
-                        message.setField(7539, CInt(o.Leg2.StopSide))
+                        message.setDouble(QuickFixEngineConstants.Fields.IFDThenPrStopRate, o.Leg2.StopPrice)
+                        message.setField(QuickFixEngineConstants.Fields.IFDThenPrStopSide, CInt(o.Leg2.StopSide))
                     Else
-                        message.setDouble(7538, o.Leg2.LimitPrice)
+                        message.setDouble(QuickFixEngineConstants.Fields.IFDThenPrLimitRate, o.Leg2.LimitPrice)
                     End If
                 Case BaseOrderType.OTO_ORDER_TYPE
                     message.setField(New OrdType(BaseOrderType.OTO_ORDER_TYPE))
                     ' OTO fixes 7535 to "W" and always encodes the second leg through
                     ' SetOCOMessageFields.
-                    message.setField(7535, "W")
-                    message.setField(7536, CInt(o.Leg2.Side))
+                    message.setField(QuickFixEngineConstants.Fields.IFDThenType, "W")
+                    message.setField(QuickFixEngineConstants.Fields.IFDThenSide, CInt(o.Leg2.Side))
                     SetIFDMessageFields(CType(o.Leg1, QFBaseOrderType), message)
                     SetOCOMessageFields(CType(o.Leg2, QFBaseOrderType), message, False)
 
@@ -617,7 +617,7 @@ Partial Public Class QuickFixEngine
                     message.setField(New TimeInForce("X"c))
                     ' Good-for-seconds sends TimeInForce "X" plus the lifetime in tag 7558, so a
                     ' 90-second span sends "90".
-                    message.setField(7558, o.ExpirationTimeSpan.TotalSeconds.ToString)
+                    message.setField(QuickFixEngineConstants.Fields.ExpireSecondsOrMilliseconds, o.ExpirationTimeSpan.TotalSeconds.ToString)
                 Case BaseOrderType.GetExpiration(ExpiryType.GoodForMilliseconds)
                     ' The exception leaves this method and SubmitOrder before SendMessage, so
                     ' nothing is sent for such an order.

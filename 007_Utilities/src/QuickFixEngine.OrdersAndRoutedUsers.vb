@@ -22,7 +22,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
 
         isLeg2 = False
         fillSide = bo.Side
-        fillID = message.getString(17)
+        fillID = message.getString(QuickFixEngineConstants.Fields.ExecID)
         fillTime = message.getUtcTimeStamp(QuickFix.TransactTime.FIELD)
         fillPrice = GetPrice(isOco, parseLeg2, isStatusReport, message)
         fillValueDate = GetValueDate(isStatusReport, message)
@@ -62,8 +62,8 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
         Dim executedLeg As Integer
         ' If tag 7546 is absent, executedLeg keeps its default of 0. That value goes to the Else
         ' branch below, so the fill is attributed to leg 2.
-        If message.isSetField(7546) Then
-            executedLeg = message.getInt(7546)
+        If message.isSetField(QuickFixEngineConstants.Fields.OCOLegId) Then
+            executedLeg = message.getInt(QuickFixEngineConstants.Fields.OCOLegId)
         End If
         ' CType throws InvalidCastException if oco is not a QFOrderCancelOrder, so callers must
         ' pass the OCO object itself and not one of its legs.
@@ -178,8 +178,8 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 sd = CInt(message.getString(QuickFix.Side.FIELD))
                 cumqty = message.getString(QuickFix.OrderQty.FIELD)
                 TimeInForce = message.getString(QuickFix.TimeInForce.FIELD)
-                If message.isSetField(7558) Then 'user set this as GFM time.  Currenex sends GFM as integer millisecons.
-                    Dim expiry As Integer = CInt(message.getString(7558))
+                If message.isSetField(QuickFixEngineConstants.Fields.ExpireSecondsOrMilliseconds) Then 'user set this as GFM time.  Currenex sends GFM as integer millisecons.
+                    Dim expiry As Integer = CInt(message.getString(QuickFixEngineConstants.Fields.ExpireSecondsOrMilliseconds))
                     If BaseOrderType.IsGFM(TimeInForce) Then
                         ' The same tag value means different durations: 90000 is 90 seconds for a
                         ' GFM order but 90,000 seconds (25 hours) otherwise.
@@ -243,8 +243,8 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
 
         ' Execution side precedence: tag 7534 from the message, then the tracked order's StopSide
         ' for replacements, then a side derived from the buy/sell side.
-        If message.isSetField(7534) Then
-            executionSide = message.getInt(7534)
+        If message.isSetField(QuickFixEngineConstants.Fields.StopSide) Then
+            executionSide = message.getInt(QuickFixEngineConstants.Fields.StopSide)
         Else
             If isreplacedOrder Then
                 executionSide = oNormalOrder.StopSide
@@ -275,17 +275,17 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 If message.isSetField(QuickFix.StopPx.FIELD) Then
                     trailPx = GetStopPrice(message)
                 End If
-                limitPx = message.getDouble(7587)
+                limitPx = message.getDouble(QuickFixEngineConstants.Fields.TrailBy)
 
                 stopPx = Utils.UNSET_VALUE
-                If message.isSetField(7588) Then
-                    stopPx = message.getDouble(7588)
+                If message.isSetField(QuickFixEngineConstants.Fields.MaxSlippage) Then
+                    stopPx = message.getDouble(QuickFixEngineConstants.Fields.MaxSlippage)
                 End If
                 oQF = New QFStopLimit(ClientId, Fx_symbol, DealtCcy, sd, cumqty, limitPx, stopPx, TimeInForce, expiredate, expireMs, executionSide, stopT.TrailingStop)
                 oQF.TrailTriggerPrice = trailPx
                 ' The effective stop is only overwritten when tag 7589 is present; otherwise
                 ' whatever the QFStopLimit constructor set is kept.
-                If message.isSetField(7589) Then
+                If message.isSetField(QuickFixEngineConstants.Fields.EffectiveStopRate) Then
                     oQF.EffectiveStopRate = GetEffectiveStopPrice(message)
                 End If
 
@@ -338,14 +338,14 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 Dim ifOrderType, iftype As String
                 Dim myOtherLeg As QFBaseOrderType = Nothing
 
-                If message.isSetField(7569) Then
-                    ifOrderType = message.getString(7569)
+                If message.isSetField(QuickFixEngineConstants.Fields.IFDIfType) Then
+                    ifOrderType = message.getString(QuickFixEngineConstants.Fields.IFDIfType)
                 Else
                     ifOrderType = oNormalOrder.Leg1.OrderType
                 End If
 
-                If message.isSetField(7539) Then
-                    ifStopSide = message.getInt(7539)
+                If message.isSetField(QuickFixEngineConstants.Fields.IFDThenPrStopSide) Then
+                    ifStopSide = message.getInt(QuickFixEngineConstants.Fields.IFDThenPrStopSide)
                 Else
                     If isreplacedOrder Then
                         ifStopSide = oNormalOrder.Leg2.StopSide
@@ -358,8 +358,8 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
 
                 myOrderR = GetIFDIFLeg(ClientId, Fx_symbol, DealtCcy, sd, cumqty, TimeInForce, expiredate, expireMs, message, ifOrderType, executionSide, user)
 
-                If message.isSetField(7535) Then
-                    iftype = message.getString(7535)
+                If message.isSetField(QuickFixEngineConstants.Fields.IFDThenType) Then
+                    iftype = message.getString(QuickFixEngineConstants.Fields.IFDThenType)
                 Else
                     iftype = oNormalOrder.Leg2.OrderType
                 End If
@@ -377,7 +377,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
 
                     Dim aStop, limit As Double
                     aStop = GetIFDThenStopPrice(message)
-                    limit = message.getDouble(7587)
+                    limit = message.getDouble(QuickFixEngineConstants.Fields.TrailBy)
                     myOtherLeg = New QFStopLimit(ClientId, Fx_symbol, DealtCcy, Utils.OppositeSide(sd), cumqty, aStop, limit, TimeInForce, expiredate, expireMs, ifStopSide, stopT.TrailingStop)
 
                 ElseIf iftype = "F" Then 'is a limit order
@@ -402,7 +402,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                     ' Only a decimal point is allowed, in US format, so "1.2345" parses but a
                     ' sign, thousands separator or exponent throws FormatException.
                     fillPrice = Double.Parse(message.getField(QuickFix.AvgPx.FIELD), System.Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
-                    myOrderR.AddFill(message.getString(17), fillPrice, CULng(message.getDouble(QuickFix.CumQty.FIELD)), Now, message.getUtcTimeStamp(QuickFix.TransactTime.FIELD), sd, usaSettlementDate, message, True, True)
+                    myOrderR.AddFill(message.getString(QuickFixEngineConstants.Fields.ExecID), fillPrice, CULng(message.getDouble(QuickFix.CumQty.FIELD)), Now, message.getUtcTimeStamp(QuickFix.TransactTime.FIELD), sd, usaSettlementDate, message, True, True)
 
                 End If
 
@@ -410,7 +410,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 ' status comes from tag 7547. Replacements leave the THEN leg status as
                 ' constructed.
                 If Not isreplacedOrder Then
-                    If message.getInt(7556) <> 0 Then
+                    If message.getInt(QuickFixEngineConstants.Fields.IFDThenPrLeavesQty) <> 0 Then
                         myOtherLeg.OrdStatus = "0"
                     Else
                         myOtherLeg.OrdStatus = message.getField(7547)
@@ -436,7 +436,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                     DealtCcy = oNormalOrder.DealtCurrency
                     replacedIfdoOCO = oNormalOrder
                 Else
-                    iftype = message.getString(7569)
+                    iftype = message.getString(QuickFixEngineConstants.Fields.IFDIfType)
                 End If
 
                 'if-then order and doc order must be same order type...
@@ -454,8 +454,8 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 If Not isreplacedOrder Then
                     ' Unlike the plain OCO case, tags 7549 and 7551 are read unconditionally here
                     ' and throw if absent.
-                    ifdoOCO.Leg1.OrdStatus = GetComplexOrderStatus(message, message.getInt(7549)) ' cum qty, leg 1
-                    ifdoOCO.Leg2.OrdStatus = GetComplexOrderStatus(message, message.getInt(7551)) ' cum qty, leg 2
+                    ifdoOCO.Leg1.OrdStatus = GetComplexOrderStatus(message, message.getInt(QuickFixEngineConstants.Fields.OCOLeg1CumQty)) ' cum qty, leg 1
+                    ifdoOCO.Leg2.OrdStatus = GetComplexOrderStatus(message, message.getInt(QuickFixEngineConstants.Fields.OCOLeg2CumQty)) ' cum qty, leg 2
 
                 End If
 
@@ -479,12 +479,12 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 ' Leg statuses are recomputed only for new orders, and only from the cumulative
                 ' quantity tags that are present.
                 If Not isreplacedOrder Then
-                    If message.isSetField(7549) Then
-                        myOco.Leg1.OrdStatus = GetComplexOrderStatus(message, message.getInt(7549))
+                    If message.isSetField(QuickFixEngineConstants.Fields.OCOLeg1CumQty) Then
+                        myOco.Leg1.OrdStatus = GetComplexOrderStatus(message, message.getInt(QuickFixEngineConstants.Fields.OCOLeg1CumQty))
                     End If
 
-                    If message.isSetField(7551) Then
-                        myOco.Leg2.OrdStatus = GetComplexOrderStatus(message, message.getInt(7551))
+                    If message.isSetField(QuickFixEngineConstants.Fields.OCOLeg2CumQty) Then
+                        myOco.Leg2.OrdStatus = GetComplexOrderStatus(message, message.getInt(QuickFixEngineConstants.Fields.OCOLeg2CumQty))
                     End If
 
 
@@ -565,7 +565,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
                 Dim limitPx As Double
 
                 stopPx = GetIFDStopPrice(message)
-                limitPx = message.getDouble(7587)
+                limitPx = message.getDouble(QuickFixEngineConstants.Fields.TrailBy)
                 r = New QFStopLimit(ClientId, ccy, dealtCurrency, sd, size, stopPx, limitPx, expires, expireDate, expireSecs, stopside, stopT.TrailingStop)
 
             Case "C"
@@ -587,8 +587,8 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
 
         Dim ordtype2 As String
         Dim Lim1Px As Double
-        If message.isSetField(7540) Then
-            Lim1Px = Double.Parse(message.getField(7540), System.Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+        If message.isSetField(QuickFixEngineConstants.Fields.OCOLeg1LimitRate) Then
+            Lim1Px = Double.Parse(message.getField(QuickFixEngineConstants.Fields.OCOLeg1LimitRate), System.Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
         Else
             Lim1Px = replaceOrder.LimitPrice
         End If
@@ -597,8 +597,8 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
         ' result back into the side value. Size, expiry and IDs are copied from bo.
         Dim limit As New QFLimitOrder(bo.ClientOrderId, bo.CurrencyPair, bo.DealtCurrency, CInt(IIf(flipSide, Utils.OppositeSide(bo.Side), bo.Side)), bo.Size, Lim1Px, bo.WhenToExpire, bo.DateToExpire, CUInt(bo.ExpirationTimeSpan.TotalMilliseconds))
         If replaceOrder IsNot Nothing Then oco = replaceOrder.Leg2
-        If message.isSetField(7541) Then
-            ordtype2 = message.getField(7541)
+        If message.isSetField(QuickFixEngineConstants.Fields.OCOLeg2Type) Then
+            ordtype2 = message.getField(QuickFixEngineConstants.Fields.OCOLeg2Type)
         Else
             oco = replaceOrder.Leg2
             ordtype2 = oco.Leg2.OrderType
@@ -608,33 +608,33 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
         ' Any leg-2 type other than "3", including an empty one, produces a stop-limit leg.
         If ordtype2 = "3" Then ' is a stop loss
             Dim stop2Px As Double
-            If message.isSetField(7542) Then
-                stop2Px = Double.Parse(message.getField(7542), System.Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+            If message.isSetField(QuickFixEngineConstants.Fields.OCOLeg2StopRate) Then
+                stop2Px = Double.Parse(message.getField(QuickFixEngineConstants.Fields.OCOLeg2StopRate), System.Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
             Else
                 stop2Px = oco.Leg2.StopPrice
             End If
-            If message.isSetField(7543) Then
-                stopside = message.getInt(7543)
+            If message.isSetField(QuickFixEngineConstants.Fields.OCOLeg2StopSide) Then
+                stopside = message.getInt(QuickFixEngineConstants.Fields.OCOLeg2StopSide)
             Else
                 stopside = oco.Leg2.StopSide
             End If
             leg2 = New QFStopLoss(bo.ClientOrderId, bo.CurrencyPair, bo.DealtCurrency, CInt(IIf(flipSide, Utils.OppositeSide(bo.Side), bo.Side)), bo.Size, stop2Px, bo.WhenToExpire, bo.DateToExpire, CUInt(bo.ExpirationTimeSpan.TotalMilliseconds), stopside)
         Else
             Dim stop2Px As Double
-            If message.isSetField(7542) Then
-                stop2Px = Double.Parse(message.getField(7542), System.Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+            If message.isSetField(QuickFixEngineConstants.Fields.OCOLeg2StopRate) Then
+                stop2Px = Double.Parse(message.getField(QuickFixEngineConstants.Fields.OCOLeg2StopRate), System.Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
             Else
                 stop2Px = oco.Leg2.StopPrice
             End If
-            If message.isSetField(7544) Then
+            If message.isSetField(QuickFixEngineConstants.Fields.OCOLeg2StopLimitRate) Then
                 ' Reusing Lim1Px for leg 2's limit does not alter leg 1, which was already
                 ' constructed with the earlier value.
-                Lim1Px = Double.Parse(message.getField(7544), System.Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+                Lim1Px = Double.Parse(message.getField(QuickFixEngineConstants.Fields.OCOLeg2StopLimitRate), System.Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
             Else
                 Lim1Px = oco.Leg2.LimitPrice
             End If
-            If message.isSetField(7543) Then
-                stopside = message.getInt(7543)
+            If message.isSetField(QuickFixEngineConstants.Fields.OCOLeg2StopSide) Then
+                stopside = message.getInt(QuickFixEngineConstants.Fields.OCOLeg2StopSide)
             Else
                 stopside = oco.Leg2.StopSide
             End If
