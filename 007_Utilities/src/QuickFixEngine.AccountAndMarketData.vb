@@ -94,7 +94,7 @@ Partial Public Class QuickFixEngine
         For i As Integer = 1 To numContraBrokers
             ' The single group instance is reused; GetGroup overwrites its fields on each pass.
             msg.GetGroup(i, gr)
-            accName = gr.GetField(337)
+            accName = gr.GetField(QuickFix.ContraTrader.FIELD)
         Next
         Return accName
     End Function
@@ -517,9 +517,9 @@ Partial Public Class QuickFixEngine
             If entrytype = CStr(MDEntryType.BID) Then
                 ' Every entry in the message gets the header's tag 52 (SendingTime). Any entry
                 ' type other than BID is stamped on the offer side.
-                _marketDataItem.BidLastUpdated = msg.getHeader().GetUtcTimeStamp(52)
+                _marketDataItem.BidLastUpdated = msg.getHeader().GetUtcTimeStamp(QuickFix.SendingTime.FIELD)
             Else
-                _marketDataItem.OfferLastUpdated = msg.getHeader().GetUtcTimeStamp(52)
+                _marketDataItem.OfferLastUpdated = msg.getHeader().GetUtcTimeStamp(QuickFix.SendingTime.FIELD)
             End If
             ' Only the NEW action carries size, originator and price; every other action is turned
             ' into a DELETE below.

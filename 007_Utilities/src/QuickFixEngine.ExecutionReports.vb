@@ -141,7 +141,7 @@ Partial Public Class QuickFixEngine
 
         ' Ccy (field 15) is compared below with the first three characters of Pair to set
         ' Direction.
-        tradeObj.Vs = message.getField(120)
+        tradeObj.Vs = message.getField(QuickFixEngineConstants.Fields.SettleCurrency)
         tradeObj.Ccy = message.getField(QuickFix.Currency.FIELD)
         ' Every trade built here is marked "Spot", with an empty ExcelTradeId and, further down,
         ' an empty Broker.
@@ -164,9 +164,9 @@ Partial Public Class QuickFixEngine
         ' CounterAmount is parsed with the current culture. Amount and Rate use USACulture with
         ' AllowDecimalPoint only, so a sign or a thousands separator, as in "1,000.50", throws
         ' there and that assignment is skipped.
-        tradeObj.CounterAmount = Double.Parse(message.getField(119))
+        tradeObj.CounterAmount = Double.Parse(message.getField(QuickFixEngineConstants.Fields.SettlCurrAmt))
         tradeObj.Amount = Double.Parse(message.getField(QuickFix.LastQty.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
-        tradeObj.Rate = Double.Parse(message.getField(31), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
+        tradeObj.Rate = Double.Parse(message.getField(Fields.LastPx.FIELD), Globalization.NumberStyles.AllowDecimalPoint, Foundation.Utils.USACulture.NumberFormat)
         tradeObj.Broker = String.Empty
         ' Normal when Pair begins with Ccy, otherwise Inverse. For example, Pair "EUR/USD" with
         ' Ccy "EUR" gives Normal, and with Ccy "USD" gives Inverse.

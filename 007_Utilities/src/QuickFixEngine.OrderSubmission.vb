@@ -426,11 +426,11 @@ Partial Public Class QuickFixEngine
                 ' Replaces the parties group (tag 453) with a single entry of role 3 holding the
                 ' trader id; removing it first keeps repeated amendments from stacking several
                 ' party entries.
-                Dim ng1 As New QuickFix.Group(453, 1)
+                Dim ng1 As New QuickFix.Group(QuickFix.NoPartyIDs.FIELD, 1)
                 ng1.setField(New QuickFix.PartyRole(3))
                 ng1.setField(New QuickFix.PartyID(o.trader))
-                message.removeGroup(453)
-                message.addGroup(453, ng1)
+                message.removeGroup(QuickFix.NoPartyIDs.FIELD)
+                message.addGroup(QuickFix.NoPartyIDs.FIELD, ng1)
             End If
             ' Without partial fills MinQty equals ReplacedSize (all or nothing). With partial
             ' fills, a positive MinimumFillSize and a ClientOrderId without "P", it is the minimum

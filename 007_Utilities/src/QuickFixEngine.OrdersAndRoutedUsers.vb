@@ -163,7 +163,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
             ' Any exception here is logged and the function returns Nothing without building or
             ' registering an order.
             Try
-                ClientId = message.getString(11)
+                ClientId = message.getString(QuickFix.ClOrdID.FIELD)
                 CXOrdId = message.getString(QuickFix.OrderID.FIELD)
                 Dim ccy As String = String.Empty
                 If message.isSetField(17) Then ccy = message.getString(17)
@@ -519,7 +519,7 @@ Partial Public Class QuickFixEngine : Implements QuickFix.Application
     ''' </summary>
     Private Shared Function GetTrader(ByVal message As QuickFix.Message) As String
         Dim userName As String
-        Dim noPartyIds As Integer? = message.TryGetIntField(453)
+        Dim noPartyIds As Integer? = message.TryGetIntField(QuickFix.NoPartyIDs.FIELD)
         If noPartyIds.HasValue AndAlso noPartyIds.Value = 1 Then
             userName = message.getGroup(1, QuickFix.NoPartyIDs.FIELD).getField(QuickFix.PartyID.FIELD)
         Else
