@@ -439,25 +439,25 @@ Partial Public Class QuickFixEngine
 
         If Not oco.Replaced Then
             ' The leg-2 order type is sent as its string form.
-            message.SetField(7541, CStr(oco.Leg2.OrderType))
+            message.SetField(QuickFixEngineConstants.Fields.OCOLeg2Type, CStr(oco.Leg2.OrderType))
         End If
-        message.SetDouble(7540, oco.Leg1.LimitPrice)
+        message.SetDouble(QuickFixEngineConstants.Fields.OCOLeg1LimitRate, oco.Leg1.LimitPrice)
 
         ' A stop-limit second leg also carries its limit price in 7544. Any other second leg sends
         ' only its stop price.
         If TypeOf oco.Leg2 Is QFStopLimit Then
-            message.SetDouble(7542, oco.Leg2.StopPrice)
-            message.SetDouble(7544, oco.Leg2.LimitPrice)
+            message.SetDouble(QuickFixEngineConstants.Fields.OCOLeg2StopRate, oco.Leg2.StopPrice)
+            message.SetDouble(QuickFixEngineConstants.Fields.OCOLeg2StopLimitRate, oco.Leg2.LimitPrice)
 
             If Not oco.Replaced Then
                 ' The stop side is sent as its numeric value, not its name, by converting it to
                 ' Integer and then to text.
-                message.SetField(7543, CStr(CInt(oco.StopSide)))
+                message.SetField(QuickFixEngineConstants.Fields.OCOLeg2StopSide, CStr(CInt(oco.StopSide)))
             End If
         Else
-            message.SetDouble(7542, oco.Leg2.StopPrice)
+            message.SetDouble(QuickFixEngineConstants.Fields.OCOLeg2StopRate, oco.Leg2.StopPrice)
             If Not oco.Replaced Then
-                message.SetField(7543, CStr(CInt(oco.StopSide)))
+                message.SetField(QuickFixEngineConstants.Fields.OCOLeg2StopSide, CStr(CInt(oco.StopSide)))
             End If
         End If
 
@@ -690,8 +690,8 @@ Public Class QuickFixEngineConstants
         ' OCO FIELDS
         Public Const OCOLeg1LimitRate As Integer = 7540
         ''' <summary>
-        ''' These OCO tags match the literal numbers that SetOCOMessageFields writes directly: 7540,
-        ''' 7541, 7542, 7543 and 7544.
+        ''' These OCO tags are the ones SetOCOMessageFields writes: 7540, 7541, 7542, 7543 and
+        ''' 7544.
         ''' </summary>
         Public Const OCOLeg2Type As Integer = 7541
         Public Const OCOLeg2StopRate As Integer = 7542
