@@ -592,7 +592,7 @@ Partial Public Class QuickFixEngine
         Dim message2 As String = String.Empty
         If message.IsSetField(QuickFix.Text.FIELD) Then message2 = (message.GetString(QuickFix.Text.FIELD))
         logger.AddLine(logger.MessageType.Margin, "Business Reject: code=" & CType(errorCategory, String) & ", details: " & message2)
-        Return New QuickFixException(CType(6000, QuickFixException.ErrorTypeList), errorCategory, message.GetString(QuickFix.RefMsgType.FIELD) & " - " & message2 & " (" & errorCode & ")", "", Nothing)
+        Return New QuickFixException(QuickFixException.ErrorTypeList.BusinessMessageReject, errorCategory, message.GetString(QuickFix.RefMsgType.FIELD) & " - " & message2 & " (" & errorCode & ")", "", Nothing)
     End Function
 
 #End Region 'fromQuickFixeng
