@@ -408,7 +408,7 @@ Partial Public Class QuickFixEngine
     Private Sub ParseExecutionReport(ByVal message As QuickFix.Message)
         ' This holds the exec type character, not OrdStatus. If the field is missing it stays
         ' Chr(0), which matches none of the checks below.
-        Dim ordstatus As Char
+        Dim execTypeCode As Char
         Dim isStatusReport As Boolean
         Dim orderClosed As Boolean = False
         Dim baseOrder As QFBaseOrderType = Nothing
@@ -417,16 +417,16 @@ Partial Public Class QuickFixEngine
 
         If _useFix44 Then
             If message.isSetField(Fields.ExecType.FIELD) Then
-                ordstatus = message.getField(Fields.ExecType.FIELD)
-                isStatusReport = (ordstatus = QuickFix.ExecType.ORDER_STATUS)
+                execTypeCode = message.getField(Fields.ExecType.FIELD)
+                isStatusReport = (execTypeCode = QuickFix.ExecType.ORDER_STATUS)
             End If
             If message.isSetField(QuickFix.LastRptRequested.FIELD) Then
                 isStatusRequest = True
             End If
         Else
             If message.isSetField(Fields.ExecTransType.FIELD) Then
-                ordstatus = message.getField(Fields.ExecTransType.FIELD)
-                isStatusReport = (ordstatus = QuickFix.ExecTransType.STATUS)
+                execTypeCode = message.getField(Fields.ExecTransType.FIELD)
+                isStatusReport = (execTypeCode = QuickFix.ExecTransType.STATUS)
             End If
         End If
 
@@ -438,7 +438,7 @@ Partial Public Class QuickFixEngine
             If isStatusReport = True Then
                 If bo.OrdStatus <> "7" Then
                     isStatusReport = False
-                    ordstatus = QuickFix.ExecType.[NEW]
+                    execTypeCode = QuickFix.ExecType.[NEW]
                 End If
             End If
         End If
@@ -458,18 +458,18 @@ Partial Public Class QuickFixEngine
         ' The report is created even when no order could be resolved; in that case only ExecType
         ' is set on it.
         er = New ExecutionReport(baseOrder)
-        er.ExecType = ordstatus
+        er.ExecType = execTypeCode
 
         If Not baseOrder Is Nothing Then
             ' This must run before the checks below, because it sets OrdStatus on non-container
             ' orders, and that value is read when deciding whether to remove the order.
-            SetSomeFieldsOnOrder(message, ordstatus, baseOrder)
+            SetSomeFieldsOnOrder(message, execTypeCode, baseOrder)
 
             Dim ordStatusString As String = message.getString(Fields.OrdStatus.FIELD)
 
             ' A REPLACED exec type forces the replace branch whatever OrdStatus the message
             ' carries.
-            If ordstatus = QuickFix.ExecType.REPLACED Then
+            If execTypeCode = QuickFix.ExecType.REPLACED Then
                 ordStatusString = QuickFix.OrdStatus.REPLACED
             End If
 
