@@ -24,7 +24,7 @@ Partial Public Class QuickFixEngine
     Private Sub ParseMarginNotification(ByVal msg As Message)
         ' GetString throws if tag 7999 is absent, and Char.Parse throws unless the tag holds
         ' exactly one character, so every margin notification must carry it.
-        Dim notificationType As Char = Char.Parse(msg.GetString(QuickFixEngineConstants.Fields.serverAlertType))
+        Dim alertType As Char = Char.Parse(msg.GetString(QuickFixEngineConstants.Fields.serverAlertType))
         Dim sAlertContent As String = String.Empty
         Dim sNotification As String = String.Empty
         Dim accName As String = String.Empty
@@ -32,7 +32,7 @@ Partial Public Class QuickFixEngine
         ' The double negation reduces to IsSetField being True, so the account is read only when
         ' it is present.
         If Not (msg.IsSetField(QuickFix.Account.FIELD)) = False Then accName = msg.GetString(QuickFix.Account.FIELD)
-        If notificationType = "0"c Then
+        If alertType = "0"c Then
             logger.AddLine(logger.MessageType.Margin, "Received Alert")
             ' Tags 8000 and 8001 are required on the alert path because they are fetched without a
             ' presence check.
@@ -40,7 +40,7 @@ Partial Public Class QuickFixEngine
             Dim alertLevel As String = msg.GetField(8001)
             ' Alerts have no tag 7593, so the kind is passed as zero. alertText fills the slot
             ' where notices pass Nothing.
-            RaiseEvent ReceivedServerNotificationEvent(accName, notificationType, CType(0, QuickFixEngineConstants.notificationTypes), alertText, alertLevel)
+            RaiseEvent ReceivedServerNotificationEvent(accName, alertType, CType(0, QuickFixEngineConstants.notificationTypes), alertText, alertLevel)
         Else
             ' CType converts a string to the enum through its numeric value. Tag 7593 must
             ' therefore hold a number; non-numeric text throws.
@@ -59,13 +59,13 @@ Partial Public Class QuickFixEngine
                 ' generic notification follows. sNotification is still empty when it is passed
                 ' here, and the last argument is always zero.
                 Case QuickFixEngineConstants.notificationTypes.CommissionUpdate
-                    Dim SettlCurrBid As String = msg.GetField(1003)
+                    Dim tradeId As String = msg.GetField(QuickFixEngineConstants.Fields.TradeID)
                     Dim lastQuantity As Double = msg.GetDouble(QuickFix.LastQty.FIELD)
                     Dim commissionCurrency As String = msg.GetField(QuickFix.Currency.FIELD)
                     Dim tradeDate As Date = msg.GetUtcDateOnly(QuickFix.TradeDate.FIELD)
                     ' Tag 8017 goes through the same numeric conversion as tag 7593.
                     Dim commissionType As QuickFixEngineConstants.TempCommissionType = CType(msg.GetField(QuickFixEngineConstants.Fields.CommissionType), QuickFixEngineConstants.TempCommissionType)
-                    RaiseEvent ReceivedCommissionUpdateEvent(accName, commissionCurrency, SettlCurrBid, lastQuantity, tradeDate, sNotification, commissionType, 0D)
+                    RaiseEvent ReceivedCommissionUpdateEvent(accName, commissionCurrency, tradeId, lastQuantity, tradeDate, sNotification, commissionType, 0D)
                     Exit Sub
             End Select
             ' The alert text is appended and logged only when the type mapped to a resource
@@ -77,7 +77,7 @@ Partial Public Class QuickFixEngine
             End If
             ' Raised for every non-alert type except commission updates, including types that
             ' matched no case.
-            RaiseEvent ReceivedServerNotificationEvent(accName, notificationType, notifyType, Nothing, sNotification)
+            RaiseEvent ReceivedServerNotificationEvent(accName, alertType, notifyType, Nothing, sNotification)
         End If
     End Sub
 
