@@ -32,7 +32,7 @@ Partial Public Class QuickFixEngine
         ' The double negation reduces to IsSetField being True, so the account is read only when
         ' it is present.
         If Not (msg.IsSetField(QuickFix.Account.FIELD)) = False Then accName = msg.GetString(QuickFix.Account.FIELD)
-        If alertType = "0"c Then
+        If alertType = QuickFixEngineConstants.generalAlertType Then
             logger.AddLine(logger.MessageType.Margin, "Received Alert")
             ' Tags 8000 and 8001 are required on the alert path because they are fetched without a
             ' presence check.
