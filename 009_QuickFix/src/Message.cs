@@ -329,8 +329,8 @@ namespace QuickFix
             if ((pDD != null) && (pDD.isDataField(tag))) {
                 int checkLenTag = tag - 1;
                 // special case for signature - it's the one data field that doesn't follow this rule
-                if (tag == 89) {
-                    checkLenTag = 93;
+                if (tag == Tags.Signature) {
+                    checkLenTag = Tags.SignatureLength;
                 }
                 if (pGroup != null && pGroup.isSetField(checkLenTag)) {
                     string len = pGroup.getField(checkLenTag);
