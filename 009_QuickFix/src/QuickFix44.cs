@@ -10,7 +10,7 @@ namespace QuickFix44
     {
         public class NoAllocs : Group
         {
-            public NoAllocs() : base(78, 79, new int[] { 79 }) { }
+            public NoAllocs() : base(78, AllocAccount.FIELD, new int[] { AllocAccount.FIELD }) { }
             public void set(AllocAccount value) { setField(value); }
         }
     }
@@ -19,7 +19,7 @@ namespace QuickFix44
     {
         public class NoRelatedSym : Group
         {
-            public NoRelatedSym() : base(146, 55, new int[] { 55 }) { }
+            public NoRelatedSym() : base(QuickFix.NoRelatedSym.FIELD, Symbol.FIELD, new int[] { Symbol.FIELD }) { }
             public void set(Symbol value) { setField(value); }
         }
     }
@@ -28,7 +28,7 @@ namespace QuickFix44
     {
         public class NoMDEntryTypes : Group
         {
-            public NoMDEntryTypes() : base(267, 269, new int[] { 269 }) { }
+            public NoMDEntryTypes() : base(QuickFix.NoMDEntryTypes.FIELD, MDEntryType.FIELD, new int[] { MDEntryType.FIELD }) { }
             public void set(MDEntryType value) { setField(value); }
         }
     }
@@ -37,7 +37,7 @@ namespace QuickFix44
     {
         public class NoMDEntries : Group
         {
-            public NoMDEntries() : base(268, 279, new int[] { 279 }) { }
+            public NoMDEntries() : base(QuickFix.NoMDEntries.FIELD, MDUpdateAction.FIELD, new int[] { MDUpdateAction.FIELD }) { }
             public MDUpdateAction getMDUpdateAction() { return (MDUpdateAction)getField(new MDUpdateAction()); }
             public MDEntryType getMDEntryType() { return (MDEntryType)getField(new MDEntryType()); }
             public MDEntryID getMDEntryID() { return (MDEntryID)getField(new MDEntryID()); }
@@ -52,7 +52,7 @@ namespace QuickFix44
     {
         public class NoOrders : Group
         {
-            public NoOrders() : base(73, 11, new int[] { 11 }) { }
+            public NoOrders() : base(QuickFix.NoOrders.FIELD, ClOrdID.FIELD, new int[] { ClOrdID.FIELD }) { }
             public bool isSetClOrdID() { return isSetField(ClOrdID.FIELD); }
             public ClOrdID getClOrdID() { return (ClOrdID)getField(new ClOrdID()); }
             public bool isSetAvgPx() { return isSetField(AvgPx.FIELD); }
@@ -64,7 +64,7 @@ namespace QuickFix44
     {
         public class NoContraBrokers : Group
         {
-            public NoContraBrokers() : base(382, 375, new int[] { 375 }) { }
+            public NoContraBrokers() : base(QuickFix.NoContraBrokers.FIELD, 375, new int[] { 375 }) { }
         }
     }
 
@@ -72,16 +72,16 @@ namespace QuickFix44
     {
         public class NoSides : Group
         {
-            public NoSides() : base(552, 54, new int[] { 54 }) { }
+            public NoSides() : base(552, Side.FIELD, new int[] { Side.FIELD }) { }
             public Side getSide() { return (Side)getField(new Side()); }
 
             public class NoPartyIDs : Group
             {
-                public NoPartyIDs() : base(453, 448, new int[] { 448 }) { }
+                public NoPartyIDs() : base(QuickFix.NoPartyIDs.FIELD, PartyID.FIELD, new int[] { PartyID.FIELD }) { }
 
                 public class NoPartySubIDs : Group
                 {
-                    public NoPartySubIDs() : base(802, 523, new int[] { 523 }) { }
+                    public NoPartySubIDs() : base(802, QuickFix.Fields.PartySubID.FIELD, new int[] { QuickFix.Fields.PartySubID.FIELD }) { }
                 }
             }
         }
@@ -91,11 +91,11 @@ namespace QuickFix44
     {
         public class NoRelatedSym : Group
         {
-            public NoRelatedSym() : base(146, 55, new int[] { 55 }) { }
+            public NoRelatedSym() : base(QuickFix.NoRelatedSym.FIELD, Symbol.FIELD, new int[] { Symbol.FIELD }) { }
 
             public class NoInstrAttrib : Group
             {
-                public NoInstrAttrib() : base(870, 871, new int[] { 871 }) { }
+                public NoInstrAttrib() : base(QuickFix.NoInstrAttrib.FIELD, InstrAttribType.FIELD, new int[] { InstrAttribType.FIELD }) { }
             }
         }
     }
@@ -104,7 +104,7 @@ namespace QuickFix44
     {
         public class LinesOfText : Group
         {
-            public LinesOfText() : base(33, 58, new int[] { 58 }) { }
+            public LinesOfText() : base(QuickFix.LinesOfText.FIELD, Text.FIELD, new int[] { Text.FIELD }) { }
         }
     }
 
@@ -112,14 +112,14 @@ namespace QuickFix44
     {
         public class NoPositions : Group
         {
-            public NoPositions() : base(702, 703, new int[] { 703 }) { }
+            public NoPositions() : base(QuickFix.NoPositions.FIELD, PosType.FIELD, new int[] { PosType.FIELD }) { }
             public PosType getPosType() { return (PosType)getField(new PosType()); }
-            public bool isSetLongQty() { return isSetField(704); }
+            public bool isSetLongQty() { return isSetField(LongQty.FIELD); }
         }
 
         public class NoPosAmt : Group
         {
-            public NoPosAmt() : base(753, 707, new int[] { 707 }) { }
+            public NoPosAmt() : base(QuickFix.NoPosAmt.FIELD, PosAmtType.FIELD, new int[] { PosAmtType.FIELD }) { }
         }
     }
 }
