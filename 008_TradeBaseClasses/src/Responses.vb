@@ -365,7 +365,7 @@ Public MustInherit Class Displayer
     ''' DisplayBidOffer return True, while DisplayExecutions returns False.
     ''' </summary>
     Public Shared Function DisplaySeries(ByVal data As UInt32) As Boolean
-        Return (data And 1) = 1
+        Return (data And GraphTypes.Series) = GraphTypes.Series
     End Function
     Public Shared Function DisplayBidOffer(ByVal data As UInt32) As Boolean
         Return (data And GraphTypes.BidOffer) = GraphTypes.BidOffer
@@ -611,7 +611,7 @@ Public MustInherit Class DataSource
                         dr.numAttempts += 1
                         ' The request goes back to the DataSource that created it, and
                         ' HandleRequest runs on the timer thread.
-                        CType(dr, DataRequest).source.HandleRequest(dr)
+                        dr.source.HandleRequest(dr)
                         logger.AddLine(logger.MessageType.RequestHandling, "Attempt #" & dr.numAttempts & " for " & dr.name)
                     Else
                         logger.AddLine(logger.MessageType.RequestHandling, "Giving up on request " & dr.name)
