@@ -359,21 +359,21 @@ Public Class FullBookType
         Dim _sort As String
         Dim ret As DataView
         If type = Utilities.ChartDataType.BuyLevels Then
-            _qtyCol = 1
-            _rateCol = 4
+            _qtyCol = BidTableColumns.qtybid
+            _rateCol = BidTableColumns.bid
             Select Case sortby
                 Case SortedBy.Amount
                     _sort = BidTableColumns.qtybid.ToString + " desc"
-                    _keyColumnIndex = 1
+                    _keyColumnIndex = BidTableColumns.qtybid
                 Case SortedBy.CounterParty
-                    _keyColumnIndex = 2
+                    _keyColumnIndex = BidTableColumns.cptybid
                     _sort = BidTableColumns.cptybid.ToString + " desc"
                 Case Else
-                    _keyColumnIndex = 4
+                    _keyColumnIndex = BidTableColumns.bid
                     _sort = BidTableColumns.bid.ToString + " desc"
             End Select
             ' Key index 4 is the rate column on both sides.
-            If _keyColumnIndex = 4 Then
+            If _keyColumnIndex = BidTableColumns.bid Then
                 _dvBidTable = _dvBidSortByRate
             Else
                 If Me._dvBidTable Is Nothing Then
@@ -384,20 +384,20 @@ Public Class FullBookType
             ret = _dvBidTable
         Else
 
-            _qtyCol = 3
-            _rateCol = 4
+            _qtyCol = OfferTableColumns.qtyoffer
+            _rateCol = OfferTableColumns.offer
             Select Case sortby
                 Case SortedBy.Amount
-                    _keyColumnIndex = 3
+                    _keyColumnIndex = OfferTableColumns.qtyoffer
                     _sort = OfferTableColumns.qtyoffer.ToString + " asc"
                 Case SortedBy.CounterParty
-                    _keyColumnIndex = 2
+                    _keyColumnIndex = OfferTableColumns.cptyoffer
                     _sort = OfferTableColumns.cptyoffer.ToString + " asc"
                 Case Else
-                    _keyColumnIndex = 4
+                    _keyColumnIndex = OfferTableColumns.offer
                     _sort = OfferTableColumns.offer.ToString + " asc"
             End Select
-            If _keyColumnIndex = 4 Then
+            If _keyColumnIndex = OfferTableColumns.offer Then
                 _dvOfferTable = _dvOfferSortByRate
             Else
                 If Me._dvOfferTable Is Nothing Then
