@@ -35,20 +35,20 @@ namespace Foundation
             // then "a", giving "b a".
             for (int matchNumber = matches.Count - 1; matchNumber >= 0; matchNumber--)
             {
-                stringBuilder.Append(GetWhiteSpaceFromMatch(matches[matchNumber]));
                 stringBuilder.Append(GetWordFromMatch(matches[matchNumber]));
+                stringBuilder.Append(GetWhiteSpaceFromMatch(matches[matchNumber]));
             }
 
             return stringBuilder.ToString();
         }
 
-        private static string GetWhiteSpaceFromMatch(Match match)
+        private static string GetWordFromMatch(Match match)
         {
             // Returns group 2, the non-whitespace run of the match.
             return match.Groups[2].Value;
         }
 
-        private static string GetWordFromMatch(Match match)
+        private static string GetWhiteSpaceFromMatch(Match match)
         {
             // Returns group 1, the leading whitespace run of the match.
             return match.Groups[1].Value;
