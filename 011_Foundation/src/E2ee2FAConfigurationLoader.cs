@@ -48,8 +48,8 @@ namespace Foundation
                 // Only direct children of the root are examined, and the root's own name is not
                 // checked. A repeated element overwrites the earlier value, and names compare
                 // without a namespace.
-                IEnumerable<XElement> stacksXmlElements = doc.Elements();
-                foreach (XElement element in stacksXmlElements)
+                IEnumerable<XElement> configXmlElements = doc.Elements();
+                foreach (XElement element in configXmlElements)
                 {
                     if (element.Name == "twoFaEnabled")
                     {
