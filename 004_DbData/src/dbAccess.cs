@@ -300,14 +300,14 @@ namespace DbData
         /// </summary>
         public List<DB_Layouts> GetLayoutsByIdFromDB(int l_id)
         {
-            List<DB_Layouts> ret_charts = null;
+            List<DB_Layouts> retLayouts = null;
 
-            var chartsDB = (from c in _context.DB_Layouts where c.id == l_id select c);
-            if (chartsDB.Count() > 0)
+            var layoutsDB = (from c in _context.DB_Layouts where c.id == l_id select c);
+            if (layoutsDB.Count() > 0)
             {
-                ret_charts = chartsDB.ToList();
+                retLayouts = layoutsDB.ToList();
             }
-            return ret_charts;
+            return retLayouts;
         }
 
         /// <summary>
