@@ -120,8 +120,7 @@ namespace QuickFix
 
         public Socket connect(string address, int port, bool noDelay, Strategy strategy)
         {
-            Socket s = connect(address, port, noDelay);
-            return s;
+            return connect(address, port, noDelay);
         }
 
         /// <summary>
