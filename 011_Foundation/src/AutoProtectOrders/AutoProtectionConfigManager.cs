@@ -53,15 +53,12 @@ namespace Foundation.AutoProtectOrders
 
         public AutoProtectionConfig GetConfig(String instrumentId)
         {
-            var config = _configs.ContainsKey(instrumentId) ? _configs[instrumentId] : GetDefaultConfig();
-
-            return config;
+            return _configs.ContainsKey(instrumentId) ? _configs[instrumentId] : GetDefaultConfig();
         }
 
         public AutoProtectionConfig GetDefaultConfig()
         {
-            var config = _configs.ContainsKey(DEFAULT_CONFIG_ID) ? _configs[DEFAULT_CONFIG_ID] : DefaultHardcodedConfig;
-            return config;
+            return _configs.ContainsKey(DEFAULT_CONFIG_ID) ? _configs[DEFAULT_CONFIG_ID] : DefaultHardcodedConfig;
         }
 
         public void AddOrUpdateConfig(AutoProtectionConfig config)
