@@ -194,8 +194,7 @@ namespace DbData
         public List<DB_charts> GetDbChartsList()
         {
             
-            List<DB_charts> charts = _context.DB_charts.ToList<DB_charts>();
-            return charts;
+            return _context.DB_charts.ToList<DB_charts>();
         }
 
         /// <summary>
