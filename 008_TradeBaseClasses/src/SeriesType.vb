@@ -334,8 +334,7 @@ Public Class SeriesType
     ''' </summary>
     Public Overrides Function Count() As Integer
         Try
-            Dim dataCount As Integer = DataSource.Count(Me.DataInterval, Me.TimeType)
-            Return dataCount
+            Return DataSource.Count(Me.DataInterval, Me.TimeType)
         Catch ex As Exception
             Foundation.logger.AddLine(MessageType.Exceptions, "Exception in SeriesType/Count: No data source for " & GetHashName(Me) + vbCrLf + ex.Message & vbCrLf & ex.StackTrace)
         End Try
