@@ -12,7 +12,7 @@ namespace QuickFix
             m_endTime = endTime;
             m_startDay = startDay;
             m_endDay = endDay;
-            if (startDay > 0 && endDay > 0 && startDay == endDay && (QfDateTime)endTime > (QfDateTime)startTime)
+            if (startDay > 0 && endDay > 0 && startDay == endDay && endTime > startTime)
             {
                 m_endTime = m_startTime;
             }
@@ -30,14 +30,14 @@ namespace QuickFix
         // or false if the time is outside of the session
         public static bool isSessionTime(UtcTimeOnly start, UtcTimeOnly end, UtcTimeStamp time)
         {
-            UtcTimeOnly time2 = new UtcTimeOnly((QfDateTime)time);
+            UtcTimeOnly time2 = new UtcTimeOnly(time);
             // Normal Situation : start is less than end
-            if ((QfDateTime)start < (QfDateTime)end)
+            if (start < end)
             {
-                return ((QfDateTime)time2 >= (QfDateTime)start && (QfDateTime)time2 <= (QfDateTime)end);
+                return (time2 >= start && time2 <= end);
             }
 
-            if ((QfDateTime)time2 >= (QfDateTime)start || (QfDateTime)time2 <= (QfDateTime)end)
+            if (time2 >= start || time2 <= end)
             {
                 return true;
             }
@@ -50,10 +50,10 @@ namespace QuickFix
         public static bool isSessionTime(UtcTimeOnly startTime, UtcTimeOnly endTime, Int32 startDay, Int32 endDay, UtcTimeStamp time)
         {
             Int32 weekDay = time.getWeekDay();
-            UtcTimeOnly timeOnly = new UtcTimeOnly((QfDateTime)time);
+            UtcTimeOnly timeOnly = new UtcTimeOnly(time);
             if (startDay == endDay)
             {
-                if (((QfDateTime)timeOnly < (QfDateTime)startTime && (QfDateTime)timeOnly > (QfDateTime)endTime))
+                if ((timeOnly < startTime && timeOnly > endTime))
                 {
                     return false;
                 }
@@ -65,12 +65,12 @@ namespace QuickFix
                     return false;
                 }
 
-                if (weekDay == startDay && ((QfDateTime)timeOnly < (QfDateTime)startTime))
+                if (weekDay == startDay && (timeOnly < startTime))
                 {
                     return false;
                 }
 
-                if (weekDay == endDay && ((QfDateTime)timeOnly > (QfDateTime)endTime))
+                if (weekDay == endDay && (timeOnly > endTime))
                 {
                     return false;
                 }
@@ -82,12 +82,12 @@ namespace QuickFix
                     return false;
                 }
 
-                if (weekDay == startDay && ((QfDateTime)timeOnly < (QfDateTime)startTime))
+                if (weekDay == startDay && (timeOnly < startTime))
                 {
                     return false;
                 }
 
-                if (weekDay == endDay && ((QfDateTime)timeOnly > (QfDateTime)endTime))
+                if (weekDay == endDay && (timeOnly > endTime))
                 {
                     return false;
                 }
@@ -109,44 +109,44 @@ namespace QuickFix
                 return false;
             }
 
-            if ((QfDateTime)time1 == (QfDateTime)time2)
+            if (time1 == time2)
             {
                 return true;
             }
 
             // Normal Situation : start is less than end
-            if ((QfDateTime)start < (QfDateTime)end || (QfDateTime)start == (QfDateTime)end)
+            if (start < end || start == end)
             {
-                UtcDate date1 = new UtcDate((QfDateTime)time1);
-                UtcDate date2 = new UtcDate((QfDateTime)time2);
-                return (QfDateTime)date1 == (QfDateTime)date2;
+                UtcDate date1 = new UtcDate(time1);
+                UtcDate date2 = new UtcDate(time2);
+                return date1 == date2;
             }
 
             // Current day starts after the session date
-            Int64 timeDiff = (86400 - ((QfDateTime)start - (QfDateTime)end));
-            if ((QfDateTime)time1 > (QfDateTime)time2)
+            Int64 timeDiff = (86400 - (start - end));
+            if (time1 > time2)
             {
-                UtcTimeOnly to = new UtcTimeOnly((QfDateTime)time2);
+                UtcTimeOnly to = new UtcTimeOnly(time2);
 
-                Int64 sessionTime = (QfDateTime)to - (QfDateTime)start;
+                Int64 sessionTime = to - start;
                 if (sessionTime < 0)
                 {
                     sessionTime = 86400 - (System.Math.Abs(sessionTime));
                 }
 
-                return (QfDateTime)time1 - (QfDateTime)time2 < (timeDiff - sessionTime);
+                return time1 - time2 < (timeDiff - sessionTime);
             }
             else
             {
-                UtcTimeOnly from = new UtcTimeOnly((QfDateTime)time1);
+                UtcTimeOnly from = new UtcTimeOnly(time1);
 
-                Int64 sessionTime = (QfDateTime)from - (QfDateTime)start;
+                Int64 sessionTime = from - start;
                 if (sessionTime < 0)
                 {
                     sessionTime = 86400 - (System.Math.Abs(sessionTime));
                 }
 
-                return (QfDateTime)time2 - (QfDateTime)time1 < (timeDiff - sessionTime);
+                return time2 - time1 < (timeDiff - sessionTime);
             }
         }
 
@@ -183,7 +183,7 @@ namespace QuickFix
 
         public bool isSameSession(UtcTimeStamp time1, UtcTimeStamp time2)
         {
-            if ((QfDateTime)m_startTime == (QfDateTime)m_endTime)
+            if (m_startTime == m_endTime)
             {
                 return true;
             }
