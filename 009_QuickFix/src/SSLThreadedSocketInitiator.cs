@@ -99,7 +99,7 @@ namespace QuickFix
 
                     // The TLS handshake happens inside this call. If it throws, the catch below
                     // takes over: setPending has already run but no thread is started.
-                    SSLThreadedSocketConnection connection = new SSLThreadedSocketConnection(s, socket, getApplication(), (Log)this, createSSLStream(socket, SocketInitiatorUtils.getCertificateName(d)));
+                    SSLThreadedSocketConnection connection = new SSLThreadedSocketConnection(s, socket, getApplication(), this, createSSLStream(socket, SocketInitiatorUtils.getCertificateName(d)));
                     
                     // The pair type matches what this class's socketThread unboxes; the base
                     // socketThread expects a different pair type.
@@ -175,7 +175,7 @@ namespace QuickFix
             // selection callback is supplied.
             System.Net.Security.SslStream sslStream =
                 new System.Net.Security.SslStream(
-                    (System.IO.Stream)socketStream,
+                    socketStream,
                     false,
                     new RemoteCertificateValidationCallback(ValidateServerCertificate),
                     null

@@ -285,7 +285,7 @@ public class ThreadedSocketInitiator : Initiator
                     s,
                     socket,
                     getApplication(),
-                    (Log)this);
+                    this);
 
                 // The thread argument must be exactly this KeyValuePair type, because socketThread
                 // unboxes it as that type.
@@ -439,7 +439,7 @@ public class ThreadedSocketInitiator : Initiator
         if (quickFixSession != null)
         {
             
-            ((Session)quickFixSession).disconnect();
+            quickFixSession.disconnect();
             setDisconnected(quickFixSession.getSessionID());
         }
         
