@@ -161,8 +161,7 @@ namespace QuickFix
         /// The cast throws if the stored map is not a Group instance.
         /// </summary>
         public new Group getGroup(int num, int field) {
-            FieldMap base_group = base.getGroup(num, field);
-            return (Group)base_group;
+            return (Group)base.getGroup(num, field);
         }
 
         void removeGroup(int num, Group group) {
