@@ -139,27 +139,27 @@ namespace QuickFix
         {
             KeyValuePair<SSLThreadedSocketInitiator, SSLThreadedSocketConnection> pair =
                 (KeyValuePair<SSLThreadedSocketInitiator, SSLThreadedSocketConnection>)data;
-            SSLThreadedSocketInitiator y = pair.Key;
+            SSLThreadedSocketInitiator initiator = pair.Key;
 
             SSLThreadedSocketConnection connection = pair.Value;
             SessionID sessionID = connection.getSession().getSessionID();
             Session qfSession = Session.lookupSession(sessionID);
 
-            y.setConnected(sessionID);
+            initiator.setConnected(sessionID);
             qfSession.next();
 
             Socket s = connection.getSocket();
-            while (!y.isStopped())
+            while (!initiator.isStopped())
             {
                 if (!connection.read())
                     break;
             }
-            if (!y.isStopped())
+            if (!initiator.isStopped())
             {
-                y.removeThread(s);
+                initiator.removeThread(s);
             }
 
-            y.setDisconnected(sessionID);
+            initiator.setDisconnected(sessionID);
         }
 
         #endregion

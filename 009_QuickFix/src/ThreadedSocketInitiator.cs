@@ -369,7 +369,7 @@ public class ThreadedSocketInitiator : Initiator
     {
         KeyValuePair<ThreadedSocketInitiator, ThreadedSocketConnection> pair =
                             (KeyValuePair<ThreadedSocketInitiator, ThreadedSocketConnection>)data;
-        ThreadedSocketInitiator y = pair.Key;
+        ThreadedSocketInitiator initiator = pair.Key;
 
         ThreadedSocketConnection connection = pair.Value;
         // The session comes from the connection, so this thread needs a connection whose session
@@ -378,26 +378,26 @@ public class ThreadedSocketInitiator : Initiator
         Session qfSession = Session.lookupSession(sessionID);
 
         // The session is marked connected and run through next() once before any data is read.
-        y.setConnected(sessionID);
+        initiator.setConnected(sessionID);
         qfSession.next();
 
         Socket s = connection.getSocket();
         // Each read waits at most one second, so a stop is noticed within about a second; a false
         // read ends the loop.
-        while (!y.isStopped())
+        while (!initiator.isStopped())
         {
             if (!connection.read())
                 break;
         }
         // While stopping, onStop clears m_threads itself, so the entry is removed here only when
         // the connection failed.
-        if (!y.isStopped())
+        if (!initiator.isStopped())
         {
-            y.removeThread(s);
+            initiator.removeThread(s);
             
         }
 
-        y.setDisconnected(sessionID);
+        initiator.setDisconnected(sessionID);
     }
 
     #endregion
