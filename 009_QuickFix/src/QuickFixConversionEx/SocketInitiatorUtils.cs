@@ -58,7 +58,7 @@ namespace QuickFixConversionEx
             int num = 0;
 
             if (sessionToHostNum.ContainsKey(s))
-                num = (int)sessionToHostNum[s];
+                num = sessionToHostNum[s];
 
             try
             {
