@@ -100,14 +100,14 @@ namespace QuickFixConversionEx
 
         private static HostAndPort getProxyHostAndPort(Dictionary props)
         {
-            char chs = ':';
+            char portSeparator = ':';
             string proxyHost = props.getString(SessionSettings.PROXY_SERVER);
 
             int proxyPort;
 
-            if (proxyHost.Contains(chs))
+            if (proxyHost.Contains(portSeparator))
             {
-                string[] temp = proxyHost.Split(chs);
+                string[] temp = proxyHost.Split(portSeparator);
                 proxyHost = temp[0];
                 proxyPort = Convert.ToInt32(temp[1]);
             }
