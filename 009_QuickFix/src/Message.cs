@@ -312,18 +312,18 @@ namespace QuickFix
         /// holds that field, the value ends at the next SOH as usual.
         /// </summary>
         private FieldBase extractField(string str, ref int pos, DataDictionary pDD, Group pGroup) {
-            int LIMIT = str.IndexOf('=', pos);
-            if (LIMIT == -1)
+            int equalSign = str.IndexOf('=', pos);
+            if (equalSign == -1)
                 throw new InvalidMessage("Equal sign not found in field");
             int tag;
-            string strTag = str.Substring(pos, LIMIT - pos);
+            string strTag = str.Substring(pos, equalSign - pos);
             try {
                 tag = System.Convert.ToInt32(strTag);
             } catch (Exception) {
                 throw new InvalidMessage("Missing fields in message");
             }
-            int LIMIT2 = str.IndexOf('\x1', LIMIT + 1);
-            if (LIMIT2 == -1)
+            int soh = str.IndexOf('\x1', equalSign + 1);
+            if (soh == -1)
                 throw new InvalidMessage("SOH not found at end of field");
             if ((pDD != null) && (pDD.isDataField(tag))) {
                 int checkLenTag = tag - 1;
@@ -333,15 +333,15 @@ namespace QuickFix
                 }
                 if (pGroup != null && pGroup.isSetField(checkLenTag)) {
                     string len = pGroup.getField(checkLenTag);
-                    LIMIT2 = dataFieldEnd(str, LIMIT, len);
+                    soh = dataFieldEnd(str, equalSign, len);
                 } else if (isSetField(checkLenTag)) {
                     string len = getField(checkLenTag);
-                    LIMIT2 = dataFieldEnd(str, LIMIT, len);
+                    soh = dataFieldEnd(str, equalSign, len);
                 }
             }
 
-            pos = LIMIT2 + 1;
-            return new FieldBase(tag, str.Substring(LIMIT + 1, (LIMIT2) - (LIMIT + 1)));
+            pos = soh + 1;
+            return new FieldBase(tag, str.Substring(equalSign + 1, (soh) - (equalSign + 1)));
         }
 
         // end position of a data field whose length is given by its length field

@@ -27,17 +27,17 @@ namespace QuickFix
             if (buffer.Length == 0)
                 return false;
 
-            int LIMIT = buffer.IndexOf("\u00019=", 0);
-            if (LIMIT == -1) 
+            int lengthStart = buffer.IndexOf("\u00019=", 0);
+            if (lengthStart == -1) 
                 return false;
 
-            LIMIT += 3;
+            lengthStart += 3;
 
-            int LIMIT2 = buffer.IndexOf('\x1', LIMIT);
-            if (LIMIT2 == -1)
+            int lengthEnd = buffer.IndexOf('\x1', lengthStart);
+            if (lengthEnd == -1)
                 return false;
 
-            string strLen = buffer.Substring(LIMIT, LIMIT2 - LIMIT);
+            string strLen = buffer.Substring(lengthStart, lengthEnd - lengthStart);
             try
             {
                 length = IntConvertor.convert(strLen);
@@ -48,7 +48,7 @@ namespace QuickFix
             {
                 throw new MessageParseError("extractLength");
             }
-            pos = LIMIT2 + 1;
+            pos = lengthEnd + 1;
             return true;
         }
 
