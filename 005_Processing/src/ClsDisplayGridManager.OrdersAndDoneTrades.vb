@@ -322,7 +322,7 @@ Partial Public Class ClsDisplayGridManager : Implements IPresenter
         Dim expiration As String
 
         Dim row As DataRow = _ordersTable.NewRow()
-        row(_ORDERID & "Orders") = CStr(order.ClientOrderId)
+        row(_ORDERID & "Orders") = order.ClientOrderId
         row(_ID & "Orders") = order.CXOrderID
 
         ' The updated time is set only once the order has a fill. Before that the cell stays
@@ -517,7 +517,7 @@ Partial Public Class ClsDisplayGridManager : Implements IPresenter
                     AddTradeRow(row)
                     ' For a child order this passes the id that was just blanked, which is an
                     ' empty string.
-                    Call ChangeOrderGridStyle(CStr(row(_ID & "Orders").ToString))
+                    Call ChangeOrderGridStyle(row(_ID & "Orders").ToString)
                 End If
                 iterator = CType(CType(order, LinkedOrderType).GetNext, BaseOrderType)
                 If iterator IsNot Nothing AndAlso iterator.HasChildren Then

@@ -129,7 +129,7 @@ Partial Public Class ClsDisplayGridManager
 
                             If e.RowIndex > -1 Then
                                 If e.ColumnIndex = _positionGrid.CurrentRow.Cells(_CLOSEPOSITION & _positionGrid.Name).ColumnIndex Then
-                                    CType(_positionGrid, HierarchicalGridView).CurrentCell.ReadOnly = True
+                                    _positionGrid.CurrentCell.ReadOnly = True
                                     HandleClosePosition(cur, side, amount, userText)
                                 ElseIf e.ColumnIndex = _positionGrid.CurrentRow.Cells(_PROTECTPOSITION & _positionGrid.Name).ColumnIndex Then
                                     ' Protect starts from the position's open price. The price is

@@ -508,7 +508,7 @@ Partial Public Class ClsDisplayGridManager
                     unrealTerm = sinfo.LongPositions.UnrealizedTerm.Value
                     ' A zero result gets plain symbol-and-amount text, while other values get
                     ' FormatUnrealized, which appends the term currency code.
-                    row.Item("buy" & _UNREALIZEDTERM & _summaryGrid.Name) = IIf(unrealTerm = 0, FormatCurrencyDollars(TermCurrency(ccyPair), 0).ToString, FormatUnrealized(unrealTerm, ccyPair))
+                    row.Item("buy" & _UNREALIZEDTERM & _summaryGrid.Name) = IIf(unrealTerm = 0, FormatCurrencyDollars(TermCurrency(ccyPair), 0), FormatUnrealized(unrealTerm, ccyPair))
                 Else
                     row.Item("buy" & _UNREALIZEDTERM & _summaryGrid.Name) = My.Resources.norate
                 End If
@@ -517,25 +517,25 @@ Partial Public Class ClsDisplayGridManager
                 uhome = sinfo.LongPositions.UnrealizedHome
                 ' UNSET_VALUE in the home unrealized means no rate is available, so "no rate"
                 ' is shown instead of an amount.
-                row.Item("buy" & _UNREALIZEDHOME & _summaryGrid.Name) = IIf(UNSET_VALUE = uhome, My.Resources.norate, IIf(uhome = 0, FormatCurrencyDollars(user.HomeCurrency, 0).ToString(), FormatCurrencyDollars(user.HomeCurrency, uhome)))
+                row.Item("buy" & _UNREALIZEDHOME & _summaryGrid.Name) = IIf(UNSET_VALUE = uhome, My.Resources.norate, IIf(uhome = 0, FormatCurrencyDollars(user.HomeCurrency, 0), FormatCurrencyDollars(user.HomeCurrency, uhome)))
                 row.Item("buy" & _PROFITLOSSHOME & _summaryGrid.Name) = IIf(sinfo.LongPositions.ProfitHome = 0, _
-                                                                    FormatCurrencyDollars(user.HomeCurrency, 0).ToString, _
+                                                                    FormatCurrencyDollars(user.HomeCurrency, 0), _
                                                                     FormatCurrencyDollars(user.HomeCurrency, sinfo.LongPositions.ProfitHome))
 
                 row.Item("sellamount" & _summaryGrid.Name) = sinfo.ShortPositions.Amount
                 row.Item("sell" & _VWAP & _summaryGrid.Name) = IIf(sinfo.ShortPositions.Amount = 0, 0, Convert.ToDouble(sinfo.ShortPositions.Vwap) / sinfo.ShortPositions.Amount)
-                row.Item("sell" & _PROFITLOSSHOME & _summaryGrid.Name) = IIf(sinfo.ShortPositions.ProfitHome = 0, FormatCurrencyDollars(user.HomeCurrency, 0).ToString, FormatCurrencyDollars(user.HomeCurrency, sinfo.ShortPositions.ProfitHome))
+                row.Item("sell" & _PROFITLOSSHOME & _summaryGrid.Name) = IIf(sinfo.ShortPositions.ProfitHome = 0, FormatCurrencyDollars(user.HomeCurrency, 0), FormatCurrencyDollars(user.HomeCurrency, sinfo.ShortPositions.ProfitHome))
 
                 If sinfo.ShortPositions.UnrealizedTerm.HasValue Then
                     unrealTerm = sinfo.ShortPositions.UnrealizedTerm.Value
-                    row.Item("sell" & _UNREALIZEDTERM & _summaryGrid.Name) = IIf(unrealTerm = 0, FormatCurrencyDollars(TermCurrency(ccyPair), 0).ToString, FormatUnrealized(unrealTerm, ccyPair))
+                    row.Item("sell" & _UNREALIZEDTERM & _summaryGrid.Name) = IIf(unrealTerm = 0, FormatCurrencyDollars(TermCurrency(ccyPair), 0), FormatUnrealized(unrealTerm, ccyPair))
                 Else
                     row.Item("sell" & _UNREALIZEDTERM & _summaryGrid.Name) = My.Resources.norate
                 End If
 
 
                 uhome = sinfo.ShortPositions.UnrealizedHome
-                row.Item("sell" & _UNREALIZEDHOME & _summaryGrid.Name) = IIf(UNSET_VALUE = uhome, My.Resources.norate, IIf(uhome = 0, FormatCurrencyDollars(user.HomeCurrency, 0).ToString, FormatCurrencyDollars(user.HomeCurrency, uhome)))
+                row.Item("sell" & _UNREALIZEDHOME & _summaryGrid.Name) = IIf(UNSET_VALUE = uhome, My.Resources.norate, IIf(uhome = 0, FormatCurrencyDollars(user.HomeCurrency, 0), FormatCurrencyDollars(user.HomeCurrency, uhome)))
 
                 ' need to update here, as the datarow.item adding above doesn't handle nullables
                 _summaryTable.BeginLoadData()

@@ -456,7 +456,7 @@ Partial Public Class ClsDisplayGridManager
         Dim currency As String = a.Currency
         If add Then
             If _activeAlerts(currency) Is Nothing Then
-                _activeAlerts(currency) = CInt(1)
+                _activeAlerts(currency) = 1
             Else
                 _activeAlerts(currency) = CInt(_activeAlerts(currency)) + 1
             End If
