@@ -908,7 +908,7 @@ Public Class ClsDataStorage
         ' The result is only correct after _daysDownloaded has been set for this interval, so
         ' GetDateRangeToDownloadFrom assigns it first.
         If LastDownload(downloadInterval).From_date.AddDays(_daysDownloaded) < GetEarliestDateAllowed(downloadInterval) Then
-            Dim d As TimeSpan = CType(GetEarliestDateAllowed(downloadInterval) - LastDownload(downloadInterval).From_date, TimeSpan)
+            Dim d As TimeSpan = GetEarliestDateAllowed(downloadInterval) - LastDownload(downloadInterval).From_date
             maxdays = d.TotalDays
         End If
         Return maxdays
@@ -928,7 +928,7 @@ Public Class ClsDataStorage
     ''' </summary>
     Private Sub ResetSeriesStates(ByVal ienum As Dictionary(Of String, BarSeries).Enumerator)
         While (ienum.MoveNext)
-            Dim kvpair As KeyValuePair(Of String, BarSeries) = CType(ienum.Current, KeyValuePair(Of String, BarSeries))
+            Dim kvpair As KeyValuePair(Of String, BarSeries) = ienum.Current
             Dim currBarSeries As BarSeries = kvpair.Value
             Select Case currBarSeries.TimeType
                 Case TimeIncrement.MinuteIncrement
@@ -1096,7 +1096,7 @@ Public Class ClsDataStorage
                             req.errCode = ErrorTypes.DOWNLOAD_IN_PROGRESS
                         End If
                     Else
-                        req.errCode = CType(err, ErrorTypes)
+                        req.errCode = err
                     End If
                     ' The flag is cleared before parsing, so a new request for this interval can
                     ' start while the data is being applied.
@@ -1134,7 +1134,7 @@ Public Class ClsDataStorage
             Case GraphTime.ONE_DAY
                 ' _daysDownloaded must be assigned before GetMaximumDaysAllowed runs, because that
                 ' method reads it.
-                _daysDownloaded = CDbl(GetDaysToDownload(LastDownload(type).From_date, GraphTime.ONE_DAY, numbars))
+                _daysDownloaded = GetDaysToDownload(LastDownload(type).From_date, GraphTime.ONE_DAY, numbars)
                 ' Math.Floor on a negative offset moves further back, so -20.4 becomes -21.
                 Dim maxdays As Integer = CInt(Math.Floor(GetMaximumDaysAllowed(GraphTime.ONE_DAY)))
                 ' Both ends of a day range are moved to 17:00 New York time on their dates,
@@ -1235,7 +1235,7 @@ Public Class ClsDataStorage
     ''' unless Die has set _abort.
     ''' </summary>
     Public Function HandleRequestAsynch(ByVal obj As DataSource.DataRequest) As Boolean
-        Dim req As DataRequest = CType(obj, DataRequest)
+        Dim req As DataRequest = obj
         Dim dr As dateRange = req.range
         If Not _abort Then
             If dr Is Nothing Then
@@ -1446,7 +1446,7 @@ Public Class ClsDataStorage
     Public Sub InvokeBarUpdates(ByVal updateType As DataUpdateType, ByVal updateDataType As DataSink)
         Dim array As ArrayList
         For Each i As KeyValuePair(Of Object, ArrayList) In _barUpdateCallbacks
-            array = CType(i.Value, ArrayList)
+            array = i.Value
             Try
                 ' The subscriber itself, not the updated series, is passed to its delegates.
                 Dim graphable As DataSink = CType(i.Key, DataSink)
@@ -1467,7 +1467,7 @@ Public Class ClsDataStorage
     Private Sub InvokeTopOfBookUpdates(ByVal ut As DataUpdateType)
         Dim array As ArrayList
         For Each i As KeyValuePair(Of Object, ArrayList) In _topofbookcallbacks
-            array = CType(i.Value, ArrayList)
+            array = i.Value
             For Each j As OnDataUpdate In array
                 j.Invoke(ut, i.Key, TopOfBook)
             Next
@@ -1480,7 +1480,7 @@ Public Class ClsDataStorage
     Private Sub InvokeFullBookUpdates(ByVal ut As DataUpdateType)
         Dim array As ArrayList
         For Each i As KeyValuePair(Of Object, ArrayList) In _fullbookcallbacks
-            array = CType(i.Value, ArrayList)
+            array = i.Value
             For Each j As OnDataUpdate In array
                 j.Invoke(ut, i.Key, Nothing)
             Next
