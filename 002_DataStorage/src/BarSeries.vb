@@ -35,7 +35,7 @@ Public Class BarSeries
 
     Public Sub New()
         ' Initial value for the inherited time type; this class sets nothing else on it.
-        _timeType = -1
+        _timeType = TimeIncrement.NotSet
         ' Marks no saved bar yet, since a new DateTime equals DateTime.MinValue.
         _savedBarDate = New DateTime
     End Sub

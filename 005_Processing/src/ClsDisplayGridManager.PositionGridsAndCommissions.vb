@@ -484,7 +484,7 @@ Partial Public Class ClsDisplayGridManager
         HideFromContextMenu(_leverageGrid)
         AddHandler _leverageGrid.CellContextMenuStripNeeded, AddressOf leverageGrid_CellContextMenuStripNeeded
 
-        Dim maxcols As Integer = 4
+        Dim maxcols As Integer = MAX_AVAILABLEMARGIN_COLUMNS
         Dim i As Integer
         Dim column(4) As DataColumn
         _availableMarginTable = New DataTable("marginTable")
