@@ -156,10 +156,10 @@ Partial Public Class ClsDisplayGridManager
     ''' <summary>
     ''' Closes positions one order at a time. With byUser, positionID is a client key and every
     ''' nonzero position of that client is closed, allocated to the client's user ID. Without
-    ''' byUser, rowIndex names the currency and positionID the position, and every managed client
+    ''' byUser, currencyPair names the currency and positionID the position, and every managed client
     ''' holding it gets a separate order.
     ''' </summary>
-    Sub SendEachIndividually(ByVal positionID As String, ByVal rowIndex As String, ByVal byUser As Boolean)
+    Sub SendEachIndividually(ByVal positionID As String, ByVal currencyPair As String, ByVal byUser As Boolean)
         'This sub will close each users' position in the same currency separately.
 
         If byUser Then
@@ -177,7 +177,7 @@ Partial Public Class ClsDisplayGridManager
             Next
 
         Else
-            Dim curStorage = ClsGlobalConfig.InstrumentModelManager.GetCurrency(rowIndex)
+            Dim curStorage = ClsGlobalConfig.InstrumentModelManager.GetCurrency(currencyPair)
             Dim client As Client
             For Each client In ClsGlobalConfig.ClientManager.ActiveClient.ManagedClients.Values
                 ' GetPositions can return Nothing for a client with no position under this ID;
@@ -202,7 +202,7 @@ Partial Public Class ClsDisplayGridManager
     ''' contributing clients. For example, +100000, +50000 and -30000 give a sell of 150000
     ''' allocated "a=100000;b=50000;" and a buy of 30000 allocated "c=30000;".
     ''' </summary>
-    Sub SendSummedUpOrders(ByVal positionID As String, ByVal rowIndex As String)
+    Sub SendSummedUpOrders(ByVal positionID As String, ByVal currencyPair As String)
 
         Dim amount As Double
         Dim allocationString As String = String.Empty
@@ -225,8 +225,8 @@ Partial Public Class ClsDisplayGridManager
                 End If
             End If
         Next
-        ' rowIndex carries a currency name here and is used only to look up the instrument.
-        Dim curStorage = ClsGlobalConfig.InstrumentModelManager.GetCurrency(rowIndex)
+        ' currencyPair is used only to look up the instrument.
+        Dim curStorage = ClsGlobalConfig.InstrumentModelManager.GetCurrency(currencyPair)
         ' Each side is sent only when its total is nonzero, so a purely long book produces just
         ' the sell order.
         If totalAmountLong > 0 Then

@@ -276,7 +276,7 @@ Partial Public Class ClsDisplayGridManager
     ''' with its row-specific items, and selects only that row. A right click over headers or empty
     ''' space gives a row index of -1 and shows the menu with the row items turned off.
     ''' </summary>
-    Private Sub DataGridView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles _alertGrid.MouseDown
+    Private Sub _alertGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles _alertGrid.MouseDown
         Dim dg As NDataGridView = CType(sender, NDataGridView)
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
             Dim currentMouseOverRow As Integer = dg.HitTest(e.X, e.Y).RowIndex

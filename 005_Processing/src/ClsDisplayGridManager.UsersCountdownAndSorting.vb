@@ -310,22 +310,22 @@ Partial Public Class ClsDisplayGridManager
             Return CDbl(value)
         End If
 
-        Dim intShareStr As String = value.ToString
-        If (String.IsNullOrEmpty(intShareStr)) Then
+        Dim cellText As String = value.ToString
+        If (String.IsNullOrEmpty(cellText)) Then
             Return Nothing
         End If
 
         ' One leading character that is neither a digit nor "-" is dropped, such as a currency
         ' symbol. So "$12.5" parses as 12.5, "-3.2" keeps its sign, and only the first character
         ' is ever stripped.
-        If (Not IsNumeric(intShareStr(0))) Then
-            If (intShareStr(0) <> "-") Then
-                intShareStr = intShareStr.Substring(1)
+        If (Not IsNumeric(cellText(0))) Then
+            If (cellText(0) <> "-") Then
+                cellText = cellText.Substring(1)
             End If
         End If
 
         Dim result As Double
-        Dim isParsed As Boolean = Double.TryParse(intShareStr, result)
+        Dim isParsed As Boolean = Double.TryParse(cellText, result)
         ' A failed parse becomes an empty Double?, which the sort handler places before numbers.
         Dim intersharesnum As Double? = IIf(isParsed, result, Nothing)
         Return intersharesnum

@@ -134,7 +134,7 @@ Partial Public Class ClsDisplayGridManager
     ''' interface, or the loop's cast throws.
     ''' </summary>
     Private _gridviews As New ArrayList
-    Private ReadOnly _sortPositionGridTask As New Foundation.Threads.LimitedFrequencyTask(AddressOf Task, 50)
+    Private ReadOnly _sortPositionGridTask As New Foundation.Threads.LimitedFrequencyTask(AddressOf SortPositionGrid, 50)
     ''' <summary>
     ''' Positions are grouped by currency pair until another grouping is chosen.
     ''' </summary>
@@ -422,7 +422,7 @@ Partial Public Class ClsDisplayGridManager
     ''' <summary>
     ''' The work of _sortPositionGridTask: reapplies the position grid's sort.
     ''' </summary>
-    Private Sub Task()
+    Private Sub SortPositionGrid()
         SortGrid(_positionGrid)
     End Sub
 
