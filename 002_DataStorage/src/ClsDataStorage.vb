@@ -396,53 +396,53 @@ Public Class ClsDataStorage
     ''' raised while the items were applied.
     ''' </summary>
     Public Overrides Sub ProcessMarketDataItems(ByVal marketItems As ArrayList)
-        Dim ndbanknomktempty As Integer, ndbankbnomktempty As Integer
-        Dim ndbankbidupdates, ndbankaskupdates As Integer
+        Dim fullBookBidUpdates As Integer, fullBookOfferUpdates As Integer
+        Dim bidUpdates, askUpdates As Integer
         For Each m As MarketDataItem In marketItems
             ' A delete carries no price, so its side is taken from which last-updated time is set;
             ' other items count as bids when Bid is non-zero and as offers otherwise.
             If m.action = MarketDataItem.MDUPDATEACTION.Delete Then
                 If m.BidLastUpdated <> Nothing Then
                     If HandleBidUpdate(m) = True Then
-                        ndbankbidupdates += 1
+                        bidUpdates += 1
                     ElseIf MarketDepth = MarketLevel.FullBook Then
-                        ndbanknomktempty += 1
+                        fullBookBidUpdates += 1
                     End If
                 Else
                     If HandleOfferUpdate(m) = True Then
-                        ndbankaskupdates += 1
+                        askUpdates += 1
                     ElseIf MarketDepth = MarketLevel.FullBook Then
-                        ndbankbnomktempty += 1
+                        fullBookOfferUpdates += 1
                     End If
                 End If
             ElseIf m.Bid <> 0 Then
                 ' The handlers return True only when the side's price changed; in full-book mode
                 ' an unchanged price still counts toward a full-book notification.
                 If HandleBidUpdate(m) = True Then
-                    ndbankbidupdates += 1
+                    bidUpdates += 1
                 ElseIf MarketDepth = MarketLevel.FullBook Then
-                    ndbanknomktempty += 1
+                    fullBookBidUpdates += 1
                 End If
             Else
                 If HandleOfferUpdate(m) = True Then
-                    ndbankaskupdates += 1
+                    askUpdates += 1
                 ElseIf MarketDepth = MarketLevel.FullBook Then
-                    ndbankbnomktempty += 1
+                    fullBookOfferUpdates += 1
                 End If
             End If
         Next
         ' The order of notifications is fixed: top-of-book bid, top-of-book ask, full-book offer,
         ' full-book bid, then per-series bar notices.
-        If ndbankbidupdates > 0 Then
+        If bidUpdates > 0 Then
             DataUpdated(DataUpdateType.TopOfBookBid)
         End If
-        If ndbankaskupdates > 0 Then
+        If askUpdates > 0 Then
             DataUpdated(DataUpdateType.TopOfBookAsk)
         End If
-        If ndbankbnomktempty > 0 Then
+        If fullBookOfferUpdates > 0 Then
             DataUpdated(DataUpdateType.FullBookOffer)
         End If
-        If ndbanknomktempty > 0 Then
+        If fullBookBidUpdates > 0 Then
             DataUpdated(DataUpdateType.FullBookBid)
         End If
         ' AddRealTimeData raises barupdated and newbar during the handlers above; clearing each
