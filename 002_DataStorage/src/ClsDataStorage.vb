@@ -1264,7 +1264,6 @@ Public Class ClsDataStorage
     ''' have no label and leave it empty.
     ''' </summary>
     Private Function GetRequestName(ByVal type As GraphTime, ByVal range As dateRange) As String
-        Dim retstr As String = ""
         Dim timespan As String = ""
         Select Case type
             Case GraphTime.OneMin
@@ -1278,8 +1277,7 @@ Public Class ClsDataStorage
             Case GraphTime.ThirtyMin
                 timespan = "30 Minute"
         End Select
-        retstr = _item + " " + timespan + ":" + range.From_date.ToString + "-" + range.To_date.ToString
-        Return retstr
+        Return _item + " " + timespan + ":" + range.From_date.ToString + "-" + range.To_date.ToString
     End Function
     ''' <summary>
     ''' Applies downloaded text to the interval's series, then resets those series and calls the

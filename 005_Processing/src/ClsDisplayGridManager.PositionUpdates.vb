@@ -568,7 +568,6 @@ Partial Public Class ClsDisplayGridManager
         Dim sccy As String = Char.ConvertFromUtf32(CurrencySymbol(TermCurrency(ccyPair)))
 
         Dim str As New Text.StringBuilder(sccy)
-        str = New Text.StringBuilder(sccy)
         str.AppendFormat("{0:#,###,###,###0.00}", number)
         str.Append(" (")
         str.Append(TermCurrency(ccyPair))

@@ -327,8 +327,7 @@ Partial Public Class ClsDisplayGridManager
         Dim result As Double
         Dim isParsed As Boolean = Double.TryParse(cellText, result)
         ' A failed parse becomes an empty Double?, which the sort handler places before numbers.
-        Dim intersharesnum As Double? = IIf(isParsed, result, Nothing)
-        Return intersharesnum
+        Return IIf(isParsed, result, Nothing)
     End Function
 
 #End Region
