@@ -890,7 +890,7 @@ Public MustInherit Class Client : Implements IClient
     Public ReadOnly Property UsedMarginRatio() As Decimal
         Get
             If _positionTracker.AccountValue <> 0 Then
-                Return CDec(AvailableForTrading / _positionTracker.AccountValue)
+                Return AvailableForTrading / _positionTracker.AccountValue
             End If
             Return 0
         End Get

@@ -299,7 +299,7 @@ Public Class AllocationGroup
 
     Private Sub SaveAllocationType()
         ' Stores the enum member name, which LoadAllocationType parses back with Enum.Parse.
-        WhiteLabelString(PropertySpec.Type, String.Empty) = CType(Type, AllocationType).ToString()
+        WhiteLabelString(PropertySpec.Type, String.Empty) = Type.ToString()
     End Sub
 
     Private Sub SaveLotSizes()
