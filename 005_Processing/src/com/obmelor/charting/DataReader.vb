@@ -668,8 +668,8 @@ Public Class DataReader
 
         ' The line's position and its label text both come from the local time in the culture's
         ' full date/time pattern.
-        Dim date_Renamed As System.Nullable(Of Date) = DateTime.Parse((currentDateTime.ToLocalTime.ToString(System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FullDateTimePattern)))
-        Dim line1 As New FixedVerticalLine(date_Renamed, chartPanel.styleConstants.axisLabelColor, 2, 1, chartPanel.innerChart, currentDateTime.ToLocalTime.ToString(System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FullDateTimePattern))
+        Dim lineDate As System.Nullable(Of Date) = DateTime.Parse((currentDateTime.ToLocalTime.ToString(System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FullDateTimePattern)))
+        Dim line1 As New FixedVerticalLine(lineDate, chartPanel.styleConstants.axisLabelColor, 2, 1, chartPanel.innerChart, currentDateTime.ToLocalTime.ToString(System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FullDateTimePattern))
         chartPanel.innerChart.verticalLines.Add(line1)
 
     End Sub
