@@ -83,7 +83,7 @@ Partial Public Class ClsDisplayGridManager : Implements IPresenter
             End If
             ' FIX OrdStatus "2" is Filled and "1" is Partially filled. Only these statuses add
             ' done rows.
-            If ((iterator.OrdStatus = "2") OrElse (iterator.OrdStatus = "1")) Then
+            If ((iterator.OrdStatus = QuickFix.OrdStatus.FILLED) OrElse (iterator.OrdStatus = QuickFix.OrdStatus.PARTIALLY_FILLED)) Then
                 If IsDisplayable(iterator) Then
 
                     Dim currentFill As Fill = iterator.CurrentFill("")
@@ -421,7 +421,7 @@ Partial Public Class ClsDisplayGridManager : Implements IPresenter
         Dim existingOrder As DataRow = _ordersTable.Rows.Find(order.ClientOrderId)
         ' For a partially filled order that already has a row, the stored expiration text is
         ' carried over instead of being recomputed.
-        If order.OrdStatus = "1" And existingOrder IsNot Nothing Then
+        If order.OrdStatus = QuickFix.OrdStatus.PARTIALLY_FILLED And existingOrder IsNot Nothing Then
             row(_EXPIRATION & "Orders") = existingOrder(_EXPIRATION & "Orders")
         Else
             row(_EXPIRATION & "Orders") = expiration
@@ -489,7 +489,7 @@ Partial Public Class ClsDisplayGridManager : Implements IPresenter
             ' for the order's currency pair and secondary id.
             EnablePositionGridButtons(True, order.CurrencyPair, order.SecondaryClOrdID(False), String.Empty, False)
         Else
-            If order.OrdStatus = "1" Then
+            If order.OrdStatus = QuickFix.OrdStatus.PARTIALLY_FILLED Then
                 EnablePositionGridButtons(True, order.CurrencyPair, order.SecondaryClOrdID(False), String.Empty, False)
             End If
             Dim iterator As BaseOrderType = CType(CType(order, LinkedOrderType).GetFirst(), BaseOrderType)

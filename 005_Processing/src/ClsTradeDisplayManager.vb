@@ -323,9 +323,9 @@ Select Case order.OrderType
 Case BaseOrderType.LimitOrder, BaseOrderType.StopOrder, BaseOrderType.StopLimitOrder
 	If order.IsClosed Then
 		RemoveOrderFromChart(order)
-	ElseIf order.OrdStatus = "0" Then
+	ElseIf order.OrdStatus = QuickFix.OrdStatus.[NEW] Then
 		AddOrderToChart(order)
-	ElseIf order.OrdStatus = "5" Then
+	ElseIf order.OrdStatus = QuickFix.OrdStatus.REPLACED Then
 		RemoveOrderFromChart(order)
 		AddOrderToChart(order)
 	End If

@@ -59,7 +59,7 @@ Public Class ClsTradeManager
         Dim retval As Boolean = True
 
         'If this order is already filled or cancelled, let the user know and exit.  If it is partially filled, let the user know the risks and exit.
-        If Not (bo.OrdStatus = "0" Or bo.OrdStatus = "5") Then
+        If Not (bo.OrdStatus = QuickFix.OrdStatus.[NEW] Or bo.OrdStatus = QuickFix.OrdStatus.REPLACED) Then
             Utils.Msgbox(My.Resources.partiallyfilledcantreplace, MsgBoxStyle.OkOnly, My.Resources.ordercancelreplacerejected)
             Return False
         End If
@@ -172,7 +172,7 @@ Public Class ClsTradeManager
         Try
 
             'If we have a full or partial fill, play a notify sound
-            If order.OrdStatus = "2" OrElse order.OrdStatus = "1" OrElse order.OrdStatus = "D" Then
+            If order.OrdStatus = QuickFix.OrdStatus.FILLED OrElse order.OrdStatus = QuickFix.OrdStatus.PARTIALLY_FILLED OrElse order.OrdStatus = "D" Then
                 TradeAlert()
                 TradeAlerted = True
             End If
@@ -360,8 +360,8 @@ Public Class ClsTradeManager
 
         If bo IsNot Nothing Then
             'If this order is already filled or cancelled, let the user know and exit.  If it is partially filled, let the user know the risks and exit.
-            If bo.OrdStatus = "1" OrElse _
-                bo.OrdStatus = "2" Then
+            If bo.OrdStatus = QuickFix.OrdStatus.PARTIALLY_FILLED OrElse _
+                bo.OrdStatus = QuickFix.OrdStatus.FILLED Then
                 Utils.Msgbox(My.Resources.partiallyfilledcantreplace, MsgBoxStyle.OkOnly, My.Resources.ordercancelreplacerejected)
                 Return Nothing
             End If
@@ -496,7 +496,7 @@ Public Class ClsTradeManager
     ''' ActiveOrder status "1" counts as partially filled.
     ''' </summary>
     Private Shared Function IsPositionPartiallyFilled(ByVal position As positionItem) As Boolean
-        If position Is Nothing OrElse position.ActiveOrder Is Nothing OrElse position.ActiveOrder.OrdStatus <> "1" Then
+        If position Is Nothing OrElse position.ActiveOrder Is Nothing OrElse position.ActiveOrder.OrdStatus <> QuickFix.OrdStatus.PARTIALLY_FILLED Then
             Return False
         End If
 
