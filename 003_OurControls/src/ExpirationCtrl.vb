@@ -51,7 +51,7 @@ Public Class ExpirationCtrl
     ''' </summary>
     Private _currency As String
     Private _mode As ModeType
-    Private _initialized As Boolean 'TITAN-69    
+    Private _initialized As Boolean
 
     ''' <summary>
     ''' Text of the selection made before the list was narrowed to GTS; an empty value means there
@@ -317,7 +317,6 @@ Public Class ExpirationCtrl
         End If
     End Sub
 
-    'TITAN-69
     Public Sub ChangeExpiryType(ByVal orderType As Char)
         ' "T" locks the combo to a single GTS item; any other character restores the full list.
         If CStr(orderType) = "T" Then
