@@ -781,11 +781,11 @@ Public Class ChartHolder
     ''' locked.
     ''' </summary>
     Public Sub VerticalLayout()
-        Dim oldSetButThatsTheOnePanelIsHavingTroubleWith As Boolean
+        Dim wasLocked As Boolean
 
         Dim controlArray As New List(Of NDockingPanel)
         CreateNotFloatingControlArray(controlArray)
-        oldSetButThatsTheOnePanelIsHavingTroubleWith = AllowPanelsToDock(controlArray, True)
+        wasLocked = AllowPanelsToDock(controlArray, True)
 
         If controlArray.Count > 0 Then
             For Each pan As NDockingPanel In controlArray
@@ -793,7 +793,7 @@ Public Class ChartHolder
             Next
         End If
 
-        If oldSetButThatsTheOnePanelIsHavingTroubleWith Then AllowPanelsToDock(controlArray, False)
+        If wasLocked Then AllowPanelsToDock(controlArray, False)
     End Sub
 
     ''' <summary>
@@ -801,11 +801,11 @@ Public Class ChartHolder
     ''' places them side by side.
     ''' </summary>
     Public Sub HorizonatalLayout()
-        Dim oldSetButThatsTheOnePanelIsHavingTroubleWith As Boolean
+        Dim wasLocked As Boolean
 
         Dim controlArray As New List(Of NDockingPanel)
         CreateNotFloatingControlArray(controlArray)
-        oldSetButThatsTheOnePanelIsHavingTroubleWith = AllowPanelsToDock(controlArray, True)
+        wasLocked = AllowPanelsToDock(controlArray, True)
 
         If controlArray.Count > 0 Then
             Dim panelSize As Integer = Me.Width \ controlArray.Count
@@ -818,7 +818,7 @@ Public Class ChartHolder
             Next
         End If
 
-        If oldSetButThatsTheOnePanelIsHavingTroubleWith Then AllowPanelsToDock(controlArray, False)
+        If wasLocked Then AllowPanelsToDock(controlArray, False)
 
     End Sub
 
