@@ -1570,9 +1570,9 @@ Partial Public Class FrmOrderTabbed
     ''' </summary>
     Private Shared Function GetOneClickAmount(ByRef btn As Nevron.UI.WinForm.Controls.NButton, ByVal ccy As String) As ULong
         Dim amt As ULong = 0
-        Dim ispaircoloncolonquotes As Integer = btn.Text.IndexOf(" ")
-        If ispaircoloncolonquotes > 0 Then
-            amt = btn.Text.Substring(ispaircoloncolonquotes + 1)
+        Dim spaceIndex As Integer = btn.Text.IndexOf(" ")
+        If spaceIndex > 0 Then
+            amt = btn.Text.Substring(spaceIndex + 1)
         End If
         If ClsGlobalConfig.LotDisplayMode = Utilities.LotMode.Tiles Then
             Return amt * Utils.TradeAmountIncrement(ccy)
