@@ -456,16 +456,16 @@ Public Class StopLossCtrl
     ''' Order matters: _ph goes first, because TypeChanged and ConfigureSlippage need it, and the
     ''' support flags come before SetInitStopType, which reads StopLossSupported. The
     ''' side-visibility lookup is passed an empty second argument, while the other two lookups use
-    ''' someString.
+    ''' propertiesKey.
     ''' </summary>
-    Public Sub Initialize(ByVal ph As Utilities.PriceHelper, ByVal someString As String)
+    Public Sub Initialize(ByVal ph As Utilities.PriceHelper, ByVal propertiesKey As String)
         _ph = ph
 
         Me.TriggerOnVisible = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.VIKING_ENABLE_STOP_TRIGGER_SIDE, "")
 
-        Me.StopLossSupported = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.StopLossSupported, someString)
+        Me.StopLossSupported = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.StopLossSupported, propertiesKey)
 
-        Me.EffectiveStopRateEnabled = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.AllowEffectiveStopRate, someString)
+        Me.EffectiveStopRateEnabled = Utilities.WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.AllowEffectiveStopRate, propertiesKey)
 
         SetInitStopType()
 
@@ -774,7 +774,7 @@ Public Class StopLossCtrl
         Dim triggeradjusttoaskprice As Boolean = False
 
         ' Stays 0 for buys; only the sell branch gives it a negative slippage distance.
-        Dim cdma As Double
+        Dim slippageDistance As Double
 
         ' A buy trigger at or below the market rate would fire at once. Stop-limit orders are
         ' still accepted when their limit is below the market rate. disallowtrade returns its own
@@ -802,7 +802,7 @@ Public Class StopLossCtrl
         Else
             ' Turns slippage pips into a negative price distance, for example a pip increment of
             ' 0.0001 times 15 pips gives -0.0015.
-            cdma = -_ph.PipIncrement * CDbl(Utilities.Utils.ControlValue(nudMaxSlippage))
+            slippageDistance = -_ph.PipIncrement * CDbl(Utilities.Utils.ControlValue(nudMaxSlippage))
 
             ' The mirror case for sells: a trigger at or above the market rate fails unless a
             ' stop-limit's limit is above it.
@@ -829,7 +829,7 @@ Public Class StopLossCtrl
 
         ' Only stop-limit orders reach this test: the trigger less the slippage distance must not
         ' go below zero, so a sell trigger of 0.0010 with 15 pips of slippage fails.
-        If CDbl(Triggerrate) + cdma < 0 AndAlso StopType = Utilities.stopT.stoplimitmarket Then
+        If CDbl(Triggerrate) + slippageDistance < 0 AndAlso StopType = Utilities.stopT.stoplimitmarket Then
             Utilities.Utils.HighlightControl(TriggerCtrl)
             Return Utilities.Utils.ErrorCode.slippagemoreTHANtrigerrate
         End If
