@@ -360,8 +360,7 @@ Public Class PlaceOrderCtrl
     ''' do not dismiss it.
     ''' </summary>
     Private Sub PopupClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
-        Dim msginrtddetector As Boolean = WasMouseClickInAllocationControlPopupWindow()
-        If msginrtddetector Then
+        If WasMouseClickInAllocationControlPopupWindow() Then
             e.Cancel = True
         End If
 
