@@ -239,7 +239,7 @@ Public Class StopLossCtrl
             End If
 
             Dim val As Decimal
-            Dim um As Decimal = CType(Utilities.Utils.ControlValue(nudTrigger), Decimal)
+            Dim um As Decimal = Utilities.Utils.ControlValue(nudTrigger)
 
             If _stopType = Utilities.stopT.stoplimitmarket Or _stopType = Utilities.stopT.stoplossmarket Then
                 Return um

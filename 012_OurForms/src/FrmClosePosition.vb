@@ -158,7 +158,7 @@ Public Class FrmClosePosition
                 warning = My.Resources.Resources.errormsginvalidamtforclose
             End If
             ' Warnings are keyed by LotCtrl1, so RemoveWarning below clears exactly this entry.
-            PlaceOrderCtrl1.AddWarning(CType(Utils.ErrorCode.UnknownError, Utils.ErrorCode), warning, LotCtrl1)
+            PlaceOrderCtrl1.AddWarning(Utils.ErrorCode.UnknownError, warning, LotCtrl1)
         Else
             PlaceOrderCtrl1.RemoveWarning(LotCtrl1)
         End If
