@@ -366,14 +366,14 @@ Public Class veProChart
     End Function
     Public Function FirstVisibleDate() As DateTime
 
-        Dim clifix As Integer
+        Dim startIndex As Integer
         If (chartApplicationPanel1.GetChartPanel().innerChart.timeAxis.clippedStartIndex Is Nothing) Then
-            clifix = 0
+            startIndex = 0
         Else
-            clifix = chartApplicationPanel1.GetChartPanel().innerChart.timeAxis.clippedStartIndex
+            startIndex = chartApplicationPanel1.GetChartPanel().innerChart.timeAxis.clippedStartIndex
         End If
 
-        Return chartApplicationPanel1.GetChartPanel().innerChart.timeAxis.dateTimeValues(clifix)
+        Return chartApplicationPanel1.GetChartPanel().innerChart.timeAxis.dateTimeValues(startIndex)
 
     End Function
     Public Function LastVisibleDate() As DateTime
