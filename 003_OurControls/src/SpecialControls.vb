@@ -116,7 +116,7 @@ Public Class ConditionalComponent
             Return result
         End If
 
-        Dim currentBid As Double
+        Dim currentRate As Double
 
         ' The first seven characters are the currency key, so an ex1 shorter than seven
         ' characters throws here.
@@ -124,9 +124,9 @@ Public Class ConditionalComponent
 
         ' Any "SELL" in the text selects the bid; anything else uses the offer.
         If _expression1.Contains("SELL") Then
-            currentBid = currency.Bid
+            currentRate = currency.Bid
         Else
-            currentBid = currency.Offer
+            currentRate = currency.Offer
         End If
 
         'perform the math operation based on the operator
@@ -135,17 +135,17 @@ Public Class ConditionalComponent
             ' 1.2510 with ">" against "1.25" gives True. An operator not listed falls through,
             ' and the function returns False.
             Case "="
-                Return currentBid = _expression2
+                Return currentRate = _expression2
             Case "<"
-                Return currentBid < _expression2
+                Return currentRate < _expression2
             Case ">"
-                Return currentBid > _expression2
+                Return currentRate > _expression2
             Case ">="
-                Return currentBid >= _expression2
+                Return currentRate >= _expression2
             Case "<="
-                Return currentBid <= _expression2
+                Return currentRate <= _expression2
             Case "!="
-                Return currentBid <> _expression2
+                Return currentRate <> _expression2
         End Select
     End Function
 End Class
