@@ -163,8 +163,8 @@ Public Class LimitOrder
         Dim dotdashed() As Single = {0.5F}
 
         Dim basicStroke As New BasicStroke(widthStroke)
-        Dim dashedStroke As New BasicStroke(widthStroke, 0, 1, 0, dash1, 50)
-        Dim triangleStroke As New BasicStroke(widthStroke * 5, 0, 1, 0, dotdashed, 0)
+        Dim dashedStroke As New BasicStroke(widthStroke, net.awt.BasicStroke.CAP_BUTT, 1, 0, dash1, 50)
+        Dim triangleStroke As New BasicStroke(widthStroke * 5, net.awt.BasicStroke.CAP_BUTT, 1, 0, dotdashed, 0)
 
         ' Cached so SetYVal can map the mouse back to a price with the same mapping that Draw
         ' used.
@@ -320,7 +320,7 @@ Public Class LimitOrder
     ''' Clicks and moves always return 2, the same value a press outside the handle gives.
     ''' </summary>
     Public Function ProcessMouseClick(ByVal e As events.MouseEvent) As Integer Implements tools.MouseActionProcessor.ProcessMouseClick
-        Return 2
+        Return MouseActionProcessor_Constants.ACTION_IGNORED
     End Function
 
     ''' <summary>
@@ -330,14 +330,14 @@ Public Class LimitOrder
         If _proccessMouseEvents Then
             SetYVal(e.GetPoint)
             panel.RedrawChart()
-            Return 0
+            Return MouseActionProcessor_Constants.ACTION_CONSUMED
 
         End If
-        Return 2
+        Return MouseActionProcessor_Constants.ACTION_IGNORED
     End Function
 
     Public Function ProcessMouseMove(ByVal e As events.MouseEvent) As Integer Implements tools.MouseActionProcessor.ProcessMouseMove
-        Return 2
+        Return MouseActionProcessor_Constants.ACTION_IGNORED
     End Function
 
     ''' <summary>
@@ -348,7 +348,7 @@ Public Class LimitOrder
         If _proccessMouseEvents AndAlso _originalPrice.HasValue Then
             Dim b As Boolean? = Rate <> _originalPrice
         End If
-        Return 1
+        Return MouseActionProcessor_Constants.ACTION_COMPLETE
     End Function
 
     ''' <summary>
@@ -365,10 +365,10 @@ Public Class LimitOrder
     Public Function ProcessMousePress(ByVal e As events.MouseEvent) As Integer Implements tools.MouseActionProcessor.ProcessMousePress
         If Me.Contains(e.GetPoint) Then
             _proccessMouseEvents = True
-            Return 0
+            Return MouseActionProcessor_Constants.ACTION_CONSUMED
         Else
             _proccessMouseEvents = False
-            Return 2
+            Return MouseActionProcessor_Constants.ACTION_IGNORED
         End If
 
     End Function

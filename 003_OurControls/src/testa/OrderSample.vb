@@ -152,16 +152,16 @@ Namespace testa
             Dim result As Integer = -1
             If (Me._allowDragNDrop) Then
                 If (e.IsPopupTrigger()) Then
-                    Return 2
+                    Return tools.MouseActionProcessor_Constants.ACTION_IGNORED
                 End If
                 mousePressY = e.GetY()
                 startMovePrice = price
                 If (isHighlighted) Then
                     m_chart.SetPaintable(Nothing)
-                    Return 1
+                    Return tools.MouseActionProcessor_Constants.ACTION_COMPLETE
                 End If
                 result = MyBase.ProcessMousePress(e)
-                If (result = 0) Then
+                If (result = tools.MouseActionProcessor_Constants.ACTION_CONSUMED) Then
                     m_chart.SetPaintable(Me)
                     editing = True
                 End If
@@ -178,13 +178,13 @@ Namespace testa
         Public Overrides Function ProcessMouseRelease(ByVal e As events.MouseEvent) As Integer
             If (Me._allowDragNDrop) Then
                 If (Not (editing)) Then
-                    Return 2
+                    Return tools.MouseActionProcessor_Constants.ACTION_IGNORED
                 End If
                 If (e.IsPopupTrigger()) Then
-                    Return 2
+                    Return tools.MouseActionProcessor_Constants.ACTION_IGNORED
                 End If
                 If (Math.Abs(e.GetY() - mousePressY) < 3) Then
-                    Return 1
+                    Return tools.MouseActionProcessor_Constants.ACTION_COMPLETE
                 End If
                 editing = False
                 m_description = Nothing
@@ -194,9 +194,9 @@ Namespace testa
                 End If
                 RaiseEvent mp()
 
-                Return 1
+                Return tools.MouseActionProcessor_Constants.ACTION_COMPLETE
             End If
-            Return 2
+            Return tools.MouseActionProcessor_Constants.ACTION_IGNORED
         End Function
         ''' <summary>
         ''' Converts the flipped pointer row to a price through the transform and moves the datum
@@ -204,17 +204,17 @@ Namespace testa
         ''' </summary>
         Public Overrides Function ProcessMouseDrag(ByVal e As events.MouseEvent) As Integer
             If (Not (editing)) Then
-                Return 2
+                Return tools.MouseActionProcessor_Constants.ACTION_IGNORED
             End If
             If (e.IsPopupTrigger()) Then
-                Return 2
+                Return tools.MouseActionProcessor_Constants.ACTION_IGNORED
             End If
             Dim WindowSize As Integer = m_chart.GetHeight
             Dim y As Integer = WindowSize - e.GetY()
             price = DirectCast(GetTransform(), Transform).YValue(y)
             m_datum.SetY(price)
             m_chart.Repaint()
-            Return 0
+            Return tools.MouseActionProcessor_Constants.ACTION_CONSUMED
 
         End Function
 
