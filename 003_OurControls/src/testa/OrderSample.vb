@@ -211,7 +211,7 @@ Namespace testa
             End If
             Dim WindowSize As Integer = m_chart.GetHeight
             Dim y As Integer = WindowSize - e.GetY()
-            price = DirectCast(GetTransform(), Transform).YValue(y)
+            price = GetTransform().YValue(y)
             m_datum.SetY(price)
             m_chart.Repaint()
             Return tools.MouseActionProcessor_Constants.ACTION_CONSUMED
