@@ -241,36 +241,36 @@ Public Class veProChart
     Public Function GetVEInterval(ByVal interval As Integer, ByVal incrtype As Integer) As Integer
 
         Select Case incrtype
-            Case 8
-                Return 20
-            Case 32
-                Return 21
-            Case 2
+            Case TimeIncrement.DayIncrement
+                Return valrinex.prochart.control.Interval.Daily
+            Case TimeIncrement.Weekly
+                Return valrinex.prochart.control.Interval.Weekly
+            Case TimeIncrement.HourIncrement
                 Select Case interval
                     Case 2
-                        Return 11
+                        Return valrinex.prochart.control.Interval.TwoHours
                     Case 4
-                        Return 13
+                        Return valrinex.prochart.control.Interval.FourHours
                     Case 6
                         Return 1
                     Case 8
-                        Return 14
+                        Return valrinex.prochart.control.Interval.EightHours
                     Case Else
-                        Return 10
+                        Return valrinex.prochart.control.Interval.OneHour
 
                 End Select
-            Case 1
+            Case TimeIncrement.MinuteIncrement
                 Select Case interval
                     Case 5
-                        Return 3
+                        Return valrinex.prochart.control.Interval.FiveMinutes
                     Case 10
-                        Return 4
+                        Return valrinex.prochart.control.Interval.TenMinutes
                     Case 15
-                        Return 5
+                        Return valrinex.prochart.control.Interval.FifteenMinutes
                     Case 30
-                        Return 6
+                        Return valrinex.prochart.control.Interval.ThirtyMinutes
                     Case Else
-                        Return 0
+                        Return valrinex.prochart.control.Interval.OneMinute
 
                 End Select
             Case Else
