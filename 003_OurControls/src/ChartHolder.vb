@@ -1560,8 +1560,7 @@ Public Class ChartHolder
             Next
             _customizedIntervals.Clear()
 
-            Dim alD As ArrayList = f.CustomizedIntervals
-            For Each disi As DataSink In alD
+            For Each disi As DataSink In f.CustomizedIntervals
                 Dim newid As Integer = o_dbaccess.AddChartInterval(disi.DataInterval, disi.TimeType, False)
 
                 ' Only intervals the database accepted with a positive id get menu entries and
