@@ -312,8 +312,7 @@ Public Class StopLossCtrl
     Default Public Property LimitRate(ByVal s As Utilities.QuickFixEngineConstants.SideType) As Decimal
         Get
             If _stopType = Utilities.stopT.stoplimitmarket Or _stopType = Utilities.stopT.stoplossmarket Then
-                Dim ud1 As Decimal = CDec(_ph.GetStopLimitPrice(s, Triggerrate, nudMaxSlippage.Value))
-                Return ud1
+                Return CDec(_ph.GetStopLimitPrice(s, Triggerrate, nudMaxSlippage.Value))
             ElseIf _stopType = Utilities.stopT.stopValue Then
                 If ckbxMaxSlippage.Checked Then
                     Return nudMaxSlippage.Value
