@@ -211,9 +211,7 @@ Public Class MarketOrderDetailsPanel
       ' Adds group separators and ends in 0 so that zero shows as "0"; under a comma-grouping
       ' culture, 100000 becomes "100,000".
       Dim amountText As String = Format(amount, "#,###,###,##0")
-      Dim buttonText As String = sideText & " " & amountText
-
-      Return buttonText
+      Return sideText & " " & amountText
 
    End Function
 

@@ -376,8 +376,7 @@ returnerror:
       'this check is not necessary
 
       Dim maxAmountText As String = Format(nudAmount.Maximum, "#,###,###,##0")
-      Dim str As String = String.Format(My.Resources.Resources.errormsgamttobig, maxAmountText)
-      Return str
+      Return String.Format(My.Resources.Resources.errormsgamttobig, maxAmountText)
     End If
 
     ' Reached only when no message applies, so the returned string is empty.
