@@ -288,8 +288,7 @@ Public Class AutoProtectConfigTable
 	''' The sort in the Configs setter later refreshes them all.
 	''' </summary>
 	Private Sub ConfigGrid_OnRowsAdded(sender As Object, e As System.Windows.Forms.DataGridViewRowsAddedEventArgs) Handles ConfigGrid.RowsAdded
-		Dim r = e.RowIndex
-		UpdateMaxSlippagePipsColumnReadonlyState(r)
+		UpdateMaxSlippagePipsColumnReadonlyState(e.RowIndex)
 	End Sub
 
 

@@ -204,8 +204,7 @@ Public Class FrmHeaderControl
                 lblCurrPrice2.Text = My.Resources.norate
 
             Else
-                Dim tmp As String = Utils.FormatPriceNoRounding(value, NumberOfPip)
-                lblCurrPrice2.Text = tmp
+                lblCurrPrice2.Text = Utils.FormatPriceNoRounding(value, NumberOfPip)
             End If
 
         End Set

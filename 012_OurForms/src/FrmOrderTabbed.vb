@@ -1558,8 +1558,7 @@ Partial Public Class FrmOrderTabbed
             Return
         End If
         LotCtrlAmount.Amount = GetOneClickAmount(btn, _formHelper.Currency)
-        Dim originatingString As String = e.OriginatingString
-        _formHelper.HandlePlaceOrder(LotCtrlAmount.Amount, originatingString)
+        _formHelper.HandlePlaceOrder(LotCtrlAmount.Amount, e.OriginatingString)
     End Sub
 
     ''' <summary>
