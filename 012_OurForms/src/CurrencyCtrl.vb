@@ -752,9 +752,9 @@ Public Class CurrencyCtrl
         lblLowAmt.Width = txtWidth
         Utils.MeasureText(PriceDifference.Item.Text, PriceDifference.Item.Style.FontInfo.ToFont(), txtWidth, txtHeight, 0)
         PriceDifference.Width = txtWidth
-        Dim lpr As Integer = lblBaseFlag.Margin.Right
+        Dim baseFlagRightMargin As Integer = lblBaseFlag.Margin.Right
         Dim newloc As Point = lblBaseFlag.Location
-        Dim differencexLoc As Integer = newloc.X + lblBaseFlag.Width + lpr
+        Dim differencexLoc As Integer = newloc.X + lblBaseFlag.Width + baseFlagRightMargin
         Dim newloc0 As New Point(differencexLoc, NRichTextLabel1.Location.Y)
         Dim diffx As Integer = NRichTextLabel1.Location.X - newloc0.X
         Me.NRichTextLabel1.Location = newloc0
@@ -872,20 +872,20 @@ Public Class CurrencyCtrl
         Dim last As Double
         Dim pipLabel As NRichTextLabel
         Dim fractionLabel As NRichTextLabel
-        Dim nlbl As NRichTextLabel
+        Dim arrowLabel As NRichTextLabel
 
 
         If type = QuickFixEngineConstants.ExecutionSide.Bid Then
             last = _lastbid
             pipLabel = lblBid2
             fractionLabel = lblBid3
-            nlbl = lblBidArrow
+            arrowLabel = lblBidArrow
 
         Else
             last = _lastoffer
             pipLabel = lblOffer2
             fractionLabel = lblOffer3
-            nlbl = lblOfferArrow
+            arrowLabel = lblOfferArrow
 
 
         End If
@@ -893,14 +893,14 @@ Public Class CurrencyCtrl
         ' compared.
         If last <= 0 Then
 
-            nlbl.Item.Image = Nothing
+            arrowLabel.Item.Image = Nothing
         ElseIf value > last Then
-            nlbl.Item.Image = My.Resources.bullet_triangle_glass_green.ToBitmap()
+            arrowLabel.Item.Image = My.Resources.bullet_triangle_glass_green.ToBitmap()
 
 
         ElseIf value < last Then
             ' An equal price matches no branch, so the arrow from the previous tick stays.
-            nlbl.Item.Image = My.Resources.bullet_triangle_glass_red.ToBitmap()
+            arrowLabel.Item.Image = My.Resources.bullet_triangle_glass_red.ToBitmap()
 
         End If
 
