@@ -1520,9 +1520,9 @@ Public Class CurrencyCtrl
     End Sub
 
     ''' <summary>
-    ''' Handles Click, not Paint; a click on the outer panel selects the tile.
+    ''' A click on the outer panel selects the tile.
     ''' </summary>
-    Private Sub PnlMain_Paint(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pnlMain.Click
+    Private Sub PnlMain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pnlMain.Click
         ItemClicked(CType(e, MouseEventArgs))
     End Sub
 
@@ -1578,7 +1578,7 @@ Public Class CurrencyCtrl
     End Sub
 
 
-    Private Sub TableLayoutPanel2_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DecoratorTopRow.DragDrop
+    Private Sub DecoratorTopRow_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DecoratorTopRow.DragDrop
         ' Uses the drop event's X and Y directly as the new location.
         Me.Location = New Point(e.X, e.Y)
     End Sub
