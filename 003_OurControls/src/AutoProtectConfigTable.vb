@@ -298,7 +298,7 @@ Public Class AutoProtectConfigTable
 	''' <remarks>
 	''' This handler checks if the state of the content in the grid is changed and ensures all uncommitted value.
 	''' </remarks>
-	Private Sub ConfigGrid_OnColumnSortModeChanged(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles ConfigGrid.ColumnHeaderMouseClick
+	Private Sub ConfigGrid_OnColumnHeaderMouseClick(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles ConfigGrid.ColumnHeaderMouseClick
 		' Runs on a column header click. A pending edit is written to the data before the rows
 		' reorder, so the typed value is not lost.
 		If ConfigGrid.IsCurrentCellDirty Then

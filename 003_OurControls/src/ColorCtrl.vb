@@ -20,11 +20,11 @@ Public Class ColorCtrl
          Return lblColor.FillInfo
       End Get
    End Property
-   Private Sub ColorPickerButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColorPickerButton1.ColorChanged
+   Private Sub ColorPickerButton1_ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColorPickerButton1.ColorChanged
       Me.ChangeColor()
    End Sub
 
-   Private Sub ColorPickerButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColorPickerButton2.ColorChanged
+   Private Sub ColorPickerButton2_ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColorPickerButton2.ColorChanged
       Me.ChangeColor()
    End Sub
 
@@ -146,7 +146,7 @@ Public Class ColorCtrl
       RaiseEvent colorchanged()
    End Sub
 
-   Private Sub ComboBoxAdv1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxAdv1.SelectedIndexChanged
+   Private Sub ComboBoxAdv1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxAdv1.SelectedIndexChanged
       ' The second colour is enabled for every style except Solid, which uses one colour.
       Me.ColorPickerButton2.Enabled = True
       If Me.ComboBoxAdv1.Text = My.Resources.Resources.solid Then

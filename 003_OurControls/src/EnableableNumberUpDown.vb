@@ -89,7 +89,7 @@ Public Class EnableableNumberUpDown
     ''' Handles CheckedChanged, so it also runs when Checked is changed in code by IsSelected, Lock
     ''' or Unlock. OnSelected is raised both on ticking and unticking.
     ''' </summary>
-    Private Sub chkEnabled_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkEnabled.CheckedChanged
+    Private Sub chkEnabled_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkEnabled.CheckedChanged
         nudValue.Enabled = chkEnabled.Checked
         RaiseEvent OnSelected()
     End Sub
@@ -119,7 +119,7 @@ Public Class EnableableNumberUpDown
 
     ''' <summary>
     ''' Disables only the checkbox, so the user cannot change it. The entry's enabled state still
-    ''' follows the new Checked value through chkEnabled_Click.
+    ''' follows the new Checked value through chkEnabled_CheckedChanged.
     ''' </summary>
     Public Sub Lock(ByVal isEnabled As Boolean)
         chkEnabled.Enabled = False

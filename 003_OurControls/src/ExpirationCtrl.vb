@@ -230,7 +230,7 @@ Public Class ExpirationCtrl
         Return text
     End Function
 
-    Private Sub cmbExipration_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbExipration.SelectedIndexChanged
+    Private Sub cmbExipration_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbExipration.SelectedIndexChanged
 
         'This line below is necessary because there migth be a chance when user clicks on a char
         ' and it doesn't match anything in then dropdown list so selected index = -1. This 

@@ -691,7 +691,7 @@ Public Class StopLossCtrl
     ''' Ignored while the type is sINT; otherwise it marks the slippage spinner as the last edited
     ''' control, validates, and reports the change.
     ''' </summary>
-    Private Sub nudStopLimit_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudMaxSlippage.EditTextChanged
+    Private Sub nudMaxSlippage_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudMaxSlippage.EditTextChanged
         If _stopType = Utilities.stopT.sINT Then
             Exit Sub
         End If
@@ -840,7 +840,7 @@ Public Class StopLossCtrl
     ''' Blocks the minus key so that a negative slippage cannot be typed; this runs alongside the
     ''' shared Utils filter added at load.
     ''' </summary>
-    Private Shared Sub nudStopLimit_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles nudMaxSlippage.KeyPress
+    Private Shared Sub nudMaxSlippage_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles nudMaxSlippage.KeyPress
         If CStr(e.KeyChar) = "-" Then
             e.Handled = True
             Exit Sub

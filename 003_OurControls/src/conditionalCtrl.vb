@@ -348,7 +348,7 @@ Public Class ConditionalCtrl
         EnableToolBarItems(items_t.bidoffer)
     End Sub
 
-    Private Sub BtnExpression_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOperator.Click
+    Private Sub btnOperator_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOperator.Click
         ActiveButton = btnOperator
         EnableToolBarItems(items_t.expressions)
     End Sub
@@ -437,7 +437,7 @@ Public Class ConditionalCtrl
     ''' Handles SelectedIndexChanged: besides naming the pair on the active button, it resizes the
     ''' price spinner to the new pair's precision with the same lookup as AvailableCurrencys.
     ''' </summary>
-    Private Sub tscbxCurrencies_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tscbxCurrencies.SelectedIndexChanged
+    Private Sub tscbxCurrencies_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tscbxCurrencies.SelectedIndexChanged
         Dim info As CurrencyPairInformation = CType(_availableCurrencies.Item(tscbxCurrencies.Text), CurrencyPairInformation)
         nudPrice.DecimalPlaces = info.decimalPlaces
         nudPrice.Increment = info.pipValue
@@ -449,7 +449,7 @@ Public Class ConditionalCtrl
     ''' The selected side, e.g. Bid or Offer, goes onto btnBidOffer1 or btnBidOffer2, whichever is
     ''' active.
     ''' </summary>
-    Private Sub tscbxBidOffer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tscbxBidOffer.SelectedIndexChanged
+    Private Sub tscbxBidOffer_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tscbxBidOffer.SelectedIndexChanged
         _activeButton.Text = tscbxBidOffer.Text
         RaiseEvent ExpressionChanged(Me)
     End Sub
@@ -487,7 +487,7 @@ Public Class ConditionalCtrl
         RaiseEvent ExpressionChanged(Me)
     End Sub
 
-    Private Sub NumericUpDown1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nudPrice.ValueChanged
+    Private Sub nudPrice_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nudPrice.ValueChanged
         RaiseEvent ExpressionChanged(Me)
     End Sub
 

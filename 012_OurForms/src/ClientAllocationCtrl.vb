@@ -884,7 +884,7 @@ Public Class ClientAllocationCtrl
     ''' <summary>
     ''' On a grid data error the editing control's text is replaced with "0".
     ''' </summary>
-    Private Sub UserGridView_CellFormatting(ByVal sender As Object, ByVal e As EventArgs) Handles usergrid.DataError
+    Private Sub usergrid_DataError(ByVal sender As Object, ByVal e As EventArgs) Handles usergrid.DataError
         If usergrid.EditingControl IsNot Nothing Then
             usergrid.EditingControl.Text = "0"
         End If
