@@ -262,9 +262,9 @@ Partial Public Class InstrumentContainerCtrl
         ' disappear on the next relocation. A detached tile is dropped from the list and its
         ' detached window is closed.
         If item.Attached Then
-            Dim currConverter = CType(item, CurrencyCtrl)
-            RemoveHandler currConverter.MoveCompletedEvent, AddressOf MoveCompleted
-            RemoveHandler currConverter.MarketDepthShown, AddressOf MarketDepthChanged
+            Dim tile = CType(item, CurrencyCtrl)
+            RemoveHandler tile.MoveCompletedEvent, AddressOf MoveCompleted
+            RemoveHandler tile.MarketDepthShown, AddressOf MarketDepthChanged
             _instrumentTilePanel.Controls.Remove(item)
             If _relocateInstruments Then
                 RelocateAllCurrencies()
