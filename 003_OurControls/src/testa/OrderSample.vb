@@ -8,7 +8,7 @@ Namespace testa
     ''' <summary>
     ''' A sample order marker drawn as a green triangle and a white line with a price label. When
     ''' dragging is allowed, a press that the base class accepts starts editing, drags move the
-    ''' price through the chart transform, and a release notifies the listener and raises mp.
+    ''' price through the chart transform, and a release notifies the listener and raises PriceModified.
     ''' </summary>
     Public Class OrderSample
         Inherits Order
@@ -169,11 +169,11 @@ Namespace testa
             Return result
         End Function
 
-        Public Event mp As modifyPrice
+        Public Event PriceModified As modifyPrice
         ''' <summary>
         ''' A release less than 3 pixels from the press counts as a click: pressing at 200 and
         ''' releasing at 202 returns 1 and keeps editing on. A longer move ends editing, calls the
-        ''' listener and then raises mp.
+        ''' listener and then raises PriceModified.
         ''' </summary>
         Public Overrides Function ProcessMouseRelease(ByVal e As events.MouseEvent) As Integer
             If (Me._allowDragNDrop) Then
@@ -192,7 +192,7 @@ Namespace testa
                 If (orderChangeListener IsNot Nothing) Then
                     orderChangeListener.ChangeOrder(Me)
                 End If
-                RaiseEvent mp()
+                RaiseEvent PriceModified()
 
                 Return tools.MouseActionProcessor_Constants.ACTION_COMPLETE
             End If
