@@ -246,7 +246,7 @@ Partial Public Class FrmMain
         ' Preferences has no toolbar command, so its menu item is created and wired directly.
         Dim prefItem As New System.Windows.Forms.ToolStripMenuItem(My.Resources.preferencesitem)
         AddHandler prefItem.Click, AddressOf PrefrencesToolStripMenuItem_ContextMenu_Click
-        _cm.Items.Add(CType(prefItem, ToolStripItem))
+        _cm.Items.Add(prefItem)
         _cm.Items.Add("-")
         _chartContainer.AddPrinting(cmdPrint, _cm.Items.Add(cmdPrint.Properties.TooltipText))
 

@@ -50,28 +50,28 @@ Partial Public Class FrmMain
         If sym = "+" Then
             Select Case cSize
                 Case DisplaySize.small
-                    Return CType(DisplaySize.medium, DisplaySize)
+                    Return DisplaySize.medium
                 Case DisplaySize.medium
-                    Return CType(DisplaySize.large, DisplaySize)
+                    Return DisplaySize.large
                 Case DisplaySize.large
-                    Return CType(DisplaySize.EXTRALARGE, DisplaySize)
+                    Return DisplaySize.EXTRALARGE
                 ' The top end is clamped: "+" on xLarge returns xLarge again, so repeated presses
                 ' stop at the largest size.
                 Case DisplaySize.EXTRALARGE
-                    Return CType(DisplaySize.EXTRALARGE, DisplaySize)
+                    Return DisplaySize.EXTRALARGE
             End Select
         Else
             ' Shrinking mirrors growing. For example, large gives medium and medium gives small.
             Select Case cSize
                 Case DisplaySize.EXTRALARGE
-                    Return CType(DisplaySize.large, DisplaySize)
+                    Return DisplaySize.large
                 Case DisplaySize.large
-                    Return CType(DisplaySize.medium, DisplaySize)
+                    Return DisplaySize.medium
                 Case DisplaySize.medium
-                    Return CType(DisplaySize.small, DisplaySize)
+                    Return DisplaySize.small
                 ' The bottom end is clamped: "-" on small returns small.
                 Case DisplaySize.small
-                    Return CType(DisplaySize.small, DisplaySize)
+                    Return DisplaySize.small
             End Select
         End If
     End Function

@@ -264,10 +264,10 @@ Partial Public Class FrmReports
             accBrInfoTableNewRow(_TransType) = "-"
             accBrInfoTableNewRow(_TransDate) = FormatDateTime(_rsp.requestPeriod.begin, DateFormat.ShortDate)
             accBrInfoTableNewRow(_ExecId) = "-"
-            accBrInfoTableNewRow("Amount") = GetFormattedString(CType(currentBalance, Decimal))
+            accBrInfoTableNewRow("Amount") = GetFormattedString(currentBalance)
             accBrInfoTableNewRow(_ConversionRate) = "-"
             accBrInfoTableNewRow(_Description) = My.Resources.beginningbalance
-            accBrInfoTableNewRow(_Balance) = GetFormattedString(CType(currentBalance, Decimal))
+            accBrInfoTableNewRow(_Balance) = GetFormattedString(currentBalance)
 
             _accBrInfoTable.BeginLoadData()
             ' LoadDataRow with True accepts the change at once, so the rows never stay in the

@@ -334,7 +334,7 @@ Partial Public Class FrmReports
 
         EnableSave(False)
 
-        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.BooksAndRecordsRqst, CType(request, Object))
+        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.BooksAndRecordsRqst, request)
 
         'THREADING RELATED CODE
         AddHandler ClsGlobalConfig.Connection.ReceivedBooksAndRecords, AddressOf OnBooksAndRecordsCompleted
@@ -358,7 +358,7 @@ Partial Public Class FrmReports
 
         EnableSave(False)
 
-        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.AccountEquityReportRqst, CType(request, Object))
+        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.AccountEquityReportRqst, request)
 
         'THREADING RELATED CODE
         AddHandler ClsGlobalConfig.Connection.ReceivedAccountEquityReport, AddressOf OnAccountEquityReportCompleted
@@ -405,7 +405,7 @@ Partial Public Class FrmReports
         request.dtPeriod.begin = oPrevDateTime
         request.dtPeriod.end = oNextDateTime
 
-        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.OrdersHistoryRqst, CType(request, Object))
+        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.OrdersHistoryRqst, request)
 
     End Sub
 
@@ -431,7 +431,7 @@ Partial Public Class FrmReports
         End If
 
         EnableSave(False)
-        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.AccountEquityReportRqst, CType(oEquityReportRequest, Object))
+        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.AccountEquityReportRqst, oEquityReportRequest)
         RemoveHandler ClsGlobalConfig.Connection.ReceivedAccountEquityReport, AddressOf OnMMClientPositionReportCompleted
         AddHandler ClsGlobalConfig.Connection.ReceivedAccountEquityReport, AddressOf OnMMClientPositionReportCompleted
     End Sub
@@ -461,7 +461,7 @@ Partial Public Class FrmReports
 
         tradeSummaryRequest.filter = filter
 
-        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.TradeSummaryRqst, CType(tradeSummaryRequest, Object))
+        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.TradeSummaryRqst, tradeSummaryRequest)
         RemoveHandler ClsGlobalConfig.Connection.ReceivedTrades, tradeSummaryHandler
         AddHandler ClsGlobalConfig.Connection.ReceivedTrades, tradeSummaryHandler
 
@@ -494,7 +494,7 @@ Partial Public Class FrmReports
 
         EnableSave(False)
 
-        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.MMTradeCommissionReportRqst, CType(request, Object))
+        ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.MMTradeCommissionReportRqst, request)
 
         RemoveHandler ClsGlobalConfig.Connection.ReceivedMMCommissionReport, AddressOf OnMMCommissionReportCompleted
         AddHandler ClsGlobalConfig.Connection.ReceivedMMCommissionReport, AddressOf OnMMCommissionReportCompleted
