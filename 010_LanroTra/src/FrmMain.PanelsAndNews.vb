@@ -18,7 +18,7 @@ Partial Public Class FrmMain
     Private Sub ShowInstrumentGrid()
 
         If (PanelInstrumentGrid.ParentZone Is Nothing AndAlso
-            PanelInstrumentGrid.DockState = CType(8, DockState)) Then
+            PanelInstrumentGrid.DockState = DockState.Hidden) Then
             PanelInstrumentGrid.ParentZone = PanelInstrumentPanel.ParentZone
         End If
 
@@ -479,7 +479,7 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
 
         views += Convert.ToUInt16(newsStoryMenuItem.Checked) * 1UI
         views += Convert.ToUInt16(NewsHeadlinesMenuItem.Checked) * 4UI
-        views += Convert.ToUInt16(ChartToolStripMenuItem.Checked) * 8UI
+        views += Convert.ToUInt16(ChartToolStripMenuItem.Checked) * CHART_PANEL
         views += Convert.ToUInt16(AccountMenuItem.Checked) * ACCOUNT_INFO_PANEL
         views += Convert.ToUInt16(positionsMenuItem.Checked) * POSITIONS_PANEL
         views += Convert.ToUInt16(doneOrdersMenuItem.Checked) * DONE_ORDERS_PANEL

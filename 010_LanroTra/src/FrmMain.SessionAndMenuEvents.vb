@@ -162,7 +162,7 @@ Partial Public Class FrmMain
         ' items already present. The first theme gets 48 and the second 49. The check runs before
         ' Add, so at most ten items, with codes 48 to 57, get a shortcut.
         If ConfigurationService.Instance.IsDebugMode AndAlso ThemesMenuItem.Commands.Count <= 9 Then
-            newItem.Properties.Shortcut = New NShortcut(ThemesMenuItem.Commands.Count + 48, Keys.Control)
+            newItem.Properties.Shortcut = New NShortcut(ThemesMenuItem.Commands.Count + Keys.D0, Keys.Control)
         End If
         newItem.Properties.Text = s
         ThemesMenuItem.Commands.Add(newItem)
