@@ -72,8 +72,7 @@ Partial Public Class FrmMain
         UpdateMarginStatusInfo()
         ' Stocks load only when the white-label flag is set. The empty second argument is passed
         ' unchanged to WhiteLabelBoolean.
-        Dim bUsingWhiteLabelStocks = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelItem.ENABLE_STOCK_QUOTES, "")
-        If bUsingWhiteLabelStocks Then LoadStocks()
+        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelItem.ENABLE_STOCK_QUOTES, "") Then LoadStocks()
         GridManager.UpdateLeverageTable(False) ' update the leverage table
         'Allow ( or disable) change password
         EnableChangePassword()
