@@ -653,13 +653,13 @@ Partial Public Class FrmMain
             TradeMode = ModeType.OneClickMode
             InstrumentContainerPresenter.OneClickMode = True
             ' This is True only for account-ID-only users, and it is passed through to MsgboxWait.
-            Dim accountoneClock As Boolean = (ClsGlobalConfig.ClientManager.ActiveClient.UserType = UserType.AccountIDOnly)
+            Dim accountIdOnly As Boolean = (ClsGlobalConfig.ClientManager.ActiveClient.UserType = UserType.AccountIDOnly)
             ' Single-hedge trading mode shows a different closing text in the confirmation. The
             ' other arguments are the same in both calls.
             If (ClsGlobalConfig.ClientManager.ActiveClient.TradingMode = TradingMode.CurrencyPairAndSingleHedge) Then
-                MsgboxWait(Resources.oneclickenabledmessage, MsgBoxStyle.OkOnly, Resources.oneclickenabledtitle, Resources.oneclickenabledclosedtextSH, WhiteLabelSupport.DataBaseItem.ShowOneClickEnabled, accountoneClock)
+                MsgboxWait(Resources.oneclickenabledmessage, MsgBoxStyle.OkOnly, Resources.oneclickenabledtitle, Resources.oneclickenabledclosedtextSH, WhiteLabelSupport.DataBaseItem.ShowOneClickEnabled, accountIdOnly)
             Else
-                MsgboxWait(Resources.oneclickenabledmessage, MsgBoxStyle.OkOnly, Resources.oneclickenabledtitle, Resources.oneclickenabledclosedtext, WhiteLabelSupport.DataBaseItem.ShowOneClickEnabled, accountoneClock)
+                MsgboxWait(Resources.oneclickenabledmessage, MsgBoxStyle.OkOnly, Resources.oneclickenabledtitle, Resources.oneclickenabledclosedtext, WhiteLabelSupport.DataBaseItem.ShowOneClickEnabled, accountIdOnly)
             End If
             Me.NCmdOneClick.Properties.TooltipText = Resources.disableoneclick
         Else
