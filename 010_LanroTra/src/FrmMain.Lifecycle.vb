@@ -98,19 +98,19 @@ Partial Public Class FrmMain
                 Case "Sell Stop"
                     KeyboardTrade(Utilities.BaseOrderType.StopOrder, Utilities.QuickFixEngineConstants.SideType.Sell, Utilities.ModeType.Trade)
                 Case "Buy Trailing Stop"
-                    KeyboardTrade("V"c, Utilities.QuickFixEngineConstants.SideType.Buy, Utilities.ModeType.Trade)
+                    KeyboardTrade(Utilities.BaseOrderType.TRAILING_ORDER_TYPE, Utilities.QuickFixEngineConstants.SideType.Buy, Utilities.ModeType.Trade)
                 Case "Sell Trailing Stop"
-                    KeyboardTrade("V"c, Utilities.QuickFixEngineConstants.SideType.Sell, Utilities.ModeType.Trade)
+                    KeyboardTrade(Utilities.BaseOrderType.TRAILING_ORDER_TYPE, Utilities.QuickFixEngineConstants.SideType.Sell, Utilities.ModeType.Trade)
                 Case "Buy OCO"
-                    KeyboardTrade("W"c, Utilities.QuickFixEngineConstants.SideType.Buy, Utilities.ModeType.Trade)
+                    KeyboardTrade(Utilities.BaseOrderType.OCO_ORDER_TYPE, Utilities.QuickFixEngineConstants.SideType.Buy, Utilities.ModeType.Trade)
                 Case "Sell OCO"
-                    KeyboardTrade("W"c, Utilities.QuickFixEngineConstants.SideType.Sell, Utilities.ModeType.Trade)
+                    KeyboardTrade(Utilities.BaseOrderType.OCO_ORDER_TYPE, Utilities.QuickFixEngineConstants.SideType.Sell, Utilities.ModeType.Trade)
                 ' A close is sent as a Sell market order in ClosePosition mode; the mode, not the
                 ' side, marks it as a close.
                 Case "Close Position"
                     KeyboardTrade(Utilities.BaseOrderType.MarketOrder, Utilities.QuickFixEngineConstants.SideType.Sell, Utilities.ModeType.ClosePosition)
                 Case "Protect Position"
-                    KeyboardTrade("W"c, Utilities.QuickFixEngineConstants.SideType.Sell, Utilities.ModeType.ProtectPosition)
+                    KeyboardTrade(Utilities.BaseOrderType.OCO_ORDER_TYPE, Utilities.QuickFixEngineConstants.SideType.Sell, Utilities.ModeType.ProtectPosition)
                 ' Cancel works only while the orders panel is active, so the keystroke can target
                 ' the order selected there. In any other panel it does nothing.
                 Case "Cancel an order"
