@@ -318,8 +318,7 @@ Partial Public Class FrmMain
         End If
         If conn IsNot Nothing Then
             conn.MakeWebRequest(Utilities.WebRequests.MarginInfo, Nothing)
-            Dim stockQuotesEnabled As Boolean = WhiteLabelBoolean(WhiteLabelItem.ENABLE_STOCK_QUOTES, "")
-            If stockQuotesEnabled Then
+            If WhiteLabelBoolean(WhiteLabelItem.ENABLE_STOCK_QUOTES, "") Then
                 conn.MakeWebRequest(Utilities.WebRequests.StockQuotes, Nothing)
             End If
         End If

@@ -29,8 +29,7 @@ Partial Public Class FrmMain
         PanelInstrumentGrid.Permissions.Editable = True
         PanelInstrumentGrid.Permissions.AllowHide = False
         PanelInstrumentGrid.Permissions.Editable = False
-        Dim showCurrencyList As Boolean = WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ShowInstrumentGrid, "")
-        If showCurrencyList = False Then
+        If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ShowInstrumentGrid, "") = False Then
             PanelInstrumentGrid.Permissions.Editable = True
             CType(PanelInstrumentGrid, NCaptionPanel).Close()
         End If
