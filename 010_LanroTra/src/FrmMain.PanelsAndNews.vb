@@ -31,7 +31,7 @@ Partial Public Class FrmMain
         PanelInstrumentGrid.Permissions.Editable = False
         If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.ShowInstrumentGrid, "") = False Then
             PanelInstrumentGrid.Permissions.Editable = True
-            CType(PanelInstrumentGrid, NCaptionPanel).Close()
+            PanelInstrumentGrid.Close()
         End If
     End Sub
 
