@@ -313,14 +313,14 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
 
     End Sub
 
-    Private Sub dgvResearch_doubleclicked(sender As Object, e As EventArgs) Handles dgvHeadlines.CellDoubleClick
+    Private Sub dgvHeadlines_CellDoubleClick(sender As Object, e As EventArgs) Handles dgvHeadlines.CellDoubleClick
 
         If DirectCast(e, DataGridViewCellEventArgs).RowIndex >= 0 Then
-            _viewInACivilizedManner = True
+            _viewNewsInBrowser = True
 
 
             ViewNewsStory()
-            _viewInACivilizedManner = False
+            _viewNewsInBrowser = False
         End If
 
     End Sub
@@ -336,7 +336,7 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
         Next
     End Sub
 
-    Private Sub dgvResearch_SelectionChanged(sender As Object, e As EventArgs) Handles dgvHeadlines.CellClick
+    Private Sub dgvHeadlines_CellClick(sender As Object, e As EventArgs) Handles dgvHeadlines.CellClick
 
         If DirectCast(e, DataGridViewCellEventArgs).RowIndex >= 0 Then ViewNewsStory()
 
@@ -395,7 +395,7 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
             htmlText = header
         End If
 
-        If _viewInACivilizedManner Then
+        If _viewNewsInBrowser Then
             ViewNewsInBrowser(htmlText, isUrl)
         Else
             wbrNewsSummary.Document.Body.InnerHtml = Nothing

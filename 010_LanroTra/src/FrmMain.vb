@@ -93,9 +93,10 @@ Partial Public Class FrmMain
 
 #Region "Member variables"
     ''' <summary>
-    ''' This Boolean keeps its odd name as written. Like _clientSelectorEnabled it starts False.
+    ''' True only while a double-clicked headline is opened in the external browser. Like
+    ''' _clientSelectorEnabled it starts False.
     ''' </summary>
-    Private _viewInACivilizedManner As Boolean
+    Private _viewNewsInBrowser As Boolean
     Private _clientSelectorEnabled As Boolean
     ''' <summary>
     ''' The array is declared without bounds, so it is Nothing until it is assigned or ReDim'd.
