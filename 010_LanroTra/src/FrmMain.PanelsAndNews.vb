@@ -657,10 +657,10 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
         Dim cdr As New CustomDockingRenderer
 
         AddHandler PanelCharts.CaptionButtonClicked, AddressOf GridCaptionButtonClick
-        PanelCharts.Caption.Buttons.Add(New NCaptionButton(4))
-        PanelCharts.Caption.Buttons.Add(New NCaptionButton(5))
-        PanelCharts.Caption.Buttons.Add(New NCaptionButton(6))
-        PanelCharts.Caption.Buttons.Add(New NCaptionButton(7))
+        PanelCharts.Caption.Buttons.Add(New NCaptionButton(DockCommands.WindowsTileDropDown))
+        PanelCharts.Caption.Buttons.Add(New NCaptionButton(DockCommands.WindowsArrangeHorizontal))
+        PanelCharts.Caption.Buttons.Add(New NCaptionButton(DockCommands.WindowsArrangeVertical))
+        PanelCharts.Caption.Buttons.Add(New NCaptionButton(DockCommands.WindowsCascade))
 
         dmgMain.Renderer = cdr
 
@@ -669,8 +669,8 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
     Private Sub AddIntrumentPanelIcons()
 
         AddHandler PanelInstrumentPanel.CaptionButtonClicked, AddressOf InstrumentPanelCaptionButtonClick
-        PanelInstrumentPanel.Caption.Buttons.Add(New NCaptionButton(8))
-        PanelInstrumentPanel.Caption.Buttons.Add(New NCaptionButton(9))
+        PanelInstrumentPanel.Caption.Buttons.Add(New NCaptionButton(DockCommands.ReduceMDIInstrumentPanelSize))
+        PanelInstrumentPanel.Caption.Buttons.Add(New NCaptionButton(DockCommands.IncreaseMDIInstrumentPanelSize))
 
     End Sub
 
@@ -705,7 +705,7 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
 
     Private Sub GridCaptionButtonClick(sender As Object, e As CaptionEventArgs)
 
-        If e.ClickedID >= 4 AndAlso e.ClickedID <= 7 Then
+        If e.ClickedID >= DockCommands.WindowsTileDropDown AndAlso e.ClickedID <= DockCommands.WindowsCascade Then
 
             _chartContainer.Alignment = e.ClickedID
 
@@ -715,10 +715,10 @@ dmgMain.AfterPanelAutoHide, dmgMain.AfterPanelDock
 
     Private Shared Sub InstrumentPanelCaptionButtonClick(sender As Object, e As CaptionEventArgs)
         Select Case e.ClickedID
-            Case 8
+            Case DockCommands.ReduceMDIInstrumentPanelSize
                 SetCurrencyPanelSize("-")
 
-            Case 9
+            Case DockCommands.IncreaseMDIInstrumentPanelSize
                 SetCurrencyPanelSize("+")
         End Select
 
