@@ -210,7 +210,7 @@ Partial Public Class FrmMain
 
         ' Rolling the wheel toward the user gives a negative delta, which scrolls down by the same
         ' SmallChange + 4 step per notch. The remainder is carried toward zero.
-        While _wheelPos <= -120
+        While _wheelPos <= -WHEEL_DELTA
             ScrollLine(wbrNvScrollBar1.SmallChange + 4)
             _wheelPos += WHEEL_DELTA
         End While
