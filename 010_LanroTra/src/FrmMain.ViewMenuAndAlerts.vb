@@ -705,13 +705,11 @@ Partial Public Class FrmMain
     End Sub
 
     ''' <summary>
-    ''' Reads the stored KEYBOARDTRADING_ENABLED flag and passes its negation on. Despite its name, disabled holds
-    ''' the new enabled state. For example, a stored True passes False and turns keyboard trading
-    ''' off.
+    ''' Reads the stored KEYBOARDTRADING_ENABLED flag and passes its negation on. For example, a
+    ''' stored True passes False and turns keyboard trading off.
     ''' </summary>
     Private Sub NCommandKeyBoard_Click(ByVal sender As System.Object, ByVal e As Nevron.UI.WinForm.Controls.CommandEventArgs) Handles NCommandKeyBoard.Click
-        Dim disabled As Boolean = Not WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.KEYBOARDTRADING_ENABLED)
-        ChangeKeyboardTradingStatus(disabled)
+        ChangeKeyboardTradingStatus(Not WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.KEYBOARDTRADING_ENABLED))
     End Sub
 
 #End Region
