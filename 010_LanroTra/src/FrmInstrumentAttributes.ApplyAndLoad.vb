@@ -181,9 +181,9 @@ Partial Public Class FrmInstrumentAttributes
             cbxWindowFrame.Items.Add(PredefinedFrame.YellowGlazed)
             cbxWindowFrame.Items.Add(PredefinedFrame.Zack)
             ' The current frame is selected before the handler is attached, so this initial
-            ' selection does not reach NComboBox1_SelectedIndexChanged.
+            ' selection does not reach cbxWindowFrame_SelectedIndexChanged.
             cbxWindowFrame.SelectedItem = WhiteLabelSupport.WindowFrame
-            AddHandler cbxWindowFrame.SelectedIndexChanged, AddressOf NComboBox1_SelectedIndexChanged
+            AddHandler cbxWindowFrame.SelectedIndexChanged, AddressOf cbxWindowFrame_SelectedIndexChanged
         End If
         ' These lines run even at design time. Colorchanged paints the preview once with
         ' everything loaded above.

@@ -167,27 +167,27 @@ Partial Public Class FrmInstrumentAttributes
     ''' Each blotter color button routes to GetButtonColor. Sender arrives as Object and is narrowed
     ''' to NButton at run time, so only an NButton may be wired to these handlers.
     ''' </summary>
-    Private Sub btnNewsBackGroundOdd_Click(sender As Object, e As EventArgs) Handles btnBlotterBackGroundOdd.Click
+    Private Sub btnBlotterBackGroundOdd_Click(sender As Object, e As EventArgs) Handles btnBlotterBackGroundOdd.Click
         GetButtonColor(sender)
     End Sub
 
-    Private Sub btnNewsBackGroundEven_Click(sender As Object, e As EventArgs) Handles btnBlotterBackGroundEven.Click
+    Private Sub btnBlotterBackGroundEven_Click(sender As Object, e As EventArgs) Handles btnBlotterBackGroundEven.Click
         GetButtonColor(sender)
     End Sub
 
-    Private Sub btnNewsForeGroundOdd_Click(sender As Object, e As EventArgs) Handles btnBlotterForeGroundOdd.Click
+    Private Sub btnBlotterForeGroundOdd_Click(sender As Object, e As EventArgs) Handles btnBlotterForeGroundOdd.Click
         GetButtonColor(sender)
     End Sub
 
-    Private Sub btnNewsForeGroundEven_Click(sender As Object, e As EventArgs) Handles btnBlotterEvenForeGround.Click
+    Private Sub btnBlotterEvenForeGround_Click(sender As Object, e As EventArgs) Handles btnBlotterEvenForeGround.Click
         GetButtonColor(sender)
     End Sub
 
-    Private Sub btnNewsSelectedBackGround_Click(sender As Object, e As EventArgs) Handles btnBlotterSelectedBackGround.Click
+    Private Sub btnBlotterSelectedBackGround_Click(sender As Object, e As EventArgs) Handles btnBlotterSelectedBackGround.Click
         GetButtonColor(sender)
     End Sub
 
-    Private Sub btnNewsSelectedForeGround_Click(sender As Object, e As EventArgs) Handles btnBlotterSelectedForeGround.Click
+    Private Sub btnBlotterSelectedForeGround_Click(sender As Object, e As EventArgs) Handles btnBlotterSelectedForeGround.Click
         GetButtonColor(sender)
     End Sub
 
@@ -464,7 +464,7 @@ Partial Public Class FrmInstrumentAttributes
     ''' model form reloads its white label, and SetTheme runs. On any other result, _palette is
     ''' dropped, and the next click starts from a new copy.
     ''' </summary>
-    Private Sub NButton1_Click(sender As Object, e As EventArgs) Handles btnModifyTheme.Click
+    Private Sub btnModifyTheme_Click(sender As Object, e As EventArgs) Handles btnModifyTheme.Click
         If _palette Is Nothing Then
             _palette = New NUIPalette
         End If
@@ -554,7 +554,7 @@ Partial Public Class FrmInstrumentAttributes
     ''' Handles cbxUseThemeInstruments. The checkbox state is read inside
     ''' ChangeInstrumentButtonColors rather than passed in.
     ''' </summary>
-    Private Sub NCheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles cbxUseThemeInstruments.CheckedChanged
+    Private Sub cbxUseThemeInstruments_CheckedChanged(sender As Object, e As EventArgs) Handles cbxUseThemeInstruments.CheckedChanged
         ChangeInstrumentButtonColors()
     End Sub
 
@@ -671,7 +671,7 @@ Partial Public Class FrmInstrumentAttributes
     ''' Stores the selected item of cbxWindowFrame as WindowFrameStyle. When nothing is selected,
     ''' SelectedItem is Nothing.
     ''' </summary>
-    Private Sub NComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbxWindowFrame_SelectedIndexChanged(sender As Object, e As EventArgs)
         WindowFrameStyle = cbxWindowFrame.SelectedItem
     End Sub
 
