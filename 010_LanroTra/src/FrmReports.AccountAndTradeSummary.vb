@@ -44,7 +44,7 @@ Partial Public Class FrmReports
         BeginDate.Enabled = enabled
         ' For report types 4 and 5 EndDate is never re-enabled, so only the begin date stays
         ' editable there.
-        If _reportType <> 4 AndAlso _reportType <> 5 Then EndDate.Enabled = enabled
+        If _reportType <> OrderHistoryRpt AndAlso _reportType <> ClientPositionRpt Then EndDate.Enabled = enabled
         ' ViewCombo is only shown or hidden when the form caption equals the downloadtrades
         ' resource; otherwise its visibility is left as is.
         If Me.Text = My.Resources.downloadtrades Then ViewCombo.Visible = enabled
@@ -212,7 +212,7 @@ Partial Public Class FrmReports
             _accInfoDataTable = _reportsDataSet.AcctInfoDataTable
 
             ' Update the binding to the server side RDL file
-            If _reportType = 2 Then
+            If _reportType = AccountInfo Then
                 ' With culture "en-US" the path becomes _templatesPath + "RptAccountInfo.rdlc";
                 ' with "ko-KR" it uses "RptAccountInfo_dbcs.rdlc".
                 SetProgressBarStatus(_prepRptStatMsg, 50)
@@ -232,7 +232,7 @@ Partial Public Class FrmReports
             If _rsp Is Nothing Then
 
                 ' If we don't have account info, go on with the customer statement
-                If _reportType <> 2 Then
+                If _reportType <> AccountInfo Then
                     lblStatusVal.Text = "No Account Information Data"
                     SetProgressBarStatus("No Account Information Data", 0)
                     PrepareCustomerStatementReport()
@@ -325,7 +325,7 @@ Partial Public Class FrmReports
 
             ' Only report type 2 binds and shows the account report here; type 3 hands over to the
             ' customer statement.
-            If _reportType = 2 Then
+            If _reportType = AccountInfo Then
 
                 SetProgressBarStatus(_prepRptStatMsg, 70)
 
@@ -355,7 +355,7 @@ Partial Public Class FrmReports
                 EnableSave(True)
                 SetProgressBarStatus(My.Resources.finished, 100)
 
-            ElseIf _reportType = 3 Then
+            ElseIf _reportType = CustomerStatement Then
                 logger.AddLine(logger.MessageType.Debug, "Started RequestHubAccountEquityReport")
                 SetProgressBarStatus(_requestStatMsg, 75)
                 ' Continues the type 3 chain; the customer statement is prepared from the data
@@ -498,7 +498,7 @@ Partial Public Class FrmReports
             ' With no response, type 1 stops with a service error, while other types report that
             ' there is no trade data and still request account activity.
             If tsr Is Nothing Then
-                If _reportType <> 1 Then
+                If _reportType <> DownloadTrades Then
                     lblStatusVal.Text = "No Data for Trades"
                     SetProgressBarStatus("No Data for Trades", 0)
                     RequestAccountActivity()
@@ -510,7 +510,7 @@ Partial Public Class FrmReports
                 Return
             End If
 
-            If _reportType = 1 Then SetProgressBarStatus(_prepRptStatMsg, 50)
+            If _reportType = DownloadTrades Then SetProgressBarStatus(_prepRptStatMsg, 50)
 
             Dim activeTradingMode As TradingMode = ClsGlobalConfig.ClientManager.ActiveClient.TradingMode
             ' Both net worth modes use the hedge mode table, layouts and data source name; every
@@ -612,7 +612,7 @@ Partial Public Class FrmReports
 
             ' The header row is only refreshed when the trade report is displayed; in the chained
             ' flow the previous header is left untouched.
-            If _reportType = 1 Then
+            If _reportType = DownloadTrades Then
                 tradeRptInfoDataTable.Clear()
                 tradeRptInfoDataTable.AddTradeRptInfoDataTableRow(timeFrame, My.Resources.downloadtradesreport)
                 SetProgressBarStatus(_prepRptStatMsg, 60)
@@ -656,7 +656,7 @@ Partial Public Class FrmReports
                 ReportViewer1.LocalReport.ReportPath = String.Concat(_templatesPath, rptTradeSumByCurrPair)
             End If
 
-            If _reportType = 1 Then
+            If _reportType = DownloadTrades Then
 
                 SetProgressBarStatus(_prepRptStatMsg, 80)
 
@@ -675,7 +675,7 @@ Partial Public Class FrmReports
                 EnableSave(True)
                 SetProgressBarStatus(My.Resources.finished, 100)
 
-            ElseIf _reportType = 3 Then
+            ElseIf _reportType = CustomerStatement Then
                 ' Type 3 continues with the account activity request, whose response leads to
                 ' PrepareAccountInfoReport.
                 SetProgressBarStatus(_requestStatMsg, 50)

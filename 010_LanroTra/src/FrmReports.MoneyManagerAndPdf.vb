@@ -210,7 +210,7 @@ Partial Public Class FrmReports
                 ' For report types other than 1, an empty reply is not final: the status reads "No
                 ' Data for Trades" and the account activity request is made next. Report type 1
                 ' treats the empty reply as a web-service error.
-                If _reportType <> 1 Then
+                If _reportType <> DownloadTrades Then
                     lblStatusVal.Text = "No Data for Trades"
                     SetProgressBarStatus("No Data for Trades", 0)
                     RequestAccountActivity()
@@ -226,7 +226,7 @@ Partial Public Class FrmReports
                 Dim userParam As Microsoft.Reporting.WinForms.ReportParameter = New Microsoft.Reporting.WinForms.ReportParameter("MMUser", _accountID)
                 Dim commentParam As Microsoft.Reporting.WinForms.ReportParameter = New Microsoft.Reporting.WinForms.ReportParameter("MMComment", "")
 
-                If _reportType = 6 Then
+                If _reportType = TradeDetailRpt Then
                     SetProgressBarStatus(_prepRptStatMsg, 50)
                 End If
 
@@ -597,11 +597,11 @@ Partial Public Class FrmReports
     ''' </summary>
     Private Sub frmDownLoadTrades_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        If _reportType = 4 Then
+        If _reportType = OrderHistoryRpt Then
             BeginDate.Value = System.DateTime.Today
             BeginDate.MaxDate = System.DateTime.Today
             EndDate.Enabled = False
-        ElseIf _reportType = 5 Then
+        ElseIf _reportType = ClientPositionRpt Then
             BeginDate.Value = System.DateTime.Today
             BeginDate.MaxDate = System.DateTime.Today
             EndDate.Enabled = False
@@ -669,12 +669,12 @@ Partial Public Class FrmReports
         lblStatusVal.Visible = False
 
         ' For types 4 and 5 the end date follows the begin date, so the range stays a single day.
-        If _reportType = 5 OrElse _reportType = 4 Then EndDate.Value = BeginDate.Value
+        If _reportType = ClientPositionRpt OrElse _reportType = OrderHistoryRpt Then EndDate.Value = BeginDate.Value
     End Sub
 
     Private Sub EndDate_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles EndDate.ValueChanged
         lblStatusVal.Visible = False
-        If _reportType = 5 OrElse _reportType = 4 Then
+        If _reportType = ClientPositionRpt OrElse _reportType = OrderHistoryRpt Then
             ' The equality check stops the loop. Setting EndDate.Value raises this event again,
             ' but the second call finds the dates equal and does nothing.
             If EndDate.Value <> BeginDate.Value Then EndDate.Value = BeginDate.Value

@@ -53,17 +53,17 @@ Partial Public Class FrmReports
 
         ' Type 1 and type 5 get only the trade display table. Type 2 gets only the account info
         ' table. Type 7 gets neither. Every other number, including 3, 4 and 6, gets both.
-        If _reportType = 1 Then
+        If _reportType = DownloadTrades Then
             _dt = BuildTradeDisplay()
-        ElseIf _reportType = 2 Then
+        ElseIf _reportType = AccountInfo Then
             _accBrInfoTable = BuildAccountInfoTable()
             ' Hiding the combo does not clear it. Type 3 is hidden in the final branch, yet the
             ' statement request still reads the selection that InitializeStaticData made.
             ViewCombo.Visible = False
             lblHeader.Visible = False
-        ElseIf _reportType = 5 Then
+        ElseIf _reportType = ClientPositionRpt Then
             _dt = BuildTradeDisplay()
-        ElseIf _reportType = 7 Then
+        ElseIf _reportType = CommissionRpt Then
             'do nothing
         Else
             _dt = BuildTradeDisplay()
@@ -106,22 +106,22 @@ Partial Public Class FrmReports
         rbnLocalTime.Text = My.Resources.localtime
         rbnGmt.Text = My.Resources.expiredatestrgtd
 
-        If _reportType = 1 Then
+        If _reportType = DownloadTrades Then
             pageHeaderTxt = My.Resources.downloadtrades
             lblHeader.Text = My.Resources.sortby & ":"
             ViewCombo.Items.Add(My.Resources.tradetime)
             ViewCombo.Items.Add(My.Resources.currencypair)
             ViewCombo.SelectedItem = My.Resources.tradetime
-        ElseIf _reportType = 2 Then
+        ElseIf _reportType = AccountInfo Then
             pageHeaderTxt = My.Resources.accountinformation
-        ElseIf _reportType = 3 Then
+        ElseIf _reportType = CustomerStatement Then
             pageHeaderTxt = My.Resources.customerstatement
             ViewCombo.Items.Add(My.Resources.tradetime)
             ViewCombo.Items.Add(My.Resources.currencypair)
             ViewCombo.SelectedItem = My.Resources.tradetime
-        ElseIf _reportType = 4 Then
+        ElseIf _reportType = OrderHistoryRpt Then
             pageHeaderTxt = My.Resources.orderhistoryreport
-        ElseIf _reportType = 5 Then
+        ElseIf _reportType = ClientPositionRpt Then
             pageHeaderTxt = My.Resources.clientpositionreport
             lblHeader.Text = My.Resources.account & ":"
             Dim lsit As New ArrayList
@@ -137,9 +137,9 @@ Partial Public Class FrmReports
             If ViewCombo.Items.Count > 0 Then
                 ViewCombo.SelectedIndex = 0
             End If
-        ElseIf _reportType = 6 Then
+        ElseIf _reportType = TradeDetailRpt Then
             pageHeaderTxt = My.Resources.tradedetailreport
-        ElseIf _reportType = 7 Then
+        ElseIf _reportType = CommissionRpt Then
             pageHeaderTxt = My.Resources.commissionreport
             lblHeader.Text = My.Resources.account & ":"
             Dim lsit As New ArrayList
@@ -510,7 +510,7 @@ Partial Public Class FrmReports
         InitializeStaticData()
         ' Type 1 rebuilds the trade display table into _dt. Every other type puts the account info
         ' table into _dt, and _accBrInfoTable is left as it was.
-        If _reportType = 1 Then
+        If _reportType = DownloadTrades Then
             _dt = BuildTradeDisplay()
         Else
             _dt = BuildAccountInfoTable()
