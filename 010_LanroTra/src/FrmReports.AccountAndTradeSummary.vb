@@ -118,7 +118,7 @@ Partial Public Class FrmReports
             'StringReader type instead
             Dim  s As StringReader = New StringReader(rdo.DocumentElement.OuterXml)
 
-            'EqFix: set ReportPath to String.Empty to not get an RSInvalidReportDefinition Exception
+            'set ReportPath to String.Empty to not get an RSInvalidReportDefinition Exception
             lr.ReportPath = String.Empty
             ' The definition is loaded from the edited XML text, so the rewritten captions reach
             ' the report without changing the file on disk.
