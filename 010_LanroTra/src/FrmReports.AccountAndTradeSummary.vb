@@ -453,8 +453,7 @@ Partial Public Class FrmReports
         logger.AddLine(logger.MessageType.Debug, errMsg)
         ' Whatever the server's message, the user sees the trade volume exceeded text; the
         ' original message only goes to the log.
-        Dim msg As String = My.Resources.tradevolumeexceedederrormsg
-        SetProgressBarStatus(msg, 0)
+        SetProgressBarStatus(My.Resources.tradevolumeexceedederrormsg, 0)
         RequestFormEnabled(True)
     End Sub
 
