@@ -25,7 +25,6 @@ Partial Public Class FrmReports
 
 #Region " AERs and DIs - Customer Statement Report "
 
-    ' Bug 840
     ' Same code must be used to generate AERs and Daily Interest reports
     Private Sub PrepareCustomerStatementReport()
         ' Any exception in the steps below is logged, the progress bar shows the error text at 0
@@ -186,10 +185,8 @@ Partial Public Class FrmReports
             Else
                 aerInfoList.Add(disclaimer)
             End If
-            ' Bug 1039
             aerInfoList.Add(My.Resources.requiredmargin)
             aerInfoList.Add(GetFormattedString(acctEquityReport.endingMarginRequired)) ' required marging
-            ' Bug 1039
             aerInfoList.Add(My.Resources.availablefortrading)
             aerInfoList.Add(GetFormattedString(acctEquityReport.endingFreeCash)) ' trading Margin available for trading
             ' Load AER Info Data Table
@@ -207,7 +204,6 @@ Partial Public Class FrmReports
             ' deposits, withdrawals, realized P&L, unrealized P&L, ending balance and ending
             ' equity; with every flag on, it holds 12 rows.
             mainDict.Add(My.Resources.beginningbalance, GetFormattedString(acctEquityReport.beginningBalance))
-            'Bug 1592
             If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.EnableCSRptBeginningEquityField,
                                                    ClsGlobalConfig.ClientManager.GetPropertiesKey()) Then
                 mainDict.Add(My.Resources.beginningequity, GetFormattedString(acctEquityReport.beginningEquity))
@@ -215,23 +211,19 @@ Partial Public Class FrmReports
             mainDict.Add(My.Resources.totaldeposits, GetFormattedString(acctEquityReport.totalDeposits))
             mainDict.Add(My.Resources.totalwithdrawals, GetFormattedString(acctEquityReport.totalWithdrawals))
             mainDict.Add(My.Resources.totalrealizedpl, GetFormattedString(acctEquityReport.totalRealizedPL))
-            'Bug 1592
             If (WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.COMMISSIONS,
                                                     ClsGlobalConfig.ClientManager.GetPropertiesKey())) Then
                 mainDict.Add(My.Resources.totalcommission, GetFormattedString(acctEquityReport.totalCommission))
             End If
-            'Bug 1592
             If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.EnableCSRptRolloverInterestField,
                                                    ClsGlobalConfig.ClientManager.GetPropertiesKey()) Then
                 mainDict.Add(My.Resources.totalrollinterest, GetFormattedString(acctEquityReport.totalRollInterest))
             End If
-            'Bug 1592
             If (WhiteLabelSupport.WhiteLabelBoolean(Utilities.WhiteLabelSupport.WhiteLabelItem.EnableCSRptCashInterestField,
                                                     ClsGlobalConfig.ClientManager.GetPropertiesKey())) Then
                 mainDict.Add(My.Resources.cashinterest, GetFormattedString(acctEquityReport.totalCashInterest))
             End If
             mainDict.Add(My.Resources.unrealizedprofitandloss, GetFormattedString(acctEquityReport.totalUnrealizedPL))
-            'Bug 1592
             If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.WhiteLabelItem.EnableCSRptMarkToMarketPLField,
                                                    ClsGlobalConfig.ClientManager.GetPropertiesKey()) Then
                 mainDict.Add(My.Resources.totalmarktomarketpl, GetFormattedString(acctEquityReport.totalMarketToMarketPL))
