@@ -417,7 +417,7 @@ Partial Public Class FrmReports
         ' Leg order has no "Size Outstanding" if no partial fill
         orderList.Add((oOrder.Size - oOrder.FilledSize).ToString) ' P.190
         ' Leg order has no "Cancelled" when pending
-        If (oOrder.OrdStatus = "4") Then
+        If (oOrder.OrdStatus = Utilities.QuickFixEngineConstants.OrderStatus.Canceled) Then
             orderList.Add(oOrder.CancelledAmount.ToString)
         Else
             orderList.Add("--")
