@@ -461,7 +461,7 @@ Partial Public Class FrmMain
             Dim d As New ReceivedMarginNotificationEventDelegate(AddressOf ReceivedServerNotification)
             ClsGlobalConfig.DelegateForm.Invoke(d, userid, alertType, notificationType, headerText, bodyText)
         Else
-            If alertType = "1"c Then  ' margin notification
+            If alertType = QuickFixEngineConstants.marginAlertType Then  ' margin notification
                 If notificationType = QuickFixEngineConstants.notificationTypes.AccountSummary OrElse _
                    notificationType = QuickFixEngineConstants.notificationTypes.Leverage Then
                     SetMarginToolTip()
