@@ -151,8 +151,7 @@ Partial Public Class FrmReports
             For Each eachPosition As Position In ar.position
                 ' The four rate values are fixed to eight decimals, while the P/L and margin
                 ' amounts go through GetFormattedString. With a JPY home currency those amounts
-                ' lose their fraction; for example 1234.56 becomes "1,235"? No: it is floored to
-                ' "1,234".
+                ' lose their fraction; for example 1234.56 is floored to "1,234".
                 aerPositionDT.AddAERPositionsDataTableRow(eachPosition.baseCurrency & "/" & eachPosition.termCurrency, eachPosition.positionSize.ToString, String.Format("{0:N8}", eachPosition.averageRate), Me.GetFormattedString(eachPosition.realizedPL), Me.GetFormattedString(eachPosition.unrealizedPL), Me.GetFormattedString(eachPosition.marginRequirement), String.Format("{0:N8}", eachPosition.termsHomeRate), String.Format("{0:N8}", eachPosition.baseTermsRate), String.Format("{0:N8}", eachPosition.baseHomeRate), eachPosition.positionId)
             Next
         End If
