@@ -52,7 +52,7 @@ Partial Public Class FrmReports
                     ' Legs whose OrdStatus is "0" or "4" are left out. All other legs are added
                     ' with the leg flag set and a label built from the leg's LinkNumber, such as
                     ' "Leg 2".
-                    If (linkedOrder.OrdStatus <> "0") AndAlso (linkedOrder.OrdStatus <> "4") Then
+                    If (linkedOrder.OrdStatus <> Utilities.QuickFixEngineConstants.OrderStatus.[NEW]) AndAlso (linkedOrder.OrdStatus <> Utilities.QuickFixEngineConstants.OrderStatus.Canceled) Then
                         PopulateOrderDataTable(linkedOrder, ordDT, True, "Leg " & CType(linkedOrder, LinkedOrderType).LinkNumber.ToString)
                     End If
                 Next
