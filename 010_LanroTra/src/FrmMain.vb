@@ -200,8 +200,7 @@ Partial Public Class FrmMain
 #End Region
 
     ''' <summary>
-    ''' The field name keeps its spelling as written. Both presenter fields are Nothing until
-    ''' created, so calls through them before then throw.
+    ''' Both presenter fields are Nothing until created, so calls through them before then throw.
     ''' </summary>
     Private _newsGridPreseneter As NewsGridPresenter
     Private _calendarPresenter As CalendarPresenter
