@@ -360,7 +360,7 @@ Partial Public Class FrmMain
     End Sub
 
     Private Shared Function GetMenuItem(ByVal item As String) As String
-        If (item.StartsWith("@")) Then
+        If (item.StartsWith(RESOURCEINDICATOR)) Then
             item = item.Remove(0, 1)
             item = Utils.GetResourceString(item)
         End If
