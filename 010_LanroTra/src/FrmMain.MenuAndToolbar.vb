@@ -488,7 +488,7 @@ Partial Public Class FrmMain
         ' Non-forced updates are throttled to one per second. A call within one second of the last
         ' accepted one is dropped. Forced calls always run and do not move the timestamp.
         If (Not forceupdate) Then
-            If (Now < _lastMarginUpdate.AddSeconds(1)) Then
+            If (Now < _lastMarginUpdate.AddSeconds(DISPLAY_THROTTLE_TIME)) Then
                 Return
             End If
             _lastMarginUpdate = Now
