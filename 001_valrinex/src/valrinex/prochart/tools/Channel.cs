@@ -98,15 +98,15 @@ namespace valrinex.prochart.tools
 			if (secondMousePress == null)
 			{
 				//Redraw the cursor hairline
-				return 0;
+				return MouseActionProcessor_Constants.ACTION_CONSUMED;
 			}
 			else if (finalMousePress == null)
 			{
 				//Redraw the second trendline
-				return 0;
+				return MouseActionProcessor_Constants.ACTION_CONSUMED;
 			}
 			else
-				return 1;
+				return MouseActionProcessor_Constants.ACTION_COMPLETE;
 		}
 		
 		public virtual int ProcessMousePress(net.awt.events.MouseEvent e)

@@ -70,12 +70,12 @@ namespace valrinex.prochart.tools {
 		/// </summary>
 		public virtual int ProcessMouseClick(MouseEvent e) {
 
-      return 2;
+      return MouseActionProcessor_Constants.ACTION_IGNORED;
     }
 		
 		public virtual int ProcessMouseDrag(MouseEvent e) { 
 		
-      return 2;
+      return MouseActionProcessor_Constants.ACTION_IGNORED;
     }
 		
 		/// <summary>
@@ -104,7 +104,7 @@ namespace valrinex.prochart.tools {
           panel.SetHighlightedItem(p);
         }
       }
-      return 0;
+      return MouseActionProcessor_Constants.ACTION_CONSUMED;
     }
 		
 		/// <summary>
@@ -135,9 +135,9 @@ namespace valrinex.prochart.tools {
         // Finds the chart window under the press point and converts the point to a data value in
         // that window; its Y becomes the click value offered to the dialog.
         ChartWindow w = panel.innerChart.GetWindow(panel.innerChart.GetWindow(e.GetPoint()));
-        if (w == null) return 2;
+        if (w == null) return MouseActionProcessor_Constants.ACTION_IGNORED;
         var datum = panel.DatumForPoint(e.GetPoint(), w.GetWindowID());
-        if (datum == null) return 2;
+        if (datum == null) return MouseActionProcessor_Constants.ACTION_IGNORED;
         double thresh = datum.GetY();  
          
         c.SetClickVal(thresh);
@@ -148,12 +148,12 @@ namespace valrinex.prochart.tools {
         // acted.
         hasClicked = true;
       
-      return 1;
+      return MouseActionProcessor_Constants.ACTION_COMPLETE;
     }
 		
 		public virtual int ProcessMouseRelease(MouseEvent e) {
       
-      return 2;
+      return MouseActionProcessor_Constants.ACTION_IGNORED;
     }
 
 		public virtual void SetChartPanel(ChartPanel p) {

@@ -11,16 +11,16 @@ public class ConfigurationTool : MouseActionProcessor {
 	internal ChartPanel panel = null;
 
 	public virtual int ProcessMouseClick(MouseEvent e) {
-		return 2;
+		return MouseActionProcessor_Constants.ACTION_IGNORED;
 	}
 
 	public virtual int ProcessMouseDrag(MouseEvent e) {
-		return 2;
+		return MouseActionProcessor_Constants.ACTION_IGNORED;
 	}
 
 	public virtual int ProcessMouseMove(MouseEvent e) {
 		panel.HighlightItemAt(e.GetPoint());
-		return 0;
+		return MouseActionProcessor_Constants.ACTION_CONSUMED;
 	}
 
 	public virtual bool IsDrawTool() {
@@ -42,11 +42,11 @@ public class ConfigurationTool : MouseActionProcessor {
 		} else if (o is HasDialog) {
 			((HasDialog) o).LaunchConfigurationDialog();
 		}
-		return 1;
+		return MouseActionProcessor_Constants.ACTION_COMPLETE;
 	}
 
 	public virtual int ProcessMouseRelease(MouseEvent e) {
-		return 2;
+		return MouseActionProcessor_Constants.ACTION_IGNORED;
 	}
 
 	public virtual void SetChartPanel(ChartPanel p) {

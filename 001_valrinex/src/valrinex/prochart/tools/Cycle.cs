@@ -157,13 +157,13 @@ namespace valrinex.prochart.tools {
             return "CYD;" + this.lineStyle + ";" + valrinex.prochart.CommandProcessor.GetColorString(this.color) + ";" + cs + ";" + cr + ";" + this.lineWidth;
         }
         public virtual int ProcessMouseRelease(net.awt.events.MouseEvent e) {
-            return 2;
+            return MouseActionProcessor_Constants.ACTION_IGNORED;
         }
         public virtual int ProcessMouseClick(net.awt.events.MouseEvent e) {
-            return 2;
+            return MouseActionProcessor_Constants.ACTION_IGNORED;
         }
         public virtual int ProcessMouseDrag(net.awt.events.MouseEvent e) {
-            return 2;
+            return MouseActionProcessor_Constants.ACTION_IGNORED;
         }
         /// <summary>
         /// Every move re-registers this tool as the panel's paintable. Once the first press is
@@ -174,10 +174,10 @@ namespace valrinex.prochart.tools {
             this.panel.SetPaintable(this);
             if (this.firstMousePress != null) {
                 this.mouseMovePoint = e.GetPoint();
-                return 0;
+                return MouseActionProcessor_Constants.ACTION_CONSUMED;
             }
             else {
-                return 2;
+                return MouseActionProcessor_Constants.ACTION_IGNORED;
             }
         }
         /// <summary>
@@ -188,12 +188,12 @@ namespace valrinex.prochart.tools {
             if (this.firstMousePress == null) {
                 this.panel.SetPaintable(this);
                 this.firstMousePress = e.GetPoint();
-                return 0;
+                return MouseActionProcessor_Constants.ACTION_CONSUMED;
             }
             else {
                 this.AddToChart(e.GetX());
                 this.panel.SetPaintable(null);
-                return 1;
+                return MouseActionProcessor_Constants.ACTION_COMPLETE;
             }
         }
         private void AddToChart(int where) {

@@ -15,24 +15,24 @@ public class DeletionTool : MouseActionProcessor {
 	}
 
 	public virtual int ProcessMouseClick(MouseEvent e) {
-		return 2;
+		return MouseActionProcessor_Constants.ACTION_IGNORED;
 	}
 
 	public virtual int ProcessMouseDrag(MouseEvent e) {
-		return 2;
+		return MouseActionProcessor_Constants.ACTION_IGNORED;
 	}
 
 	public virtual int ProcessMouseMove(MouseEvent e) {
 		panel.HighlightItemAt(e.GetPoint());
-		return 0;
+		return MouseActionProcessor_Constants.ACTION_CONSUMED;
 	}
 
 	public virtual int ProcessMousePress(MouseEvent e) {
-		if (panel.DeleteDrawObjectAt(e.GetPoint())) return 1; else return 1;
+		if (panel.DeleteDrawObjectAt(e.GetPoint())) return MouseActionProcessor_Constants.ACTION_COMPLETE; else return MouseActionProcessor_Constants.ACTION_COMPLETE;
 	}
 
 	public virtual int ProcessMouseRelease(MouseEvent e) {
-		return 2;
+		return MouseActionProcessor_Constants.ACTION_IGNORED;
 	}
 
 	public virtual void SetChartPanel(ChartPanel p) {

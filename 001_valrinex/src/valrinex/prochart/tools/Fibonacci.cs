@@ -576,15 +576,15 @@ if(firstMousePress == null)
 panel.SetPaintable(this);
 firstMousePress=panel.GetAssistedPoint(e.GetPoint());
 if(firstMousePress == null)
-return 2;
-return 0;
+return MouseActionProcessor_Constants.ACTION_IGNORED;
+return MouseActionProcessor_Constants.ACTION_CONSUMED;
 }
 else if(secondMousePress == null && style == EXPANSION)
 {
 secondMousePress=panel.GetAssistedPoint(e.GetPoint());
 if(secondMousePress == null)
-return 2;
-return 0;
+return MouseActionProcessor_Constants.ACTION_IGNORED;
+return MouseActionProcessor_Constants.ACTION_CONSUMED;
 }
 else
 {
@@ -592,7 +592,7 @@ net.awt.Point p=e.GetPoint();
 p=Trendline.LimitPoint(p, chart, window);
 AddToChart(panel.GetAssistedPoint(p));
 panel.SetPaintable(null);
-return 1;
+return MouseActionProcessor_Constants.ACTION_COMPLETE;
 }
 }
 private void  AddToChart(net.awt.Point p)
@@ -739,11 +739,11 @@ return ret;
 }
 public virtual int ProcessMouseClick(net.awt.events.MouseEvent e)
 {
-return 2;
+return MouseActionProcessor_Constants.ACTION_IGNORED;
 }
 public virtual int ProcessMouseRelease(net.awt.events.MouseEvent e)
 {
-return 2;
+return MouseActionProcessor_Constants.ACTION_IGNORED;
 }
 public virtual int ProcessMouseDrag(net.awt.events.MouseEvent e)
 {
@@ -752,13 +752,13 @@ return ProcessMouseMove(e);
 public virtual int ProcessMouseMove(net.awt.events.MouseEvent e)
 {
 if(firstMousePress == null)
-return 2;
+return MouseActionProcessor_Constants.ACTION_IGNORED;
 net.awt.Point p=e.GetPoint();
 window=chart.GetWindow(p);
 p=Trendline.LimitPoint(p, chart, window);
 p=panel.GetAssistedPoint(p);
 mouseMovePoint=p;
-return 0;
+return MouseActionProcessor_Constants.ACTION_CONSUMED;
 }
 public virtual ToolConfiguration GetConfiguration()
 {

@@ -343,22 +343,22 @@ namespace valrinex.prochart.tools
 		//Mouse action processor methods
 		public virtual int ProcessMouseClick(net.awt.events.MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 		
 		public virtual int ProcessMouseRelease(net.awt.events.MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 		
 		public virtual int ProcessMouseDrag(net.awt.events.MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 		
 		public virtual int ProcessMouseMove(net.awt.events.MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 		
 		public virtual int ProcessMousePress(net.awt.events.MouseEvent e)
@@ -377,7 +377,7 @@ namespace valrinex.prochart.tools
 			//Add myself as a draw object
 			this.chart.AddForegroundDrawObject(this, window);
 			
-			return 1;
+			return MouseActionProcessor_Constants.ACTION_COMPLETE;
 		}
 		
 		/// <summary> Returns a configuration set implementation that lets us modify the

@@ -52,12 +52,12 @@ namespace valrinex.prochart.tools
 
         public virtual int ProcessMouseClick(MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 
         public virtual int ProcessMouseDrag(MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 
 		//implementation of MouseActionProcessor
@@ -86,7 +86,7 @@ namespace valrinex.prochart.tools
 			Point p = e.GetPoint();
 			window = chart.GetWindow(p);
 			if (window == -1)
-				return 2;
+				return MouseActionProcessor_Constants.ACTION_IGNORED;
 			
 			GeometryTransform t = panel.GetWindowTransform(window);
 			// The x from the last time index marks the right edge where a line can end.
@@ -98,7 +98,7 @@ namespace valrinex.prochart.tools
 			//use assisted point for better accuracy
 			p = panel.GetAssistedPoint(p);
 			if (p == null)
-				return 2;
+				return MouseActionProcessor_Constants.ACTION_IGNORED;
 			
 			// Equal steps in x and y keep the line at 45 degrees. With upLine, right = 500 and p =
 			// (100, 80): diffX is 400 and diffY is 80, so the end is (180, 0). With p = (450, 200)
@@ -131,7 +131,7 @@ namespace valrinex.prochart.tools
 			// startPoint is stored only once endPoint is set, so a non-null startPoint always
 			// comes with an endPoint.
 			startPoint = p;
-            return 0;
+            return MouseActionProcessor_Constants.ACTION_CONSUMED;
 		}
 
 		public virtual void Paint(net.awt.Graphics g)
@@ -166,11 +166,11 @@ namespace valrinex.prochart.tools
             // If either end doesn't map to a data point with a valid time index, the method
             // returns without creating a line.
             if(startPoint == null || d == null || chart.GetIndexForTime(d.GetTimestamp()) == FinanceChart.BAD_TIME_INDEX)
-                return 1;
+                return MouseActionProcessor_Constants.ACTION_COMPLETE;
             Datum d1 = d;
             d = panel.DatumForPoint(endPoint, window);
             if(endPoint == null || d == null || chart.GetIndexForTime(d.GetTimestamp()) == FinanceChart.BAD_TIME_INDEX)
-                return 1;
+                return MouseActionProcessor_Constants.ACTION_COMPLETE;
             Datum d2 = d;
             int style = 2;
             net.awt.Color color = panel.commandProcessor.GetNextTrendColor();
@@ -187,12 +187,12 @@ namespace valrinex.prochart.tools
             // from here on, Draw paints the line.
             panel.innerChart.AddForegroundDrawObject(this, window);
             panel.SetPaintable(null);
-            return 1;
+            return MouseActionProcessor_Constants.ACTION_COMPLETE;
         }
 
         public virtual int ProcessMouseRelease(MouseEvent e)
 		{
-            return 2;
+            return MouseActionProcessor_Constants.ACTION_IGNORED;
 
         }
 

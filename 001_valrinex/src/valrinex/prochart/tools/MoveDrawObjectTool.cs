@@ -29,22 +29,22 @@ public class MoveDrawObjectTool : MouseActionProcessor {
 	}
 
 	public virtual int ProcessMouseClick(MouseEvent e) {
-		return 2;
+		return MouseActionProcessor_Constants.ACTION_IGNORED;
 	}
 
 	public virtual int ProcessMouseDrag(MouseEvent e) {
-		if (moveItem == null) return 1;
+		if (moveItem == null) return MouseActionProcessor_Constants.ACTION_COMPLETE;
 		if (startPoint == null) startPoint = e.GetPoint();
 		// Move always gets the first point and the current one, so it sees the total offset of the
 		// drag, not the step since the last event.
 		dragPoint = e.GetPoint();
 		moveItem.Move(startPoint, dragPoint);
-		return 0;
+		return MouseActionProcessor_Constants.ACTION_CONSUMED;
 	}
 
 	public virtual int ProcessMouseMove(MouseEvent e) {
 		if (moveItem == null) panel.HighlightItemAt(e.GetPoint());
-		return 0;
+		return MouseActionProcessor_Constants.ACTION_CONSUMED;
 	}
 
 	public virtual int ProcessMousePress(MouseEvent e) {
@@ -53,22 +53,22 @@ public class MoveDrawObjectTool : MouseActionProcessor {
 			Pickable p = panel.GetHighlightedItem();
 			if (p is Moveable) moveItem = (Moveable) p;
 		}
-		if (moveItem == null) return 1;
+		if (moveItem == null) return MouseActionProcessor_Constants.ACTION_COMPLETE;
 		startPoint = e.GetPoint();
 		bool handled = moveItem.StartMove(startPoint);
 		// If the object declines the move, the panel's paintable is cleared and the press returns
 		// 1.
 		if (handled) {
-			return 0;
+			return MouseActionProcessor_Constants.ACTION_CONSUMED;
 		}
 		panel.SetPaintable(null);
-		return 1;
+		return MouseActionProcessor_Constants.ACTION_COMPLETE;
 	}
 
 	public virtual int ProcessMouseRelease(MouseEvent e) {
 		if (moveItem != null) moveItem.FinishMove(startPoint, e.GetPoint());
 		panel.RedrawChart();
-		return 0;
+		return MouseActionProcessor_Constants.ACTION_CONSUMED;
 	}
 
 	public virtual void SetChartPanel(ChartPanel p) {

@@ -133,7 +133,7 @@ public class PanTool : MouseActionProcessor, Paintable {
     }
     
     public virtual int ProcessMouseClick(MouseEvent e) {
-        return 2;
+        return MouseActionProcessor_Constants.ACTION_IGNORED;
     }
 
     public virtual bool IsDrawTool() {
@@ -143,7 +143,7 @@ public class PanTool : MouseActionProcessor, Paintable {
     public virtual int ProcessMouseDrag(MouseEvent e) {
         // Without a recorded press and axis range there is nothing to measure from, so the drag is
         // ignored and 1 is returned.
-        if (yAxis == null || mousePress == null || yAxisStart == null || yAxisEnd == null) return 1;
+        if (yAxis == null || mousePress == null || yAxisStart == null || yAxisEnd == null) return MouseActionProcessor_Constants.ACTION_COMPLETE;
         // Clamping to the window edges stops the offset from growing once the cursor leaves the
         // plot.
         int x = System.Math.Min(rightEdge, e.GetX());
@@ -198,7 +198,7 @@ public class PanTool : MouseActionProcessor, Paintable {
                 panel.ConfigureScrollbar(state, last);
                 panel.RedrawChart();
             }
-            return 0;
+            return MouseActionProcessor_Constants.ACTION_CONSUMED;
         }
         // find out how far we must move
         int yDelta = e.GetY() - mousePress.y;
@@ -307,7 +307,7 @@ public class PanTool : MouseActionProcessor, Paintable {
             // further marker drags measure from where the marker now sits.
             mousePress.x = (int) panel.innerChart.priceWindow.GetGeometryTransform().Point(closePriceCount, 0).x;
         }
-        return 0;
+        return MouseActionProcessor_Constants.ACTION_CONSUMED;
     }
 
     public virtual int ProcessMouseMove(MouseEvent e) {
@@ -316,10 +316,10 @@ public class PanTool : MouseActionProcessor, Paintable {
         // cleared and 2 is returned.
         if (p.x > adjusterLeft && p.x < adjusterRight && p.y < adjusterBase && p.y > adjusterTop) {
             inAdjuster = true;
-            return 0;
+            return MouseActionProcessor_Constants.ACTION_CONSUMED;
         }
         inAdjuster = false;
-        return 2;
+        return MouseActionProcessor_Constants.ACTION_IGNORED;
     }
 
     /// <summary>
@@ -358,7 +358,7 @@ public class PanTool : MouseActionProcessor, Paintable {
         if (chartWindow == -1) {
             // determine if this is a press on the time axis
             adjustTimeAxis = true;
-            return 0;
+            return MouseActionProcessor_Constants.ACTION_CONSUMED;
         }
         // this is a press on the y axis
         if (e.GetX() > rightEdge) {
@@ -371,7 +371,7 @@ public class PanTool : MouseActionProcessor, Paintable {
                 yAxis.panning = false;
                 yAxis.SetAxisStart(double.NegativeInfinity);
                 yAxis.SetAxisEnd(double.NegativeInfinity);
-                return 1;
+                return MouseActionProcessor_Constants.ACTION_COMPLETE;
             }
             adjustAxisBounds = true;
             GeometryTransform transform = GetTransform();
@@ -382,7 +382,7 @@ public class PanTool : MouseActionProcessor, Paintable {
                 adjustUpperAxis = false;
             }
         }
-        return 0;
+        return MouseActionProcessor_Constants.ACTION_CONSUMED;
     }
 
     public virtual int ProcessMouseRelease(MouseEvent e) {
@@ -401,7 +401,7 @@ public class PanTool : MouseActionProcessor, Paintable {
         adjustTimeAxis = false;
         adjustAxisBounds = false;
         adjustUpperAxis = true;
-        return 1;
+        return MouseActionProcessor_Constants.ACTION_COMPLETE;
     }
 
     public virtual void SetChartPanel(ChartPanel p) {

@@ -131,10 +131,10 @@ namespace valrinex.prochart.tools
 					this.initialRightPoint = new Point(this.rightPoint.x, this.rightPoint.y);
 					// From here the panel calls Paint, which draws the copy following the pointer.
 					panel.SetPaintable(this);
-					return 0;
+					return MouseActionProcessor_Constants.ACTION_CONSUMED;
 				}
 				else
-					return 1;
+					return MouseActionProcessor_Constants.ACTION_COMPLETE;
 			}
 			else
 			{
@@ -145,7 +145,7 @@ namespace valrinex.prochart.tools
 				// Clearing the paintable ends the provisional drawing once the real trendline has
 				// been added.
 				panel.SetPaintable(null);
-				return 1;
+				return MouseActionProcessor_Constants.ACTION_COMPLETE;
 			}
 		}
 		

@@ -248,7 +248,7 @@ namespace valrinex.prochart.tools
 		public override int ProcessMouseMove(net.awt.events.MouseEvent e)
 		{
 			if (pitchfork1 == null)
-				return 2;
+				return MouseActionProcessor_Constants.ACTION_IGNORED;
 			if (pitchfork2 != null)
 			{
 				net.awt.Point t = e.GetPoint();
@@ -256,7 +256,7 @@ namespace valrinex.prochart.tools
 				t = this.LimitPoint(t);
 				mouseMovePoint = panel.GetAssistedPoint(t);
 			}
-			return 0;
+			return MouseActionProcessor_Constants.ACTION_CONSUMED;
 		}
 		
 		/// <summary>
@@ -270,18 +270,18 @@ namespace valrinex.prochart.tools
 			{
 				firstMousePress = panel.GetAssistedPoint(e.GetPoint());
 				if (firstMousePress == null)
-					return 2;
+					return MouseActionProcessor_Constants.ACTION_IGNORED;
 				panel.SetPaintable(this);
 				window = this.chart.GetWindow(firstMousePress);
 				pitchfork1 = firstMousePress;
-				return 0;
+				return MouseActionProcessor_Constants.ACTION_CONSUMED;
 			}
 			else if (pitchfork2 == null)
 			{
 				net.awt.Point t = e.GetPoint();
 				t = this.LimitPoint(t); // want to limit the point  
 				MidPitchfork(panel.GetAssistedPoint(t));
-				return 0;
+				return MouseActionProcessor_Constants.ACTION_CONSUMED;
 			}
 			else
 			{
@@ -289,7 +289,7 @@ namespace valrinex.prochart.tools
 				t = this.LimitPoint(t); // want to limit the point
 				AddPitchforkToChart(panel.GetAssistedPoint(t));
 				panel.SetPaintable(null);
-				return 1;
+				return MouseActionProcessor_Constants.ACTION_COMPLETE;
 			}
 		}
 		

@@ -159,7 +159,7 @@ namespace valrinex.prochart.tools
 			Point pt = e.GetPoint();
 			pt = LimitPoint(pt);
 			latestBar = chart.BarAtLocation(pt.x);
-			return 0;
+			return MouseActionProcessor_Constants.ACTION_CONSUMED;
 		}
 		
 		public virtual void  Paint(Graphics g)
@@ -307,7 +307,7 @@ namespace valrinex.prochart.tools
 				{
 					return MouseActionProcessor_Fields.DONE;
 				}
-				return 0;
+				return MouseActionProcessor_Constants.ACTION_CONSUMED;
 			}
 			// get the color here
 			color = panel.commandProcessor.GetNextTrendColor();

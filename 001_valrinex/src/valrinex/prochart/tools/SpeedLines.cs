@@ -213,10 +213,10 @@ namespace valrinex.prochart.tools {
             return sb.ToString();
         }
         public virtual int ProcessMouseClick(net.awt.events.MouseEvent e) {
-            return 2;
+            return MouseActionProcessor_Constants.ACTION_IGNORED;
         }
         public virtual int ProcessMouseDrag(net.awt.events.MouseEvent e) {
-            return 2;
+            return MouseActionProcessor_Constants.ACTION_IGNORED;
         }
         /// <summary>
         /// Before the first press nothing is previewed and 2 is returned; afterwards the assisted
@@ -224,13 +224,13 @@ namespace valrinex.prochart.tools {
         /// </summary>
         public virtual int ProcessMouseMove(net.awt.events.MouseEvent e) {
             if (this.firstMousePress == null) {
-                return 2;
+                return MouseActionProcessor_Constants.ACTION_IGNORED;
             }
             this.mouseMovePoint = this.panel.GetAssistedPoint(e.GetPoint());
-            return 0;
+            return MouseActionProcessor_Constants.ACTION_CONSUMED;
         }
         public virtual int ProcessMouseRelease(net.awt.events.MouseEvent e) {
-            return 2;
+            return MouseActionProcessor_Constants.ACTION_IGNORED;
         }
         /// <summary>
         /// The first press fixes the start and the window under it and returns 0, or 2 if the panel
@@ -242,14 +242,14 @@ namespace valrinex.prochart.tools {
                 this.panel.SetPaintable(this);
                 this.firstMousePress = this.panel.GetAssistedPoint(e.GetPoint());
                 if (this.firstMousePress == null) {
-                    return 2;
+                    return MouseActionProcessor_Constants.ACTION_IGNORED;
                 }
                 this.window = this.chart.GetWindow(this.firstMousePress);
-                return 0;
+                return MouseActionProcessor_Constants.ACTION_CONSUMED;
             }
             else {
                 this.AddToChart(this.panel.GetAssistedPoint(e.GetPoint()));
-                return 1;
+                return MouseActionProcessor_Constants.ACTION_COMPLETE;
             }
         }
         public virtual void SetChartPanel(valrinex.prochart.ChartPanel p) {

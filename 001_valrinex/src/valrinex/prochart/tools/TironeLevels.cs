@@ -154,7 +154,7 @@ namespace valrinex.prochart.tools
 		/// </returns>
 		public virtual int ProcessMouseClick(net.awt.events.MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 		
 		/// <summary> Processes the mouse drag event
@@ -164,7 +164,7 @@ namespace valrinex.prochart.tools
 		/// </returns>
 		public virtual int ProcessMouseDrag(net.awt.events.MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 		
 		/// <summary> Process the mouse movement
@@ -178,7 +178,7 @@ namespace valrinex.prochart.tools
 		{
 			//if there was no first mouse press, then there's nothing else to do
 			if (firstMousePress == null)
-				return 2;
+				return MouseActionProcessor_Constants.ACTION_IGNORED;
 			
 			
 			//if we are building the line, draw it as needed
@@ -194,9 +194,9 @@ namespace valrinex.prochart.tools
 			latestBar = this.chart.BarAtLocation(nowPoint.x);
 			
 			if (latestBar < 0)
-				return 0;
+				return MouseActionProcessor_Constants.ACTION_CONSUMED;
 			
-			return 0;
+			return MouseActionProcessor_Constants.ACTION_CONSUMED;
 		}
 		
 		/// <summary> Built the points and call draw on each trendline that composes this 
@@ -329,7 +329,7 @@ namespace valrinex.prochart.tools
 				//Make sure they are in a price Region
 				int window = this.chart.GetWindow(firstMousePress);
 				if (window != 1)
-					return 1;
+					return MouseActionProcessor_Constants.ACTION_COMPLETE;
 				
 				//get the top of the chart
 				top = panel.GetSize().height;
@@ -346,7 +346,7 @@ namespace valrinex.prochart.tools
 				//Set the anchors
 				anchorBar = this.chart.BarAtLocation(e.GetX());
 				if (anchorBar >= highs.Length || anchorBar < 0)
-					return 1;
+					return MouseActionProcessor_Constants.ACTION_COMPLETE;
 			}
 			else
 			{
@@ -362,9 +362,9 @@ namespace valrinex.prochart.tools
 				//Add myself as a draw object
 				this.chart.AddForegroundDrawObject(this, 1);
 				
-				return 1;
+				return MouseActionProcessor_Constants.ACTION_COMPLETE;
 			}
-			return 0;
+			return MouseActionProcessor_Constants.ACTION_CONSUMED;
 		}
 		
 		/// <summary> Processes the mouse release event
@@ -376,7 +376,7 @@ namespace valrinex.prochart.tools
 		/// </returns>
 		public virtual int ProcessMouseRelease(net.awt.events.MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 		
 		/// <summary> Sets teh chart panel for the drawing

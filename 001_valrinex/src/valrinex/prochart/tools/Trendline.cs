@@ -897,24 +897,24 @@ namespace valrinex.prochart.tools
 		/// </summary>
 		public virtual int ProcessMouseClick(MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 
 		public virtual int ProcessMouseDrag(MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 
 		public virtual int ProcessMouseMove(MouseEvent e)
 		{
 			// Mouse moves are ignored until the first press has started a line.
-			if (firstMousePress == null) return 2;
+			if (firstMousePress == null) return MouseActionProcessor_Constants.ACTION_IGNORED;
             mouseMovePoint = e.GetPoint();
 			// The point is clamped vertically to the window before the panel's assistance is
 			// applied, so assistance works on an in-window point.
 			mouseMovePoint = this.LimitPoint(mouseMovePoint);
 			mouseMovePoint = panel.GetAssistedPoint(mouseMovePoint);
-			return 0;
+			return MouseActionProcessor_Constants.ACTION_CONSUMED;
 		}
 
 		public virtual int ProcessMousePress(MouseEvent e)
@@ -932,15 +932,15 @@ namespace valrinex.prochart.tools
 				{
 					window = this.chart.GetWindow(firstMousePress);
 					panel.SetPaintable(this);
-					return 0;
+					return MouseActionProcessor_Constants.ACTION_CONSUMED;
 				}
-				else return 2;
+				else return MouseActionProcessor_Constants.ACTION_IGNORED;
 			}
 			else
 			{
 				AddToChart(panel.GetAssistedPoint(e.GetPoint()));
 				panel.SetPaintable(null);
-				return 1;
+				return MouseActionProcessor_Constants.ACTION_COMPLETE;
 			}
 		}
 
@@ -1421,7 +1421,7 @@ namespace valrinex.prochart.tools
 		/// <param name="e"></param>
 		public virtual int ProcessMouseRelease(MouseEvent e)
 		{
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		}
 
 		protected internal Point LimitPoint(Point p)

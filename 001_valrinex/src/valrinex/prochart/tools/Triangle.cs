@@ -280,10 +280,10 @@ namespace valrinex.prochart.tools
 		  firstMousePress = panel.GetAssistedPoint(e.GetPoint());
 		  if (firstMousePress == null)
 		  {
-			return 2;
+			return MouseActionProcessor_Constants.ACTION_IGNORED;
 		  }
 		  window = chart.GetWindow(firstMousePress);
-		  return 0;
+		  return MouseActionProcessor_Constants.ACTION_CONSUMED;
 		}
 		else if (secondMousePress == null)
 		{
@@ -292,7 +292,7 @@ namespace valrinex.prochart.tools
 		  Point p = e.GetPoint();
 		  p = LimitPoint(p);
 		  secondMousePress = panel.GetAssistedPoint(p);
-		  return 0;
+		  return MouseActionProcessor_Constants.ACTION_CONSUMED;
 		}
 
 		Point p2 = e.GetPoint();
@@ -300,7 +300,7 @@ namespace valrinex.prochart.tools
 		AddToChart(p2);
 		// Clearing the paintable ends the sketch once the shape is added.
 		panel.SetPaintable(null);
-		return 1;
+		return MouseActionProcessor_Constants.ACTION_COMPLETE;
 	  }
 
 	  public override void Paint(Graphics g)
