@@ -17,7 +17,7 @@ public class AwesomeOscillator : valrinex.prochart.studies.Oscillator
     {
         SetDefaultName(defaultName);
         AddIndicator(indicatorNames[0]);
-        AddProperty(propertyNames[0], (System.Object)(int)(34));
+        AddProperty(propertyNames[0], 34);
         AddProperty(propertyNames[1], new PriceType(6));
     }
 

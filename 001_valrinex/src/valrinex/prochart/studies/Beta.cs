@@ -43,8 +43,8 @@ namespace valrinex.prochart.studies {
         }
 
         public override void SetLocalParams(String s) {
-            barLength = (int)GetIntegerProperty(propertyNames[0]);
-            returnPeriod = (int)GetIntegerProperty(propertyNames[1]);
+            barLength = GetIntegerProperty(propertyNames[0]);
+            returnPeriod = GetIntegerProperty(propertyNames[1]);
             riskFreeRateOfReturn = GetDoubleProperty(propertyNames[2]);
         }
 
@@ -195,7 +195,7 @@ namespace valrinex.prochart.studies {
         public override int GetPreBars() {
             // The first beta needs barLength returns, and each return reaches returnPeriod bars
             // back.
-            return (int)(barLength + returnPeriod);
+            return barLength + returnPeriod;
         }
 
         internal void CreateDataHandler() {

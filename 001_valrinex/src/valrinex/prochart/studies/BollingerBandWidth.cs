@@ -141,7 +141,7 @@ namespace valrinex.prochart.studies
 			{
 				mean += yVals[k];
 			}
-			mean /= (double)length;
+			mean /= length;
 			/** Calculate the Varience of points **/
 			double var = 0.0;
 			int j = start - length + 1;

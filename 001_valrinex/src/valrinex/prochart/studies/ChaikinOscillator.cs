@@ -19,13 +19,13 @@ namespace valrinex.prochart.studies {
         }
 
         public override void SetLocalParams(String s) {
-            fastLength = (int)GetIntegerProperty(propertyNames[0]);
-            slowLength = (int)GetIntegerProperty(propertyNames[1]);
+            fastLength = GetIntegerProperty(propertyNames[0]);
+            slowLength = GetIntegerProperty(propertyNames[1]);
 
         }
 
         public override int GetPreBars() {
-            return Math.Max((int)fastLength, (int)slowLength);
+            return Math.Max(fastLength, slowLength);
         }
 
         public override void Calculate() {

@@ -15,7 +15,7 @@ public class ChandeMomentum : valrinex.prochart.studies.Oscillator
     {
         SetDefaultName(defaultName);
         AddIndicator(indicatorNames[0]);
-        AddProperty(propertyNames[0], (System.Object)(int)(14));
+        AddProperty(propertyNames[0], 14);
         AddProperty(propertyNames[1], new PriceType(0));
     }
 

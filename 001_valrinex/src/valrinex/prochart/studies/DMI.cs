@@ -418,8 +418,8 @@ namespace valrinex.prochart.studies {
 			
 			// Double.MinValue is the most negative double, so if no value is scanned the axis is
 			// left with max below min.
-			double min = (double) System.Double.MaxValue;
-			double max = (double) System.Double.MinValue;
+			double min = System.Double.MaxValue;
+			double max = System.Double.MinValue;
 			int count = 0;
 			
 			// The loop count comes from the first enabled DI array, or from the ADX array when DI

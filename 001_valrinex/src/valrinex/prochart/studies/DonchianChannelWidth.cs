@@ -14,16 +14,16 @@ namespace valrinex.prochart.studies {
             double[] highs = GetHighs();
             double[] lows = GetLows();
             double[] highVals = new double[highs.Length];
-            int i = (int)(length);
+            int i = length;
             for (; i < highVals.Length; i++) {
                 highVals[i] = Utilities.HighestHigh(highs,
-                        (int)length, i);
+                        length, i);
             }
             double[] lowVals = new double[lows.Length];
-            int j = (int)(length);
+            int j = length;
             for (; j < lowVals.Length; j++) {
                 lowVals[j] = Utilities.LowestLow(lows,
-                    (int)length, j);
+                    length, j);
             }
             double[] difVals = new double[lowVals.Length];
             for (int k = 0; k < difVals.Length; k++) {
@@ -37,7 +37,7 @@ namespace valrinex.prochart.studies {
         public override void SetLocalParams(String s) {
             // Only one property is read, the length, which InitializeIndicators sets to 20 by
             // default.
-            length = (int)GetIntegerProperty(propertyNames[0]);
+            length = GetIntegerProperty(propertyNames[0]);
         }
 
         protected internal override void InitializeIndicators() {

@@ -31,8 +31,8 @@ namespace valrinex.prochart.studies {
         }
 
         public override void SetLocalParams(String s) {
-            kLength = (int)GetIntegerProperty(propertyNames[0]);
-            dLength = (int)GetIntegerProperty(propertyNames[1]);
+            kLength = GetIntegerProperty(propertyNames[0]);
+            dLength = GetIntegerProperty(propertyNames[1]);
         }
 
         public override void Calculate() {
@@ -51,7 +51,7 @@ namespace valrinex.prochart.studies {
 
         public override int GetPreBars() {
             // Requests enough history for %K to fill before %D averages it.
-            return (int)kLength + (int)dLength;
+            return kLength + dLength;
         }
 
         /// <summary>

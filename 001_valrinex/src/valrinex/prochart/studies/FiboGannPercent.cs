@@ -129,9 +129,9 @@ public class FiboGannPercent : valrinex.prochart.studies.ZigZagPercent
         AddIndicator(indicatorNames[0], 2);
         // The property order here fixes the indices that SetLocalParams reads: reversal amount,
         // Gann increment count, then Gann increment size.
-        AddProperty(propertyNames[0], (System.Object).05);
-        AddProperty(propertyNames[1], (System.Object)(int)(2));
-        AddProperty(propertyNames[2], (System.Object).25);
+        AddProperty(propertyNames[0], .05);
+        AddProperty(propertyNames[1], 2);
+        AddProperty(propertyNames[2], .25);
     }
 
     public override void SetLocalParams(string s)

@@ -85,7 +85,7 @@ namespace valrinex.prochart.studies {
 		/// the maximum.
 		/// </summary>
 		internal double MinLow(double[] arr, int length, int where) {
-			double minLow = (double) System.Double.MaxValue;
+			double minLow = System.Double.MaxValue;
 			
 			for (int k = 0;k < length;k++) {
 				double LP = arr[where - k];
@@ -96,7 +96,7 @@ namespace valrinex.prochart.studies {
 		}
 		
 		internal double MaxHigh(double[] arr, int length, int where) {
-			double maxHigh = - (double) System.Double.MaxValue;
+			double maxHigh = - System.Double.MaxValue;
 			
 			for (int k = 0;k < length;k++) {
 				double HP = arr[where - k];

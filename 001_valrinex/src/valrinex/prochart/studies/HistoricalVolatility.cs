@@ -17,7 +17,7 @@ public class HistoricalVolatility : valrinex.prochart.studies.Oscillator
     {
         SetDefaultName(defaultName);
         AddIndicator(indicatorNames[0]);
-        AddProperty(propertyNames[0], (System.Object)(int)(20));
+        AddProperty(propertyNames[0], 20);
     }
 
     public override void SetLocalParams(string s)
@@ -40,7 +40,7 @@ public class HistoricalVolatility : valrinex.prochart.studies.Oscillator
             }
         }
         double[] vols = new double[logReturns.Length];
-        double scale = System.Math.Sqrt((double)dataCount);
+        double scale = System.Math.Sqrt(dataCount);
         {
             // Starting at length + 1 keeps every window, indices i - length + 1 through i, clear
             // of the empty first return. This is why GetPreBars reports length + 1.

@@ -514,7 +514,7 @@ namespace valrinex.prochart.studies
 				// If calculation still leaves displayValues null, the result is all zeros.
 				double[] ret = new double[parentStudy.dataHandler.GetUnGappedPrices().Length];
 				if (displayValues != null)
-					System.Array.Copy((System.Array) displayValues, 0, (System.Array) ret, ret.Length - displayValues.Length, displayValues.Length);
+					System.Array.Copy(displayValues, 0, ret, ret.Length - displayValues.Length, displayValues.Length);
 				
 				return ret;
 			}
@@ -538,9 +538,9 @@ namespace valrinex.prochart.studies
 			{
 				origValues = new double[parentStudy.dataHandler.GetPreBars() + parentStudy.GetDisplayCount()];
 				if (origValues.Length >= vals.Length)
-					System.Array.Copy((System.Array) vals, 0, (System.Array) origValues, origValues.Length - vals.Length, vals.Length);
+					System.Array.Copy(vals, 0, origValues, origValues.Length - vals.Length, vals.Length);
 				else
-					System.Array.Copy((System.Array) vals, vals.Length - origValues.Length, (System.Array) origValues, 0, origValues.Length);
+					System.Array.Copy(vals, vals.Length - origValues.Length, origValues, 0, origValues.Length);
 				
 				vals = parentStudy.ReGapStudyArray(vals);
 				vals = parentStudy.TrimArray(vals, parentStudy.GetDisplayCount());
@@ -999,11 +999,11 @@ namespace valrinex.prochart.studies
 				// Works on copies so the padding done by FillSpanRegion never changes the series'
 				// own arrays.
 				double[] temp = new double[span2.Length];
-				System.Array.Copy((System.Array) (span2), (int) 0, (System.Array) temp, 0, (System.Int32) (span2.Length));
+				System.Array.Copy(span2, 0, temp, 0, span2.Length);
 				span2 = temp;
 				
 				temp = new double[span2.Length];
-				System.Array.Copy((System.Array) (span1), (int) 0, (System.Array) temp, 0, (System.Int32) (span1.Length));
+				System.Array.Copy(span1, 0, temp, 0, span1.Length);
 				span1 = temp;
 				
 				// The band is filled first and the two series are drawn over it, so their lines

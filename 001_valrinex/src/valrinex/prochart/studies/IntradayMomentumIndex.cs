@@ -20,7 +20,7 @@ namespace valrinex.prochart.studies {
 			
 			HorizontalLine[] hz = new HorizontalLine[]{new HorizontalLine(this, indicatorNames[1], 70, Color.red), new HorizontalLine(this, indicatorNames[2], 30, Color.blue)};
 			for (int i = 0;i < hz.Length;i++) {
-				AddIndicator((Indicator) hz[i]);
+				AddIndicator(hz[i]);
 			}
 			
 			AddProperty(propertyNames[0], 14);

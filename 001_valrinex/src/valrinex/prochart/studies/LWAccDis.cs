@@ -30,7 +30,7 @@ namespace valrinex.prochart.studies {
                     // 9.5 = 1.3.
                     results[i] = prices[i] - lowVal;
                 } else if (prices[i] < prices[i - 1]) {
-                    results[i] = (double)(prices[i] - highVal);
+                    results[i] = prices[i] - highVal;
                 } else {
                     results[i] = 0;
                 }

@@ -17,7 +17,7 @@ public class LarryWilliams : valrinex.prochart.studies.Oscillator
     {
         SetDefaultName(defaultName);
         AddIndicator(indicatorNames[0]);
-        AddProperty(propertyNames[0], (System.Object)(int)(10));
+        AddProperty(propertyNames[0], 10);
     }
 
     public override void SetLocalParams(string s)

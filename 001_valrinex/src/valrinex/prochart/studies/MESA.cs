@@ -22,7 +22,7 @@ namespace valrinex.prochart.studies {
         }
 
         public override void SetLocalParams(String s) {
-            length = (int)GetIntegerProperty(propertyNames[0]);
+            length = GetIntegerProperty(propertyNames[0]);
             SetPriceType(GetPriceTypeProperty(propertyNames[1]));
         }
 
@@ -30,7 +30,7 @@ namespace valrinex.prochart.studies {
             double[] prices = dataHandler.GetUnGappedPrices();
             double[] reals = new double[prices.Length];
             double[] imags = new double[prices.Length];
-            int j = (int)length;
+            int j = length;
             for (; j < prices.Length; j++) {
                 // Bars before length stay 0, because each sum reaches length - 1 bars back.
                 reals[j] = RealPart(prices, j);
@@ -38,7 +38,7 @@ namespace valrinex.prochart.studies {
             }
             double[] sinWaves = new double[prices.Length];
             double[] triggers = new double[prices.Length];
-            for (int i = (int)length; i < imags.Length; i++) {
+            for (int i = length; i < imags.Length; i++) {
                 double tanVal;
                 if (imags[i] == 0.0)
                     tanVal = Math.PI / 2;
@@ -67,7 +67,7 @@ namespace valrinex.prochart.studies {
 
         double RealPart(double[] prices, int where) {
             double realVal = 0;
-            int i = (int)(where - length);
+            int i = where - length;
             int k = 0;
             // k = 0 weights the current bar, and k counts backwards through prices[where - k] with
             // weight sin(2*pi*k/length). With length 4, the weights for the current bar and the
@@ -81,7 +81,7 @@ namespace valrinex.prochart.studies {
 
         double ImagPart(double[] prices, int where) {
             double val = 0;
-            int i = (int)(where - length);
+            int i = where - length;
             int k = 0;
             // Same backward walk with cosine weights; with length 4 they are 1, 0, -1, 0.
             for (; k < length; i++, k++) {
@@ -99,7 +99,7 @@ namespace valrinex.prochart.studies {
         }
 
         public override int GetPreBars() {
-            return (int)length;
+            return length;
         }
     }
 }

@@ -17,7 +17,7 @@ namespace valrinex.prochart.studies {
         }
 
         public override void SetLocalParams(String s) {
-            length = (int)GetIntegerProperty(propertyNames[0]);
+            length = GetIntegerProperty(propertyNames[0]);
         }
 
         public override void Calculate() {
@@ -35,7 +35,7 @@ namespace valrinex.prochart.studies {
 
             double[] posNegFlow = new double[typicalPrices.Length];
             // Starting at length + 1 keeps i - k - 1 at 0 or above when k reaches length.
-            int i = (int)(length + 1);
+            int i = length + 1;
             for (; i < typicalPrices.Length; i++) {
 
                 double pos = 0;
@@ -65,7 +65,7 @@ namespace valrinex.prochart.studies {
 
         public override int GetPreBars() {
             // Requests twice the length as history.
-            return (int)(length * 2);
+            return length * 2;
         }
     }
 }

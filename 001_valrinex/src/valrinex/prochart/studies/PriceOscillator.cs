@@ -19,15 +19,15 @@ namespace valrinex.prochart.studies {
         }
 
         public override void SetLocalParams(String s) {
-            fastLength = (int)GetIntegerProperty(propertyNames[0]);
-            slowLength = (int)GetIntegerProperty(propertyNames[1]);
+            fastLength = GetIntegerProperty(propertyNames[0]);
+            slowLength = GetIntegerProperty(propertyNames[1]);
             SetPriceType(GetPriceTypeProperty(propertyNames[2]));
         }
 
         public override void Calculate() {
             double[] prices = GetPrices();
-            double[] fastMAValues = Utilities.GetSAverages(prices, (int)fastLength);
-            double[] slowMAValues = Utilities.GetSAverages(prices, (int)slowLength);
+            double[] fastMAValues = Utilities.GetSAverages(prices, fastLength);
+            double[] slowMAValues = Utilities.GetSAverages(prices, slowLength);
             double[] results = new double[fastMAValues.Length];
             for (int i = 0; i < fastMAValues.Length; i++) {
                 // Example: a fast average of 52 and a slow average of 50 give 2.
@@ -40,7 +40,7 @@ namespace valrinex.prochart.studies {
         public override int GetPreBars() {
             // Requests history for whichever of the two lengths is longer, so the order of the
             // fast and slow properties does not matter.
-            return Math.Max((int)slowLength, (int)fastLength);
+            return Math.Max(slowLength, fastLength);
         }
     }
 }

@@ -34,8 +34,8 @@ namespace valrinex.prochart.studies {
         }
 
         public override void SetLocalParams(String s) {
-            length = (int)GetIntegerProperty(propertyNames[0]);
-            avgPer = (int)GetIntegerProperty(propertyNames[1]);
+            length = GetIntegerProperty(propertyNames[0]);
+            avgPer = GetIntegerProperty(propertyNames[1]);
             SetPriceType(GetPriceTypeProperty(propertyNames[2]));
         }
 
@@ -45,8 +45,8 @@ namespace valrinex.prochart.studies {
             double[] sumUp = new double[prices.Length];
             double[] sumDown = new double[prices.Length];
             double diff, posDiff;
-            int i = (int)length;
-            int j = (int)i;
+            int i = length;
+            int j = i;
             for (; j < prices.Length; j++) {
                 // The seed bar takes the mean of the last length up moves and down moves and
                 // reaches back to prices[0], which is why GetPreBars asks for length + 1.

@@ -29,7 +29,7 @@ public class RSquared : valrinex.prochart.studies.Oscillator
     {
         SetDefaultName(defaultName);
         AddIndicator(indicatorNames[0]);
-        AddProperty(propertyNames[0], (System.Object)(int)(14));
+        AddProperty(propertyNames[0], 14);
         AddProperty(propertyNames[1], new PriceType(0));
     }
 

@@ -105,7 +105,7 @@ namespace valrinex.prochart.studies
             }
             // Divides by length - 1, the sample form, so stddevLength must be at least 2 to avoid
             // dividing by zero.
-            return Math.Sqrt(sumSquares / (Double)(length - 1));
+            return Math.Sqrt(sumSquares / (length - 1));
         }
 
         private double GetWindowMean(double[] yVals, int start, int length)
@@ -116,7 +116,7 @@ namespace valrinex.prochart.studies
             {
                 mean += yVals[index];
             }
-            mean /= (Double)length;
+            mean /= length;
             return mean;
 
         }

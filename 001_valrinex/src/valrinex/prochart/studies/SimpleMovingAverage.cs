@@ -24,8 +24,8 @@ namespace valrinex.prochart.studies {
         }
 
         public override void SetLocalParams(String s) {
-            windowSize = (int)GetIntegerProperty(propertyNames[0]);
-            offset = (int)GetIntegerProperty(propertyNames[1]);
+            windowSize = GetIntegerProperty(propertyNames[0]);
+            offset = GetIntegerProperty(propertyNames[1]);
             SetPriceType(GetPriceTypeProperty(propertyNames[2]));
         }
 

@@ -71,7 +71,7 @@ namespace valrinex.prochart.studies
                     n++;
                 }
             }
-            mean /= (Double)n;
+            mean /= n;
             double sumSquares = 0.0;
             for (int i = 0; i < yVals.Length; i++)
             {
@@ -83,7 +83,7 @@ namespace valrinex.prochart.studies
                     sumSquares += hold * hold;
                 }
             }
-            return Math.Sqrt(sumSquares / (Double)n);
+            return Math.Sqrt(sumSquares / n);
         }
 
     }

@@ -72,7 +72,7 @@ namespace valrinex.prochart.studies
                     count++;
                 }
             }
-            mean /= (Double)count;
+            mean /= count;
             double sumSquares = 0.0;
             int i = 0;
             double hold;
@@ -87,8 +87,8 @@ namespace valrinex.prochart.studies
             }
             // This local holds a square root, the deviation, and dividing it by the square root of
             // the count turns it into the standard error.
-            double variance = Math.Sqrt(sumSquares / (Double)yVals.Length);
-            return variance / Math.Sqrt((Double)yVals.Length);
+            double variance = Math.Sqrt(sumSquares / yVals.Length);
+            return variance / Math.Sqrt(yVals.Length);
         }
     }
 

@@ -30,8 +30,8 @@ namespace valrinex.prochart.studies {
         }
 
         public override void SetLocalParams(String s) {
-            rsiLength = (int)GetIntegerProperty(propertyNames[0]);
-            dLength = (int)GetIntegerProperty(propertyNames[1]);
+            rsiLength = GetIntegerProperty(propertyNames[0]);
+            dLength = GetIntegerProperty(propertyNames[1]);
         }
 
         public override void Calculate() {
@@ -40,8 +40,8 @@ namespace valrinex.prochart.studies {
             double[] sumUp = new double[prices.Length];
             double[] sumDown = new double[prices.Length];
             double diff, posDiff;
-            int i = (int)rsiLength;
-            int j = (int)i;
+            int i = rsiLength;
+            int j = i;
             for (; j < prices.Length; j++) {
                 // The first bar, j == rsiLength, seeds the averages with a plain mean of the last
                 // rsiLength gains and losses, reaching back to prices[0].

@@ -653,7 +653,7 @@ namespace valrinex.prochart.studies
 			if (del != null)
 			{
 				deleteRectangle = new Rectangle(x, p.y - del.GetHeight(null), del.GetWidth(null), del.GetHeight(null));
-				g.DrawImage(del, deleteRectangle.x, deleteRectangle.y, (net.awt.image.ImageObserver)null);
+				g.DrawImage(del, deleteRectangle.x, deleteRectangle.y, null);
 				x += del.GetWidth(null) + 2;
 			}
 			string name = GetName();

@@ -29,7 +29,7 @@ namespace valrinex.prochart.studies {
 			
 			HorizontalLine[] hz = new HorizontalLine[]{new HorizontalLine(this, indicatorNames[1], 100, Color.red), new HorizontalLine(this, indicatorNames[2], -100, Color.red)};
 			for (int i = 0;i < hz.Length;i++) {
-				AddIndicator((Indicator) hz[i]);
+				AddIndicator(hz[i]);
 			}
 			
 			AddProperty(propertyNames[0], 15);
@@ -60,7 +60,7 @@ namespace valrinex.prochart.studies {
 					ttf[i] = ((buyingPower[i] - sellingPower[i]) / (0.5 * (buyingPower[i] + sellingPower[i]))) * 100;
 				}
 				catch (System.Exception ex) {
-					ttf[i] = (double)System.Double.NegativeInfinity;
+					ttf[i] = System.Double.NegativeInfinity;
 				}
 			}
 			

@@ -21,8 +21,8 @@ public class TriangularMovingAverage : valrinex.prochart.studies.Study, valrinex
     {
         SetDefaultName(defaultName);
         AddIndicator(indicatorNames[0], 2);
-        AddProperty(propertyNames[0], (System.Object)(int)(12));
-        AddProperty(propertyNames[1], (System.Object)(int)(0));
+        AddProperty(propertyNames[0], 12);
+        AddProperty(propertyNames[1], 0);
         AddProperty(propertyNames[2], new PriceType(0));
     }
 

@@ -31,9 +31,9 @@ namespace valrinex.prochart.studies {
         }
 
         public override void SetLocalParams(String s) {
-            avg1 = (int)GetIntegerProperty(propertyNames[0]);
-            avg2 = (int)GetIntegerProperty(propertyNames[1]);
-            avg3 = (int)GetIntegerProperty(propertyNames[2]);
+            avg1 = GetIntegerProperty(propertyNames[0]);
+            avg2 = GetIntegerProperty(propertyNames[1]);
+            avg3 = GetIntegerProperty(propertyNames[2]);
         }
 
         public override void Calculate() {
@@ -50,22 +50,22 @@ namespace valrinex.prochart.studies {
                 buyingPressures[j] = prices[j] - trueLows[j];
             }
             double[] results = new double[prices.Length];
-            int i = (int)avg3;
+            int i = avg3;
             // Starts at avg3 so that the longest window, which reads avg3 values before i, begins
             // at index 0.
             for (; i < prices.Length; i++) {
-                double Range1 = Sum(trueRange, i, (int)avg1);
-                double Range2 = Sum(trueRange, i, (int)avg2);
-                double Range3 = Sum(trueRange, i, (int)avg3);
+                double Range1 = Sum(trueRange, i, avg1);
+                double Range2 = Sum(trueRange, i, avg2);
+                double Range3 = Sum(trueRange, i, avg3);
 
                 // Any zero range sum would cause a division by zero, so the bar is set to 0
                 // instead.
                 if (Range1 == 0 || Range2 == 0 || Range3 == 0) {
                     results[i] = 0;
                 } else {
-                    double bp1 = Sum(buyingPressures, i, (int)avg1);
-                    double bp2 = Sum(buyingPressures, i, (int)avg2);
-                    double bp3 = Sum(buyingPressures, i, (int)avg3);
+                    double bp1 = Sum(buyingPressures, i, avg1);
+                    double bp2 = Sum(buyingPressures, i, avg2);
+                    double bp3 = Sum(buyingPressures, i, avg3);
 
                     double value1 = bp1 / Range1;
                     double value2 = bp2 / Range2;
@@ -97,7 +97,7 @@ namespace valrinex.prochart.studies {
         }
 
         public override int GetPreBars() {
-            return (int)(avg3 + avg2);
+            return avg3 + avg2;
         }
     }
 }

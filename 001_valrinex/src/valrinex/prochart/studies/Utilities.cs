@@ -60,14 +60,14 @@ namespace valrinex.prochart.studies
 		/// at least length inputs.
 		/// </summary>
 		public static double[] GetWildersAverages(double[] inVals, int length) {
-			double multiplier = ((double) length - 1.0) / (double) length;
-			double one_div = 1.0 / ((double) length);
+			double multiplier = (length - 1.0) / length;
+			double one_div = 1.0 / length;
 			double[] wavgs = new double[inVals.Length];
 			for (int i = 0; i < length; i++)
 			{
 				wavgs[length-1] += inVals[i];
 			}
-			wavgs[length-1] = wavgs[length-1] / ((double) length);
+			wavgs[length-1] = wavgs[length-1] / length;
 			for (int i = length; i < wavgs.Length; i++)
 			{
 				wavgs[i] = wavgs[i-1] * multiplier + inVals[i] * one_div;

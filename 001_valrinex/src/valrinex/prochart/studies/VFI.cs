@@ -131,7 +131,7 @@ namespace valrinex.prochart.studies
 			{
 				mean += yVals[k];
 			}
-			mean /= (double)length;
+			mean /= length;
 			double var = 0.0;
 			int j = where - length;
 			for (int i = 0; i < length; i++, j++)

@@ -323,7 +323,7 @@ namespace valrinex.prochart.tools
 			ToolConfiguration configuration = new ToolConfiguration();
 			configuration.commandProcessor = panel.commandProcessor;
 			configuration.AddItem(Strings.GetString("BuySellMarker.anchor"), anchor);
-			configuration.AddItem(Strings.GetString("BuySellMarker.buy"), (object)(buyOrSell == BUY));
+			configuration.AddItem(Strings.GetString("BuySellMarker.buy"), buyOrSell == BUY);
 			return configuration;
 		}
 		/// <summary>

@@ -219,8 +219,8 @@ namespace valrinex.prochart.tools
 			
 			Datum dat1 = null;
 			Datum dat2 = null;
-			dat1 = (Datum) panel.DatumForPoint(p1, window);
-			dat2 = (Datum) panel.DatumForPoint(p2, window);
+			dat1 = panel.DatumForPoint(p1, window);
+			dat2 = panel.DatumForPoint(p2, window);
 			
 			if ((dat1 == null) || (dat2 == null))
 			{

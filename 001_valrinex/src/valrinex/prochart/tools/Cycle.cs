@@ -139,7 +139,7 @@ namespace valrinex.prochart.tools {
                         valrinex.prochart.tools.Trendline.DrawDottedLine(g, this.lineWidth, loc, top, loc, bottom);
                     }
                     else {
-                        net.awt.Stroke stroke = new net.awt.BasicStroke((float)this.lineWidth, net.awt.BasicStroke.CAP_BUTT, net.awt.BasicStroke.JOIN_MITER, 10f, null, 0f);
+                        net.awt.Stroke stroke = new net.awt.BasicStroke(this.lineWidth, net.awt.BasicStroke.CAP_BUTT, net.awt.BasicStroke.JOIN_MITER, 10f, null, 0f);
                         ((net.awt.Graphics2D)g).SetStroke(stroke);
                         g.DrawLine(loc, top, loc, bottom);
                     }

@@ -153,15 +153,15 @@ if(!isMoving)
 CreateMoveAnchorPoints();
 if(style == ARC)
 {
-System.DateTime start=new System.DateTime(((long) (long) dat1.GetX()) * 10000);
-System.DateTime end=new System.DateTime(((long) (long) dat2.GetX()) * 10000);
+System.DateTime start=new System.DateTime((long)dat1.GetX() * 10000);
+System.DateTime end=new System.DateTime((long)dat2.GetX() * 10000);
 double xStart=chart.GetIndexForTime(start);
 double xEnd=chart.GetIndexForTime(end);
 Transform trans=GetTransform();
 g=GetClippedWindow(g);
 Point startWindowPoint=trans.Point(xStart, dat1.GetY());
 Point endWindowPoint=trans.Point(xEnd, dat2.GetY());
-double r=System.Math.Sqrt(System.Math.Pow((double) System.Math.Abs(endWindowPoint.y - startWindowPoint.y), 2) + System.Math.Pow((double) System.Math.Abs(endWindowPoint.x - startWindowPoint.x), 2));
+double r=System.Math.Sqrt(System.Math.Pow(System.Math.Abs(endWindowPoint.y - startWindowPoint.y), 2) + System.Math.Pow(System.Math.Abs(endWindowPoint.x - startWindowPoint.x), 2));
 double sine=(endWindowPoint.y - startWindowPoint.y) / r;
 double rads=System.Math.Asin(sine);
 degrees=180 * rads / System.Math.PI;
@@ -176,7 +176,7 @@ g.SetXORMode(Color.cyan);
 else
 {
 g.SetColor(color);
-Stroke bss=new BasicStroke((float) lineWidth, BasicStroke.CAP_BUTT, BasicStroke.JOIN_MITER, 10.0f, null, 0.0f);
+Stroke bss=new BasicStroke(lineWidth, BasicStroke.CAP_BUTT, BasicStroke.JOIN_MITER, 10.0f, null, 0.0f);
 ((Graphics2D) g).SetStroke(bss);
 }
 for(int i=0; i < rVals.Length; i++)
@@ -226,7 +226,7 @@ public virtual bool Contains(net.awt.Point p)
 if(style == ARC)
 {
 // first test if the point lies within a certain radius
-double r=System.Math.Sqrt(System.Math.Pow((double) (p.y - centerPoint.y), 2) + System.Math.Pow((double) (p.x - centerPoint.x), 2));
+double r=System.Math.Sqrt(System.Math.Pow(p.y - centerPoint.y, 2) + System.Math.Pow(p.x - centerPoint.x, 2));
 double sine=(p.y - centerPoint.y) / r;
 double rads=System.Math.Asin(sine);
 double mouseDregrees=180 * rads / System.Math.PI;
@@ -282,8 +282,8 @@ public virtual String GetDescription()
 if(style == ARC)
 {
 System.Text.StringBuilder sb=new System.Text.StringBuilder(Strings.GetString("FibonacciArcs.defaultDescription"));
-sb.Append("|" + Strings.GetString("FibonacciArcs.start") + " " + Trendline.dateFormat.Format(new System.DateTime(((long) (long) dat1.GetX()) * 10000)));
-sb.Append("|" + Strings.GetString("FibonacciArcs.end") + " " + Trendline.dateFormat.Format(new System.DateTime(((long) (long) dat2.GetX()) * 10000)));
+sb.Append("|" + Strings.GetString("FibonacciArcs.start") + " " + Trendline.dateFormat.Format(new System.DateTime((long)dat1.GetX() * 10000)));
+sb.Append("|" + Strings.GetString("FibonacciArcs.end") + " " + Trendline.dateFormat.Format(new System.DateTime((long)dat2.GetX() * 10000)));
 return sb.ToString();
 }
 else if(trendlineOfInterest != null)
@@ -312,13 +312,13 @@ public virtual String GetSaveString()
 {
 System.Text.StringBuilder ret=new System.Text.StringBuilder("FID;" + style + ";");
 ILOG.J2CsMapping.Text.SimpleDateFormat df=new ILOG.J2CsMapping.Text.SimpleDateFormat("yyyy MMdd HH:mm");
-String s=df.Format(new System.DateTime(((long) (long) dat1.GetX()) * 10000));
+String s=df.Format(new System.DateTime((long)dat1.GetX() * 10000));
 ret.Append(s + ";" + CommandProcessor.saveFormatter.Format(dat1.GetY()) + ";");
-s=df.Format(new System.DateTime(((long) (long) dat2.GetX()) * 10000));
+s=df.Format(new System.DateTime((long)dat2.GetX() * 10000));
 ret.Append(s + ";" + CommandProcessor.saveFormatter.Format(dat2.GetY()) + ";");
 if(style == EXPANSION)
 {
-s=df.Format(new System.DateTime(((long) (long) dat3.GetX()) * 10000));
+s=df.Format(new System.DateTime((long)dat3.GetX() * 10000));
 ret.Append(s + ";" + CommandProcessor.saveFormatter.Format(dat3.GetY()) + ";");
 }
 ret.Append(panel.commandProcessor.GetColorSaveString(color));
@@ -465,13 +465,13 @@ return best;
 private void  CreateMoveAnchorPoints()
 {
 Transform t=panel.GetWindowTransform(window);
-System.Nullable<System.DateTime> date1=new System.DateTime(((long) (long) dat1.GetX()) * 10000);
+System.Nullable<System.DateTime> date1=new System.DateTime((long)dat1.GetX() * 10000);
 int x1=chart.GetIndexForTime(date1);
 Point p1=t.Point(x1, dat1.GetY());
-date1=new System.DateTime(((long) (long) dat2.GetX()) * 10000);
+date1=new System.DateTime((long)dat2.GetX() * 10000);
 int x2=chart.GetIndexForTime(date1);
 Point p2=t.Point(x2, dat2.GetY());
-date1=new System.DateTime(((long) (long) dat3.GetX()) * 10000);
+date1=new System.DateTime((long)dat3.GetX() * 10000);
 int x3=chart.GetIndexForTime(date1);
 Point p3=t.Point(x3, dat3.GetY());
 p1.y=chart.GetGlobals().GetMaxY() - p1.y;
@@ -656,7 +656,7 @@ if(d1 == null || d2 == null || d3 == null)
 return;
 if(style == ARC)
 {
-double r=System.Math.Sqrt(System.Math.Pow((double) System.Math.Abs(p2.y - p1.y), 2) + System.Math.Pow((double) System.Math.Abs(p2.x - p1.x), 2));
+double r=System.Math.Sqrt(System.Math.Pow(System.Math.Abs(p2.y - p1.y), 2) + System.Math.Pow(System.Math.Abs(p2.x - p1.x), 2));
 double sine=(p1.y - p2.y) / r;
 double rads=System.Math.Asin(sine);
 double degrees=180 * rads / System.Math.PI;

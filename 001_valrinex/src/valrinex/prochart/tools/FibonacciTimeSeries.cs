@@ -101,7 +101,7 @@ namespace valrinex.prochart.tools
 			{
 				values[i] = (System.Int64) ((System.Nullable<System.Int64>) longValues[i]);
 			}
-			anchor = new System.DateTime((System.Int64) values[0] * 10000);
+			anchor = new System.DateTime(values[0] * 10000);
 		}
 		
 		
@@ -231,7 +231,7 @@ namespace valrinex.prochart.tools
 			g.SetColor(color);
 			
 			//set the line width
-			net.awt.Stroke lineStroke = new net.awt.BasicStroke((float) lineWidth, net.awt.BasicStroke.CAP_BUTT, net.awt.BasicStroke.JOIN_MITER, 10f, null, 0f);
+			net.awt.Stroke lineStroke = new net.awt.BasicStroke(lineWidth, net.awt.BasicStroke.CAP_BUTT, net.awt.BasicStroke.JOIN_MITER, 10f, null, 0f);
 			((net.awt.Graphics2D) g).SetStroke(lineStroke);
 			
 			//use the time axis font for the labels

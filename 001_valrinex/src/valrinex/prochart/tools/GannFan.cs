@@ -109,7 +109,7 @@ namespace valrinex.prochart.tools
 			// a preview fan is drawn from startPoint.
 			if (trendlines != null && ((Trendline)trendlines[0]).isMoving)
 			{
-				IIterator iterator = ((IIterator)new IteratorAdapter(trendlines.GetEnumerator()));
+				IIterator iterator = new IteratorAdapter(trendlines.GetEnumerator());
 				while (iterator.HasNext())
 				{
 					Trendline tl = (Trendline)iterator.Next();
@@ -222,7 +222,7 @@ namespace valrinex.prochart.tools
 				// .NET ticks are 100 ns, so dividing by 10000 gives milliseconds, the unit
 				// BuySellMarker multiplies by 10000 to rebuild a DateTime. Reading right.Value
 				// throws if right has no value.
-				Datum da = new Datum(right.Value.Ticks / 10000, endVals[i], (Globals)null);
+				Datum da = new Datum(right.Value.Ticks / 10000, endVals[i], null);
 				Trendline line = new Trendline(anchor, da, 0, color, panel, window);
 				line.extendRight = true;
 				line.lineStyle = style;
@@ -254,7 +254,7 @@ namespace valrinex.prochart.tools
 		public virtual string GetSaveString()
 		{
 			StringBuilder val = new StringBuilder();
-			IIterator iterator = ((IIterator)new IteratorAdapter(trendlines.GetEnumerator()));
+			IIterator iterator = new IteratorAdapter(trendlines.GetEnumerator());
 			while (iterator.HasNext())
 			{
 				val.Append(((Trendline)iterator.Next()).GetSaveString() + "#");
@@ -263,7 +263,7 @@ namespace valrinex.prochart.tools
 		}
 		public virtual bool Contains(Point p)
 		{
-			IIterator iterator = ((IIterator)new IteratorAdapter(trendlines.GetEnumerator()));
+			IIterator iterator = new IteratorAdapter(trendlines.GetEnumerator());
 			while (iterator.HasNext())
 			{
 				if (((Trendline)iterator.Next()).Contains(p))
@@ -273,7 +273,7 @@ namespace valrinex.prochart.tools
 		}
 		public virtual void Draw(Graphics g)
 		{
-			IIterator iterator = ((IIterator)new IteratorAdapter(trendlines.GetEnumerator()));
+			IIterator iterator = new IteratorAdapter(trendlines.GetEnumerator());
 			while (iterator.HasNext())
 			{
 				((Trendline)iterator.Next()).Draw(g);
@@ -290,7 +290,7 @@ namespace valrinex.prochart.tools
 		}
 		public virtual void Highlight(Graphics g)
 		{
-			IIterator iterator = ((IIterator)new IteratorAdapter(trendlines.GetEnumerator()));
+			IIterator iterator = new IteratorAdapter(trendlines.GetEnumerator());
 			while (iterator.HasNext())
 			{
 				((Trendline)iterator.Next()).Highlight(g);
@@ -301,7 +301,7 @@ namespace valrinex.prochart.tools
 			ToolConfiguration configuration = new ToolConfiguration();
 			configuration.commandProcessor = panel.commandProcessor;
 			configuration.AddItem(Strings.GetString("GannFan.color"), color);
-			configuration.AddItem(Strings.GetString("GannFan.lineStyle"), (object)new System.Nullable<int>(style));
+			configuration.AddItem(Strings.GetString("GannFan.lineStyle"), new System.Nullable<int>(style));
 			configuration.AddItem(Strings.GetString("GannFan.lineWidth"), new LineWidth(lineWidth));
 			return configuration;
 		}
@@ -316,7 +316,7 @@ namespace valrinex.prochart.tools
 		}
 		public virtual void Move(Point from, Point to)
 		{
-			IIterator iterator = ((IIterator)new IteratorAdapter(trendlines.GetEnumerator()));
+			IIterator iterator = new IteratorAdapter(trendlines.GetEnumerator());
 			while (iterator.HasNext())
 			{
 				Trendline tl = (Trendline)iterator.Next();
@@ -330,7 +330,7 @@ namespace valrinex.prochart.tools
 			// previous style is restored. The anchor ends up as the last line's first anchor.
 			int save = panel.GetSnapStyle();
 			panel.SetSnapStyle(2);
-			IIterator iterator = ((IIterator)new IteratorAdapter(trendlines.GetEnumerator()));
+			IIterator iterator = new IteratorAdapter(trendlines.GetEnumerator());
 			while (iterator.HasNext())
 			{
 				Trendline tl = (Trendline)iterator.Next();
@@ -343,7 +343,7 @@ namespace valrinex.prochart.tools
 		{
 			if (trendlines == null)
 				return;
-			IIterator iterator = ((IIterator)new IteratorAdapter(trendlines.GetEnumerator()));
+			IIterator iterator = new IteratorAdapter(trendlines.GetEnumerator());
 			while (iterator.HasNext())
 			{
 				Trendline tl = (Trendline)iterator.Next();
@@ -363,7 +363,7 @@ namespace valrinex.prochart.tools
 		/// </summary>
 		public virtual bool StartMove(Point start)
 		{
-			IIterator iterator = ((IIterator)new IteratorAdapter(trendlines.GetEnumerator()));
+			IIterator iterator = new IteratorAdapter(trendlines.GetEnumerator());
 			bool contains = false;
 			while (!contains && iterator.HasNext())
 			{
@@ -372,7 +372,7 @@ namespace valrinex.prochart.tools
 			}
 			if (!contains)
 				return false;
-			iterator = ((IIterator)new IteratorAdapter(trendlines.GetEnumerator()));
+			iterator = new IteratorAdapter(trendlines.GetEnumerator());
 			while (iterator.HasNext())
 			{
 				Trendline tl = (Trendline)iterator.Next();

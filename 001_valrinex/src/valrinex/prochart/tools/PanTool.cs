@@ -163,7 +163,7 @@ public class PanTool : MouseActionProcessor, Paintable {
             // later while the end stays put, narrowing the range. Dragging left widens it.
             // Example: a press range of 100 to 199 with end index 200, dragged 30 pixels right,
             // gives 130 to 200.
-            dta.clippedStartIndex = (int) ((int) xAxisStart) + xDelta;
+            dta.clippedStartIndex = (int)xAxisStart + xDelta;
             dta.clippedEndIndex = oldEnd;
             // Before the first bar the start is cleared and the range grows at the end instead.
             // Example: start 10 and end 109 dragged 30 pixels left gives an end of 99 + 30 = 129.
@@ -305,7 +305,7 @@ public class PanTool : MouseActionProcessor, Paintable {
             int closePriceCount = panel.dataHandler.GetTrimmedClosePrices().Length;
             // After bars are added, the press x becomes the pixel just after the last close, so
             // further marker drags measure from where the marker now sits.
-            mousePress.x = (int) panel.innerChart.priceWindow.GetGeometryTransform().Point(closePriceCount, 0).x;
+            mousePress.x = panel.innerChart.priceWindow.GetGeometryTransform().Point(closePriceCount, 0).x;
         }
         return MouseActionProcessor_Constants.ACTION_CONSUMED;
     }

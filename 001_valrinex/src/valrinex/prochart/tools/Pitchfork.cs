@@ -92,9 +92,9 @@ namespace valrinex.prochart.tools
 				System.DateTime anchorThreeTime = new System.DateTime((long) anchorThree.GetX() * 10000L);
 				double anchorThreeIndex = this.chart.GetIndexForTime(anchorThreeTime);
 				// Each anchor is re-expressed as a bar index and a price before the transform.
-				Datum h = new Datum(anchorThreeIndex, anchorThree.GetY(), (Globals) null);
-				Datum s = new Datum(anchorTwoIndex, anchorTwo.GetY(), (Globals) null);
-				Datum a = new Datum(anchorOneIndex, anchorOne.GetY(), (Globals) null);
+				Datum h = new Datum(anchorThreeIndex, anchorThree.GetY(), null);
+				Datum s = new Datum(anchorTwoIndex, anchorTwo.GetY(), null);
+				Datum a = new Datum(anchorOneIndex, anchorOne.GetY(), null);
 				Transform t = GetTransform();
 				g.SetColor(color);
 				// Passing createMode as false makes DrawPitchfork flip y and refresh the cached

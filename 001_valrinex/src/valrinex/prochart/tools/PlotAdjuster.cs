@@ -148,7 +148,7 @@ namespace valrinex.prochart.tools
 			savedCursor = null;
 			// The tool releases the paintable only if it holds it, so another tool's painting is
 			// left alone, and the repaint erases the bar.
-			if((object) panel.GetPaintable() == (object) this)
+			if(panel.GetPaintable() == this)
 			{
 				panel.SetPaintable(null);
 				panel.Repaint();
@@ -173,7 +173,7 @@ namespace valrinex.prochart.tools
 		public virtual void  Paint(net.awt.Graphics g)
 		{
 			// Redrawing the buffered chart first erases the bar drawn at the previous height.
-			g.DrawImage(panel.imageBuffer, 0, 0, (net.awt.image.ImageObserver) panel);
+			g.DrawImage(panel.imageBuffer, 0, 0, panel);
 			g.SetColor(Color.lightGray);
 			// The raised bar is 3 pixels tall and ends just above drawLocation: for drawLocation
 			// 200 it covers rows 197 to 199 across the full panel width.

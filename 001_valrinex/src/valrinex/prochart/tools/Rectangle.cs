@@ -58,8 +58,8 @@ namespace valrinex.prochart.tools
 			double anchorTwoIndex = this.chart.GetIndexForTime(anchorTwoTime);
 			// The transform works on bar indexes, so new Datums pair each index with the anchor's
 			// price.
-			Datum h = new Datum(anchorTwoIndex, anchorTwo.GetY(), (Globals) null);
-			Datum s = new Datum(anchorOneIndex, anchorOne.GetY(), (Globals) null);
+			Datum h = new Datum(anchorTwoIndex, anchorTwo.GetY(), null);
+			Datum s = new Datum(anchorOneIndex, anchorOne.GetY(), null);
 			Transform t = GetTransform();
 			g.SetColor(color);
 			// transform anchor points into device coordinate points
@@ -87,7 +87,7 @@ namespace valrinex.prochart.tools
 					dashArray = Trendline.dashArray;
 				else if (lineStyle == 3)
 					dashArray = Trendline.dotArray;
-				net.awt.Stroke wideStroke = new net.awt.BasicStroke((float) lineWidth, 0, 0, 10f, dashArray, 0f);
+				net.awt.Stroke wideStroke = new net.awt.BasicStroke(lineWidth, 0, 0, 10f, dashArray, 0f);
 				((net.awt.Graphics2D)g).SetStroke(wideStroke);
 				g.DrawRect(System.Math.Min(startPoint.x, endPoint.x), System.Math.Min(startPoint.y, endPoint.y), System.Math.Abs(endPoint.x - startPoint.x), System.Math.Abs(endPoint.y - startPoint.y));
 			}
@@ -235,11 +235,11 @@ namespace valrinex.prochart.tools
 			}
 			System.DateTime doIt2;
 			// Compares the timestamps in milliseconds and swaps them so anchorOne is the earlier.
-			if ((System.Int64) anchorOne.GetTimestamp().Value.Ticks / 10000 > (System.Int64) anchorTwo.GetTimestamp().Value.Ticks / 10000)
+			if (anchorOne.GetTimestamp().Value.Ticks / 10000 > anchorTwo.GetTimestamp().Value.Ticks / 10000)
 			{
 				doIt2 = anchorOne.GetTimestamp().Value;
-				anchorOne.SetX((System.Int64) anchorTwo.GetTimestamp().Value.Ticks / 10000);
-				anchorTwo.SetX((System.Int64) doIt2.Ticks / 10000);
+				anchorOne.SetX(anchorTwo.GetTimestamp().Value.Ticks / 10000);
+				anchorTwo.SetX(doIt2.Ticks / 10000);
 			}
 			// Registers the tool as a background object in the window chosen at press time.
 			this.chart.AddBackgroundDrawObject(this, window);
@@ -271,7 +271,7 @@ namespace valrinex.prochart.tools
 			color = (net.awt.Color) tc.GetValue(Strings.GetString("Rectangle.color"));
 			System.Object obj = tc.GetValue(Strings.GetString("Rectangle.fill"));
 			// The fill entry comes back as a boxed Boolean and is unboxed here.
-			doFill = (Boolean)(System.Boolean)obj;
+			doFill = (System.Boolean)obj;
 			lineStyle = (System.Int32) tc.GetValue(Strings.GetString("Rectangle.lineStyle"));
 			lineWidth = ((LineWidth) tc.GetValue(Strings.GetString("Rectangle.lineWidth"))).IntValue();
 			// need to redraw since we may be moved off the page with this...

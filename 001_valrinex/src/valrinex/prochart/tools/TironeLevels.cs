@@ -423,7 +423,7 @@ namespace valrinex.prochart.tools
 			buffer.Append(anchorTwoString + ";" + CommandProcessor.saveFormatter.Format(anchorTwo.GetY()) + ";");
 			
 			//Add shift
-			buffer.Append(CommandProcessor.saveFormatter.Format((System.Double) doubleShift) + ";");
+			buffer.Append(CommandProcessor.saveFormatter.Format(doubleShift) + ";");
 			
 			//Add in the extend. 
 			if (extendRight)

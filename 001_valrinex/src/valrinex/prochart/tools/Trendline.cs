@@ -278,7 +278,7 @@ namespace valrinex.prochart.tools
 				tc.AddItem(Strings.GetString("Trendline.anchorTwo"), anchorTwo);
 			}
 			tc.AddItem(Strings.GetString("Trendline.color"), color);
-			tc.AddItem(Strings.GetString("Trendline.lineStyle"), (int)lineStyle);
+			tc.AddItem(Strings.GetString("Trendline.lineStyle"), lineStyle);
 			if (conditionSetOwner == null)
 			{
 				tc.AddItem(Strings.GetString("Trendline.lineWidth"), new LineWidth(lineWidth));
@@ -586,7 +586,7 @@ namespace valrinex.prochart.tools
 				if (this.chart.timeAxis.clippedStartIndex != null) startIndex = (int)this.chart.timeAxis.clippedStartIndex;
 				startIndex++; // start one bar in from left.
 				double Y = this.ValueAtIndex(startIndex);
-				Point lp = transform.Point((double)startIndex, Y);
+				Point lp = transform.Point(startIndex, Y);
 				lp.y = this.chart.GetGlobals().maxY - lp.y;
 				if (lp.x < lp1.x) lp = lp1;
 
@@ -718,7 +718,7 @@ namespace valrinex.prochart.tools
 				// The line's row is interpolated at mouseX. With ends at (100, 50) and (200, 150)
 				// the slope is 1, so mouseX 150 gives row 100 and a mouse at row 104 is 4 pixels
 				// away.
-				double slope = (double) yDist/(double) xDist;
+				double slope = yDist/(double) xDist;
 				int startX = mouseX - leftSide;
 				int startY = (int) (this.displayList[0] + slope*startX);
 				int deltaY = System.Math.Abs(mouseY - startY);
@@ -1073,7 +1073,7 @@ namespace valrinex.prochart.tools
 						Transform transform = this.GetTransform();
 						int revisedMouseX = transform.Point(rightEdge, 0).x - deltaX;
 
-						double m = (double) (anchorPointTwo.y - anchorPointOne.y)/(double) (anchorPointTwo.x - anchorPointOne.x);
+						double m = (anchorPointTwo.y - anchorPointOne.y)/(double) (anchorPointTwo.x - anchorPointOne.x);
 						int dx = anchorPointTwo.x - revisedMouseX;
 						int revisedMouseY = (int) (dx*m);
 						anchorPointTwo.x = revisedMouseX;
@@ -1084,7 +1084,7 @@ namespace valrinex.prochart.tools
 					{
 						Transform transform = GetTransform();
 						int revisedMouseX = transform.Point(leftEdge, 0).x - deltaX;
-						double m = (double) (anchorPointTwo.y - anchorPointOne.y)/(double) (anchorPointTwo.x - anchorPointOne.x);
+						double m = (anchorPointTwo.y - anchorPointOne.y)/(double) (anchorPointTwo.x - anchorPointOne.x);
 						int dx = anchorPointTwo.x - revisedMouseX;
 						int revisedMouseY = (int) (dx*m);
 						anchorPointTwo.x = revisedMouseX;
@@ -1101,7 +1101,7 @@ namespace valrinex.prochart.tools
 						// reset m,b
 						Transform transform = GetTransform();
 						int revisedMouseX = transform.Point(rightEdge, 0).x - deltaX;
-						double m = (double) (anchorPointTwo.y - anchorPointOne.y)/(double) (anchorPointTwo.x - anchorPointOne.x);
+						double m = (anchorPointTwo.y - anchorPointOne.y)/(double) (anchorPointTwo.x - anchorPointOne.x);
 						int dx = anchorPointOne.x - revisedMouseX;
 						int revisedMouseY = (int) (dx*m);
 						anchorPointOne.x = revisedMouseX;
@@ -1111,7 +1111,7 @@ namespace valrinex.prochart.tools
 					{
 						Transform transform = GetTransform();
 						int revisedMouseX = transform.Point(leftEdge, 0).x - deltaX;
-						double m = (double) (anchorPointTwo.y - anchorPointOne.y)/(double) (anchorPointTwo.x - anchorPointOne.x);
+						double m = (anchorPointTwo.y - anchorPointOne.y)/(double) (anchorPointTwo.x - anchorPointOne.x);
 						int dx = anchorPointOne.x - revisedMouseX;
 						int revisedMouseY = (int) (dx*m);
 						anchorPointOne.x = revisedMouseX;

@@ -77,11 +77,11 @@ namespace valrinex.prochart.tools
 			int loc = length - offset;
 			// The x always comes from the price window's transform, so every pane gets the same
 			// column.
-			Transform transform = new GeometryTransform(this.chart.priceWindow.plotarea, (Axis)this.chart.timeAxis, this.chart.GetPriceAxis());
+			Transform transform = new GeometryTransform(this.chart.priceWindow.plotarea, this.chart.timeAxis, this.chart.GetPriceAxis());
 			Point p = transform.Point(loc, 0.0);
 			loc = p.x;
 			displayList = new System.Nullable<int>(loc);
-			IIterator windows = ((IIterator)new IteratorAdapter(this.chart.GetVisibleChartWindows().GetEnumerator()));
+			IIterator windows = new IteratorAdapter(this.chart.GetVisibleChartWindows().GetEnumerator());
 			Graphics g2 = g;
 			while (windows.HasNext())
 			{
@@ -121,7 +121,7 @@ namespace valrinex.prochart.tools
 					Trendline.DrawDottedLine(g, lineWidth, loc, top, loc, bottom);
 				else
 				{
-					Stroke s = new BasicStroke((float)lineWidth, 0, 0, 10f, (float[])null, 0f);
+					Stroke s = new BasicStroke(lineWidth, 0, 0, 10f, null, 0f);
 					((Graphics2D)(object) g).SetStroke(s);
 					g.DrawLine(loc, top, loc, bottom);
 				}
@@ -228,7 +228,7 @@ namespace valrinex.prochart.tools
 			configuration.AddItem(Strings.GetString("VerticalLine.descriptionString"), this.description);
 			configuration.AddItem(Strings.GetString("VerticalLine.offset"), new System.Nullable<double>(offset));
 			configuration.AddItem(Strings.GetString("VerticalLine.color"), color);
-			configuration.AddItem(Strings.GetString("VerticalLine.lineStyle"), (object)new System.Nullable<int>(lineStyle));
+			configuration.AddItem(Strings.GetString("VerticalLine.lineStyle"), new System.Nullable<int>(lineStyle));
 			configuration.AddItem(Strings.GetString("VerticalLine.lineWidth"), new LineWidth(lineWidth));
 			return configuration;
 		}

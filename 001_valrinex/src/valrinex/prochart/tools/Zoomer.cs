@@ -131,7 +131,7 @@ namespace valrinex.prochart.tools
 				p.x = chart.GetLeftEdge();
 			}			
 			// Drawing the buffered chart first erases the box from the previous paint.
-			g.DrawImage(panel.imageBuffer, 0, 0, (net.awt.image.ImageObserver) null);
+			g.DrawImage(panel.imageBuffer, 0, 0, null);
 
 			// Alpha 100 out of 255 keeps the chart visible through the box.
 			Color opaqueBlue = new Color(120, 120, 200, 100);			
@@ -143,9 +143,9 @@ namespace valrinex.prochart.tools
 			for (int i = 0; i < topEdges.Length; i++)
             {
 				g.FillRect(
-					(int)Math.Min(firstMousePress.x, p.x), 
-					topEdges[i], 
-					(int)Math.Abs(p.x - firstMousePress.x), 
+                    Math.Min(firstMousePress.x, p.x), 
+					topEdges[i],
+                    Math.Abs(p.x - firstMousePress.x), 
 					(bottomEdges[i] - topEdges[i]));
             }
 			
@@ -172,7 +172,7 @@ namespace valrinex.prochart.tools
 				p.x = this.chart.GetLeftEdge();
 			}
 			int startX = Math.Max(firstMousePress.x, this.chart.GetLeftEdge());
-			chart.ZoomAxisTo((int)Math.Min(p.x, startX), (int) Math.Max(p.x, startX));
+			chart.ZoomAxisTo(Math.Min(p.x, startX), Math.Max(p.x, startX));
 			panel.Repaint();
 			if(panel.GetGUIConnector() != null)
 			{

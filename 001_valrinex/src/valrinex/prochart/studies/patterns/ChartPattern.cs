@@ -745,8 +745,8 @@ namespace valrinex.prochart.studies.patterns
                 int num2 = ((PIP)pips[0]).location;
                 double num3 = this.MaxPip(pips);
                 double num5 = this.MinPip(pips);
-                Point point = transform.Point(((double)num2) - 0.5, num5);
-                Point point2 = transform.Point(((double)num4) + 0.5, num3);
+                Point point = transform.Point(num2 - 0.5, num5);
+                Point point2 = transform.Point(num4 + 0.5, num3);
                 // Transform points count y upward, as OverPatternLines also assumes, so maxY −
                 // point2.y gives the top edge in screen coordinates.
                 Rectangle rectangle = new Rectangle(point.x, this.gc.GetGlobals().maxY - point2.y, point2.x - point.x, point2.y - point.y);
@@ -800,7 +800,7 @@ namespace valrinex.prochart.studies.patterns
             for (int i = 0; i < lineVector.Length; i++)
             {
                 PIP pip = (PIP)v[i];
-                lineVector[i] = (double)pip.location;
+                lineVector[i] = pip.location;
                 priceVector[i] = pip.price;
             }
 
@@ -873,7 +873,7 @@ namespace valrinex.prochart.studies.patterns
             {
                 var shapeSortPip = (ShapeSortPip)this.spearmanPips[j];
                 shapeSortPip.rankX = j + 1;
-                num3 += this.Squared(((double)shapeSortPip.rankY) - shapeSortPip.rankX);
+                num3 += this.Squared(shapeSortPip.rankY - shapeSortPip.rankX);
             }
             double num5 = this.spearmanPips.Count;
             return (1.0 - ((6.0 * num3) / (num5 * (this.Squared(num5) - 1.0))));
@@ -911,7 +911,7 @@ namespace valrinex.prochart.studies.patterns
             {
                 num6 += ((PIP)iterator.Next()).price;
             }
-            double num7 = ((double)num6) / ((double)pips_0.Count);
+            double num7 = ((double)num6) / pips_0.Count;
             double num8 = trimmedClosePrices[num3];
             for (int i = num3 + 1; i < location; i++)
             {
@@ -921,7 +921,7 @@ namespace valrinex.prochart.studies.patterns
                 }
                 num8 += trimmedClosePrices[i];
             }
-            double num10 = ((double)num8) / ((double)(location - num3));
+            double num10 = ((double)num8) / (location - num3);
             if (num10 > price)
             {
                 return false;
@@ -959,7 +959,7 @@ namespace valrinex.prochart.studies.patterns
             {
                 num6 += ((PIP)iterator.Next()).price;
             }
-            double num7 = ((double)num6) / ((double)pips_0.Count);
+            double num7 = ((double)num6) / pips_0.Count;
             double num8 = trimmedClosePrices[num3];
             for (int i = num3 + 1; i < location; i++)
             {
@@ -969,7 +969,7 @@ namespace valrinex.prochart.studies.patterns
                 }
                 num8 += trimmedClosePrices[i];
             }
-            double num10 = num8 / (double)(location - num3);
+            double num10 = num8 / (location - num3);
             if (num10 < price)
             {
                 return false;
@@ -1250,7 +1250,7 @@ namespace valrinex.prochart.studies.patterns
                 o.buyPattern = true;
             }
             int num2 = o.patternLength / 2;
-            double num3 = ((double)o.confirmationBars) / ((double)num2);
+            double num3 = o.confirmationBars / ((double)num2);
             o.stars = (int)Math.Min((long)Math.Round((double)(num3 * 4.0), MidpointRounding.AwayFromZero), 4L);
             pattern2.patternInfo = o;
         }
@@ -1357,9 +1357,9 @@ namespace valrinex.prochart.studies.patterns
             {
                 PIP startPIP = (PIP)pattern.pips[i - 1];
                 PIP endPIP = (PIP)pattern.pips[i];
-                Point point = transform.Point((double)startPIP.location, startPIP.price);
-                Point point2 = transform.Point((double)endPIP.location, endPIP.price);
-                double num4 = ((double)(point2.y - point.y)) / ((double)(point2.x - point.x));
+                Point point = transform.Point(startPIP.location, startPIP.price);
+                Point point2 = transform.Point(endPIP.location, endPIP.price);
+                double num4 = (point2.y - point.y) / ((double)(point2.x - point.x));
                 double num5 = point.y + (num4 * (p.x - point.x));
                 if (Math.Abs((double)(num5 - (maxY - p.y))) < 10.0)
                 {
@@ -1444,8 +1444,8 @@ namespace valrinex.prochart.studies.patterns
                     PIP pip2 = (PIP)pattern.pips[i];
                     // Ticks count 100-nanosecond units, so dividing by 10000 gives milliseconds
                     // for the trendline's time axis.
-                    Datum datum = new Datum(TimeAtBar(pip.location).Value.Ticks / 10000L, pip.price, (Globals)null);
-                    Datum datum2 = new Datum(TimeAtBar(pip2.location).Value.Ticks / 10000L, pip2.price, (Globals)null);
+                    Datum datum = new Datum(TimeAtBar(pip.location).Value.Ticks / 10000L, pip.price, null);
+                    Datum datum2 = new Datum(TimeAtBar(pip2.location).Value.Ticks / 10000L, pip2.price, null);
                     Trendline trend = new Trendline(datum, datum2, 0, this.color, this.dataHandler.panel, 1) { extendLeft = false, extendRight = false, useLabel = false, descriptionString = this.GetDefaultName(), lineWidth = this.GetIndicator(this.indicatorNames[0]).lineWidth };
                     innerChart.AddForegroundDrawObject(trend, 1);
                     pip = pip2;

@@ -1101,7 +1101,7 @@ namespace valrinex.prochart.studies.patterns
 
             // Screen-space slope between the two end points. The line equation then gives the
             // line's y at the mouse x.
-            double slope = (double)(pt2.y - pt1.y) / (double)(pt2.x - pt1.x);
+            double slope = (pt2.y - pt1.y) / (double)(pt2.x - pt1.x);
             double yValPosted = pt1.y + slope * (p.x - pt1.x);
 
             // The transform's y runs the other way from mouse y, so the mouse value is flipped as
@@ -1110,7 +1110,7 @@ namespace valrinex.prochart.studies.patterns
 
             pt1 = gt.Point(iStart, topStart);
             pt2 = gt.Point(iEnd, topEnd);
-            slope = (double)(pt2.y - pt1.y) / (double)(pt2.x - pt1.x);
+            slope = (pt2.y - pt1.y) / (double)(pt2.x - pt1.x);
             yValPosted = pt1.y + slope * (p.x - pt1.x);
             if (Math.Abs(yValPosted - (height - p.y)) < 10) return true;
 

@@ -65,7 +65,7 @@ namespace valrinex.prochart.studies.patterns {
             for (int i=0;i<7;i++) {
                 // The token is scaled by 10,000 twice, so a token of 5 becomes 500,000,000
                 // DateTime ticks; zero means no pivot.
-                long l = Int64.Parse(st.NextToken(),System.Globalization.NumberStyles.Integer) * ((long) 10000);
+                long l = Int64.Parse(st.NextToken(),System.Globalization.NumberStyles.Integer) * 10000;
                 if (l!=0) {
                     pipLocations[i] = new System.DateTime(l*10000);
                 } else {
@@ -182,7 +182,7 @@ namespace valrinex.prochart.studies.patterns {
 			// On any other interval drawing stops here, and roughRectangle keeps its earlier
 			// value.
 			if (this.m_chart.dataHandler.chartInterval!=this.initialInterval) return ;
-			roughRectangle = new net.awt.Rectangle(minX,this.gc.GetGlobals().maxY - maxY,(int) maxX - minX,(int) (maxY - minY));
+			roughRectangle = new net.awt.Rectangle(minX,this.gc.GetGlobals().maxY - maxY, maxX - minX, maxY - minY);
 			
 			// Equal top and bottom mean no target box was saved.
 			if (this.projectionBoxTop!=this.projectionBoxBottom) {

@@ -79,7 +79,7 @@ namespace valrinex.prochart.studies.patterns {
 			if (includeData) {
 				// The pivot is cloned before editing because the window's pivots are shared with
 				// every other window and threshold pass.
-				start = (PIP) start.Clone();
+				start = start.Clone();
 				pips[0] = start;
 				int startLocation = end.location;
 				double compareLevel = mid.price;
@@ -92,7 +92,7 @@ namespace valrinex.prochart.studies.patterns {
 				start.location = startLocation;
 				start.price = myVals[startLocation];
 				if (tail != null) {
-					tail = (PIP) tail.Clone();
+					tail = tail.Clone();
 					pips[4] = tail;
 					int endLocation = beg.location;
 					// Walks right from the second low to the first bar back at the peak level; any

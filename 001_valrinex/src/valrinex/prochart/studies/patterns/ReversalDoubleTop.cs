@@ -74,7 +74,7 @@ namespace valrinex.prochart.studies.patterns {
 			if (includeData) {
 				// The pivot is cloned so the shared pivots used by other windows keep their
 				// original positions.
-				start = (PIP) start.Clone();
+				start = start.Clone();
 				pips[0] = start;
 				int startLocation = end.location;
 				double compareLevel = mid.price;
@@ -87,7 +87,7 @@ namespace valrinex.prochart.studies.patterns {
 				start.location = startLocation;
 				start.price = myVals[startLocation];
 				if (tail != null) {
-					tail = (PIP) tail.Clone();
+					tail = tail.Clone();
 					pips[4] = tail;
 					int endLocation = beg.location;
 					// Walks right to the first bar back down at the trough level; any higher high

@@ -101,7 +101,7 @@ namespace valrinex.prochart.studies.patterns {
 			// peak must be within a factor of 2.5 of each other.
 			if (rightTime > leftTime * 2.5 || rightTime < leftTime / 2.5) return false;
 			if (includeData) {
-				start = (PIP) start.Clone();
+				start = start.Clone();
 				pips[0] = start;
 				int startLocation = myNeckAStart.location;
 				// The start walks left from the first peak to the first bar at or below the lower
@@ -114,7 +114,7 @@ namespace valrinex.prochart.studies.patterns {
 				start.location = startLocation;
 				start.price = vals[startLocation];
 				if (rightShoulderEnd != null) {
-					rightShoulderEnd = (PIP) rightShoulderEnd.Clone();
+					rightShoulderEnd = rightShoulderEnd.Clone();
 					pips[6] = rightShoulderEnd;
 					int endLocation = myNeckBStart.location;
 					// The end walks right from the last peak toward the lower trough's level but

@@ -108,7 +108,7 @@ namespace valrinex.prochart.studies.patterns {
 			// With 10 bars on the left, the right side may take from 4 to 25 bars.
 			if (rightTime > leftTime * 2.5 || rightTime < leftTime / 2.5) return false;
 			if (includeData) {
-				start = (PIP) start.Clone();
+				start = start.Clone();
 				pips[0] = start;
 				// Walks left from the first trough to the first bar at or above the higher peak,
 				// or to bar 0.
@@ -130,7 +130,7 @@ namespace valrinex.prochart.studies.patterns {
 					}
 					
 					// The clone replaces the shared pivot object only in this window.
-					rightShoulderEnd = (PIP) rightShoulderEnd.Clone();
+					rightShoulderEnd = rightShoulderEnd.Clone();
 					pips[6] = rightShoulderEnd;
 					rightShoulderEnd.location = endLocation;
 					rightShoulderEnd.price = vals[endLocation];

@@ -116,7 +116,7 @@ namespace valrinex.prochart.studies.patterns {
 			if (passed)
 			{
 				// p1 is replaced in pips by a clone before it is moved.
-				p1 = (ChartPattern.PIP) p1.Clone();
+				p1 = p1.Clone();
 				pips[0] = p1;
 
 				int prevLoc = sup1.location;
@@ -136,7 +136,7 @@ namespace valrinex.prochart.studies.patterns {
 				// p7 may be null, in which case the right edge is left as found.
 				if (p7 != null)
 				{
-					p7 = (ChartPattern.PIP) p7.Clone();
+					p7 = p7.Clone();
 					pips[6] = p7;
 
 					prevLoc = sup3.location;

@@ -354,7 +354,7 @@ namespace valrinex.prochart.studies.patterns
 			// window must end before leftEnd and must not overlap an already accepted formation.
 			for (int i = 0; i < leftEnd; i++)
 			{
-				for (int j = (int) maxWindowSize; j >= minWindowSize; j--)
+				for (int j = maxWindowSize; j >= minWindowSize; j--)
 				{
 					if (i + j < leftEnd)
 					{
@@ -1439,12 +1439,12 @@ namespace valrinex.prochart.studies.patterns
 				
 				if (patternInfo.buyPattern)
 				{
-					double m = ((double) patternInfo.buySignals / (double) len);
+					double m = (patternInfo.buySignals / (double) len);
 					barsProportion = (int) System.Math.Round(m * 4, System.MidpointRounding.AwayFromZero);
 				}
 				else
 				{
-					double m = ((double) patternInfo.sellSignals / (double) len);
+					double m = (patternInfo.sellSignals / (double) len);
 					barsProportion = (int) System.Math.Round(m * 4, System.MidpointRounding.AwayFromZero);
 				}
 			}
@@ -1455,7 +1455,7 @@ namespace valrinex.prochart.studies.patterns
 				len += 5;
 				len /= 2;
 				
-				double m = (double) System.Math.Abs(patternInfo.buySignals - patternInfo.sellSignals) / (double) len;
+				double m = System.Math.Abs(patternInfo.buySignals - patternInfo.sellSignals) / (double) len;
 				barsProportion = (int) System.Math.Round(m * 4, System.MidpointRounding.AwayFromZero);
 			}
 			
@@ -1491,7 +1491,7 @@ namespace valrinex.prochart.studies.patterns
 			// Works in screen pixels and extends the outline lines beyond start and end. The mouse
 			// y is flipped through maxY to match, and a point within 10 pixels of either outline
 			// counts as a hit.
-			double slopeBottom = ((double) (b.y - a.y)) / ((double) (b.x - a.x));
+			double slopeBottom = (b.y - a.y) / ((double) (b.x - a.x));
 			double yBottom = a.y + slopeBottom * (p.x - a.x);
 			
 			if (System.Math.Abs(yBottom - (maxY - p.y)) < 10.0)
@@ -1499,7 +1499,7 @@ namespace valrinex.prochart.studies.patterns
 			
 			a = gt.Point(w.start, w.topStart);
 			b = gt.Point(w.end, w.topEnd);
-			double slopeTop = ((double) (b.y - a.y))/((double) (b.x - a.x));
+			double slopeTop = (b.y - a.y)/((double) (b.x - a.x));
 			double yTop = a.y + slopeTop * (p.x - a.x);
 			
 			if (System.Math.Abs(yTop - (maxY - p.y)) < 10.0)
