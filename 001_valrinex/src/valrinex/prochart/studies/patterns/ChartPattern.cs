@@ -227,13 +227,13 @@ namespace valrinex.prochart.studies.patterns
                 // the full template rather than the shortened one.
                 if (pattern.pips.Count == this.templateRanking.Length)
                 {
-                    int num2 = ((PIP)pattern.pips[this.templateRanking.Length - 2]).location;
-                    for (int i = pattern.start; i < num2; i++)
+                    int completeFrom = ((PIP)pattern.pips[this.templateRanking.Length - 2]).location;
+                    for (int i = pattern.start; i < completeFrom; i++)
                     {
                         this.emergingAt[i] = true;
                         this.inPatternAt[i] = true;
                     }
-                    for (int j = num2; j <= pattern.end; j++)
+                    for (int j = completeFrom; j <= pattern.end; j++)
                     {
                         this.completeAt[j] = true;
                         this.inPatternAt[j] = true;
@@ -382,12 +382,12 @@ namespace valrinex.prochart.studies.patterns
                     ArrayList pips = this.ExtractPIPs(length - i, length);
                     if (pips != null)
                     {
-                        double num3 = this.GetSpearmansCorrelationCoefficient(pips);
+                        double coefficient = this.GetSpearmansCorrelationCoefficient(pips);
                         if (this.useAbsCorrelationValue)
                         {
-                            num3 = Math.Abs(num3);
+                            coefficient = Math.Abs(coefficient);
                         }
-                        if (num3 > this.correlation)
+                        if (coefficient > this.correlation)
                         {
                             // Any exception from the rule check or the overlap test discards that
                             // window silently and the scan moves on.
@@ -438,21 +438,21 @@ namespace valrinex.prochart.studies.patterns
                 {
                     if (length > m)
                     {
-                        ArrayList list3 = this.ExtractPIPs(length - m, length);
-                        if (list3 != null)
+                        ArrayList pips = this.ExtractPIPs(length - m, length);
+                        if (pips != null)
                         {
-                            double num6 = this.GetSpearmansCorrelationCoefficient(list3);
+                            double coefficient = this.GetSpearmansCorrelationCoefficient(pips);
                             if (this.useAbsCorrelationValue)
                             {
-                                num6 = Math.Abs(num6);
+                                coefficient = Math.Abs(coefficient);
                             }
-                            if (num6 > this.correlation)
+                            if (coefficient > this.correlation)
                             {
                                 try
                                 {
-                                    if (this.PassesRules(list3) && !this.OverlapsOtherPIPs(list3, this.zigZags))
+                                    if (this.PassesRules(pips) && !this.OverlapsOtherPIPs(pips, this.zigZags))
                                     {
-                                        Pattern item = new Pattern(list3) { isComplete = false };
+                                        Pattern item = new Pattern(pips) { isComplete = false };
                                         this.zigZags.Add(item);
                                         if (this.howManyBars == 0)
                                         {
@@ -480,31 +480,31 @@ namespace valrinex.prochart.studies.patterns
             else if (this.howManyBars == 1)
             {
                 // For each end bar n, windows ending at n − 1 are tried widest first. On a match,
-                // n jumps past the window and setting num8 to zero ends the inner loop. Example: a
+                // n jumps past the window and setting windowSize to zero ends the inner loop. Example: a
                 // 40-bar match at n = 100 moves the scan to n = 141 after the loop increment. This
                 // phase has no try/catch, so rule exceptions propagate to the caller.
                 for (int n = 0; n < this.close.Length; n++)
                 {
-                    for (int num8 = this.maxWindowSize; num8 >= this.minWindowSize; num8--)
+                    for (int windowSize = this.maxWindowSize; windowSize >= this.minWindowSize; windowSize--)
                     {
-                        if (n > num8)
+                        if (n > windowSize)
                         {
-                            ArrayList list4 = this.ExtractPIPs((n - num8) - 1, n - 1);
-                            if (list4 != null)
+                            ArrayList pips = this.ExtractPIPs((n - windowSize) - 1, n - 1);
+                            if (pips != null)
                             {
-                                double num9 = this.GetSpearmansCorrelationCoefficient(list4);
+                                double coefficient = this.GetSpearmansCorrelationCoefficient(pips);
                                 if (this.useAbsCorrelationValue)
                                 {
-                                    num9 = Math.Abs(num9);
+                                    coefficient = Math.Abs(coefficient);
                                 }
-                                if (num9 > this.correlation)
+                                if (coefficient > this.correlation)
                                 {
-                                    if (this.PassesRules(list4) && !this.OverlapsOtherPIPs(list4, this.zigZags))
+                                    if (this.PassesRules(pips) && !this.OverlapsOtherPIPs(pips, this.zigZags))
                                     {
-                                        Pattern item = new Pattern(list4) { isComplete = true };
+                                        Pattern item = new Pattern(pips) { isComplete = true };
                                         this.zigZags.Add(item);
-                                        n += num8;
-                                        num8 = 0;
+                                        n += windowSize;
+                                        windowSize = 0;
                                     }
                                 }
                             }
@@ -523,27 +523,27 @@ namespace valrinex.prochart.studies.patterns
         protected internal bool OverlapsOtherPIPs(ArrayList pips_0, ArrayList zigZags_1)
         {
             int location = ((PIP)pips_0[0]).location;
-            int num2 = ((PIP)pips_0[pips_0.Count - 1]).location;
+            int endLocation = ((PIP)pips_0[pips_0.Count - 1]).location;
             IIterator iterator = new IteratorAdapter(zigZags_1.GetEnumerator());
             while (iterator.HasNext())
             {
                 Pattern pattern = (Pattern)iterator.Next();
                 pips_0 = pattern.pips;
-                int num3 = ((PIP)pips_0[0]).location;
-                int num4 = ((PIP)pips_0[pips_0.Count - 1]).location;
-                if ((location >= num3) && (num2 <= num4))
+                int otherStart = ((PIP)pips_0[0]).location;
+                int otherEnd = ((PIP)pips_0[pips_0.Count - 1]).location;
+                if ((location >= otherStart) && (endLocation <= otherEnd))
                 {
                     return true;
                 }
-                if ((num2 <= num4) && (num2 >= num3))
+                if ((endLocation <= otherEnd) && (endLocation >= otherStart))
                 {
                     return true;
                 }
-                if ((num3 >= location) && (num3 <= num2))
+                if ((otherStart >= location) && (otherStart <= endLocation))
                 {
                     return true;
                 }
-                if ((num4 <= num2) && (num4 >= location))
+                if ((otherEnd <= endLocation) && (otherEnd >= location))
                 {
                     return true;
                 }
@@ -642,9 +642,9 @@ namespace valrinex.prochart.studies.patterns
         {
             int location = -1;
             double dist = double.NegativeInfinity;
-            double num3 = startPIP.location;
-            double num4 = endPIP.location;
-            double num5 = (endPIP.price - startPIP.price) / (num4 - num3);
+            double startLocation = startPIP.location;
+            double endLocation = endPIP.location;
+            double slope = (endPIP.price - startPIP.price) / (endLocation - startLocation);
             double price = endPIP.price;
             double[] close = this.close;
             // With highs and lows, a segment starting at an H point searches lows and one starting
@@ -660,21 +660,21 @@ namespace valrinex.prochart.studies.patterns
                     close = this.highs;
                 }
             }
-            for (int i = (int)(num3 + 1.0); i < ((int)num4); i++)
+            for (int i = (int)(startLocation + 1.0); i < ((int)endLocation); i++)
             {
-                double num8 = i;
-                double num9 = close[i];
+                double x = i;
+                double y = close[i];
                 // Foot of the perpendicular from (i, price) to the line y = m·(x − end) +
                 // endPrice, solved for x; the next two lines give its y and the squared distance.
-                double num10 = (((num8 + (num5 * num9)) + (this.Squared(num5) * num4)) - (num5 * price)) / (1.0 + this.Squared(num5));
-                double d = (num5 * num10) - (num5 * num4);
+                double footX = (((x + (slope * y)) + (this.Squared(slope) * endLocation)) - (slope * price)) / (1.0 + this.Squared(slope));
+                double d = (slope * footX) - (slope * endLocation);
                 d += price;
-                double num12 = (num10 - num8) * (num10 - num8);
-                num12 += (d - num9) * (d - num9);
-                if (Math.Sqrt(num12) > dist)
+                double squaredDistance = (footX - x) * (footX - x);
+                squaredDistance += (d - y) * (d - y);
+                if (Math.Sqrt(squaredDistance) > dist)
                 {
                     location = i;
-                    dist = Math.Sqrt(num12);
+                    dist = Math.Sqrt(squaredDistance);
                 }
             }
             // Adjacent PIPs leave no interior bar, so no point is returned.
@@ -741,12 +741,12 @@ namespace valrinex.prochart.studies.patterns
             {
                 Pattern pattern = (Pattern)this.zigZags[k];
                 ArrayList pips = pattern.pips;
-                int num4 = ((PIP)pips[pips.Count - 1]).location;
-                int num2 = ((PIP)pips[0]).location;
-                double num3 = this.MaxPip(pips);
-                double num5 = this.MinPip(pips);
-                Point point = transform.Point(num2 - 0.5, num5);
-                Point point2 = transform.Point(num4 + 0.5, num3);
+                int endLocation = ((PIP)pips[pips.Count - 1]).location;
+                int startLocation = ((PIP)pips[0]).location;
+                double maxPrice = this.MaxPip(pips);
+                double minPrice = this.MinPip(pips);
+                Point point = transform.Point(startLocation - 0.5, minPrice);
+                Point point2 = transform.Point(endLocation + 0.5, maxPrice);
                 // Transform points count y upward, as OverPatternLines also assumes, so maxY −
                 // point2.y gives the top edge in screen coordinates.
                 Rectangle rectangle = new Rectangle(point.x, this.gc.GetGlobals().maxY - point2.y, point2.x - point.x, point2.y - point.y);
@@ -814,13 +814,13 @@ namespace valrinex.prochart.studies.patterns
         internal void _drawRect(Graphics g, Point ll, Point ur, Gc gc, Transform t)
         {
             Point[] points;
-            int num;
+            int savedLineWidth;
             Point[] pointArray = new Point[5] { new Point(ll.x, ll.y), new Point(ll.x, ur.y), new Point(ur.x, ur.y), new Point(ur.x, ll.y), new Point(ll.x, ll.y) };
             points = pointArray;
-            num = gc.GetLineWidth();
+            savedLineWidth = gc.GetLineWidth();
             gc.SetLineWidth(1);
             gc.DrawPolyline(g, points);
-            gc.SetLineWidth(num);
+            gc.SetLineWidth(savedLineWidth);
         }
 
         /// <summary>
@@ -832,10 +832,10 @@ namespace valrinex.prochart.studies.patterns
             double coefficient = this.GetSpearmansCorrelationCoefficient(pips_0, this.templateRanking);
             if (this.altTemplateRanking != null)
             {
-                double num2 = this.GetSpearmansCorrelationCoefficient(pips_0, this.altTemplateRanking);
-                if (num2 > coefficient)
+                double altCoefficient = this.GetSpearmansCorrelationCoefficient(pips_0, this.altTemplateRanking);
+                if (altCoefficient > coefficient)
                 {
-                    return num2;
+                    return altCoefficient;
                 }
             }
             return coefficient;
@@ -865,18 +865,18 @@ namespace valrinex.prochart.studies.patterns
             // Stores the extreme prices in fields so subclass rules can read them after scoring.
             this.max1 = ((ShapeSortPip)this.spearmanPips[0]).originalPIP.price;
             this.max2 = ((ShapeSortPip)this.spearmanPips[1]).originalPIP.price;
-            int num2 = this.spearmanPips.Count;
-            this.min1 = ((ShapeSortPip)this.spearmanPips[num2 - 1]).originalPIP.price;
-            this.min2 = ((ShapeSortPip)this.spearmanPips[num2 - 2]).originalPIP.price;
-            double num3 = 0.0;
+            int count = this.spearmanPips.Count;
+            this.min1 = ((ShapeSortPip)this.spearmanPips[count - 1]).originalPIP.price;
+            this.min2 = ((ShapeSortPip)this.spearmanPips[count - 2]).originalPIP.price;
+            double sumSquaredDiffs = 0.0;
             for (int j = 0; j < this.spearmanPips.Count; j++)
             {
                 var shapeSortPip = (ShapeSortPip)this.spearmanPips[j];
                 shapeSortPip.rankX = j + 1;
-                num3 += this.Squared(shapeSortPip.rankY - shapeSortPip.rankX);
+                sumSquaredDiffs += this.Squared(shapeSortPip.rankY - shapeSortPip.rankX);
             }
-            double num5 = this.spearmanPips.Count;
-            return (1.0 - ((6.0 * num3) / (num5 * (this.Squared(num5) - 1.0))));
+            double n = this.spearmanPips.Count;
+            return (1.0 - ((6.0 * sumSquaredDiffs) / (n * (this.Squared(n) - 1.0))));
         }
 
         /// <summary>
@@ -889,15 +889,15 @@ namespace valrinex.prochart.studies.patterns
         protected internal bool IsRisingTrend(ArrayList pips_0, int patternMultiple, double trendRise)
         {
             int location = ((PIP)pips_0[0]).location;
-            int num2 = ((PIP)pips_0[this.templateRanking.Length - 1]).location;
-            int num3 = location - ((num2 - location) * patternMultiple);
+            int endLocation = ((PIP)pips_0[this.templateRanking.Length - 1]).location;
+            int lookbackStart = location - ((endLocation - location) * patternMultiple);
             double price = ((PIP)pips_0[1]).price;
             double[] trimmedClosePrices = this.dataHandler.GetTrimmedClosePrices();
-            double num5 = 0.0;
-            if (num3 > 0)
+            double lookbackClose = 0.0;
+            if (lookbackStart > 0)
             {
-                num5 = trimmedClosePrices[num3];
-                if ((price - num5) < trendRise)
+                lookbackClose = trimmedClosePrices[lookbackStart];
+                if ((price - lookbackClose) < trendRise)
                 {
                     return false;
                 }
@@ -906,23 +906,23 @@ namespace valrinex.prochart.studies.patterns
             {
                 return false;
             }
-            double num6 = 0.0;
+            double priceSum = 0.0;
             for (IIterator iterator = new IteratorAdapter(pips_0.GetEnumerator()); iterator.HasNext(); )
             {
-                num6 += ((PIP)iterator.Next()).price;
+                priceSum += ((PIP)iterator.Next()).price;
             }
-            double num7 = ((double)num6) / pips_0.Count;
-            double num8 = trimmedClosePrices[num3];
-            for (int i = num3 + 1; i < location; i++)
+            double averagePrice = ((double)priceSum) / pips_0.Count;
+            double closeSum = trimmedClosePrices[lookbackStart];
+            for (int i = lookbackStart + 1; i < location; i++)
             {
-                if (trimmedClosePrices[i] > num7)
+                if (trimmedClosePrices[i] > averagePrice)
                 {
                     return false;
                 }
-                num8 += trimmedClosePrices[i];
+                closeSum += trimmedClosePrices[i];
             }
-            double num10 = ((double)num8) / (location - num3);
-            if (num10 > price)
+            double averageClose = ((double)closeSum) / (location - lookbackStart);
+            if (averageClose > price)
             {
                 return false;
             }
@@ -937,15 +937,15 @@ namespace valrinex.prochart.studies.patterns
         protected internal bool IsFallingTrend(ArrayList pips_0, int patternMultiple, double trendFall)
         {
             int location = ((PIP)pips_0[0]).location;
-            int num2 = ((PIP)pips_0[this.templateRanking.Length - 1]).location;
-            int num3 = location - ((num2 - location) * patternMultiple);
+            int endLocation = ((PIP)pips_0[this.templateRanking.Length - 1]).location;
+            int lookbackStart = location - ((endLocation - location) * patternMultiple);
             double price = ((PIP)pips_0[1]).price;
             double[] trimmedClosePrices = this.dataHandler.GetTrimmedClosePrices();
-            double num5 = 0.0;
-            if (num3 > 0)
+            double lookbackClose = 0.0;
+            if (lookbackStart > 0)
             {
-                num5 = trimmedClosePrices[num3];
-                if ((num5 - price) < trendFall)
+                lookbackClose = trimmedClosePrices[lookbackStart];
+                if ((lookbackClose - price) < trendFall)
                 {
                     return false;
                 }
@@ -954,23 +954,23 @@ namespace valrinex.prochart.studies.patterns
             {
                 return false;
             }
-            double num6 = 0.0;
+            double priceSum = 0.0;
             for (IIterator iterator = new IteratorAdapter(pips_0.GetEnumerator()); iterator.HasNext(); )
             {
-                num6 += ((PIP)iterator.Next()).price;
+                priceSum += ((PIP)iterator.Next()).price;
             }
-            double num7 = ((double)num6) / pips_0.Count;
-            double num8 = trimmedClosePrices[num3];
-            for (int i = num3 + 1; i < location; i++)
+            double averagePrice = ((double)priceSum) / pips_0.Count;
+            double closeSum = trimmedClosePrices[lookbackStart];
+            for (int i = lookbackStart + 1; i < location; i++)
             {
-                if (trimmedClosePrices[i] < num7)
+                if (trimmedClosePrices[i] < averagePrice)
                 {
                     return false;
                 }
-                num8 += trimmedClosePrices[i];
+                closeSum += trimmedClosePrices[i];
             }
-            double num10 = num8 / (location - num3);
-            if (num10 < price)
+            double averageClose = closeSum / (location - lookbackStart);
+            if (averageClose < price)
             {
                 return false;
             }
@@ -1020,21 +1020,21 @@ namespace valrinex.prochart.studies.patterns
             {
                 return;
             }
-            double num = 0.0;
+            double rankTotal = 0.0;
             for (int i = 1; i <= ranks.Length; i++)
             {
-                num += i;
+                rankTotal += i;
             }
-            double num3 = 0.0;
+            double sum = 0.0;
             for (int j = 0; j < ranks.Length; j++)
             {
-                num3 += ranks[j];
+                sum += ranks[j];
             }
-            if (num3 != num)
+            if (sum != rankTotal)
             {
                 for (int k = 0; k < ranks.Length; k++)
                 {
-                    ranks[k] = (ranks[k] * num) / num3;
+                    ranks[k] = (ranks[k] * rankTotal) / sum;
                 }
             }
         }
@@ -1047,18 +1047,18 @@ namespace valrinex.prochart.studies.patterns
         /// </summary>
         protected internal double ProjectTriangle(PIP[] basePoints, PIP[] topPoints)
         {
-            double num = topPoints[1].price - topPoints[0].price;
-            double num2 = topPoints[1].location - topPoints[0].location;
-            double num3 = basePoints[1].price - basePoints[0].price;
-            double num4 = basePoints[1].location - basePoints[0].location;
-            double num5 = num / num2;
-            double num6 = num3 / num4;
+            double topRise = topPoints[1].price - topPoints[0].price;
+            double topRun = topPoints[1].location - topPoints[0].location;
+            double baseRise = basePoints[1].price - basePoints[0].price;
+            double baseRun = basePoints[1].location - basePoints[0].location;
+            double topSlope = topRise / topRun;
+            double baseSlope = baseRise / baseRun;
 
-            double num7 = topPoints[1].price;
-            double num8 = topPoints[1].location;
-            double num9 = basePoints[1].price;
-            double num10 = basePoints[1].location;
-            return (((num7 - num9) - (num5 * num8)) + (num6 * num10)) / (num6 - num5);
+            double topPrice = topPoints[1].price;
+            double topLocation = topPoints[1].location;
+            double basePrice = basePoints[1].price;
+            double baseLocation = basePoints[1].location;
+            return (((topPrice - basePrice) - (topSlope * topLocation)) + (baseSlope * baseLocation)) / (baseSlope - topSlope);
         }
 
         internal DataHandler GetDataHandler()
@@ -1084,11 +1084,11 @@ namespace valrinex.prochart.studies.patterns
                 Pattern pattern = null;
                 for (int i = 0; i < this.zigZags.Count; i++)
                 {
-                    var pattern2 = (Pattern)this.zigZags[i];
-                    if (pattern2.end > end)
+                    var candidate = (Pattern)this.zigZags[i];
+                    if (candidate.end > end)
                     {
-                        pattern = pattern2;
-                        end = pattern2.end;
+                        pattern = candidate;
+                        end = candidate.end;
                     }
                 }
                 return pattern;
@@ -1126,24 +1126,24 @@ namespace valrinex.prochart.studies.patterns
                 this.signalStrengthRanker = new SignalStrengthRanker(this);
             }
             int length = this.dataHandler.GetTrimmedClosePrices().Length;
-            int num2 = 0;
+            int total = 0;
             if (this.IsBuyPattern(p))
             {
                 for (int i = p.start + ((p.end - p.start) / 2); (i < length) && (i <= p.end); i++)
                 {
-                    double num4 = this.signalStrengthRanker.BuyStrengthAtIndex(i);
-                    num2 += (int)num4;
+                    double strength = this.signalStrengthRanker.BuyStrengthAtIndex(i);
+                    total += (int)strength;
                 }
             }
             else
             {
                 for (int j = p.start + ((p.end - p.start) / 2); (j < length) && (j <= p.end); j++)
                 {
-                    double num6 = this.signalStrengthRanker.SellStrengthAtIndex(j);
-                    num2 += (int)num6;
+                    double strength = this.signalStrengthRanker.SellStrengthAtIndex(j);
+                    total += (int)strength;
                 }
             }
-            return num2;
+            return total;
         }
 
         /// <summary>
@@ -1249,9 +1249,9 @@ namespace valrinex.prochart.studies.patterns
                 o.confirmationBars = confirmationBars;
                 o.buyPattern = true;
             }
-            int num2 = o.patternLength / 2;
-            double num3 = o.confirmationBars / ((double)num2);
-            o.stars = (int)Math.Min((long)Math.Round((double)(num3 * 4.0), MidpointRounding.AwayFromZero), 4L);
+            int halfLength = o.patternLength / 2;
+            double ratio = o.confirmationBars / ((double)halfLength);
+            o.stars = (int)Math.Min((long)Math.Round((double)(ratio * 4.0), MidpointRounding.AwayFromZero), 4L);
             pattern2.patternInfo = o;
         }
 
@@ -1359,9 +1359,9 @@ namespace valrinex.prochart.studies.patterns
                 PIP endPIP = (PIP)pattern.pips[i];
                 Point point = transform.Point(startPIP.location, startPIP.price);
                 Point point2 = transform.Point(endPIP.location, endPIP.price);
-                double num4 = (point2.y - point.y) / ((double)(point2.x - point.x));
-                double num5 = point.y + (num4 * (p.x - point.x));
-                if (Math.Abs((double)(num5 - (maxY - p.y))) < 10.0)
+                double slope = (point2.y - point.y) / ((double)(point2.x - point.x));
+                double lineY = point.y + (slope * (p.x - point.x));
+                if (Math.Abs((double)(lineY - (maxY - p.y))) < 10.0)
                 {
                     return true;
                 }
@@ -1428,10 +1428,10 @@ namespace valrinex.prochart.studies.patterns
                 IIterator iterator = new IteratorAdapter(this.zigZags.GetEnumerator());
                 while ((pattern == null) && iterator.HasNext())
                 {
-                    var pattern2 = (Pattern)iterator.Next();
-                    if (ReferenceEquals(pattern2.patternInfo, this.pickedPatternInfo))
+                    var candidate = (Pattern)iterator.Next();
+                    if (ReferenceEquals(candidate.patternInfo, this.pickedPatternInfo))
                     {
-                        pattern = pattern2;
+                        pattern = candidate;
                     }
                 }
             }
@@ -1475,21 +1475,21 @@ namespace valrinex.prochart.studies.patterns
                 return null;
             }
             string nam = this.GetType().FullName;
-            string str2 = nam.Substring(nam.LastIndexOf("patterns.", StringComparison.Ordinal) + 9);
+            string shortName = nam.Substring(nam.LastIndexOf("patterns.", StringComparison.Ordinal) + 9);
             var builder = new StringBuilder();
             var patternInfo0 = w.patternInfo;
-            string str3 = str2;
-            str3 += "|*";
+            string nameAndStars = shortName;
+            nameAndStars += "|*";
             int num = 0;
             for (num = 0; (num < patternInfo0.stars) && (num < 4); num++)
             {
-                str3 += "*";
+                nameAndStars += "*";
             }
             for (int i = num; i < 4; i++)
             {
-                str3 += "x";
+                nameAndStars += "x";
             }
-            builder.Append(str3);
+            builder.Append(nameAndStars);
             builder.Append("^");
             // format and format2 refer to the same instance, so every setting here applies to
             // format.
@@ -1523,11 +1523,11 @@ namespace valrinex.prochart.studies.patterns
                 // The prediction array holds bar locations at [0] and [2] and prices at [1] and
                 // [3]; locations are written as offsets from the pattern's end bar, so bar 130
                 // after an end at 120 is written as 10.
-                long i = ((int)untransformedPrediction[0]) - w.end;
-                long num4 = ((int)untransformedPrediction[2]) - w.end;
-                builder.Append(i.ToString());
+                long startOffset = ((int)untransformedPrediction[0]) - w.end;
+                long endOffset = ((int)untransformedPrediction[2]) - w.end;
+                builder.Append(startOffset.ToString());
                 builder.Append("^");
-                builder.Append(num4.ToString());
+                builder.Append(endOffset.ToString());
                 builder.Append("^");
                 builder.Append(format.Format(untransformedPrediction[1]));
                 builder.Append("^");
@@ -1540,7 +1540,7 @@ namespace valrinex.prochart.studies.patterns
             }
             builder.Append(this.dataHandler.chartInterval);
             builder.Append("^");
-            builder.Append(str2);
+            builder.Append(shortName);
             return ("PPT;r;" + builder.ToString());
         }
 
