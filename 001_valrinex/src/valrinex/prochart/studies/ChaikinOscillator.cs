@@ -40,7 +40,7 @@ namespace valrinex.prochart.studies {
             // Bar 0 has no predecessor and stays 0.
             int i = 1;
             for (; i < ADLine.Length; i++) {
-                double hml = (double)(highs[i] - lows[i]);
+                double hml = highs[i] - lows[i];
                 if (hml * volumes[i] > 0) {
                     // Example: high 12, low 10, open 10.5, close 11.5 and volume 1000 add (1.0 /
                     // 2) * 1000 = 500. A zero range or zero volume makes the product non-positive,

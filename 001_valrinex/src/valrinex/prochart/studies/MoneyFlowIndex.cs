@@ -53,7 +53,7 @@ namespace valrinex.prochart.studies {
                 // A zero negative flow leaves the bar at 0, and so does a ratio of exactly 1.
                 // Example: pos 3 and neg 1 give 100 - 100 / 4 = 75.
                 if (neg != 0.0) {
-                    double mfRatio = ((double)pos / neg);
+                    double mfRatio = (pos / neg);
                     if (mfRatio == 1)
                         continue;
                     posNegFlow[i] = 100 - (100 / (1 + mfRatio));

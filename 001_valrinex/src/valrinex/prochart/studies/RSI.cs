@@ -66,8 +66,8 @@ namespace valrinex.prochart.studies {
                         sUp = sUp + diff;
                         sDown = sDown + posDiff;
                     }
-                    sumUp[j] = (double)(sUp) / length;
-                    sumDown[j] = (double)(sDown) / length;
+                    sumUp[j] = sUp / length;
+                    sumDown[j] = sDown / length;
                 } else {
                     diff = (prices[j] - prices[j - 1]);
                     if (diff >= 0) {
@@ -78,8 +78,8 @@ namespace valrinex.prochart.studies {
                     }
                     // Recursive smoothing keeps (length - 1) parts of the old average and adds one
                     // part of today's move; a down move is stored as a positive amount in posDiff.
-                    sumUp[j] = (double)(sumUp[j - 1] * (length - 1) + diff) / length;
-                    sumDown[j] = (double)(sumDown[j - 1] * (length - 1) + posDiff) / length;
+                    sumUp[j] = (sumUp[j - 1] * (length - 1) + diff) / length;
+                    sumDown[j] = (sumDown[j - 1] * (length - 1) + posDiff) / length;
                 }
                 if (sumUp[j] + sumDown[j] != 0.0) {
                     // Example: an average gain of 0.6 and an average loss of 0.4 give 0.6 / 1.0 =

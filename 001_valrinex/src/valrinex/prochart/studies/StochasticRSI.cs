@@ -63,8 +63,8 @@ namespace valrinex.prochart.studies {
                         sUp = sUp + diff;
                         sDown = sDown + posDiff;
                     }
-                    sumUp[j] = (double)(sUp) / rsiLength;
-                    sumDown[j] = (double)(sDown) / rsiLength;
+                    sumUp[j] = sUp / rsiLength;
+                    sumDown[j] = sDown / rsiLength;
                 } else {
                     diff = (prices[j] - prices[j - 1]);
                     if (diff >= 0) {
@@ -75,8 +75,8 @@ namespace valrinex.prochart.studies {
                     }
                     // Later bars are smoothed recursively: with rsiLength 10, a previous average
                     // gain of 0.5 and a gain of 1.5 today give (0.5 * 9 + 1.5) / 10 = 0.6.
-                    sumUp[j] = (double)(sumUp[j - 1] * (rsiLength - 1) + diff) / rsiLength;
-                    sumDown[j] = (double)(sumDown[j - 1] * (rsiLength - 1) + posDiff) / rsiLength;
+                    sumUp[j] = (sumUp[j - 1] * (rsiLength - 1) + diff) / rsiLength;
+                    sumDown[j] = (sumDown[j - 1] * (rsiLength - 1) + posDiff) / rsiLength;
                 }
                 // Flat prices make both averages 0, and the RSI is then set to 0.
                 if (sumUp[j] + sumDown[j] != 0.0) {

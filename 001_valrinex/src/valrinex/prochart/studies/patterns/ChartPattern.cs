@@ -911,7 +911,7 @@ namespace valrinex.prochart.studies.patterns
             {
                 priceSum += ((PIP)iterator.Next()).price;
             }
-            double averagePrice = ((double)priceSum) / pips_0.Count;
+            double averagePrice = priceSum / pips_0.Count;
             double closeSum = trimmedClosePrices[lookbackStart];
             for (int i = lookbackStart + 1; i < location; i++)
             {
@@ -921,7 +921,7 @@ namespace valrinex.prochart.studies.patterns
                 }
                 closeSum += trimmedClosePrices[i];
             }
-            double averageClose = ((double)closeSum) / (location - lookbackStart);
+            double averageClose = closeSum / (location - lookbackStart);
             if (averageClose > price)
             {
                 return false;
@@ -959,7 +959,7 @@ namespace valrinex.prochart.studies.patterns
             {
                 priceSum += ((PIP)iterator.Next()).price;
             }
-            double averagePrice = ((double)priceSum) / pips_0.Count;
+            double averagePrice = priceSum / pips_0.Count;
             double closeSum = trimmedClosePrices[lookbackStart];
             for (int i = lookbackStart + 1; i < location; i++)
             {
@@ -1251,7 +1251,7 @@ namespace valrinex.prochart.studies.patterns
             }
             int halfLength = o.patternLength / 2;
             double ratio = o.confirmationBars / ((double)halfLength);
-            o.stars = (int)Math.Min((long)Math.Round((double)(ratio * 4.0), MidpointRounding.AwayFromZero), 4L);
+            o.stars = (int)Math.Min((long)Math.Round(ratio * 4.0, MidpointRounding.AwayFromZero), 4L);
             pattern2.patternInfo = o;
         }
 
@@ -1361,7 +1361,7 @@ namespace valrinex.prochart.studies.patterns
                 Point point2 = transform.Point(endPIP.location, endPIP.price);
                 double slope = (point2.y - point.y) / ((double)(point2.x - point.x));
                 double lineY = point.y + (slope * (p.x - point.x));
-                if (Math.Abs((double)(lineY - (maxY - p.y))) < 10.0)
+                if (Math.Abs(lineY - (maxY - p.y)) < 10.0)
                 {
                     return true;
                 }

@@ -169,7 +169,7 @@ namespace valrinex.prochart.studies.patterns {
 				int beginX = this.transformedPipLocations[4];
 				double endY = this.pipPrices[2];
 				int endX = this.transformedPipLocations[2];
-				double m = (double) (beginY - endY) / (beginX - endX);
+				double m = (beginY - endY) / (beginX - endX);
 				int projectX = beginX + (beginX - endX);
 				double projectY = beginY + m * (projectX - beginX);
 				hat.Point p1 = gt.Point(endX,endY);
