@@ -98,14 +98,14 @@ namespace valrinex.prochart.studies
                 avgvals = new double[vals.Length];
                 for (int i = avgPer; i < vals.Length; i++)
                 {
-                    double foo = 0;
+                    double sum = 0;
                     // Averages the avgPer values before bar i, so bar i itself is left out. With
                     // avgPer 3 at bar 20, the average covers bars 17, 18 and 19.
                     for (int j = (i - avgPer), k = 0; k < avgPer; j++, k++)
                     {
-                        foo += vals[j];
+                        sum += vals[j];
                     }
-                    avgvals[i] = foo / avgPer;
+                    avgvals[i] = sum / avgPer;
                 }
             }
 
