@@ -188,8 +188,7 @@ namespace valrinex.prochart.studies {
             // Ordinary least-squares slope. Example: X = 0.01, 0.02, 0.03 and Y = 0.02, 0.04, 0.06
             // give n*xy - x*y = 0.0084 - 0.0072 = 0.0012 over a denominator of 0.0042 - 0.0036 =
             // 0.0006, a slope of 2.
-            double value = (n * xy - x * y) / denominator;
-            return value;
+            return (n * xy - x * y) / denominator;
         }
 
         public override int GetPreBars() {

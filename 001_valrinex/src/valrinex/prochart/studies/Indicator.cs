@@ -241,9 +241,7 @@ namespace valrinex.prochart.studies
 			if (blue.Length == 1)
 				blue = "0" + blue;
 			
-			System.String cString = "0x" + red + green + blue;
-			
-			return cString;
+			return "0x" + red + green + blue;
 		}
 		
 		public Study GetParentStudy()

@@ -312,8 +312,7 @@ namespace valrinex.prochart.studies
 				// intercept −2, so offset 0 yields 3 at x=5 and offset 1 yields 2.
 				double b = (Length * SumXY - SumX * SumY) / (Length * SumXX - SumX * SumX);
 				double constnt = (SumY * SumXX - SumXY * SumX) / (Length * SumXX - SumX * SumX);
-				double val = constnt + b * (X[(X.Length - 1)] - offset);
-				return val;
+				return constnt + b * (X[(X.Length - 1)] - offset);
 			}
 		}
 

@@ -296,8 +296,7 @@ namespace valrinex.prochart.tools
 		private int GetProjectedParallelEndY(net.awt.Point p)
 		{
 			int dx = p.x - lastHairlineEnd.x;
-			int ret = p.y - (int) (dx * parallelHairlineSlope);
-			return ret;
+			return p.y - (int) (dx * parallelHairlineSlope);
 		}
 		
 		public virtual ToolConfiguration GetConfiguration()

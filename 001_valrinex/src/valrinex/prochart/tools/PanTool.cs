@@ -418,8 +418,7 @@ public class PanTool : MouseActionProcessor, Paintable {
         Axis vertical = panel.innerChart.GetAxisFromWindow(chartWindow);
         Plotarea plotarea = panel.innerChart.GetPlotareaFromWindow(chartWindow);
         if (horizontal == null || vertical == null) return null;
-        GeometryTransform gt = new GeometryTransform(plotarea, horizontal, vertical);
-        return gt;
+        return new GeometryTransform(plotarea, horizontal, vertical);
     }
 
     public virtual void Paint(Graphics g) {

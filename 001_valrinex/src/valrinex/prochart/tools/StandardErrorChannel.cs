@@ -41,9 +41,7 @@ namespace valrinex.prochart.tools {
         }
       }
       
-      double result = Math.Sqrt(diffSquaredSum/points);
-      
-      return result;
+      return Math.Sqrt(diffSquaredSum/points);
     }
 		
 		public override String GetSaveString() {

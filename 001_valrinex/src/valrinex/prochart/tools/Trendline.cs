@@ -721,8 +721,7 @@ namespace valrinex.prochart.tools
 				double slope = yDist/(double) xDist;
 				int startX = mouseX - leftSide;
 				int startY = (int) (this.displayList[0] + slope*startX);
-				int deltaY = System.Math.Abs(mouseY - startY);
-				return deltaY;
+				return System.Math.Abs(mouseY - startY);
 			}
 			catch (Exception)
 			{
@@ -848,8 +847,7 @@ namespace valrinex.prochart.tools
 				return Strings.GetString("AlertStatusDialog.price");
 			else if (value_Renamed is valrinex.prochart.studies.Indicator)
 			{
-				string indicatorName = ((valrinex.prochart.studies.Indicator) value_Renamed).GetParentStudy().GetName() + "," + ((valrinex.prochart.studies.Indicator) value_Renamed).GetName();
-				return indicatorName;
+				return ((valrinex.prochart.studies.Indicator) value_Renamed).GetParentStudy().GetName() + "," + ((valrinex.prochart.studies.Indicator) value_Renamed).GetName();
 			}
 			else if (value_Renamed is Trendline)
 			{
@@ -1474,8 +1472,7 @@ namespace valrinex.prochart.tools
 			double slope = (endDraw.GetY() - startDraw.GetY())/(endDraw.GetX() - startDraw.GetX());
 			double b = startDraw.GetY();
 			double roundedCount = startDraw.GetX();
-			double value = b + slope*(index - roundedCount);
-			return value;
+			return b + slope*(index - roundedCount);
 		}
 
 		public void AddCheckedCondition(valrinex.prochart.alerts.Condition condition)

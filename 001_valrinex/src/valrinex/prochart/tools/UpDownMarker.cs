@@ -215,8 +215,7 @@ namespace valrinex.prochart.tools
 		{
 			SimpleDateFormat df = new SimpleDateFormat("yyyy MMdd HH:mm");
 			String dateString = df.Format(new DateTime((long) (anchor.GetX() * 10000L)));
-			String str = "UPD;" + (upOrDown - 1) + ";" + dateString + ";" + CommandProcessor.saveFormatter.Format(anchor.GetY()) + ";" + window;
-			return str;
+			return "UPD;" + (upOrDown - 1) + ";" + dateString + ";" + CommandProcessor.saveFormatter.Format(anchor.GetY()) + ";" + window;
 		}
 		
 		public virtual void  SetChartPanel(ChartPanel p)

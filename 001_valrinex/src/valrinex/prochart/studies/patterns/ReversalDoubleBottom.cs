@@ -148,8 +148,7 @@ namespace valrinex.prochart.studies.patterns {
 			double botTop = tempTop;
 			// Holds two corners {x1, y1, x2, y2}, not a width and height, and DrawPrediction
 			// passes them to FillRect as opposite points.
-			double[] ret = new double[]{end,botTop,end + start,tempTop + (top - mid)};
-			return ret;
+			return new double[]{end,botTop,end + start,tempTop + (top - mid)};
 		}
 	}
 }

@@ -141,8 +141,7 @@ namespace valrinex.prochart.studies.patterns {
 			double tempBottom = bottom - 0.7 * (mid - bottom);
 			double botBottom = tempBottom - (mid - bottom);
 			// Corners {x1, y1, x2, y2}, with the lower edge given first.
-			double[] ret = new double[]{end,botBottom,end + start,tempBottom};
-			return ret;
+			return new double[]{end,botBottom,end + start,tempBottom};
 		}
 	}
 }

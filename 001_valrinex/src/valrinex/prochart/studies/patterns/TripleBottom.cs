@@ -212,8 +212,7 @@ namespace valrinex.prochart.studies.patterns {
         double y1 = min + (.64 * (min - max));
         double y2 = y1;
       
-        double[] ray = new double[] {end, y2, end + len, y1 + (min - max)};
-        return ray;
+        return new double[] {end, y2, end + len, y1 + (min - max)};
       }
     }
 }

@@ -206,9 +206,7 @@ namespace valrinex.prochart.studies.patterns {
         double y1 = min - (.4 * (max-min));
         double y2 = y1 - (max-min);
       
-        double[] ray = new double[] {end, y2, end + len, y1};
-
-        return ray;
+        return new double[] {end, y2, end + len, y1};
       }
     }
 }
