@@ -178,8 +178,7 @@ public class IchiMoku:Study {
 	for(int i=0;i<standard.Length;i++) {
 	    // The standard and turning values are averaged bar by bar, so both arrays must have the
 	    // same length.
-	    double tempVal=(standard[i]+turning[i])/2;
-	    firstPrecedingSpanValues[i]=tempVal;
+	    firstPrecedingSpanValues[i]=(standard[i]+turning[i])/2;
 	}
     }
 

@@ -169,8 +169,7 @@ public class PanTool : MouseActionProcessor, Paintable {
             // Example: start 10 and end 109 dragged 30 pixels left gives an end of 99 + 30 = 129.
             if (dta.clippedStartIndex < 0) {
                 dta.clippedStartIndex = null;
-                int newEnd = ((int) xAxisEnd - (int) xAxisStart) - xDelta;
-                dta.clippedEndIndex = newEnd;
+                dta.clippedEndIndex = ((int) xAxisEnd - (int) xAxisStart) - xDelta;
             }
             // Past the last bar the end is cleared, and the start is set from the press range
             // shifted to end at the last bar, never below 0.

@@ -329,8 +329,7 @@ namespace valrinex.prochart.tools
 				anchorTwo = (Datum) tc.GetValue(Strings.GetString("Trendline.anchorTwo"));
 			}
 			color = (Color) tc.GetValue(Strings.GetString("Trendline.color"));
-			int Nlinestyle = (int) tc.GetValue(Strings.GetString("Trendline.lineStyle"));
-			lineStyle = Nlinestyle;
+			lineStyle = (int) tc.GetValue(Strings.GetString("Trendline.lineStyle"));
 			if (conditionSetOwner == null)
 			{
 				LineWidth theWidth = (LineWidth) tc.GetValue(Strings.GetString("Trendline.lineWidth"));

@@ -815,8 +815,7 @@ namespace valrinex.prochart.studies.patterns
         {
             Point[] points;
             int savedLineWidth;
-            Point[] pointArray = new Point[5] { new Point(ll.x, ll.y), new Point(ll.x, ur.y), new Point(ur.x, ur.y), new Point(ur.x, ll.y), new Point(ll.x, ll.y) };
-            points = pointArray;
+            points = new Point[5] { new Point(ll.x, ll.y), new Point(ll.x, ur.y), new Point(ur.x, ur.y), new Point(ur.x, ll.y), new Point(ll.x, ll.y) };
             savedLineWidth = gc.GetLineWidth();
             gc.SetLineWidth(1);
             gc.DrawPolyline(g, points);

@@ -873,8 +873,7 @@ namespace valrinex.prochart.studies.patterns
 			double interc = (sumX * sumX2 - sumXY * sumY) / (n * sumX2 - sumY * sumY);
 			
 			// value_Renamed receives the fitted value at the last X.
-			double itp = interc + slope * X[X.Length - 1];
-			value_Renamed[0] = itp;
+			value_Renamed[0] = interc + slope * X[X.Length - 1];
 			intrcpt[0] = interc;
 			slp[0] = slope;
 			
