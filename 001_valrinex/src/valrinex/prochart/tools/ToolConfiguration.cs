@@ -20,17 +20,17 @@ namespace valrinex.prochart.tools
 
 		new internal ArrayList tooltips = new ArrayList();
 
-		public void AddItem(string label, System.Object value_Renamed)
+		public void AddItem(string label, System.Object value)
 		{
 			Collections.Add(labels, label);
-			Collections.Add(values, value_Renamed);
+			Collections.Add(values, value);
 			Collections.Add(tooltips, null);
 		}
 
-		public void AddItem(string label, System.Object value_Renamed, string tooltip)
+		public void AddItem(string label, System.Object value, string tooltip)
 		{
 			Collections.Add(labels, label);
-			Collections.Add(values, value_Renamed);
+			Collections.Add(values, value);
 			Collections.Add(tooltips, tooltip);
 		}
 
@@ -52,13 +52,13 @@ namespace valrinex.prochart.tools
 		/// Updates every item whose label matches, so duplicate labels all change; an unknown label
 		/// changes nothing.
 		/// </summary>
-		public void SetItem(string label, System.Object value_Renamed)
+		public void SetItem(string label, System.Object value)
 		{
 			string[] itemLabels = GetLabels();
 			for (int i = 0; i < itemLabels.Length; i++)
 			{
 				if (itemLabels[i].Equals(label))
-					values[i] = value_Renamed;
+					values[i] = value;
 			}
 		}
 

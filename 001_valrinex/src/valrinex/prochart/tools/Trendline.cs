@@ -840,17 +840,17 @@ namespace valrinex.prochart.tools
 		/// horizontal trendline shows its value, any other trendline shows as the selected line,
 		/// and anything else uses ToString.
 		/// </summary>
-		private string StringForMeasurable(object value_Renamed)
+		private string StringForMeasurable(object value)
 		{
-			if (value_Renamed is valrinex.prochart.alerts.MeasurablePrice)
+			if (value is valrinex.prochart.alerts.MeasurablePrice)
 				return Strings.GetString("AlertStatusDialog.price");
-			else if (value_Renamed is valrinex.prochart.studies.Indicator)
+			else if (value is valrinex.prochart.studies.Indicator)
 			{
-				return ((valrinex.prochart.studies.Indicator) value_Renamed).GetParentStudy().GetName() + "," + ((valrinex.prochart.studies.Indicator) value_Renamed).GetName();
+				return ((valrinex.prochart.studies.Indicator) value).GetParentStudy().GetName() + "," + ((valrinex.prochart.studies.Indicator) value).GetName();
 			}
-			else if (value_Renamed is Trendline)
+			else if (value is Trendline)
 			{
-				Trendline trendline = (Trendline) value_Renamed;
+				Trendline trendline = (Trendline) value;
 
 				if (trendline.anchorOne.GetY() == trendline.anchorTwo.GetY())
 				{
@@ -862,7 +862,7 @@ namespace valrinex.prochart.tools
 				}
 			}
 			else
-				return value_Renamed.ToString();
+				return value.ToString();
 		}
 
 		/// <summary>

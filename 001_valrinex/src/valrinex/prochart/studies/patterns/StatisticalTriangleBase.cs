@@ -469,13 +469,13 @@ namespace valrinex.prochart.studies.patterns
 				yVals[u] = close[i];
 			}
 			
-			double[] value_Renamed = new double[1];
+			double[] lastValue = new double[1];
 			double[] slp = new double[1];
 			double[] intercept = new double[1];
 			
 			// Regress returns 1 on success or 0 for fewer than two points; this value is what the
 			// Wedge stores as rSquared.
-			double r = Regress(xVals, yVals, value_Renamed, slp, intercept);
+			double r = Regress(xVals, yVals, lastValue, slp, intercept);
 			
 			double[] wedgeSlopes = new double[2];
 			try
@@ -677,12 +677,12 @@ namespace valrinex.prochart.studies.patterns
 			
 			double pjex = intercept + slope * (end - start + TRI_PROJECTION);
 			
-			double[] value_Renamed = new double[1];
+			double[] spreadIntercept = new double[1];
 			double[] slp = new double[1];
-			double[] intercept_Renamed = new double[1];
+			double[] spreadLastValue = new double[1];
 			// Only the slope of spread against bar position is read. A negative slope means the
 			// bars tighten around the line as the window advances.
-			Regress(posdiffIndex, posdiff, intercept_Renamed, slp, value_Renamed);
+			Regress(posdiffIndex, posdiff, spreadLastValue, slp, spreadIntercept);
 			
 			double testSlope = slp[0];
 			
@@ -843,7 +843,7 @@ namespace valrinex.prochart.studies.patterns
 		}
 		
 		//performs linear regression on a dataset
-		protected internal double Regress(double[] X, double[] Y, double[] value_Renamed, double[] slp, double[] intrcpt)
+		protected internal double Regress(double[] X, double[] Y, double[] lastValue, double[] slp, double[] intrcpt)
 		{
 			double sumY = 0;
 			double sumXY = 0;
@@ -872,8 +872,8 @@ namespace valrinex.prochart.studies.patterns
 			double slope = (n * sumXY - sumY * sumX) / (n * sumX2 - sumY * sumY);
 			double interc = (sumX * sumX2 - sumXY * sumY) / (n * sumX2 - sumY * sumY);
 			
-			// value_Renamed receives the fitted value at the last X.
-			value_Renamed[0] = interc + slope * X[X.Length - 1];
+			// lastValue receives the fitted value at the last X.
+			lastValue[0] = interc + slope * X[X.Length - 1];
 			intrcpt[0] = interc;
 			slp[0] = slope;
 			
