@@ -511,7 +511,7 @@ namespace valrinex.prochart.tools
 					dashArray = Trendline.dashArray;
 				else if (lineStyle == 3)
 					dashArray = Trendline.dotArray;
-				net.awt.Stroke wideStroke = new net.awt.BasicStroke((lineWidth - 0.5f), 0, 0, 10f, dashArray, 0f);
+				net.awt.Stroke wideStroke = new net.awt.BasicStroke((lineWidth - 0.5f), net.awt.BasicStroke.CAP_BUTT, net.awt.BasicStroke.JOIN_MITER, 10f, dashArray, 0f);
 				((net.awt.Graphics2D)g).SetStroke(wideStroke);
 			}
 			

@@ -87,7 +87,7 @@ namespace valrinex.prochart.tools
 					dashArray = Trendline.dashArray;
 				else if (lineStyle == 3)
 					dashArray = Trendline.dotArray;
-				net.awt.Stroke wideStroke = new net.awt.BasicStroke(lineWidth, 0, 0, 10f, dashArray, 0f);
+				net.awt.Stroke wideStroke = new net.awt.BasicStroke(lineWidth, net.awt.BasicStroke.CAP_BUTT, net.awt.BasicStroke.JOIN_MITER, 10f, dashArray, 0f);
 				((net.awt.Graphics2D)g).SetStroke(wideStroke);
 				g.DrawRect(System.Math.Min(startPoint.x, endPoint.x), System.Math.Min(startPoint.y, endPoint.y), System.Math.Abs(endPoint.x - startPoint.x), System.Math.Abs(endPoint.y - startPoint.y));
 			}

@@ -121,7 +121,7 @@ namespace valrinex.prochart.tools
 					Trendline.DrawDottedLine(g, lineWidth, loc, top, loc, bottom);
 				else
 				{
-					Stroke s = new BasicStroke(lineWidth, 0, 0, 10f, null, 0f);
+					Stroke s = new BasicStroke(lineWidth, BasicStroke.CAP_BUTT, BasicStroke.JOIN_MITER, 10f, null, 0f);
 					((Graphics2D)(object) g).SetStroke(s);
 					g.DrawLine(loc, top, loc, bottom);
 				}
