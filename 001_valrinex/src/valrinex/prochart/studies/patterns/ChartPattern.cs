@@ -308,7 +308,7 @@ namespace valrinex.prochart.studies.patterns
             // setting.
             if (this.dataHandler.panel.isHeadless)
             {
-                this.howManyBars = 0;
+                this.howManyBars = CompleteDataset.LATEST_BARS;
             }
         }
 
@@ -319,7 +319,7 @@ namespace valrinex.prochart.studies.patterns
         /// </summary>
         public override void Calculate()
         {
-            if ((this.howManyBars != 0) && ((this.dataHandler.panel != null) && !this.dataHandler.panel.isHeadless))
+            if ((this.howManyBars != CompleteDataset.LATEST_BARS) && ((this.dataHandler.panel != null) && !this.dataHandler.panel.isHeadless))
             {
                 this.dataHandler.panel.RunPatternCalculation(this);
             }
@@ -397,7 +397,7 @@ namespace valrinex.prochart.studies.patterns
                                 {
                                     Pattern item = new Pattern(pips) { isComplete = true };
                                     this.zigZags.Add(item);
-                                    if (this.howManyBars == 0)
+                                    if (this.howManyBars == CompleteDataset.LATEST_BARS)
                                     {
                                         // Returning here skips the shortened-template phases, so
                                         // the full templates stay in place.
@@ -454,7 +454,7 @@ namespace valrinex.prochart.studies.patterns
                                     {
                                         Pattern item = new Pattern(pips) { isComplete = false };
                                         this.zigZags.Add(item);
-                                        if (this.howManyBars == 0)
+                                        if (this.howManyBars == CompleteDataset.LATEST_BARS)
                                         {
                                             return;
                                         }
@@ -474,10 +474,10 @@ namespace valrinex.prochart.studies.patterns
             this.altTemplateRanking = this.saveAltRankTemplate;
             this.CheckRankingSize(this.templateRanking);
             this.CheckRankingSize(this.altTemplateRanking);
-            if (this.howManyBars == 0)
+            if (this.howManyBars == CompleteDataset.LATEST_BARS)
             {
             }
-            else if (this.howManyBars == 1)
+            else if (this.howManyBars == CompleteDataset.ALL_BARS)
             {
                 // For each end bar n, windows ending at n − 1 are tried widest first. On a match,
                 // n jumps past the window and setting windowSize to zero ends the inner loop. Example: a

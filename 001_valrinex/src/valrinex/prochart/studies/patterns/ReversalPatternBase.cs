@@ -63,7 +63,7 @@ namespace valrinex.prochart.studies.patterns {
 					}
 					// Unless howManyBars is 1, only windows whose last pivot lies within the final
 					// three bars are considered.
-					if (howManyBars == 1 || ((PIP) workList[workList.Count - 1]).location > vals.Length - 4) {
+					if (howManyBars == CompleteDataset.ALL_BARS || ((PIP) workList[workList.Count - 1]).location > vals.Length - 4) {
 						// PassesRules may swap cloned, relocated pivots into workList, so the
 						// Pattern built next sees the adjusted ends.
 						if (this.IsRightLength(workList) && PassesRules(workList,knownPIPs) && !OverlapsOtherPIPs(workList,zigZags)) {
@@ -79,7 +79,7 @@ namespace valrinex.prochart.studies.patterns {
 							double lastLength = System.Math.Abs(((PIP) workList[workList.Count - 1]).price - ((PIP) workList[workList.Count - 2]).price);
 							pattern.isComplete = lastLength > delta / 2;
 							
-							if (howManyBars == 1 || ((PIP) workList[workList.Count - 1]).location > vals.Length - 4) ILOG.J2CsMapping.Collections.Collections.Add(zigZags, pattern);
+							if (howManyBars == CompleteDataset.ALL_BARS || ((PIP) workList[workList.Count - 1]).location > vals.Length - 4) ILOG.J2CsMapping.Collections.Collections.Add(zigZags, pattern);
 						}
 					}
 				}

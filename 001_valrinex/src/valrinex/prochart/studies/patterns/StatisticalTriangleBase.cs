@@ -126,7 +126,7 @@ namespace valrinex.prochart.studies.patterns
 			// formation instead of also scanning the older history.
 			if (dataHandler.panel.isHeadless)
 			{
-				howManyBars = 0;
+				howManyBars = CompleteDataset.LATEST_BARS;
 			}
 			
 			//need to recalculate now
@@ -322,7 +322,7 @@ namespace valrinex.prochart.studies.patterns
 							{
 								Collections.Add(channels, wedge);
 								
-								if (howManyBars == 0)
+								if (howManyBars == CompleteDataset.LATEST_BARS)
 								{
 									return ;
 								}
@@ -340,7 +340,7 @@ namespace valrinex.prochart.studies.patterns
 				end--;
 			}
 			
-			if (howManyBars == 0)
+			if (howManyBars == CompleteDataset.LATEST_BARS)
 				return ;
 			
 			// The historical scan covers only bars left of the latest formation's start, or the
