@@ -480,7 +480,7 @@ public class FiboGannPercent : valrinex.prochart.studies.ZigZagPercent
     private void DrawDiamonds(net.awt.Graphics g, ILOG.J2CsMapping.Collections.IIterator e, valrinex.prochart.chart.GeometryTransform
          t)
     {
-        gc.SetMarkerStyle(1);
+        gc.SetMarkerStyle(Gc.MK_DIAMOND);
         while (e.HasNext())
         {
             object tmpObject = e.Next();

@@ -46,7 +46,7 @@ namespace valrinex.prochart.studies
 			// The indicator's SOLID, DASHED and DOTTED map to the graphics context's -1, 0 and 1.
 			gc.SetLineStyle(lineStyle - 1);
 			gc.DrawLine(g, t.Point(0, value_ren), t.Point(parentStudy.dataHandler.GetDisplayCount(), value_ren));
-			gc.SetLineStyle(-1);
+			gc.SetLineStyle(Gc.LINE_SOLID);
 		}
 
 		/// <summary>

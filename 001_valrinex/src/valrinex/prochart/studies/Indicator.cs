@@ -676,15 +676,15 @@ namespace valrinex.prochart.studies
 			switch (lineStyle)
 			{
 				case SOLID: 
-					gc.SetLineStyle(-1);
+					gc.SetLineStyle(Gc.LINE_SOLID);
 					break;
 				
 				case DOTTED: 
-					gc.SetLineStyle(1);
+					gc.SetLineStyle(Gc.LINE_DOT);
 					break;
 				
 				case DASHED: 
-					gc.SetLineStyle(0);
+					gc.SetLineStyle(Gc.LINE_DASH);
 					break;
 				
 				default: 
@@ -779,15 +779,15 @@ namespace valrinex.prochart.studies
 			{
 				
 				case SOLID: 
-					gc.SetLineStyle(-1);
+					gc.SetLineStyle(Gc.LINE_SOLID);
 					break;
 				
 				case DOTTED: 
-					gc.SetLineStyle(1);
+					gc.SetLineStyle(Gc.LINE_DOT);
 					break;
 				
 				case DASHED: 
-					gc.SetLineStyle(0);
+					gc.SetLineStyle(Gc.LINE_DASH);
 					break;
 				
 				default: 
@@ -835,7 +835,7 @@ namespace valrinex.prochart.studies
 			gc.SetLineColor(color);
 			gc.SetFillColor(color);
 			gc.SetMarkerStyle(markerStyle);
-			if (markerStyle == 0)
+			if (markerStyle == Gc.MK_SQUARE)
 				gc.SetMarkerSize(2);
 			else
 				gc.SetMarkerSize(4);

@@ -34,7 +34,7 @@ namespace valrinex.prochart.studies
 			AddIndicator(indicatorNames[0], 1);
 			AddIndicator(indicatorNames[1], 1);
 			AddIndicator(indicatorNames[2], 1);
-			GetIndicator(indicatorNames[1]).SetLineStyle(2);
+			GetIndicator(indicatorNames[1]).SetLineStyle(Indicator.DOTTED);
 			GetIndicator(indicatorNames[1]).SetDefaultProperties(new IndicatorProperties(GetIndicator(indicatorNames[1])));
 			AddProperty(propertyNames[0], 14);
 			AddProperty(propertyNames[1], 0);

@@ -30,7 +30,7 @@ namespace valrinex.prochart.studies
             SetDefaultName(defaultName);
 
             Indicator ind = new Indicator(this, indicatorNames[0]);
-            ind.SetStyle(5);
+            ind.SetStyle(Indicator.STEP);
             ind.SetLineWidth(2);
             ind.SetColor(Color.blue);
             AddIndicator(ind);

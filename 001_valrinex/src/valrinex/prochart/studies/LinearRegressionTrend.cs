@@ -22,7 +22,7 @@ public class LinearRegressionTrend:Study {
     protected internal override void InitializeIndicators(){
 	SetDefaultName(defaultName);
 	AddIndicator(indicatorNames[0],0);
-	GetIndicator(indicatorNames[0]).SetLineStyle(1);
+	GetIndicator(indicatorNames[0]).SetLineStyle(Indicator.DASHED);
 	AddProperty(propertyNames[0],new PriceType(0));
     }
 

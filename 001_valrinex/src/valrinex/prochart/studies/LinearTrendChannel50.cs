@@ -12,7 +12,7 @@ namespace valrinex.prochart.studies
 			AddIndicator(indicatorNames[0], 3);
 			AddIndicator(indicatorNames[1], 3);
             AddIndicator(indicatorNames[2], 3);
-            GetIndicator(indicatorNames[0]).SetLineStyle(1);
+            GetIndicator(indicatorNames[0]).SetLineStyle(Indicator.DASHED);
             AddProperty(propertyNames[0], new valrinex.prochart.studies.PriceType(0));
 		}
 

@@ -32,7 +32,7 @@ namespace valrinex.prochart.studies {
 			// use the current colors
 			Indicator actIndicator = new Indicator(this, indicatorNames[2], Color.green);
 			actIndicator.useUpDownColors = true;
-			actIndicator.SetStyle(1);
+			actIndicator.SetStyle(Indicator.HISTOGRAM);
 			
 			AddIndicator(actIndicator);
 			actIndicator.SetDefaultProperties(new IndicatorProperties(actIndicator));

@@ -14,7 +14,7 @@ namespace valrinex.prochart.studies
 			SetDefaultName(defaultName);
 			Indicator i = new Indicator(this, indicatorNames[2], net.awt.Color.green);
 			i.useUpDownColors = true;
-			i.SetStyle(1);
+			i.SetStyle(Indicator.HISTOGRAM);
 			i.SetDefaultProperties();
 			AddIndicator(i);
 			AddProperty(propertyNames[0], 12);

@@ -263,14 +263,14 @@ namespace valrinex.prochart.studies
 				// 0 and 2 to 1. Any other value leaves the context's current style in place.
 				switch (lineStyle)
 				{
-					case 0: 
-						parentStudy.gc.SetLineStyle(- 1); break;
+					case SOLID: 
+						parentStudy.gc.SetLineStyle(valrinex.prochart.chart.Gc.LINE_SOLID); break;
 
-					case 2: 
-						parentStudy.gc.SetLineStyle(1); break;
+					case DOTTED: 
+						parentStudy.gc.SetLineStyle(valrinex.prochart.chart.Gc.LINE_DOT); break;
 
-					case 1: 
-						parentStudy.gc.SetLineStyle(0); break;
+					case DASHED: 
+						parentStudy.gc.SetLineStyle(valrinex.prochart.chart.Gc.LINE_DASH); break;
 				}
 
                 parentStudy.gc.DrawLine(g, hlStartPoint, hlEndPoint);

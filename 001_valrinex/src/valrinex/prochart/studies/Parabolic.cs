@@ -31,7 +31,7 @@ public class Parabolic:Study {
     protected internal override void InitializeIndicators() {
 	SetDefaultName(defaultName);
 	Indicator i=new Indicator(this,indicatorNames[0]);
-	i.SetStyle(3);
+	i.SetStyle(Indicator.DOT);
 	i.SetColor(Color.black);
 	i.SetDefaultProperties();
 	AddIndicator(i);

@@ -144,7 +144,7 @@ namespace valrinex.prochart.studies {
 			double[] values = displayValues;
 			
 			// Line style -1 and width 2 apply to all arrows drawn in the loop.
-			gc.SetLineStyle(-1);
+			gc.SetLineStyle(valrinex.prochart.chart.Gc.LINE_SOLID);
 			gc.SetLineWidth(2);
 			for (int i = 1; i < values.Length; i++)
 			{

@@ -15,7 +15,7 @@ namespace valrinex.prochart.studies
 		{
 			SetDefaultName(defaultName);
 			Indicator indicator = new Indicator(this, indicatorNames[0]);
-			indicator.SetStyle(3);
+			indicator.SetStyle(Indicator.DOT);
 			indicator.SetColor(net.awt.Color.magenta);
 			indicator.SetDefaultProperties();
 			AddIndicator(indicator);

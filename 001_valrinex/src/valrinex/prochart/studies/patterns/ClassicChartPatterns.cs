@@ -630,7 +630,7 @@ namespace valrinex.prochart.studies.patterns
             if (zigZags == null) return;
             // Saves the current line style so it can be put back after the necklines are drawn.
             int lineStyle = gc.GetLineStyle();
-            gc.SetLineStyle(1);
+            gc.SetLineStyle(valrinex.prochart.chart.Gc.LINE_DOT);
             for (int a = 0; a < zigZags.Count; a++)
             {
                 Pattern p = (Pattern)zigZags[a];
@@ -810,7 +810,7 @@ namespace valrinex.prochart.studies.patterns
 
             if (zigZags == null) return;
             int lineStyle = gc.GetLineStyle();
-            gc.SetLineStyle(1);
+            gc.SetLineStyle(valrinex.prochart.chart.Gc.LINE_DOT);
             for (int a = 0; a < zigZags.Count; a++)
             {
                 Pattern p = (Pattern)zigZags[a];
@@ -1155,14 +1155,14 @@ namespace valrinex.prochart.studies.patterns
             topExtension = prediction;
 
             // Extensions are drawn in line style 1, and style -1 is set again afterwards.
-            gc.SetLineStyle(1);
+            gc.SetLineStyle(valrinex.prochart.chart.Gc.LINE_DOT);
             p1 = gt.Point(iEnd, bottomEnd);
             p2 = gt.Point(iEnd + extensionEnd, bottomExtension);
             gc.DrawLine(g,p1, p2);
             p1 = gt.Point(iEnd, topEnd);
             p2 = gt.Point(iEnd + extensionEnd, topExtension);
             gc.DrawLine(g,p1, p2);
-            gc.SetLineStyle(-1);
+            gc.SetLineStyle(valrinex.prochart.chart.Gc.LINE_SOLID);
 
             // p1 here is the top line's point at iEnd, so the rectangle covers only the main lines
             // and not the extensions.

@@ -175,7 +175,7 @@ namespace valrinex.prochart.studies.patterns {
 				hat.Point p1 = gt.Point(endX,endY);
 				hat.Point p2 = gt.Point(projectX,projectY);
 				// Line style 1 applies only to the neckline, and -1 is set back afterwards.
-				this.gc.SetLineStyle(1);
+				this.gc.SetLineStyle(Gc.LINE_DOT);
 				this.gc.DrawLine(g,p1,p2);
 				this.gc.SetLineStyle(- 1);
 			}

@@ -153,7 +153,7 @@ namespace valrinex.prochart.studies.patterns {
 			// Line style 1 applies to the necklines only, and the saved style is restored after
 			// the loop.
 			int lastLineStyle = gc.GetLineStyle();
-			gc.SetLineStyle(1);
+			gc.SetLineStyle(Gc.LINE_DOT);
 			//draw prediction lines for head and shoulders and reverse head and shoulders
 			for (int i = 0; i < zigZags.Count; i++) {
 				Pattern pattern = (Pattern) zigZags[i];

@@ -161,7 +161,7 @@ namespace valrinex.prochart.studies.patterns {
 			// Line style 1 applies to the necklines only, and the saved style is restored once all
 			// patterns are drawn.
 			int lastLineStyle = gc.GetLineStyle();
-			gc.SetLineStyle(1);
+			gc.SetLineStyle(Gc.LINE_DOT);
 			for (int i = 0; i < zigZags.Count; i++) {
 				Pattern pattern = (Pattern) zigZags[i];
 				System.Collections.ArrayList pips = pattern.pips;

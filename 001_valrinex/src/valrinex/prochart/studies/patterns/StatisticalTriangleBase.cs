@@ -930,7 +930,7 @@ namespace valrinex.prochart.studies.patterns
 				// before a is reused.
 				int xStart = a.x;
 				
-				gc.SetLineStyle(1);
+				gc.SetLineStyle(Gc.LINE_DOT);
 				a = gt.Point(w.end, w.bottomEnd);
 				b = gt.Point(w.extensionEnd, w.bottomExtension);
 				gc.DrawLine(g, a, b);
