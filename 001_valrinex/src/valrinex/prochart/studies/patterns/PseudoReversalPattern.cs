@@ -8,9 +8,9 @@
  * same pattern class.
  */
 using System;
-using hat = net.awt;
-using haet = net.awt.events;
-using hac = net.swing;
+using awt = net.awt;
+using events = net.awt.events;
+using swing = net.swing;
 using valrinex.prochart.chart;
 using valrinex.prochart.tools;
 using ILOG.J2CsMapping.Util;
@@ -47,11 +47,11 @@ namespace valrinex.prochart.studies.patterns {
 		/// per-segment test.
 		/// </summary>
 		private net.awt.Rectangle roughRectangle;
-		internal hat.Color color = hat.Color.gray;
+		internal awt.Color color = awt.Color.gray;
 		internal valrinex.prochart.chart.Gc gc = null;
 		internal string patternClass = "HeadAndShoulders";
         internal string definition = "";
-		internal hac.JPopupMenu menu = null;
+		internal swing.JPopupMenu menu = null;
 		public PseudoReversalPattern(valrinex.prochart.ChartPanel p,string definition):base(0,0,p) {
             this.definition = definition;
             
@@ -89,7 +89,7 @@ namespace valrinex.prochart.studies.patterns {
 			this.gc = new valrinex.prochart.chart.Gc(m_innerChart.GetGlobals());
 			this.gc.SetLineWidth(2);
 		}
-		public override bool Contains(hat.Point p) {
+		public override bool Contains(awt.Point p) {
 			// If no rectangle has been set yet, only the line test decides.
 			if (roughRectangle!=null) if (!roughRectangle.Contains(p)) return false;
 			if (!this.OverPatternLines(p)) return false;
@@ -97,7 +97,7 @@ namespace valrinex.prochart.studies.patterns {
 			return true;
 		}
 		
-		protected internal bool OverPatternLines(hat.Point p) {
+		protected internal bool OverPatternLines(awt.Point p) {
 			// Transformed points use an upward y axis, so the mouse y is flipped by maxY before it
 			// is compared.
 			int max = gc.GetGlobals().maxY;
@@ -105,8 +105,8 @@ namespace valrinex.prochart.studies.patterns {
 			int prev = 0;
 			for (int i = 1;i<this.pipLocations.Length;i++) {
 				if (this.pipLocations[i]==null) continue;
-				hat.Point p1 = gt.Point(this.transformedPipLocations[prev],this.pipPrices[i - 1]);
-				hat.Point p2 = gt.Point(this.transformedPipLocations[i],this.pipPrices[i]);
+				awt.Point p1 = gt.Point(this.transformedPipLocations[prev],this.pipPrices[i - 1]);
+				awt.Point p2 = gt.Point(this.transformedPipLocations[i],this.pipPrices[i]);
 				prev = i;
 				
 				// predY is the segment's height at the mouse x, extended along its slope, and a
@@ -118,10 +118,10 @@ namespace valrinex.prochart.studies.patterns {
 			return false;
 		}
 		
-		protected internal override void DoDraw(hat.Graphics2D g) {
+		protected internal override void DoDraw(awt.Graphics2D g) {
 			GeometryTransform gt = this.m_innerChart.priceWindow.GetGeometryTransform();
-			hat.Point p;
-			hat.Point q;
+			awt.Point p;
+			awt.Point q;
 			int minY = System.Int32.MaxValue;
 			int maxY = System.Int32.MinValue;
 			
@@ -172,8 +172,8 @@ namespace valrinex.prochart.studies.patterns {
 				double m = (beginY - endY) / (beginX - endX);
 				int projectX = beginX + (beginX - endX);
 				double projectY = beginY + m * (projectX - beginX);
-				hat.Point p1 = gt.Point(endX,endY);
-				hat.Point p2 = gt.Point(projectX,projectY);
+				awt.Point p1 = gt.Point(endX,endY);
+				awt.Point p2 = gt.Point(projectX,projectY);
 				// Line style 1 applies only to the neckline, and -1 is set back afterwards.
 				this.gc.SetLineStyle(Gc.LINE_DOT);
 				this.gc.DrawLine(g,p1,p2);
@@ -190,14 +190,14 @@ namespace valrinex.prochart.studies.patterns {
 				// With the last pivot at bar 200 and offsets 5 and 30, bars 205 to 230 are shaded.
 				int shadeStart = endLocation + this.projectionBoxStart;
 				int shadeEnd = endLocation + this.projectionBoxEnd;
-				hat.Point p1 = gt.Point(shadeStart,this.projectionBoxBottom);
-				hat.Point p2 = gt.Point(shadeEnd,this.projectionBoxTop);
+				awt.Point p1 = gt.Point(shadeStart,this.projectionBoxBottom);
+				awt.Point p2 = gt.Point(shadeEnd,this.projectionBoxTop);
 
 				
 				net.awt.Color origFill = this.gc.GetFillColor();
 				// The fill keeps the current hue at alpha 80, and the original fill is restored
 				// afterwards.
-				hat.Color fill = new hat.Color(origFill.GetRed(),origFill.GetGreen(),origFill.GetBlue(),80);
+				awt.Color fill = new awt.Color(origFill.GetRed(),origFill.GetGreen(),origFill.GetBlue(),80);
 				this.gc.SetFillColor(fill);
 				this.gc.FillRect(g,p1,p2);
 				this.gc.SetFillColor(origFill);
@@ -224,20 +224,20 @@ namespace valrinex.prochart.studies.patterns {
 			Console.Out.WriteLine("launch a dialog here to see more information, if you'd like");
 		}
 
-        public override void  Highlight(hat.Graphics g) { }
+        public override void  Highlight(awt.Graphics g) { }
 		/// <summary>
 		/// The menu is built once on first use and then reused; each item's action command is what
 		/// ActionPerformed switches on.
 		/// </summary>
-		public virtual void ShowPopupMenu(hat.AWTComponent c, int x, int y) {
+		public virtual void ShowPopupMenu(awt.AWTComponent c, int x, int y) {
 			if (menu == null) {
-				menu = new hac.JPopupMenu();
+				menu = new swing.JPopupMenu();
 				
-				hac.JMenuItem menuItem = new hac.JMenuItem(Strings.GetString("PseudoPattern.clearThisPatternMenuItem"));
+				swing.JMenuItem menuItem = new swing.JMenuItem(Strings.GetString("PseudoPattern.clearThisPatternMenuItem"));
 				menuItem.SetActionCommand("delete");
 				menuItem.AddActionListener(this);
 				this.menu.Add(menuItem);
-				menuItem = new hac.JMenuItem(Strings.GetString("PseudoPattern.scanAgainMenuItem"));
+				menuItem = new swing.JMenuItem(Strings.GetString("PseudoPattern.scanAgainMenuItem"));
 				menuItem.SetActionCommand("scan");
 				menuItem.AddActionListener(this);
 				this.menu.Add(menuItem);
@@ -245,7 +245,7 @@ namespace valrinex.prochart.studies.patterns {
 			menu.Show(c,x,y);
 		}
 		
-		public virtual void ActionPerformed(haet.ActionEvent e) {
+		public virtual void ActionPerformed(events.ActionEvent e) {
 			Console.Out.WriteLine("clearing");
 			string actionCommand = e.GetActionCommand();
 			if (actionCommand.Equals("delete")) {
