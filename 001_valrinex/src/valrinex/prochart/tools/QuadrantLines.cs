@@ -218,9 +218,9 @@ namespace valrinex.prochart.tools
 			// quarter offset is restored afterwards.
 			double tempShift = doubleShift;
 			doubleShift = high;
-			string testString = _getSaveString("QUA;");
+			string saveString = _getSaveString("QUA;");
 			doubleShift = tempShift;
-			return testString;
+			return saveString;
 		}
 	}
 }

@@ -224,22 +224,22 @@ namespace valrinex.prochart.tools
 				return ;
 			anchorOne = panel.DatumForPoint(firstMousePress, window);
 			anchorTwo = panel.DatumForPoint(p, window);
-			double doIt;
+			double higherPrice;
 			// Swaps prices so anchorOne holds the higher one; a press at 10 and a release at 12
 			// are swapped, while 12 then 10 are left as they are.
 			if (anchorTwo.GetY() > anchorOne.GetY())
 			{
-				doIt = anchorTwo.GetY();
+				higherPrice = anchorTwo.GetY();
 				anchorTwo.SetY(anchorOne.GetY());
-				anchorOne.SetY(doIt);
+				anchorOne.SetY(higherPrice);
 			}
-			System.DateTime doIt2;
+			System.DateTime laterTime;
 			// Compares the timestamps in milliseconds and swaps them so anchorOne is the earlier.
 			if (anchorOne.GetTimestamp().Value.Ticks / 10000 > anchorTwo.GetTimestamp().Value.Ticks / 10000)
 			{
-				doIt2 = anchorOne.GetTimestamp().Value;
+				laterTime = anchorOne.GetTimestamp().Value;
 				anchorOne.SetX(anchorTwo.GetTimestamp().Value.Ticks / 10000);
-				anchorTwo.SetX(doIt2.Ticks / 10000);
+				anchorTwo.SetX(laterTime.Ticks / 10000);
 			}
 			// Registers the tool as a background object in the window chosen at press time.
 			this.chart.AddBackgroundDrawObject(this, window);

@@ -579,12 +579,12 @@ namespace valrinex.prochart.studies.patterns
 			{
 				// The line is evaluated at x = i - start, matching the relative x values used when
 				// it was fitted in ExtractWedge.
-				double bob = intercept + slope * (i - start);
-				if (highs[i] > bob)
+				double lineValue = intercept + slope * (i - start);
+				if (highs[i] > lineValue)
 					highCntr++;
 				
 				
-				if (lows[i] < bob)
+				if (lows[i] < lineValue)
 					lowCntr++;
 			}
 			
@@ -603,12 +603,12 @@ namespace valrinex.prochart.studies.patterns
 			double endValue = vals[end];
 			
 			//eqn of line from start to end
-			double bob = (endValue - startValue) / (end - start);
+			double lineSlope = (endValue - startValue) / (end - start);
 			
 			double sumVals = 0;
 			for (int x = start, y = 0; x <= end; x++, y++)
 			{
-				double corrX = startValue + (y * bob);
+				double corrX = startValue + (y * lineSlope);
 				double diffHigh = highs[x] - corrX;
 				double diffLow = lows[x] - corrX;
 				
@@ -637,8 +637,8 @@ namespace valrinex.prochart.studies.patterns
 			double stdSum = 0;
 			for (int i = start; i <= end; i++)
 			{
-				double bob = (yVals[i] - mean);
-				stdSum += (bob * bob);
+				double deviation = (yVals[i] - mean);
+				stdSum += (deviation * deviation);
 			}
 			return System.Math.Sqrt((stdSum / (end - start)));
 		}
@@ -1676,20 +1676,20 @@ namespace valrinex.prochart.studies.patterns
 			stb.Append(extlen);
 			stb.Append("^");
 			
-			double[] bob = GetUntransformedPrediction(w);
+			double[] prediction = GetUntransformedPrediction(w);
 			if (w.completeAt != - 1)
 			{
 				// Prediction box edges are given as bar offsets from the formation's end. For
 				// example, end 30, completeAt 32 and a 20-bar span give offsets 2 and 22.
-				long pred1 = (int) bob[0] - w.end;
-				long pred2 = (int) bob[2] - w.end;
+				long pred1 = (int) prediction[0] - w.end;
+				long pred2 = (int) prediction[2] - w.end;
 				stb.Append(pred1.ToString());
 				stb.Append("^");
 				stb.Append(pred2.ToString());
 				stb.Append("^");
-				stb.Append(fmt.Format(bob[1]));
+				stb.Append(fmt.Format(prediction[1]));
 				stb.Append("^");
-				stb.Append(fmt.Format(bob[3]));
+				stb.Append(fmt.Format(prediction[3]));
 				stb.Append("^");
 			}
 			else
