@@ -12,27 +12,27 @@ namespace valrinex.prochart.studies
 	public class HorizontalLine : Indicator
 	{
 		/// <summary>The level, in the study's value units.</summary>
-		internal double value_ren;
+		internal double level;
 
 		public HorizontalLine(Study s, string name, double value, Color c) : base(s, name, c)
 		{
-			value_ren = value;
+			level = value;
 			SetDefaultProperties();
 		}
 
 		public double GetValue()
 		{
-			return value_ren;
+			return level;
 		}
 
 		public void SetValue(double value)
 		{
-			value_ren = value;
+			level = value;
 		}
 
 		public override double ValueAtIndex(int index)
 		{
-			return value_ren;
+			return level;
 		}
 
 		/// <summary>A line from the first displayed bar to the last; the INVISIBLE style draws nothing.</summary>
@@ -45,7 +45,7 @@ namespace valrinex.prochart.studies
 			gc.SetLineWidth(lineWidth);
 			// The indicator's SOLID, DASHED and DOTTED map to the graphics context's -1, 0 and 1.
 			gc.SetLineStyle(lineStyle - 1);
-			gc.DrawLine(g, t.Point(0, value_ren), t.Point(parentStudy.dataHandler.GetDisplayCount(), value_ren));
+			gc.DrawLine(g, t.Point(0, level), t.Point(parentStudy.dataHandler.GetDisplayCount(), level));
 			gc.SetLineStyle(Gc.LINE_SOLID);
 		}
 
@@ -55,11 +55,11 @@ namespace valrinex.prochart.studies
 		/// </summary>
 		public void DrawLabels(Graphics g, int x, int topEdge, int bottomEdge, GeometryTransform t)
 		{
-			int y = parentStudy.globals.maxY - t.Point(0, value_ren).y;
+			int y = parentStudy.globals.maxY - t.Point(0, level).y;
 			if (y < topEdge || y > bottomEdge)
 				return;
 			g.SetColor(GetColor());
-			g.DrawString(value_ren.ToString("0.##"), x, y + g.GetFontMetrics().GetAscent() / 2);
+			g.DrawString(level.ToString("0.##"), x, y + g.GetFontMetrics().GetAscent() / 2);
 		}
 	}
 }

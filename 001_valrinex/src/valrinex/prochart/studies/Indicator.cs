@@ -966,7 +966,7 @@ namespace valrinex.prochart.studies
 					span1 = new double[span2.Length];
 					for (int i = 0; i < span1.Length; i++)
 					{
-						span1[i] = ((HorizontalLine) fillBetweenIndicatorOne).value_ren;
+						span1[i] = ((HorizontalLine) fillBetweenIndicatorOne).level;
 					}
 				}
 				else if (fillBetweenIndicatorOne is MetaIndicator && ((MetaIndicator) fillBetweenIndicatorOne).calculationType == 7)
@@ -983,7 +983,7 @@ namespace valrinex.prochart.studies
 					span2 = new double[span1.Length];
 					for (int i = 0; i < span2.Length; i++)
 					{
-						span2[i] = ((HorizontalLine) fillBetweenIndicatorTwo).value_ren;
+						span2[i] = ((HorizontalLine) fillBetweenIndicatorTwo).level;
 					}
 				}
 				else if (fillBetweenIndicatorTwo is MetaIndicator && ((MetaIndicator) fillBetweenIndicatorTwo).calculationType == 7)

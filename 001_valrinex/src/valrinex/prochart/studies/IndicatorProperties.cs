@@ -18,7 +18,7 @@ namespace valrinex.prochart.studies
 		internal Color color = Color.black;
 		internal Color downColor = Color.red;
 		internal String name = "";
-		internal double value_ren = 0;
+		internal double level = 0;
 
 		/// <summary> constructor
 		///
@@ -37,15 +37,15 @@ namespace valrinex.prochart.studies
 			downColor = ind.downColor;
 			name = ind.name;
 
-            // Only a HorizontalLine has a level to copy; for other indicators value_ren stays 0.
+            // Only a HorizontalLine has a level to copy; for other indicators level stays 0.
             if (ind is HorizontalLine)
             {
-                value_ren = ((HorizontalLine)ind).value_ren;
+                level = ((HorizontalLine)ind).level;
             }
 		}
 
 		/// <summary>
-		/// This constructor sets no level, so value_ren is 0.
+		/// This constructor sets no level, so level is 0.
 		/// </summary>
 		public IndicatorProperties(System.String name_, int style_, int lineWidth_, int lineStyle_, int markerStyle_, int spanFillStyle_, bool upDown, Color color_, Color dn)
 		{
