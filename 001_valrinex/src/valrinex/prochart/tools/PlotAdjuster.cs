@@ -139,7 +139,7 @@ namespace valrinex.prochart.tools
 					if(savedCursor == null)
 						savedCursor = cursor;
 					panel.SetPaintable(this);
-					panel.SetCursor(Cursor.GetPredefinedCursor(1));
+					panel.SetCursor(Cursor.GetPredefinedCursor(Cursor.HSPLIT_CURSOR));
 					plotAdjusterIndex = i;
 					return true;
 				}
