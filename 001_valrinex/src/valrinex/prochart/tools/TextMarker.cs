@@ -24,8 +24,7 @@ namespace valrinex.prochart.tools
 	{
 	
 		/// <summary>
-		/// Style codes: GetConfiguration and UpdateConfiguration use the literals 1, 2 and 3, which
-		/// must stay equal to these.
+		/// Style codes, as GetConfiguration reads and UpdateConfiguration sets them.
 		/// </summary>
 		public const int LEFT = 1;
 		public const int RIGHT = 2;
@@ -291,8 +290,8 @@ namespace valrinex.prochart.tools
 			c.AddItem(Strings.GetString("TextMarker.description"), userText);
 			c.AddItem(Strings.GetString("TextMarker.anchor"), anchor);
 			// Style is shown as two flags, so RIGHT appears as both flags false.
-			c.AddItem(Strings.GetString("TextMarker.left"), (style == 1));
-			c.AddItem(Strings.GetString("TextMarker.markOnly"), (style == 3));
+			c.AddItem(Strings.GetString("TextMarker.left"), (style == LEFT));
+			c.AddItem(Strings.GetString("TextMarker.markOnly"), (style == MARK));
 			c.AddItem(Strings.GetString("TextMarker.color"), color);
 			return c;
 		}
@@ -302,20 +301,20 @@ namespace valrinex.prochart.tools
 			userText = (System.String) tc.GetValue(Strings.GetString("TextMarker.description"));
 			anchor = (Datum) tc.GetValue(Strings.GetString("TextMarker.anchor"));
 			System.Object b = tc.GetValue(Strings.GetString("TextMarker.left"));
-			// Left gives 1 and anything else gives 2; a true markOnly then overrides either to 3.
+			// Left gives LEFT, anything else RIGHT; a true markOnly then overrides either to MARK.
 			// The keys must match the ones used in GetConfiguration, or the casts fail.
 			if (((System.Boolean) b))
 			{
-				style = 1;
+				style = LEFT;
 			}
 			else
 			{
-				style = 2;
+				style = RIGHT;
 			}
 			b = tc.GetValue(Strings.GetString("TextMarker.markOnly"));
 			if (((System.Boolean) b))
 			{
-				style = 3;
+				style = MARK;
 			}
 			color = (Color) tc.GetValue(Strings.GetString("TextMarker.color"));
 		}
