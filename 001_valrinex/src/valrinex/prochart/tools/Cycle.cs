@@ -132,10 +132,10 @@ namespace valrinex.prochart.tools {
                 else {
                     // Style 4 draws dashed and style 3 dotted through the Trendline helpers; any
                     // other value draws a solid line with a butt-capped stroke of lineWidth.
-                    if (this.lineStyle == 4) {
+                    if (this.lineStyle == Trendline.DASH) {
                         valrinex.prochart.tools.Trendline.DrawDashedLine(g, this.lineWidth, loc, top, loc, bottom);
                     }
-                    else if (this.lineStyle == 3) {
+                    else if (this.lineStyle == Trendline.DOT) {
                         valrinex.prochart.tools.Trendline.DrawDottedLine(g, this.lineWidth, loc, top, loc, bottom);
                     }
                     else {

@@ -114,11 +114,11 @@ namespace valrinex.prochart.tools
 		  float[] dashPattern = null;
 		  // Style 4 selects the dash pattern and style 3 the dot pattern; any other value keeps a
 		  // null pattern, which strokes a solid line.
-		  if (lineStyle == 4)
+		  if (lineStyle == Trendline.DASH)
 		  {
 			dashPattern = dashArray;
 		  }
-		  else if (lineStyle == 3)
+		  else if (lineStyle == Trendline.DOT)
 		  {
 			dashPattern = dotArray;
 		  }

@@ -507,9 +507,9 @@ namespace valrinex.prochart.tools
 			{
 				ClearDisplayList();
 				float[] dashArray = null;
-				if (lineStyle == 4)
+				if (lineStyle == Trendline.DASH)
 					dashArray = Trendline.dashArray;
-				else if (lineStyle == 3)
+				else if (lineStyle == Trendline.DOT)
 					dashArray = Trendline.dotArray;
 				net.awt.Stroke wideStroke = new net.awt.BasicStroke((lineWidth - 0.5f), net.awt.BasicStroke.CAP_BUTT, net.awt.BasicStroke.JOIN_MITER, 10f, dashArray, 0f);
 				((net.awt.Graphics2D)g).SetStroke(wideStroke);

@@ -83,9 +83,9 @@ namespace valrinex.prochart.tools
 				float[] dashArray = null;
 				// Style 4 selects the shared dash pattern and style 3 the dot pattern; any other
 				// value leaves a solid line.
-				if (lineStyle == 4)
+				if (lineStyle == Trendline.DASH)
 					dashArray = Trendline.dashArray;
-				else if (lineStyle == 3)
+				else if (lineStyle == Trendline.DOT)
 					dashArray = Trendline.dotArray;
 				net.awt.Stroke wideStroke = new net.awt.BasicStroke(lineWidth, net.awt.BasicStroke.CAP_BUTT, net.awt.BasicStroke.JOIN_MITER, 10f, dashArray, 0f);
 				((net.awt.Graphics2D)g).SetStroke(wideStroke);

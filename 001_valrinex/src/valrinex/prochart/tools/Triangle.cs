@@ -152,11 +152,11 @@ namespace valrinex.prochart.tools
 		{
 		  float[] dashPattern = null;
 		  // Style 4 dashes, style 3 dots, and any other value strokes a solid line.
-		  if (lineStyle == 4)
+		  if (lineStyle == Trendline.DASH)
 		  {
 			dashPattern = dashArray;
 		  }
-		  else if (lineStyle == 3)
+		  else if (lineStyle == Trendline.DOT)
 		  {
 			dashPattern = dotArray;
 		  }

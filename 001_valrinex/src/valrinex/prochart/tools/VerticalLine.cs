@@ -115,9 +115,9 @@ namespace valrinex.prochart.tools
 			// three markers show.
 			if (!highlight || isMoving)
 			{
-				if (lineStyle == 4)
+				if (lineStyle == Trendline.DASH)
 					Trendline.DrawDashedLine(g, lineWidth, loc, top, loc, bottom);
-				else if (lineStyle == 3)
+				else if (lineStyle == Trendline.DOT)
 					Trendline.DrawDottedLine(g, lineWidth, loc, top, loc, bottom);
 				else
 				{
