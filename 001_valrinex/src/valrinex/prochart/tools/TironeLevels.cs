@@ -210,10 +210,10 @@ namespace valrinex.prochart.tools
 			top = this.chart.GetGlobals().maxY;
 			
 			//get the geometry transform
-			transform = panel.GetWindowTransform(1);
+			transform = panel.GetWindowTransform(PRICE_WINDOW);
 			
 			//Set the clips
-			g = this.chart.GetClippedWindow(g, 1);
+			g = this.chart.GetClippedWindow(g, PRICE_WINDOW);
 			
 			//set the bar boundaries
 			startBar = Math.Min(latestBar, anchorBar);
@@ -297,13 +297,13 @@ namespace valrinex.prochart.tools
 		private net.awt.Point LimitPoint(net.awt.Point p)
 		{
 			//First check for bounds        
-			if (p.y < this.chart.GetWindow(1).GetRawTopEdge())
+			if (p.y < this.chart.GetWindow(PRICE_WINDOW).GetRawTopEdge())
 			{
-				p.y = this.chart.GetWindow(1).GetRawTopEdge();
+				p.y = this.chart.GetWindow(PRICE_WINDOW).GetRawTopEdge();
 			}
-			else if (p.y > this.chart.GetWindow(1).GetRawBottomEdge())
+			else if (p.y > this.chart.GetWindow(PRICE_WINDOW).GetRawBottomEdge())
 			{
-				p.y = this.chart.GetWindow(1).GetRawBottomEdge();
+				p.y = this.chart.GetWindow(PRICE_WINDOW).GetRawBottomEdge();
 			}
 			
 			// The same Point object is changed in place and returned.
@@ -328,14 +328,14 @@ namespace valrinex.prochart.tools
 				
 				//Make sure they are in a price Region
 				int window = this.chart.GetWindow(firstMousePress);
-				if (window != 1)
+				if (window != PRICE_WINDOW)
 					return MouseActionProcessor_Constants.ACTION_COMPLETE;
 				
 				//get the top of the chart
 				top = panel.GetSize().height;
 				
 				//get the geometry transform
-				transform = panel.GetWindowTransform(1);
+				transform = panel.GetWindowTransform(PRICE_WINDOW);
 				
 				//get the Highs and lows
 				highs = this.chart.GetDataHandler().GetTrimmedHighs();
@@ -360,7 +360,7 @@ namespace valrinex.prochart.tools
 				BuildTrendlines();
 				
 				//Add myself as a draw object
-				this.chart.AddForegroundDrawObject(this, 1);
+				this.chart.AddForegroundDrawObject(this, PRICE_WINDOW);
 				
 				return MouseActionProcessor_Constants.ACTION_COMPLETE;
 			}
@@ -585,7 +585,7 @@ namespace valrinex.prochart.tools
 			testLine.extendRight = extendRight;
 			testLine.extendLeft = false;
 			testLine.useLabel = useLabels;
-			testLine.lineStyle = 3;
+			testLine.lineStyle = Trendline.DOT;
 			testLine.lineWidth = lineWidth;
 			
 			trendlines.Add(testLine);
