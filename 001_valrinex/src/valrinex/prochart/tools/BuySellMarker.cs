@@ -27,7 +27,7 @@ namespace valrinex.prochart.tools
 		/// 1 for buy, 2 for sell; the marker is a sell unless a constructor or the configuration
 		/// picks buy.
 		/// </summary>
-		public int buyOrSell = 2;
+		public int buyOrSell = SELL;
 		internal const int BUY = 1;
 		internal const int SELL = 2;
 		internal int window = 0;

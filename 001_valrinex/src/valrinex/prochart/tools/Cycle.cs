@@ -24,7 +24,7 @@ namespace valrinex.prochart.tools {
         internal net.awt.Color color;
         internal string defaultDescription = valrinex.prochart.Strings.GetString("Cycle.defaultDescription");
         public int lineWidth = 1;
-        internal int lineStyle = 2;
+        internal int lineStyle = Trendline.LINE;
         internal valrinex.prochart.ChartPanel panel;
         internal valrinex.prochart.chart.FinanceChart chart;
         /// <summary>

@@ -103,11 +103,11 @@ dm1.SetY(a);
 valrinex.prochart.chart.Datum dm2=new valrinex.prochart.chart.Datum((style == EXPANSION?x3:x2), v[i], null);
 Trendline l=new Trendline(dm1, dm2, 0, cl, panel, window);
 if(i > 1||style == EXPANSION)
-l.lineStyle=3;
+l.lineStyle=Trendline.DOT;
 l.extendRight=extendRight;
 l.extendLeft=false;
 l.useLabel=useLabels;
-l.type=1;
+l.type=Trendline.FIBO;
 l.isFiboRetracement=style == RETRACEMENT||style == EXPANSION;
 l.descriptionString=defaultName + " " + f.Format(v[i]);
 if(style == EXPANSION)

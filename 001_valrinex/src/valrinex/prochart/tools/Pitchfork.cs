@@ -333,7 +333,7 @@ namespace valrinex.prochart.tools
 				return  ;
 			}
 			// set the line style and color..
-			lineStyle = 2;
+			lineStyle = LINE;
 			color = commandProcessor.GetNextTrendColor();
 			// check the boundaries for the baselines
 			dataHandler.AdjustAnchor(a1);

@@ -138,7 +138,7 @@ namespace valrinex.prochart.tools
 			t.extendLeft = false;
 			t.useLabel = useLabels;
 			t.lineWidth = lineWidth;
-			t.lineStyle = 3;
+			t.lineStyle = Trendline.DOT;
 			trendlines.Add(t);
 			
 			// Quarter lines sit doubleShift above and below the anchors' y. The high and low lines

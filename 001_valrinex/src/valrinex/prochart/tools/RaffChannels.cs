@@ -470,7 +470,7 @@ namespace valrinex.prochart.tools
 			t.extendRight = extendRight;
 			t.extendLeft = false;
 			t.useLabel = useLabels;
-			t.lineStyle = 3;
+			t.lineStyle = Trendline.DOT;
 			t.lineWidth = lineWidth;
 			trendlines.Add(t);
 			
@@ -482,7 +482,7 @@ namespace valrinex.prochart.tools
 			t.extendRight = extendRight;
 			t.extendLeft = false;
 			t.useLabel = useLabels;
-			t.lineStyle = 3;
+			t.lineStyle = Trendline.DOT;
 			t.lineWidth = lineWidth;
 			trendlines.Add(t);
 		}

@@ -380,10 +380,10 @@ namespace valrinex.prochart.tools {
                 int style = 0;
                 valrinex.prochart.tools.Trendline tl = new valrinex.prochart.tools.Trendline(first, second, style, color_0, this.panel, this.window);
                 if (i == 0) {
-                    tl.lineStyle = 2;
+                    tl.lineStyle = Trendline.LINE;
                 }
                 else {
-                    tl.lineStyle = 3;
+                    tl.lineStyle = Trendline.DOT;
                 }
                 // Lines never extend left; extend-right, labels, description and width are copied
                 // from the tool's settings.
