@@ -528,7 +528,6 @@ Public Class ClientManager
         req.dataType = Utils.GetRetailAccountsRequestDataType(Utils.BALANCEINFO_DATA)
         ClsGlobalConfig.Connection.MakeWebRequest(Utilities.WebRequests.retailAccounts, req)
 
-        ' XSP-3144
         If WhiteLabelSupport.WhiteLabelBoolean(WhiteLabelSupport.DataBaseItem.TradePanesShowTickets) Then
             ' The trade display is cleared only when the TradePanesShowTickets setting is on.
             ClsGlobalConfig.TradeDisplayManager.ClearDisplay(True)
