@@ -1877,7 +1877,7 @@ namespace valrinex.prochart
             int start = 0;
             if (innerChart.timeAxis.clippedStartIndex != null) start = innerChart.timeAxis.clippedStartIndex.Value;
             int end = dataHandler.GetDisplayCount() + commandProcessor.GetAfterBars();
-            if (innerChart.GetChartType() >= 8)
+            if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE)
             {
                 end = innerChart.timeAxis.dateTimeValues.Length;
             }
@@ -1893,7 +1893,7 @@ namespace valrinex.prochart
             // by SetTimeAxisBounds.
             configuringScrollbar = true;
             int m = dataHandler.GetDisplayCount() + commandProcessor.GetAfterBars();
-            if (innerChart.GetChartType() >= 8) m = innerChart.timeAxis.dateTimeValues.Length;
+            if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE) m = innerChart.timeAxis.dateTimeValues.Length;
 
             if (guiConnector != null) guiConnector.ConfigureScrollbar(m, start, end);
             configuringScrollbar = false;
@@ -1907,7 +1907,7 @@ namespace valrinex.prochart
         public void ZoomAllIn()
         {
             int end = dataHandler.displayCount + commandProcessor.GetAfterBars();
-            if (innerChart.GetChartType() >= 8)
+            if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE)
             {
                 end = innerChart.timeAxis.dateTimeValues.Length;
             }
@@ -1931,7 +1931,7 @@ namespace valrinex.prochart
        public void ConfigureScrollbar(int startIndex, int endIndex)
        {
            int max = dataHandler.GetDisplayCount() + commandProcessor.GetAfterBars();
-           if (innerChart.GetChartType() >= 8) max = innerChart.timeAxis.dateTimeValues.Length;
+           if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE) max = innerChart.timeAxis.dateTimeValues.Length;
             configuringScrollbar = true;
             if (guiConnector != null) guiConnector.ConfigureScrollbar(max, startIndex, endIndex);
             configuringScrollbar = false;
@@ -1961,7 +1961,7 @@ namespace valrinex.prochart
                 if (innerChart.timeAxis.clippedStartIndex != null) start =
                         innerChart.timeAxis.clippedStartIndex.Value;
                 int range = dataHandler.GetDisplayCount() + commandProcessor.GetAfterBars();
-                if (innerChart.GetChartType() >= 8)
+                if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE)
                 {
                     range = innerChart.timeAxis.dateTimeValues.Length;
                 }
@@ -1993,7 +1993,7 @@ namespace valrinex.prochart
                 }
                 configuringScrollbar = true;
                 int max = dataHandler.GetDisplayCount() + commandProcessor.GetAfterBars();
-                if (innerChart.GetChartType() >= 8) max = innerChart.timeAxis.dateTimeValues.Length;
+                if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE) max = innerChart.timeAxis.dateTimeValues.Length;
                 if (guiConnector != null) guiConnector.ConfigureScrollbar(max, start, end);
                 configuringScrollbar = false;
                 // isZoomed clears only when the range runs from 0 to the scrollbar maximum.
@@ -2013,7 +2013,7 @@ namespace valrinex.prochart
         {
             if (guiConnector == null) return false;
             int dis = dataHandler.GetDisplayCount() + commandProcessor.GetAfterBars();
-            if (innerChart.GetChartType() >= 8) dis = innerChart.timeAxis.dateTimeValues.Length;
+            if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE) dis = innerChart.timeAxis.dateTimeValues.Length;
             if (dis == guiConnector.GetScrollbarVisibleAmount()) return true;
             return false;
         }
@@ -2031,7 +2031,7 @@ namespace valrinex.prochart
             if (guiConnector != null)
             {
                 configuringScrollbar = true;
-                if (innerChart.GetChartType() >= 8)
+                if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE)
                 {
                     innerChart.nonTimeWindow.pf.Calculate();
                     int val = innerChart.timeAxis.dateTimeValues.Length;
@@ -2321,7 +2321,7 @@ namespace valrinex.prochart
                 h = GetSize().height;
                 price = transform.YValue(h - ins0.y);
                 timestamp = dataHandler.GetTrimmedDateTimeValues()[barIndex].Value.Ticks / 10000L;
-          if (innerChart.GetChartType() >= 8)
+          if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE)
                 {
                     timestamp = innerChart.timeAxis.dateTimeValues[innerChart.BarAtLocation(ins0.x)].Value.Ticks / 10000L;
                 }
@@ -2385,7 +2385,7 @@ namespace valrinex.prochart
             int barIndex = innerChart.BarAtLocation(ins0.x);
             Transform transform = innerChart.GetWindow(window).GetGeometryTransform();
             ins0.x = transform.Point(barIndex, 0.0).x;
-      if (innerChart.GetChartType() >= 8) return ins0;
+      if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE) return ins0;
             int height = GetHeight();
             try
             {
@@ -2429,7 +2429,7 @@ namespace valrinex.prochart
             if (snapStyle == SNAP_NONE) return;
             int window = innerChart.GetWindow(ins0);
             if (window != 1) return;
-            if (innerChart.GetChartType() >= 8) return;
+            if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE) return;
             g.SetColor(net.awt.Color.RED);
             net.awt.Point ap = GetAssistedPoint(ins0);
             g.DrawRect(ap.x - 3, ap.y - 3, 6, 6);
@@ -2549,7 +2549,7 @@ namespace valrinex.prochart
         /// </summary>
         internal GeometryTransform GetSnapTransform()
         {
-        if (innerChart.GetChartType() >= 8) return innerChart.nonTimeWindow.GetGeometryTransform();
+        if (innerChart.GetChartType() >= FinanceChart.POINT_FIGURE) return innerChart.nonTimeWindow.GetGeometryTransform();
             else return innerChart.GetPriceWindow().GetGeometryTransform();
         }
         
@@ -2636,7 +2636,7 @@ namespace valrinex.prochart
                     }
                     currentPickable = null;
                 }
-                if (innerChart.GetChartType() < 8)
+                if (innerChart.GetChartType() < FinanceChart.POINT_FIGURE)
                 {
                     int studyLegend = innerChart.StudyLegendAt(p);
                     if (!(studyLegend == NONE))

@@ -274,7 +274,7 @@ namespace valrinex.prochart
 						// after them: 200 displayed bars with AFTER_BARS 5 give a scrollbar range
 						// of 205. Types 8 and up scroll over the time axis's dateTimeValues
 						// instead.
-						if (this.chart.GetChartType() < 8)
+						if (this.chart.GetChartType() < valrinex.prochart.chart.FinanceChart.POINT_FIGURE)
 							panel.GetGUIConnector().ConfigureScrollbar(panel.dataHandler.GetDisplayCount() + GetAfterBars(), 0, panel.dataHandler.GetDisplayCount() + GetAfterBars());
 						else
 							panel.GetGUIConnector().ConfigureScrollbar(this.chart.timeAxis.dateTimeValues.Length, 0, this.chart.timeAxis.dateTimeValues.Length);
@@ -1590,7 +1590,7 @@ namespace valrinex.prochart
 			// The current type is read before it changes. For the letters that select types below
 			// 8, zoom is cleared only when the previous type was 8 or higher; types 8 and up
 			// always clear zoom when a panel exists.
-			bool wasTime = this.chart.GetChartType() >= 8;
+			bool wasTime = this.chart.GetChartType() >= valrinex.prochart.chart.FinanceChart.POINT_FIGURE;
 			if (style.Equals("C"))
 			{
 				this.chart.SetChartType(0);
@@ -1665,7 +1665,7 @@ namespace valrinex.prochart
 			}
 			// Types 8 and up draw in the nonTimeWindow, which takes its settings from the tokens
 			// left after the style letter.
-			if (this.chart.GetChartType() >= 8)
+			if (this.chart.GetChartType() >= valrinex.prochart.chart.FinanceChart.POINT_FIGURE)
 			{
 				this.chart.nonTimeWindow.SetupProperties(st);
 			}

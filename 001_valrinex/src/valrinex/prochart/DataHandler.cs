@@ -711,7 +711,7 @@ namespace valrinex.prochart {
                         // For chart types below 8, the clipped window moves with the added bars:
                         // its start moves right by that many, and so does its end, but never past
                         // displayCount plus the after-bar count.
-                        if (this.chart.GetChartType() < 8) {
+                        if (this.chart.GetChartType() < FinanceChart.POINT_FIGURE) {
                             chartTypeAdjusted = true;
                             if (this.chart.timeAxis.clippedEndIndex != null) { // this needs to be jumped down, else there are no afterbars
                                   this.chart.timeAxis.clippedEndIndex = new System.Nullable<int>(Math.Min(displayCount + panel.commandProcessor.GetAfterBars(), this.chart.timeAxis.clippedEndIndex.Value + displayCountAdjustment));
@@ -826,7 +826,7 @@ namespace valrinex.prochart {
                 displayCount = currentMarketData.Count - requiredPreBars;
                 chart.timeAxis.RebuildDateTimeInformation();
 
-                if (chart.GetChartType() >= 8) // configure the pf, it's too expensive to calculate it if it isn't going to be used
+                if (chart.GetChartType() >= FinanceChart.POINT_FIGURE) // configure the pf, it's too expensive to calculate it if it isn't going to be used
                     chart.nonTimeWindow.pf.Calculate();
             } finally {
                 dataLock.ReleaseLock();
@@ -840,7 +840,7 @@ namespace valrinex.prochart {
                     // totalBars counts the displayed bars plus the empty after bars to the right;
                     // 105 bars and 20 after bars give 125 scrollbar positions.
                     int totalBars = displayCount + panel.commandProcessor.GetAfterBars();
-                    if (chart.GetChartType() >= 8) // use the entire dataset for non timeseries charts
+                    if (chart.GetChartType() >= FinanceChart.POINT_FIGURE) // use the entire dataset for non timeseries charts
                     {
                         totalBars = chart.timeAxis.dateTimeValues.Length; // changed to allow the generation work to be set by the time axes, based on how many counts were actually cut
                     }

@@ -180,7 +180,7 @@ namespace valrinex.prochart.tools
 				// The default end and the total count use the display count plus the after-bars,
 				// or the full time-axis length when the chart type is not below 8.
 				int end = panel.dataHandler.GetDisplayCount() + panel.commandProcessor.GetAfterBars();
-                if (!(this.chart.GetChartType() < 8))
+                if (!(this.chart.GetChartType() < FinanceChart.POINT_FIGURE))
                 {
                     end = this.chart.timeAxis.dateTimeValues.Length;
                 }
@@ -193,7 +193,7 @@ namespace valrinex.prochart.tools
 					end = this.chart.timeAxis.clippedEndIndex.Value;
 				
 				int count = panel.dataHandler.GetDisplayCount() + panel.commandProcessor.GetAfterBars();
-				if(!(this.chart.GetChartType() < 8))
+				if(!(this.chart.GetChartType() < FinanceChart.POINT_FIGURE))
 				{
 					count = this.chart.timeAxis.dateTimeValues.Length;
 				}
