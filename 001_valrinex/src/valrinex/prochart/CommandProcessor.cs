@@ -1593,73 +1593,73 @@ namespace valrinex.prochart
 			bool wasTime = this.chart.GetChartType() >= valrinex.prochart.chart.FinanceChart.POINT_FIGURE;
 			if (style.Equals("C"))
 			{
-				this.chart.SetChartType(0);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.CANDLE);
 				if (wasTime)
 					panel.ClearZoom();
 			}
 			else if (style.Equals("D"))
 			{
-				this.chart.SetChartType(1);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.DOT);
 				if (wasTime)
 					panel.ClearZoom();
 			}
 			else if (style.Equals("B"))
 			{
-				this.chart.SetChartType(2);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.BAR);
 				if (wasTime)
 					panel.ClearZoom();
 			}
 			else if (style.Equals("L"))
 			{
-				this.chart.SetChartType(3);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.LINE);
 				if (wasTime)
 					panel.ClearZoom();
 			}
 			else if (style.Equals("H"))
 			{
-				this.chart.SetChartType(5);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.HISTO);
 				if (wasTime)
 					panel.ClearZoom();
 			}
 			else if (style.Equals("I"))
 			{
-				this.chart.SetChartType(6);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.INVISIBLE);
 				if (wasTime)
 					panel.ClearZoom();
 			}
 			else if (style.Equals("S"))
 			{
-				this.chart.SetChartType(4);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.STEP);
 				if (wasTime)
 					panel.ClearZoom();
 			}
 			else if (style.Equals("A"))
 			{
-				this.chart.SetChartType(7);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.HEIKEN_ASHI);
 				if (wasTime)
 					panel.ClearZoom();
 			}
 			else if (style.Equals("P"))
 			{
-				this.chart.SetChartType(8);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.POINT_FIGURE);
 				if (panel != null)
 					panel.ClearZoom();
 			}
 			else if (style.Equals("R"))
 			{
-				this.chart.SetChartType(9);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.RENKO);
 				if (panel != null)
 					panel.ClearZoom();
 			}
 			else if (style.Equals("K"))
 			{
-				this.chart.SetChartType(10);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.KAGI);
 				if (panel != null)
 					panel.ClearZoom();
 			}
 			else if (style.Equals("T"))
 			{
-				this.chart.SetChartType(11);
+				this.chart.SetChartType(valrinex.prochart.chart.FinanceChart.LINE_BREAK);
 				if (panel != null)
 					panel.ClearZoom();
 			}

@@ -184,9 +184,9 @@ namespace valrinex.prochart.chart
 			// An interval of -1 forces type 3, a TechnicalLine. The cast further down that turns
 			// on bid/ask display depends on the representation being a TechnicalLine whenever the
 			// interval is -1.
-			if (dataHandler.chartInterval == -1 && this.chartType != 3)
+			if (dataHandler.chartInterval == -1 && this.chartType != FinanceChart.LINE)
 			{
-				this.SetChartType(3);
+				this.SetChartType(FinanceChart.LINE);
 			}
 
 			// The colour and style are re-read on every draw, so style changes take effect on the
