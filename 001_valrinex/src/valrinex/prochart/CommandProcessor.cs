@@ -1311,12 +1311,12 @@ namespace valrinex.prochart
 		/// Out-of-range indexes are ignored silently, so a bad CUS index changes nothing and raises
 		/// nothing.
 		/// </summary>
-		public virtual void  SetDefault(int index, System.String value_Renamed)
+		public virtual void  SetDefault(int index, System.String value)
 		{
 			
 			try
 			{
-				defaults[index] = value_Renamed;
+				defaults[index] = value;
 			}
 			catch (System.Exception exc)
 			{

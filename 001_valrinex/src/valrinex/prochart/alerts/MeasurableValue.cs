@@ -4,17 +4,17 @@
  */
 namespace valrinex.prochart.alerts {
     public class MeasurableValue : Measurable {
-        internal double value_ren;
-        public MeasurableValue(double value_ren) {
-            this.value_ren = value_ren;
+        internal double value;
+        public MeasurableValue(double value) {
+            this.value = value;
         }
 
         public virtual double ValueAtIndex(int index) {
-            return value_ren;
+            return value;
         }
 
-        public void SetValue(double value_ren) {
-            this.value_ren = value_ren;
+        public void SetValue(double value) {
+            this.value = value;
         }
     }
 }

@@ -34,26 +34,26 @@ namespace valrinex.prochart.chart
         internal bool usePriceColors = false;
 
         /// <summary>
-        /// The box's class marks its direction; value_ren holds the price level at which the box
+        /// The box's class marks its direction; level holds the price level at which the box
         /// was added.
         /// </summary>
         private class UpBox
         {
-            internal double value_ren = 0.0;
+            internal double level = 0.0;
 
             internal UpBox(double val)
             {
-                this.value_ren = val;
+                this.level = val;
             }
         }
 
         private class DownBox
         {
-            internal double value_ren = 0.0;
+            internal double level = 0.0;
 
             internal DownBox(double val)
             {
-                this.value_ren = val;
+                this.level = val;
             }
         }
 
@@ -196,7 +196,7 @@ namespace valrinex.prochart.chart
                 object colObj = columns[k];
                 bool isUpType = (colObj is Renko.UpBox);
 
-                double y = isUpType ? ((Renko.UpBox)colObj).value_ren : ((Renko.DownBox)colObj).value_ren;
+                double y = isUpType ? ((Renko.UpBox)colObj).level : ((Renko.DownBox)colObj).level;
 
                 net.awt.Point point = xfm.Point(k, isUpType ? y : y + boxSize);
                 // Flips y against the window height; each box is then filled from its upper level
@@ -296,7 +296,7 @@ namespace valrinex.prochart.chart
             {
                 object colObj = columns[bar];
                 bool isUpType = (colObj is Renko.UpBox);
-                double price = isUpType ? ((Renko.UpBox)colObj).value_ren : ((Renko.DownBox)colObj).value_ren;
+                double price = isUpType ? ((Renko.UpBox)colObj).level : ((Renko.DownBox)colObj).level;
 
                 String[] strs = new String[2];
                 strs[0] = priceFormat.Format(price);

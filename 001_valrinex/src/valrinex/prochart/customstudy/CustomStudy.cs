@@ -113,9 +113,9 @@ namespace valrinex.prochart.customstudy
 			AddIndicator(ind);
 		}
 		
-		public override void  AddProperty(System.String name, System.Object value_ren)
+		public override void  AddProperty(System.String name, System.Object value)
 		{
-			base.AddProperty(name, value_ren);
+			base.AddProperty(name, value);
 		}
 		
 		/// <summary>

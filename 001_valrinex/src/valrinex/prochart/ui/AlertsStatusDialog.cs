@@ -307,18 +307,18 @@ namespace valrinex.prochart.ui
             /// Tests types in a fixed order, and the first match wins. Plain strings from the ID,
             /// relationship and status columns reach the final ToString branch and show unchanged.
             /// </summary>
-            public override void SetValue(object value_ren)
+            public override void SetValue(object value)
             {
-                if (value_ren is valrinex.prochart.alerts.MeasurablePrice)
+                if (value is valrinex.prochart.alerts.MeasurablePrice)
                     SetText(Strings.GetString("AlertStatusDialog.price"));
-                else if (value_ren is valrinex.prochart.studies.Indicator)
+                else if (value is valrinex.prochart.studies.Indicator)
                 {
-                    string s = ((valrinex.prochart.studies.Indicator) value_ren).GetParentStudy().GetName() + "," + ((valrinex.prochart.studies.Indicator) value_ren).GetName();
+                    string s = ((valrinex.prochart.studies.Indicator) value).GetParentStudy().GetName() + "," + ((valrinex.prochart.studies.Indicator) value).GetName();
                     SetText(s);
                 }
-                else if (value_ren is valrinex.prochart.tools.Trendline)
+                else if (value is valrinex.prochart.tools.Trendline)
                 {
-                    valrinex.prochart.tools.Trendline tl = (valrinex.prochart.tools.Trendline) value_ren;
+                    valrinex.prochart.tools.Trendline tl = (valrinex.prochart.tools.Trendline) value;
                     // A trendline whose two anchors have the same Y is horizontal, so it is shown
                     // as the value label followed by that Y. With both anchors at 101.5, the text
                     // is the value label followed by the formatted 101.5.
@@ -331,36 +331,36 @@ namespace valrinex.prochart.ui
                         SetText(Strings.GetString("AlertStatusDialog.selectedLine"));
                     }
                 }
-                else if (value_ren is valrinex.prochart.alerts.MeasurableValue)
+                else if (value is valrinex.prochart.alerts.MeasurableValue)
                 {
                     SetText(Strings.GetString("AlertStatusDialog.pending"));
                 }
-                else if (value_ren is valrinex.prochart.tools.FixedVerticalLine)
+                else if (value is valrinex.prochart.tools.FixedVerticalLine)
                 {
-                    System.Nullable<System.DateTime> d = ((valrinex.prochart.tools.FixedVerticalLine) value_ren).anchor;
+                    System.Nullable<System.DateTime> d = ((valrinex.prochart.tools.FixedVerticalLine) value).anchor;
                     SetText(this.sdf.Format(d));
                 }
-                else if (value_ren is valrinex.prochart.alerts.MeasurableDate)
+                else if (value is valrinex.prochart.alerts.MeasurableDate)
                 {
                     SetText(Strings.GetString("AlertStatusDialog.currentDate"));
                 }
-                else if (value_ren is valrinex.prochart.alerts.MeasurableCurrentBar)
+                else if (value is valrinex.prochart.alerts.MeasurableCurrentBar)
                 {
                     SetText(Strings.GetString("AlertStatusDialog.currentBar"));
                 }
-                else if (value_ren is valrinex.prochart.alerts.MeasurableChartPattern)
+                else if (value is valrinex.prochart.alerts.MeasurableChartPattern)
                 {
-                    valrinex.prochart.alerts.MeasurableChartPattern m = (valrinex.prochart.alerts.MeasurableChartPattern) value_ren;
+                    valrinex.prochart.alerts.MeasurableChartPattern m = (valrinex.prochart.alerts.MeasurableChartPattern) value;
                     SetText(m.GetPatternName());
                 }
-                else if (value_ren is valrinex.prochart.alerts.MeasurableCandlestickPattern)
+                else if (value is valrinex.prochart.alerts.MeasurableCandlestickPattern)
                 {
-                    valrinex.prochart.alerts.MeasurableCandlestickPattern m = (valrinex.prochart.alerts.MeasurableCandlestickPattern) value_ren;
+                    valrinex.prochart.alerts.MeasurableCandlestickPattern m = (valrinex.prochart.alerts.MeasurableCandlestickPattern) value;
                     SetText(m.GetPatternName());
                 }
                 else
                 {
-                    SetText(value_ren.ToString());
+                    SetText(value.ToString());
                 }
             }
 
@@ -371,9 +371,9 @@ namespace valrinex.prochart.ui
             /// light gray (even rows) and (180,180,200) (odd rows). The row is looked up twice in
             /// the model for every cell.
             /// </summary>
-            public override net.swing.table.DefaultTableCellRenderer GetTableCellRendererComponent(JTable table, object value_ren, bool isSelected, bool hasFocus, int row, int column)
+            public override net.swing.table.DefaultTableCellRenderer GetTableCellRendererComponent(JTable table, object value, bool isSelected, bool hasFocus, int row, int column)
             {
-                net.swing.table.DefaultTableCellRenderer label = base.GetTableCellRendererComponent(table, value_ren, isSelected, hasFocus, row, column);
+                net.swing.table.DefaultTableCellRenderer label = base.GetTableCellRendererComponent(table, value, isSelected, hasFocus, row, column);
                 valrinex.prochart.alerts.Condition c = this.outer_AlertsStatusDialog.tableModel.GetConditionAt(row);
                 valrinex.prochart.alerts.Alert a = this.outer_AlertsStatusDialog.tableModel.GetAlertAt(row);
                 if (!a.active)

@@ -184,43 +184,43 @@ namespace valrinex.prochart.ui
             /// Indicator gives "study name,indicator name" with no space. A FixedVerticalLine gives
             /// its anchor formatted with sdf. Any other type falls back to its own ToString.
             /// </summary>
-            public string GetStringForMeasurable(object value_ren)
+            public string GetStringForMeasurable(object measurable)
             {
-                if (value_ren is valrinex.prochart.alerts.MeasurablePrice)
+                if (measurable is valrinex.prochart.alerts.MeasurablePrice)
                     return Strings.GetString("AlertDialog.value");
-                else if (value_ren is valrinex.prochart.studies.Indicator)
+                else if (measurable is valrinex.prochart.studies.Indicator)
                 {
-                    return ((valrinex.prochart.studies.Indicator) value_ren).GetParentStudy().GetName() + "," + ((valrinex.prochart.studies.Indicator) value_ren).GetName();
+                    return ((valrinex.prochart.studies.Indicator) measurable).GetParentStudy().GetName() + "," + ((valrinex.prochart.studies.Indicator) measurable).GetName();
                 }
-                else if (value_ren is valrinex.prochart.tools.Trendline)
+                else if (measurable is valrinex.prochart.tools.Trendline)
                 {
                     return Strings.GetString("AlertDialog.selectedLine");
                 }
-                else if (value_ren is valrinex.prochart.tools.FixedVerticalLine)
+                else if (measurable is valrinex.prochart.tools.FixedVerticalLine)
                 {
-                    return this.sdf.Format(((valrinex.prochart.tools.FixedVerticalLine) value_ren).anchor);
+                    return this.sdf.Format(((valrinex.prochart.tools.FixedVerticalLine) measurable).anchor);
                 }
-                else if (value_ren is valrinex.prochart.alerts.MeasurableDate)
+                else if (measurable is valrinex.prochart.alerts.MeasurableDate)
                 {
                     return Strings.GetString("AlertDialog.currentTime");
                 }
-                else if (value_ren is valrinex.prochart.alerts.MeasurableCurrentBar)
+                else if (measurable is valrinex.prochart.alerts.MeasurableCurrentBar)
                 {
                     return Strings.GetString("AlertStatusDialog.currentBar");
                 }
-                else if (value_ren is valrinex.prochart.alerts.MeasurableChartPattern)
+                else if (measurable is valrinex.prochart.alerts.MeasurableChartPattern)
                 {
-                    valrinex.prochart.alerts.MeasurableChartPattern m = (valrinex.prochart.alerts.MeasurableChartPattern) value_ren;
+                    valrinex.prochart.alerts.MeasurableChartPattern m = (valrinex.prochart.alerts.MeasurableChartPattern) measurable;
                     return m.GetPatternName();
                 }
-                else if (value_ren is valrinex.prochart.alerts.MeasurableCandlestickPattern)
+                else if (measurable is valrinex.prochart.alerts.MeasurableCandlestickPattern)
                 {
-                    valrinex.prochart.alerts.MeasurableCandlestickPattern m = (valrinex.prochart.alerts.MeasurableCandlestickPattern) value_ren;
+                    valrinex.prochart.alerts.MeasurableCandlestickPattern m = (valrinex.prochart.alerts.MeasurableCandlestickPattern) measurable;
                     return m.GetPatternName();
                 }
                 else
                 {
-                    return value_ren.ToString();
+                    return measurable.ToString();
                 }
             }
         }
