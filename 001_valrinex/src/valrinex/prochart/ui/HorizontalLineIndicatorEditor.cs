@@ -157,13 +157,13 @@ public class HorizontalLineIndicatorEditor : JPanel, ItemListener, ActionListene
 		// selection unchanged.
 		switch (ind.GetLineStyle())
 		{
-			case 0:
+			case valrinex.prochart.studies.Indicator.SOLID:
 				lineStyleChooser.SetSelectedItem(GetItemForName(lineStyleChooser, Strings.GetString("IndicatorEditor.lineSolid")));
 				break;
-			case 1:
+			case valrinex.prochart.studies.Indicator.DASHED:
 				lineStyleChooser.SetSelectedItem(GetItemForName(lineStyleChooser, Strings.GetString("IndicatorEditor.lineDashed")));
 				break;
-			case 2:
+			case valrinex.prochart.studies.Indicator.DOTTED:
 				lineStyleChooser.SetSelectedItem(GetItemForName(lineStyleChooser, Strings.GetString("IndicatorEditor.lineDotted")));
 				break;
 		}
@@ -185,9 +185,9 @@ public class HorizontalLineIndicatorEditor : JPanel, ItemListener, ActionListene
 		// name.
 		ImageIcon curStyle = (ImageIcon) lineStyleChooser.GetSelectedItem();
 		string curStyleName = curStyle.GetDescription();
-		if (curStyleName.Equals(Strings.GetString("IndicatorEditor.lineSolid"))) indicator.SetLineStyle(0);
-		else if (curStyleName.Equals(Strings.GetString("IndicatorEditor.lineDashed"))) indicator.SetLineStyle(1);
-		else if (curStyleName.Equals(Strings.GetString("IndicatorEditor.lineDotted"))) indicator.SetLineStyle(2);
+		if (curStyleName.Equals(Strings.GetString("IndicatorEditor.lineSolid"))) indicator.SetLineStyle(valrinex.prochart.studies.Indicator.SOLID);
+		else if (curStyleName.Equals(Strings.GetString("IndicatorEditor.lineDashed"))) indicator.SetLineStyle(valrinex.prochart.studies.Indicator.DASHED);
+		else if (curStyleName.Equals(Strings.GetString("IndicatorEditor.lineDotted"))) indicator.SetLineStyle(valrinex.prochart.studies.Indicator.DOTTED);
 		
 		// If the text cannot be parsed, the old value stays, while the width and style set above
 		// are still applied.

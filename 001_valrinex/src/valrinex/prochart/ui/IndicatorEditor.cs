@@ -182,27 +182,27 @@ namespace valrinex.prochart.ui
             // matching the plain string items.
             switch (ind.GetStyle())
             {
-                case 1:
+                case valrinex.prochart.studies.Indicator.BAR:
                     styleChooser.SetSelectedItem(Strings.GetString("IndicatorEditor.bar"));
                     break;
                 
-                case 0:
+                case valrinex.prochart.studies.Indicator.LINE:
                     styleChooser.SetSelectedItem(Strings.GetString("IndicatorEditor.line"));
                     break;
                 
-                case 5:
+                case valrinex.prochart.studies.Indicator.STEP:
                     styleChooser.SetSelectedItem(Strings.GetString("IndicatorEditor.step"));
                     break;
                 
-                case 2:
+                case valrinex.prochart.studies.Indicator.MOUNTAIN:
                     styleChooser.SetSelectedItem(Strings.GetString("IndicatorEditor.mountain"));
                     break;
                 
-                case 4:
+                case valrinex.prochart.studies.Indicator.INVISIBLE:
                     styleChooser.SetSelectedItem(Strings.GetString("IndicatorEditor.invisible"));
                     break;
                 
-                case 3:
+                case valrinex.prochart.studies.Indicator.DOT:
                     styleChooser.SetSelectedItem(Strings.GetString("IndicatorEditor.marker"));
                     break;
                 }
@@ -212,15 +212,15 @@ namespace valrinex.prochart.ui
             // GetItemForName, which only finds icon items and otherwise returns null.
             switch (ind.GetLineStyle())
             {
-                case 0:
+                case valrinex.prochart.studies.Indicator.SOLID:
                     lineStyleChooser.SetSelectedItem(GetItemForName(lineStyleChooser, Strings.GetString("IndicatorEditor.lineSolid")));
                     break;
                 
-                case 1:
+                case valrinex.prochart.studies.Indicator.DASHED:
                     lineStyleChooser.SetSelectedItem(GetItemForName(lineStyleChooser, Strings.GetString("IndicatorEditor.lineDashed")));
                     break;
                 
-                case 2:
+                case valrinex.prochart.studies.Indicator.DOTTED:
                     lineStyleChooser.SetSelectedItem(GetItemForName(lineStyleChooser, Strings.GetString("IndicatorEditor.lineDotted")));
                     break;
                 }
@@ -246,9 +246,9 @@ namespace valrinex.prochart.ui
             // The marker choice applies only to style 3 (marker), and line style and width only to
             // styles 0 (line) and 5 (step); UpdateIndicator repeats the same rule after each
             // change.
-            markerStyleChooser.SetEnabled(ind.GetStyle() == 3);
-            lineStyleChooser.SetEnabled(ind.GetStyle() == 0 || ind.GetStyle() == 5);
-            lineWidthChooser.SetEnabled(ind.GetStyle() == 0 || ind.GetStyle() == 5);
+            markerStyleChooser.SetEnabled(ind.GetStyle() == valrinex.prochart.studies.Indicator.DOT);
+            lineStyleChooser.SetEnabled(ind.GetStyle() == valrinex.prochart.studies.Indicator.LINE || ind.GetStyle() == valrinex.prochart.studies.Indicator.STEP);
+            lineWidthChooser.SetEnabled(ind.GetStyle() == valrinex.prochart.studies.Indicator.LINE || ind.GetStyle() == valrinex.prochart.studies.Indicator.STEP);
             upDownChooser.SetSelected(ind.UseUpDownColors());
             indicator = ind;
         }
@@ -266,17 +266,17 @@ namespace valrinex.prochart.ui
             // localized text the items were built from.
             string style = (string)styleChooser.GetSelectedItem();
             if (style.Equals(Strings.GetString("IndicatorEditor.bar")))
-                indicator.SetStyle(1);
+                indicator.SetStyle(valrinex.prochart.studies.Indicator.BAR);
             else if (style.Equals(Strings.GetString("IndicatorEditor.line")))
-                indicator.SetStyle(0);
+                indicator.SetStyle(valrinex.prochart.studies.Indicator.LINE);
             else if (style.Equals(Strings.GetString("IndicatorEditor.marker")))
-                indicator.SetStyle(3);
+                indicator.SetStyle(valrinex.prochart.studies.Indicator.DOT);
             else if (style.Equals(Strings.GetString("IndicatorEditor.step")))
-                indicator.SetStyle(5);
+                indicator.SetStyle(valrinex.prochart.studies.Indicator.STEP);
             else if (style.Equals(Strings.GetString("IndicatorEditor.mountain")))
-                indicator.SetStyle(2);
+                indicator.SetStyle(valrinex.prochart.studies.Indicator.MOUNTAIN);
             else if (style.Equals(Strings.GetString("IndicatorEditor.invisible")))
-                indicator.SetStyle(4);
+                indicator.SetStyle(valrinex.prochart.studies.Indicator.INVISIBLE);
             style = ((net.swing.ImageIcon)markerStyleChooser.GetSelectedItem()).GetDescription();
             if (style.Equals(Strings.GetString("IndicatorEditor.markerCircle")))
                 indicator.SetMarkerStyle(2);
@@ -291,18 +291,18 @@ namespace valrinex.prochart.ui
             net.swing.ImageIcon selectedLineStyleIcon = (net.swing.ImageIcon)lineStyleChooser.GetSelectedItem();
             string selectedLineStyle = selectedLineStyleIcon.GetDescription();
             if (selectedLineStyle.Equals(Strings.GetString("IndicatorEditor.lineSolid")))
-                indicator.SetLineStyle(0);
+                indicator.SetLineStyle(valrinex.prochart.studies.Indicator.SOLID);
             else if (selectedLineStyle.Equals(Strings.GetString("IndicatorEditor.lineDashed")))
-                indicator.SetLineStyle(1);
+                indicator.SetLineStyle(valrinex.prochart.studies.Indicator.DASHED);
             else if (selectedLineStyle.Equals(Strings.GetString("IndicatorEditor.lineDotted")))
-                indicator.SetLineStyle(2);
+                indicator.SetLineStyle(valrinex.prochart.studies.Indicator.DOTTED);
             indicator.SetUseUpDownColors(upDownChooser.IsSelected());
             // Re-applied here because a style change enables or disables the other choosers; for
             // example, switching to marker (3) enables the marker chooser and disables line style
             // and width.
-            markerStyleChooser.SetEnabled(indicator.GetStyle() == 3);
-            lineStyleChooser.SetEnabled(indicator.GetStyle() == 0 || indicator.GetStyle() == 5);
-            lineWidthChooser.SetEnabled(indicator.GetStyle() == 0 || indicator.GetStyle() == 5);
+            markerStyleChooser.SetEnabled(indicator.GetStyle() == valrinex.prochart.studies.Indicator.DOT);
+            lineStyleChooser.SetEnabled(indicator.GetStyle() == valrinex.prochart.studies.Indicator.LINE || indicator.GetStyle() == valrinex.prochart.studies.Indicator.STEP);
+            lineWidthChooser.SetEnabled(indicator.GetStyle() == valrinex.prochart.studies.Indicator.LINE || indicator.GetStyle() == valrinex.prochart.studies.Indicator.STEP);
             if (this.chart != null)
                 this.chart.RedrawChart();
         }
