@@ -1,7 +1,8 @@
 // Stand-in for the HierarchicalGrid library's grouping data source, which no registry serves.
-// Written from the project's callers (005_Processing ClsDisplayGridManager.4.vb/.5.vb): the source
-// names the table behind a tree grid and the columns whose group rows carry an aggregate of their
-// children. The grid's rows come from its nodes, so only the group columns are kept.
+// Written from the project's callers (005_Processing ClsDisplayGridManager.PositionGridsAndCommissions.vb
+// and .OrdersAndDoneTrades.vb): the source names the table behind a tree grid and the columns whose
+// group rows carry an aggregate of their children. The grid's rows come from its nodes, so only the
+// group columns are kept.
 using System.Collections.Generic;
 using System.Data;
 
