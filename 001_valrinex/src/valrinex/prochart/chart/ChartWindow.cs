@@ -670,7 +670,7 @@ namespace valrinex.prochart.chart
 
 				// For chartType 7, OHLC values come from the HeikenAshiCandle representation
 				// instead of the raw trimmed prices.
-				if (((PriceWindow)/**/this).chartType == 7)
+				if (((PriceWindow)/**/this).chartType == FinanceChart.HEIKEN_ASHI)
 				{
 					HeikenAshiCandle heikenAshiCandle = (HeikenAshiCandle)/**/((PriceWindow)/**/this).priceDataRepresentation;
 					

@@ -201,7 +201,7 @@ namespace valrinex.prochart.chart
 			// Type 1 (scatter) draws markers of size 4 with a transparent outline, filled in the
 			// price colour. All other types turn markers off and stroke and fill in the price
 			// colour.
-			if (this.chartType == 1)
+			if (this.chartType == FinanceChart.DOT)
 			{
 				gc.SetMarkerStyle(0);		 
 				gc.SetMarkerSize(4);
@@ -214,13 +214,13 @@ namespace valrinex.prochart.chart
 				gc.SetLineColor(this.priceColor);		  
                 gc.SetFillColor(this.priceColor);
 			}
-			if (this.chartType == 5)
+			if (this.chartType == FinanceChart.HISTO)
 			{
                 // Histogram bars are filled with the price colour at alpha 100 of 255, so grid and
                 // studies remain visible through them.
                 gc.SetFillColor(new Color(this.priceColor.GetRed(), this.priceColor.GetGreen(), this.priceColor.GetBlue(), 100));
 			}
-			if(this.chartType == 3)
+			if(this.chartType == FinanceChart.LINE)
 			{
 				gc.SetLineWidth(this.styleConstants.priceLineWidth);
 			}
