@@ -289,7 +289,7 @@ namespace valrinex.prochart.control {
         /// Captures the maximum and the owning connector so that SetMaximum can run later on the
         /// control's thread with the value from the time of the call.
         /// </summary>
-        public sealed class Anonymous_C1 : Runnable {
+        public sealed class ScrollbarMaximumSetter : Runnable {
             
             readonly ProChartGUIConnector outer_ProChartGUIConnector;
             
@@ -299,7 +299,7 @@ namespace valrinex.prochart.control {
                 this.outer_ProChartGUIConnector.scrollbar.SetMaximum(this.f_max);
             }
             
-            public Anonymous_C1(int max, ProChartGUIConnector proChartGUIConnector) {
+            public ScrollbarMaximumSetter(int max, ProChartGUIConnector proChartGUIConnector) {
                 this.outer_ProChartGUIConnector = proChartGUIConnector;
                 this.f_max = max;
             }
@@ -308,14 +308,14 @@ namespace valrinex.prochart.control {
         public virtual void SetScrollbarMaximum(int max) {
             // Returns without waiting, so a GetScrollbarMaximum call made right afterwards can
             // still see the old maximum.
-            SwingUtilities.InvokeLater(new ProChartGUIConnector.Anonymous_C1(max, this), this.scrollbar.netControl);
+            SwingUtilities.InvokeLater(new ProChartGUIConnector.ScrollbarMaximumSetter(max, this), this.scrollbar.netControl);
         }
         
         /// <summary>
         /// Captures the value and the owning connector so that SetValue can run later on the
         /// control's thread.
         /// </summary>
-        public sealed class Anonymous_C0 : Runnable {
+        public sealed class ScrollbarValueSetter : Runnable {
             
             readonly ProChartGUIConnector outer_ProChartGUIConnector;
             
@@ -325,7 +325,7 @@ namespace valrinex.prochart.control {
                 this.outer_ProChartGUIConnector.scrollbar.SetValue(this.f_val);
             }
             
-            public Anonymous_C0(int val, ProChartGUIConnector proChartGUIConnector) {
+            public ScrollbarValueSetter(int val, ProChartGUIConnector proChartGUIConnector) {
                 this.outer_ProChartGUIConnector = proChartGUIConnector;
                 this.f_val = val;
             }
@@ -333,7 +333,7 @@ namespace valrinex.prochart.control {
         
         public virtual void SetScrollbarValue(int val) {
             // Returns before the value is applied; the value is set when the queued Run executes.
-            SwingUtilities.InvokeLater(new ProChartGUIConnector.Anonymous_C0(val, this), this.scrollbar.netControl);
+            SwingUtilities.InvokeLater(new ProChartGUIConnector.ScrollbarValueSetter(val, this), this.scrollbar.netControl);
         }
         
         public virtual void SetScrollbarVisibleAmount(int amt) {
