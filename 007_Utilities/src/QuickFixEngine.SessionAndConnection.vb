@@ -102,11 +102,13 @@ Partial Public Class QuickFixEngine
                     ' Business rejects and order-cancel rejects are turned into error objects and
                     ' raised through QFEErrorEvent. The private constructor wires that event to
                     ' OnError.
-                    RaiseEvent QFEErrorEvent(ParseBusinessMessageReject(message))
+                    Dim qfe = ParseBusinessMessageReject(message)
+                    RaiseEvent QFEErrorEvent(qfe)
                 Case "Y"
                     ParseMarketDataRequestReject(message)
                 Case "9"
-                    RaiseEvent QFEErrorEvent(ParseOrderCancelReject(message))
+                    Dim e = ParseOrderCancelReject(message)
+                    RaiseEvent QFEErrorEvent(e)
                 Case "h"
                     ParseTradingSession(message)
                 Case "U14"
