@@ -496,7 +496,7 @@ Partial Public Class FrmMain
     ''' Toggles the menu check first, then makes the panel follow it. Showing a panel whose docking
     ''' is locked unlocks it, displays it if it is auto-hidden or not visible, then locks it again.
     ''' For example, a hidden locked panel gets unlock, Display, lock. Clearing the check closes the
-    ''' panel.
+    ''' panel. Both casts throw if the panel is not an NCaptionPanel.
     ''' </summary>
     Private Sub PanelVisibilityChange(ByRef panel As NDockingPanel, ByRef menuitem As NCommand)
         menuitem.Checked = Not menuitem.Checked ' toggle menu item checked state (do this first so banner popups have correct info)
@@ -511,14 +511,14 @@ Partial Public Class FrmMain
             If panel.DockState = DockState.AutoHide OrElse Not panel.Visible Then
                 ' display cancels hide
                 panel.ParentZone = Nothing
-                panel.Display()
+                CType(panel, NCaptionPanel).Display()
             End If
 
             If wasLocked Then
                 Utils.LockPanel(panel)
             End If
         Else
-            panel.Close()
+            CType(panel, NCaptionPanel).Close()
         End If
     End Sub
 
@@ -589,14 +589,14 @@ Partial Public Class FrmMain
                 PanelCharts = p
             End If
 
-            PanelCharts.Display()
+            DirectCast(PanelCharts, Nevron.UI.WinForm.Docking.NCaptionPanel).Display()
 
             p = PanelCharts
             Utils.LockPanel(p)
             PanelCharts = p
             ClsGlobalConfig.ChartContainer.ToolBarEnabled = ClsGlobalConfig.ChartContainer.Charts.Count > 0
         Else
-            PanelCharts.Close()
+            DirectCast(PanelCharts, Nevron.UI.WinForm.Docking.NCaptionPanel).Close()
         End If
     End Sub
 
