@@ -18,7 +18,7 @@ Partial Public Class FrmMain
     Private Sub ShowInstrumentGrid()
 
         If (PanelInstrumentGrid.ParentZone Is Nothing AndAlso
-            PanelInstrumentGrid.DockState = DockState.Hidden) Then
+            PanelInstrumentGrid.DockState = CType(8, DockState)) Then
             PanelInstrumentGrid.ParentZone = PanelInstrumentPanel.ParentZone
         End If
 
