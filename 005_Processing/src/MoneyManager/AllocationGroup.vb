@@ -218,15 +218,18 @@ Public Class AllocationGroup
 
     ''' <summary>
     ''' Builds the stored form "account=amount;" for each entry with a positive amount. Zero and
-    ''' negative amounts are dropped, so they disappear after a save and reload. The "0.####" format
-    ''' rounds to four decimals and writes a leading zero, e.g. 1.23456 gives "1.2346" and 0.25
-    ''' gives "0.25", using the invariant culture's decimal separator.
+    ''' negative amounts are dropped, so they disappear after a save and reload, and so is an amount
+    ''' too small to show at four decimals, which would otherwise be stored with no amount. The
+    ''' "#.####" format rounds to four decimals and writes no leading zero, e.g. 1.23456 gives
+    ''' "1.2346" and 0.25 gives ".25", using the current culture's decimal separator, which is the
+    ''' form ClientManager reads back from the same stored text when it allocates an order.
     ''' </summary>
     Public Function ToAllocationString() As String
         Dim query As IEnumerable(Of String) =
             From kvp In Allocations
-            Where kvp.Value > 0
-            Select String.Concat(kvp.Key, "=", kvp.Value.ToString("0.####", CultureInfo.InvariantCulture), ";")
+            Let amount = kvp.Value.ToString("#.####")
+            Where kvp.Value > 0 AndAlso amount <> String.Empty
+            Select String.Concat(kvp.Key, "=", amount, ";")
 
         Return String.Join("", query.ToArray())
     End Function
