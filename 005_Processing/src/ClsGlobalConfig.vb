@@ -379,16 +379,10 @@ Public Class ClsGlobalConfig
         ' AddOrUpdateConfig.
         Dim manager = New AutoProtectionConfigManager(New Dictionary(Of String, AutoProtectionConfig))
         Try
-            ' Each stored config is parsed on its own, so a parsing error is logged and skips only
-            ' that entry. The other configs are still added, and the enable flags below are still
-            ' applied.
-            For Each configString In WhiteLabelStringAESEncrypt(DataBaseItem.AUTO_PROTECT_CONFIGS).Split(SEP)
-                Try
-                    manager.AddOrUpdateConfig(ApplyPermissionsToConfig(
-                        AutoProtectionConfig.CreateFromSaveString(configString, manager.IsTakeProfitEnabledGetter, manager.IsStopLossEnabledGetter)))
-                Catch ex As Exception
-                    logger.AddLine(logger.MessageType.E_Error, "Exception loading auto protect config: " & ex.Message & vbNewLine & ex.StackTrace)
-                End Try
+            ' LoadAutoProtectConfigsFromDb skips, and logs, a stored config it can't read, so the
+            ' other configs are still added, and the enable flags below are still applied.
+            For Each config In LoadAutoProtectConfigsFromDb(manager.IsTakeProfitEnabledGetter, manager.IsStopLossEnabledGetter)
+                manager.AddOrUpdateConfig(config)
             Next
         Catch e As Exception
             logger.AddLine(logger.MessageType.E_Error, "Exception loading auto protect configs: " & e.Message & vbNewLine & e.StackTrace)
@@ -424,11 +418,20 @@ Public Class ClsGlobalConfig
     Public Shared Function LoadAutoProtectConfigsFromDb(takeProfitPips As BooleanGetter, stopLossPips As BooleanGetter) As IEnumerable(Of AutoProtectionConfig)
 
         ' All configs live in one encrypted stored string split on SEP: "a" gives one piece and
-        ' "a;b" gives two. Each piece is parsed with the manager's getters and then restricted by
-        ' ApplyPermissionsToConfig, lazily, as the caller enumerates.
+        ' "a;b" gives two. Each piece is parsed on its own with the manager's getters and then
+        ' restricted by ApplyPermissionsToConfig; a piece that can't be parsed is logged and left
+        ' out, so the pieces after it still load.
         Dim allConfigStrings As String() = WhiteLabelStringAESEncrypt(DataBaseItem.AUTO_PROTECT_CONFIGS).Split(SEP)
-        Return allConfigStrings.Select(Function(configString) ApplyPermissionsToConfig(
+        Dim configs As New List(Of AutoProtectionConfig)
+        For Each configString In allConfigStrings
+            Try
+                configs.Add(ApplyPermissionsToConfig(
                                 AutoProtectionConfig.CreateFromSaveString(configString, takeProfitPips, stopLossPips)))
+            Catch ex As Exception
+                logger.AddLine(logger.MessageType.E_Error, "Exception loading auto protect config: " & ex.Message & vbNewLine & ex.StackTrace)
+            End Try
+        Next
+        Return configs
 
     End Function
 
