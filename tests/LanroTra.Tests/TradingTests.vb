@@ -109,7 +109,7 @@ Namespace Global.LanroTra.Tests
             Dim before = TestEnvironment.OpenForms()
             _main.BeginInvoke(Sub() closeAll.PerformClick())
             Answer(before, DialogResult.Yes)
-            Assert.That(TestEnvironment.WaitFor(Function() Amount("AUD/USD") = 0 AndAlso Amount("USD/CAD") = 0), [Is].True)
+            Assert.That(TestEnvironment.WaitFor(Function() CInt(_main.Invoke(Function() ClsGlobalConfig.ClientManager.ActiveClient.NumberOfPositions())) = 0), [Is].True)
             SyncLock TestEnvironment.Trading.Lock
                 Assert.That(Book.Positions.Values.All(Function(p) p.Qty = 0) AndAlso Not Book.Orders.Any(Function(o) o.IsOpen), [Is].True)
             End SyncLock
