@@ -390,7 +390,7 @@ Partial Public Class FrmMain
             extraMenuItem = DirectCast(iter.Current, XmlNode)
             ' Any "image" attribute on this node turns the toolbar link button on. The button
             ' shows the decoded image, uses the menu label as its tooltip, and sends clicks to
-            ' LinkClicked.
+            ' LinkClicked, which opens the node's own "link", stored under that label.
             Dim mainMenuItemStr As String = GetMenuItem(extraMenuItem.Attributes.Item(0).Value)
 
             Dim attributesEnumerator As Integer
@@ -400,6 +400,8 @@ Partial Public Class FrmMain
                     cmdLinkMyWebsite.Properties.TooltipText = mainMenuItemStr
                     cmdLinkMyWebsite.Properties.Visible = True
                     AddHandler cmdLinkMyWebsite.Click, AddressOf LinkClicked
+                ElseIf extraMenuItem.Attributes.Item(attributesEnumerator).Name = "link" Then
+                    _extraMenuLinks.Item(mainMenuItemStr) = extraMenuItem.Attributes.Item(attributesEnumerator).Value
                 End If
             Next
 

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports Nevron.UI.WinForm.Controls
 Imports Nevron.UI.WinForm.Docking
 
@@ -53,6 +54,29 @@ Namespace Global.LanroTra.Tests
                 Assert.That(item.Checked, [Is].Not.EqualTo(checkedBefore), toggle)
                 TestEnvironment.Click(main, toggle)
             Next
+        End Sub
+
+        <Test>
+        Public Sub ImageLinkButtonOpensTheLinkOfItsMenu()
+            Dim main As FrmMain = TestEnvironment.MainWindow()
+            Dim opened As String = Path.Combine(TestEnvironment.Folder, "linkopened")
+            Dim link As String = Path.Combine(TestEnvironment.Folder, "link.sh")
+            File.WriteAllText(link, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
+            Diagnostics.Process.Start("chmod", "+x " & link).WaitForExit()
+            Dim image As New MemoryStream()
+            Using icon As New Drawing.Bitmap(16, 16)
+                icon.Save(image, Drawing.Imaging.ImageFormat.Png)
+            End Using
+            ' The applicationLinks setting of the theme file, which the start reads when it has one.
+            Dim links As New Xml.XmlDocument()
+            links.LoadXml(String.Format("<applicationLinks><menu name=""Site"" image=""{0}"" link=""{1}"" /></applicationLinks>", Convert.ToBase64String(image.ToArray()), link))
+            main.Invoke(Sub()
+                            Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+                            If TestEnvironment.Member(Of Collections.Hashtable)(main, "_extraMenuLinks") Is Nothing Then GetType(FrmMain).GetField("_extraMenuLinks", flags).SetValue(main, New Collections.Hashtable())
+                            GetType(FrmMain).GetMethod("AddExtraMenuItems", flags).Invoke(main, {links.DocumentElement})
+                        End Sub)
+            TestEnvironment.Click(main, "cmdLinkMyWebsite")
+            Assert.That(TestEnvironment.WaitFor(Function() File.Exists(opened)), [Is].True)
         End Sub
     End Class
 End Namespace
