@@ -3,7 +3,7 @@
  * timestamped events. Every write is flushed, so the text is in the file when the call returns.
  * The global log uses the prefix GLOBAL, and a session log builds its prefix from the session's
  * identifiers. With createGlobal false, or with the single-argument constructor, no files are
- * opened.
+ * opened and nothing is written.
  */
 using System.Linq;
 using System.Text;
@@ -127,6 +127,9 @@ namespace QuickFix
 
         private void AddText(FileStream fs, string value)
         {
+            // A log whose files were never opened writes nothing.
+            if (fs == null)
+                return;
             // GetBytes does not emit a byte order mark, so each write adds only the encoded text.
             UTF8Encoding encoding = new UTF8Encoding(true);
             byte[] sendBytes = encoding.GetBytes(value);
@@ -136,8 +139,10 @@ namespace QuickFix
 
         public void close()
         {
-            m_messages.Close();
-            m_event.Close();
+            if (null != m_messages)
+                m_messages.Close();
+            if (null != m_event)
+                m_event.Close();
         }
 
         private FileStream m_messages;

@@ -126,6 +126,17 @@ namespace QuickFix.Tests
             }
         }
 
+        [Test]
+        public void AGlobalLogNotCreatedTakesMessagesAndEventsAndWritesNothing()
+        {
+            string path = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+            Log log = new FileLogFactory(path).create(false);
+            log.onIncoming("8=FIX.4.4");
+            log.onOutgoing("8=FIX.4.4");
+            log.onEvent("Created session");
+            Assert.IsFalse(Directory.Exists(path));
+        }
+
         static Message News(string text)
         {
             Message message = new Message();
