@@ -24,6 +24,7 @@ namespace QuickFix
         {
             public Header() : base(new message_order<int>(message_order<int>.cmp_mode.header)) {}
             public Header(Message msg) : base(msg) {}
+            public Header(Header copy) : base(copy) {}
         }
 
         /// <summary>
@@ -34,6 +35,7 @@ namespace QuickFix
         {
             public Trailer() : base(new message_order<int>(message_order<int>.cmp_mode.trailer)) {}
             public Trailer(Message msg) : base(msg) {}
+            public Trailer(Trailer copy) : base(copy) {}
         }
 
         /// <summary>
@@ -104,12 +106,12 @@ namespace QuickFix
         }
 
         /// <summary>
-        /// The new message shares the source's Header and Trailer objects, so a later change to
-        /// either header shows in both; no body fields are passed to the base map.
+        /// The new message holds copies of the source's header, body and trailer fields and
+        /// groups, so a later change to either message does not show in the other.
         /// </summary>
-        public Message(Message copy) {
-            m_header = copy.m_header;
-            m_trailer = copy.m_trailer;
+        public Message(Message copy) : base(copy) {
+            m_header = new Header(copy.m_header);
+            m_trailer = new Trailer(copy.m_trailer);
             m_validStructure = copy.m_validStructure;
             m_field = copy.m_field;
         }

@@ -58,5 +58,17 @@ namespace QuickFix.Tests
             string badLength = text.Replace("\x01" + "9=", "\x01" + "9=1");
             Assert.Throws<InvalidMessage>(() => new Message(badLength, dictionary));
         }
+
+        [Test]
+        public void ACopyHoldsTheBodyAndAHeaderOfItsOwn()
+        {
+            string text = Frame(SecurityList);
+            Message message = new Message(text, new DataDictionary(Setup.DataDictionaryPath));
+            Message copy = new Message(message);
+
+            Assert.AreEqual(text, copy.toString());
+            copy.getHeader().setField(Tags.MsgSeqNum, "8");
+            Assert.AreEqual(text, message.toString());
+        }
     }
 }
