@@ -129,6 +129,23 @@ namespace ProChart.Tests
         }
 
         [Test]
+        public void RepulseWeighsThePeriodsLowestLowAndHighestHigh()
+        {
+            double[] closes = new double[152];
+            for (int i = 0; i < closes.Length; i++)
+                closes[i] = i % 2 == 0 ? 100 : 110;
+            ChartPanel panel = ChartFixture.Chart(closes);
+            panel.DoCommand("OSC;1;Repulse;5");
+            Oscillator repulse = panel.innerChart.GetOscillator(1);
+            repulse.Calculate();
+            // Over 5 periods the lowest low is 99 and the highest high 111, so bull less bear
+            // pressure of a bar closing at c is 100 (4c - 420) / c: 2000 / 110 on the last bar,
+            // -20 on the one before (each bar's own low and high would give 0). Their 25-bar
+            // average settles at (13 x last + 12 x previous) / 25.
+            Assert.AreEqual((13 * 2000.0 / 110 - 12 * 20) / 25, ((Indicator)repulse.GetIndicators()[0]).displayValues[99], 1e-3);
+        }
+
+        [Test]
         public void PivotPointsSeeNewYorkSummerTimeInJuly()
         {
             System.Reflection.MethodInfo dst = typeof(PivotPoints).GetMethod("isNycDaylightSavingTime",

@@ -1,7 +1,8 @@
 /*
- * Builds bullish and bearish pressure percentages for each bar from the close, the low, the high
- * and the open from periods - 1 bars back. It smooths each series with Utilities.GetXAverages over
- * five times the period and plots their difference, with a blue zero line as the reference.
+ * Builds bullish and bearish pressure percentages for each bar from the close, the period's lowest
+ * low and highest high, and the open from periods - 1 bars back. It smooths each series with
+ * Utilities.GetXAverages over five times the period and plots their difference, with a blue zero
+ * line as the reference.
  * GetPreBars requests the same five-times-period history that the smoothing window uses.
  */
 using net.awt;
@@ -56,14 +57,14 @@ namespace valrinex.prochart.studies
             double[] bvals = new double[closes.Length];
             double[] svals = new double[closes.Length];
             // Starting at periods keeps the open index i - (periods - 1) at 1 or above. With
-            // periods 5, close 100, low 98, high 102 and the open four bars back at 99, the bull
-            // value is 100 * (300 - 196 - 99) / 100 = 5 and the bear value is 100 * (99 + 204 -
-            // 300) / 100 = 3.
+            // periods 5, close 100, lowest low 98, highest high 102 and the open four bars back at
+            // 99, the bull value is 100 * (300 - 196 - 99) / 100 = 5 and the bear value is 100 *
+            // (99 + 204 - 300) / 100 = 3.
             for (int i = periods; i < closes.Length; i++)
             {
-                bvals[i] = 100.0 * (3.0 * closes[i] - 2.0 * lows[i] -
+                bvals[i] = 100.0 * (3.0 * closes[i] - 2.0 * hla[i] -
                     opens[i - (periods - 1)]) / closes[i];
-                svals[i] = 100.0 * (opens[i - (periods - 1)] + 2.0 * highs[i] - 3 * closes[i]) / closes[i];
+                svals[i] = 100.0 * (opens[i - (periods - 1)] + 2.0 * hha[i] - 3 * closes[i]) / closes[i];
             }
 
             double[] bUses = Utilities.GetXAverages(bvals, periods * 5);
