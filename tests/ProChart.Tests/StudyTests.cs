@@ -146,6 +146,22 @@ namespace ProChart.Tests
         }
 
         [Test]
+        public void PercentageChangePointsLeaveTheCallersValuesAsTheyAre()
+        {
+            ChartPanel panel = ChartFixture.Chart(Ramp(152, 100, 1));
+            panel.innerChart.PaintImage(new net.awt.image.BufferedImage(800, 600, 1), false);
+            valrinex.prochart.chart.GeometryTransform t = panel.innerChart.priceWindow.GetGeometryTransform();
+            t.SetPercentageChangeTransform(true);
+            t.SetPercentageChangeBaseValue(100);
+            double[] x = { 10, 20 };
+            double[] y = { 110, 120 };
+            net.awt.Point[] first = t.PointList(x, y);
+            // A redraw passes the same values again and gets the same points.
+            Assert.AreEqual(first[1].y, t.PointList(x, y)[1].y);
+            CollectionAssert.AreEqual(new double[] { 110, 120 }, y);
+        }
+
+        [Test]
         public void PivotPointsSeeNewYorkSummerTimeInJuly()
         {
             System.Reflection.MethodInfo dst = typeof(PivotPoints).GetMethod("isNycDaylightSavingTime",

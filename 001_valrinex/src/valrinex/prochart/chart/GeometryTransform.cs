@@ -49,8 +49,8 @@ namespace valrinex.prochart.chart {
 
 		public override net.awt.Point[] PointList(double[] x, double[] y) {
 			if (usePercentageChangeTransform) {
-				// Rewrites the caller's y array in place before mapping, so a second call would
-				// convert the values again.
+				// Converts a copy, so the caller's y array keeps its values for the next call.
+				y = (double[])y.Clone();
 				for (int i = 0; i < y.Length;i++) {
 					y[i] = (y[i] - percentageChangeBaseValue) / percentageChangeBaseValue;
 				}
