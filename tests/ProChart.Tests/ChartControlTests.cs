@@ -212,6 +212,17 @@ namespace ProChart.Tests
         }
 
         [Test]
+        public void SavedConditionsOnOpenHighAndLowComeBackFromTheirSaveString()
+        {
+            ChartPanel panel = app.GetChartPanel();
+            // High > close, low < close and open >= close, as the conditions write themselves.
+            app.DoCommand("CDS;Bar;0;^0;0;@H;@P;;^3;0;@L;@P;;^1;0;@O;@P;;");
+            valrinex.prochart.alerts.ConditionSet set = (valrinex.prochart.alerts.ConditionSet)panel.innerChart.conditionSets[0];
+            Assert.IsTrue(set.MatchesConditionAtIndex(panel.dataHandler.GetTrimmedClosePrices().Length - 1));
+            Assert.AreEqual("CDS;Bar;0;^0;0;@H;@P;;^3;0;@L;@P;;^1;0;@O;@P;;", set.GetSaveString());
+        }
+
+        [Test]
         public void TargetLinesStartAtTheThirdPressInThePriceWindow()
         {
             ChartPanel panel = app.GetChartPanel();

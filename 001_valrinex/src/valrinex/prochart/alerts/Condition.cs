@@ -278,10 +278,10 @@ namespace valrinex.prochart.alerts
 		}
 
 		/// <summary>
-		/// Decodes one '@' section into a live object on chartPanel's chart. P, D and B create new
-		/// measurables, while the other codes search existing patterns, lines or studies for an
-		/// exact match. A code or search that finds nothing logs the text and returns null; date or
-		/// number parse errors in F, V and T return null without logging.
+		/// Decodes one '@' section into a live object on chartPanel's chart. P, D, B, M, O, H and L
+		/// create new measurables, while the other codes search existing patterns, lines or studies
+		/// for an exact match. A code or search that finds nothing logs the text and returns null;
+		/// date or number parse errors in F, V and T return null without logging.
 		/// </summary>
 		private Measurable MeasurableForString(string str)
 		{
@@ -291,6 +291,9 @@ namespace valrinex.prochart.alerts
 				else if (a.Equals("D")) return new MeasurableDate(chartPanel.dataHandler);
 				else if (a.Equals("B")) return new MeasurableCurrentBar();
 				else if (a.Equals("M")) return new MeasurableVolume(chartPanel.dataHandler);
+				else if (a.Equals("O")) return new MeasurableOpen(chartPanel.dataHandler);
+				else if (a.Equals("H")) return new MeasurableHigh(chartPanel.dataHandler);
+				else if (a.Equals("L")) return new MeasurableLow(chartPanel.dataHandler);
 				else if (a.Equals("C"))
 			{
 				string p = configTk.NextToken();
