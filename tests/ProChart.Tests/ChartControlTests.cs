@@ -223,6 +223,28 @@ namespace ProChart.Tests
         }
 
         [Test]
+        public void DataLockReadsAsLockedWhileEitherOfTwoThreadsHoldsIt()
+        {
+            DataLock dataLock = app.GetChartPanel().dataHandler.dataLock;
+            int unmarked = 0;
+            System.Threading.ThreadStart takeTurns = delegate
+            {
+                for (int i = 0; i < 1000000; i++)
+                {
+                    dataLock.GetLock("test");
+                    if (!dataLock.IsLocked())
+                        System.Threading.Interlocked.Increment(ref unmarked);
+                    dataLock.ReleaseLock();
+                }
+            };
+            System.Threading.Thread other = new System.Threading.Thread(takeTurns);
+            other.Start();
+            takeTurns();
+            other.Join();
+            Assert.AreEqual(0, unmarked);
+        }
+
+        [Test]
         public void TargetLinesStartAtTheThirdPressInThePriceWindow()
         {
             ChartPanel panel = app.GetChartPanel();

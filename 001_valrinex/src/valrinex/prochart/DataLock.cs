@@ -32,9 +32,9 @@ namespace valrinex.prochart
 		
 		public void  ReleaseLock()
 		{
-			System.Threading.Monitor.Exit(this);
 			net.lang.ThreadUtils.notify(this);
 			isLocked = false;
+			System.Threading.Monitor.Exit(this);
 		}
 		
 		public bool IsLocked()
