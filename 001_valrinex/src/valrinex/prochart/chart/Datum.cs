@@ -60,8 +60,8 @@ namespace valrinex.prochart.chart
             this.low = low;
             this.open = open;
             this.close = close;
-            // Y mirrors close here, so GetY returns the close until SetY changes it.
-            this.y = close;
+            // Y stays unset here, so GetY returns the close, also after SetClose, until SetY
+            // changes it.
         }
 
 
