@@ -43,6 +43,29 @@ namespace ProChart.Tests
         }
 
         /// <summary>
+        /// The custom colour chosen from the study properties' down colour row gives the line its
+        /// down colour and leaves its main colour as it was.
+        /// </summary>
+        [Test]
+        public void CustomColourFromTheDownColourRowSetsTheDownColour()
+        {
+            ChartPanel panel = ChartFixture.Chart(new double[152]);
+            panel.DoCommand("STA;0;SimpleMovingAverage;20;0;0");
+            Study sma = panel.innerChart.GetStudy(0);
+            Indicator line = (Indicator)sma.GetIndicators()[0];
+            net.awt.Color main = line.GetColor();
+            IndividualStudyDialog dialog = new IndividualStudyDialog(panel, null);
+            dialog.SetCurrentStudy(sma);
+            // As the down colour row's Custom label sets up the shared colour dialog.
+            valrinex.prochart.ui.color.ColorPickerDialog custom = new valrinex.prochart.ui.color.ColorPickerDialog(panel.innerChart.styleConstants);
+            custom.SetValues(dialog.indicatorEditor.dnColorPicker);
+            custom.SetColor(net.awt.Color.green);
+            custom.ActionPerformed(new net.awt.events.ActionEvent(custom.okButton, net.awt.events.ActionEvent.ACTION_PERFORMED, ""));
+            Assert.AreEqual(net.awt.Color.green, line.GetDownColor());
+            Assert.AreEqual(main, line.GetColor());
+        }
+
+        /// <summary>
         /// Editing a saved time alert whose vertical line is on the chart: turning it into a
         /// price-against-value condition gives the value operand instead of an invalid cast.
         /// </summary>

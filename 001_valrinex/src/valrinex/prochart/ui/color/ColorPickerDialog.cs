@@ -147,7 +147,10 @@ namespace valrinex.prochart.ui.color
                 indexPicker.SetCurrentColor(currentColor);
                 if (indicator != null)
                 {
-                    indicator.SetColor(currentColor);
+                    if (!indexPicker.dnColor)
+                        indicator.SetColor(currentColor);
+                    else
+                        indicator.SetDownColor(currentColor);
                     if (chart != null)
                         chart.Repaint();
                 }
