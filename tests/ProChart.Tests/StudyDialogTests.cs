@@ -66,6 +66,19 @@ namespace ProChart.Tests
         }
 
         /// <summary>
+        /// A combo box given its row count before its items opens that many rows once they are in.
+        /// </summary>
+        [Test]
+        public void ComboRowCountSetBeforeItsItemsHoldsForTheItems()
+        {
+            net.swing.JComboBox combo = new net.swing.JComboBox();
+            combo.SetMaximumRowCount(8);
+            for (int i = 0; i < 12; i++)
+                combo.AddItem("Item " + i);
+            Assert.AreEqual(8 * combo.netCombo.ItemHeight, combo.netCombo.DropDownHeight);
+        }
+
+        /// <summary>
         /// Editing a saved time alert whose vertical line is on the chart: turning it into a
         /// price-against-value condition gives the value operand instead of an invalid cast.
         /// </summary>

@@ -259,13 +259,12 @@ namespace net {
 
 
             /// <summary>
-            /// The height is min(rowCount, current item count) times ItemHeight. For example,
-            /// rowCount 8 with 5 items of height 15 gives 75 pixels. The item count is read at call
-            /// time, so items added later do not enlarge the drop-down. The call needs at least one
-            /// item and a positive rowCount to give a nonzero height.
+            /// The height is rowCount times ItemHeight. For example, rowCount 8 with items of
+            /// height 15 gives 120 pixels; the drop-down shows up to that many rows, fewer when
+            /// there are fewer items, and items added later count too.
             /// </summary>
             public void SetMaximumRowCount(int rowCount) {
-                netCombo.DropDownHeight = Math.Min(rowCount, netCombo.Items.Count) * netCombo.ItemHeight;
+                netCombo.DropDownHeight = rowCount * netCombo.ItemHeight;
             }
 
 
