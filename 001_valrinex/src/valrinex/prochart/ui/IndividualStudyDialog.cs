@@ -236,7 +236,7 @@ namespace valrinex.prochart.ui
 		/// <summary>
 		/// Finds the study's position, by reference, in the chart's price-study list or oscillator
 		/// list. A CustomStudy is placed by IsPriceStudy and any other study by whether it is an
-		/// Oscillator. If the study is not found, nothing is sent.
+		/// Oscillator. If the study is not found, or it has no property values, nothing is sent.
 		/// </summary>
 		private void  UpdateCurrentStudyItem()
 		{
@@ -278,6 +278,7 @@ namespace valrinex.prochart.ui
 			Object[] currentPropertyValues = currentStudy.GetPropertyValues();
 			if (currentPropertyValues == null || currentPropertyValues.Length == 0)
 			{
+				return ;
 			}
 			Object[] newPropertyValues = new Object[currentPropertyValues.Length];
 			
