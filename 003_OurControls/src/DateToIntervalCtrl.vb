@@ -202,7 +202,7 @@ Public Class DateToIntervalCtrl
     ''' </summary>
     Public Sub IntervalChanged(ByVal timeType As Utilities.TimeIncrement, ByVal newInterval As Integer, Optional ByVal dataPoints As Integer = 200)
         Me._ignoreEvent = True
-        timeType = timeType
+        Me.TimeType = If(timeType = Utilities.TimeIncrement.HourIncrement, Utilities.Utils.Hours, If(timeType = Utilities.TimeIncrement.DayIncrement, Utilities.Utils.Days, Utilities.Utils.Minutes))
         Me.Interval = newInterval
 
         Dim daysToDL As Double

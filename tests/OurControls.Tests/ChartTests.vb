@@ -90,5 +90,15 @@ Namespace Global.OurControls.Tests
                 form.Close()
             End Try
         End Sub
+
+        <Test>
+        Public Sub HistoryStartCountsBarsOfTheTimeFrameItWasSwitchedTo()
+            Utilities.QuickFixEngine.ServerTime = Date.UtcNow
+            Using ctrl As New DateToIntervalCtrl()
+                ctrl.IntervalChanged(Utilities.TimeIncrement.HourIncrement, 1)
+                ctrl.FromDate = Date.Now.AddHours(-10).AddMinutes(-5)
+                Assert.AreEqual(10, ctrl.StartBar)
+            End Using
+        End Sub
     End Class
 End Namespace
