@@ -49,8 +49,6 @@ Public Class SetChartDateInterval
 
 #Region "Common form events"
     Private Sub btnApplyDate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApplyDate.Click
-        Me.DialogResult = Windows.Forms.DialogResult.OK
-
         Dim r As New dateRange(TimeFormat.FULL_DETAILS)
         r.SetRange(dateFromDay.Value, dateToDay.Value)
         ' The picker values are passed ByRef, so VB writes a clamped toDate back into dateToDay
@@ -61,6 +59,7 @@ Public Class SetChartDateInterval
             Else
                 _disp.DumpData(r)
             End If
+            Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
         Else
             lblError.Visible() = True
