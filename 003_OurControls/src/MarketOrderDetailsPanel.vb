@@ -126,7 +126,7 @@ Public Class MarketOrderDetailsPanel
    ' To prevent the one-click buttons from taking that many RTS queries each time the orders dialog is launched, the one-click amounts are stored
    ' in local member variables in this control when the dialog is first launched.  Then the buttons text are set using these values every
    ' time the dialog is launched thereafter.
-   Public Sub InitializeOneClickAssignments(ByVal oneClickAmounts As List(Of Integer), ByVal oneClickCodes As List(Of String))
+   Public Sub InitializeOneClickAssignments(ByVal oneClickAmounts As List(Of Long), ByVal oneClickCodes As List(Of String))
 
       ' Both lists must hold exactly three items, one per button; otherwise it throws before the
       ' stored list is replaced.
@@ -146,7 +146,7 @@ Public Class MarketOrderDetailsPanel
    ''' Expects at least three amounts and an existing list; each button keeps its code and only its
    ''' amount changes.
    ''' </summary>
-   Public Sub ResetOneClickAmounts(ByVal oneClickAmounts As List(Of Integer))
+   Public Sub ResetOneClickAmounts(ByVal oneClickAmounts As List(Of Long))
 
       Dim oneClickEventsNew As New List(Of OneClickEventArgs)
       For i As Integer = 0 To 2
@@ -206,7 +206,7 @@ Public Class MarketOrderDetailsPanel
 
    End Sub
 
-   Private Shared Function SetupOneClickButtonsText(ByVal sideText As String, ByVal amount As Integer) As String
+   Private Shared Function SetupOneClickButtonsText(ByVal sideText As String, ByVal amount As Long) As String
 
       ' Adds group separators and ends in 0 so that zero shows as "0"; under a comma-grouping
       ' culture, 100000 becomes "100,000".
@@ -259,11 +259,11 @@ Public Class OneClickEventArgs
 
    Inherits EventArgs
 
-   Public ReadOnly Amount As Integer
+   Public ReadOnly Amount As Long
    Public ReadOnly OriginatingString As String
 
 
-   Public Sub New(ByVal amountValue As Integer, ByVal originatingValue As String)
+   Public Sub New(ByVal amountValue As Long, ByVal originatingValue As String)
       Me.Amount = amountValue
       Me.OriginatingString = originatingValue
    End Sub

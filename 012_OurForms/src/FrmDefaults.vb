@@ -39,12 +39,11 @@ Public Class FrmDefaults
         QuickTradeAmount(_curr, 2) = lot2
         QuickTradeAmount(_curr, 3) = lot3
 
-        ' CInt raises OverflowException above 2,147,483,647, a value the controls' Maximum of
-        ' 10,000,000,000 allows.
-        Dim Amounts As New List(Of Integer)
-        Amounts.Add(CInt(LotCtrl1.Value))
-        Amounts.Add(CInt(LotCtrl2.Value))
-        Amounts.Add(CInt(LotCtrl3.Value))
+        ' Long holds every amount up to the controls' Maximum of 10,000,000,000.
+        Dim Amounts As New List(Of Long)
+        Amounts.Add(CLng(LotCtrl1.Value))
+        Amounts.Add(CLng(LotCtrl2.Value))
+        Amounts.Add(CLng(LotCtrl3.Value))
         panel.ResetOneClickAmounts(Amounts)
         Me.Close()
     End Sub

@@ -1336,12 +1336,12 @@ Partial Public Class FrmOrderTabbed
     ''' quick-trade amounts are paired by position with OneClickCodes.
     ''' </summary>
     Private Sub InitMarketOrderDetailsPanel()
-        Dim amounts As New List(Of Integer)
+        Dim amounts As New List(Of Long)
         ' Each quick amount is raised to at least the lot control's minimum, so 500 with a minimum
-        ' of 1000 shows as 1000. CInt throws OverflowException for results above Integer.MaxValue.
-        amounts.Add(CInt(Math.Max(ClsGlobalConfig.QuickTradeAmount(Me.Helper.Currency, 1), Me.LotCtrlAmount.Minimum)))
-        amounts.Add(CInt(Math.Max(ClsGlobalConfig.QuickTradeAmount(Me.Helper.Currency, 2), Me.LotCtrlAmount.Minimum)))
-        amounts.Add(CInt(Math.Max(ClsGlobalConfig.QuickTradeAmount(Me.Helper.Currency, 3), Me.LotCtrlAmount.Minimum)))
+        ' of 1000 shows as 1000.
+        amounts.Add(CLng(Math.Max(ClsGlobalConfig.QuickTradeAmount(Me.Helper.Currency, 1), Me.LotCtrlAmount.Minimum)))
+        amounts.Add(CLng(Math.Max(ClsGlobalConfig.QuickTradeAmount(Me.Helper.Currency, 2), Me.LotCtrlAmount.Minimum)))
+        amounts.Add(CLng(Math.Max(ClsGlobalConfig.QuickTradeAmount(Me.Helper.Currency, 3), Me.LotCtrlAmount.Minimum)))
 
         MarketOrderDetailsPanel1.InitializeOneClickAssignments(amounts, OneClickCodes)
         MarketOrderDetailsPanel1.ProtectionControl.InitSide(OrderFormHelper.TriggerSideFor(Utils.OppositeSide(Side)), Side)

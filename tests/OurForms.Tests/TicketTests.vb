@@ -178,5 +178,31 @@ Namespace Global.Processing.Tests.Tickets
                                        End Sub)
             Assert.That(Sent.Count, [Is].EqualTo(count))
         End Sub
+
+        <Test>
+        Public Sub SetDefaultsPutsAnAmountOverTwoBillionOnTheOneClickButton()
+            Dim form = Open("EUR/USD", Side.Buy, ModeType.Trade)
+            Dim before As ULong = ClsGlobalConfig.QuickTradeAmount("EUR/USD", 1)
+            Dim captions As New List(Of String)
+            Try
+                TestEnvironment.OnUiThread(Sub()
+                                               Find(Of Button)(form, "btnSetDefaults").PerformClick()
+                                               Dim defaults = Application.OpenForms.OfType(Of FrmDefaults)().First()
+                                               Find(Of lotCtrl)(defaults, "LotCtrl1").Amount = 3000000000UL
+                                               Find(Of Button)(defaults, "btnApplyDefault").PerformClick()
+                                               captions.Add(Find(Of Button)(form, "btnOneClickAmt1").Text)
+                                               form.Close()
+                                           End Sub)
+                ' A ticket opened afterwards starts with the new amount.
+                Dim again = Open("EUR/USD", Side.Buy, ModeType.Trade)
+                TestEnvironment.OnUiThread(Sub()
+                                               captions.Add(Find(Of Button)(again, "btnOneClickAmt1").Text)
+                                               again.Close()
+                                           End Sub)
+            Finally
+                ClsGlobalConfig.QuickTradeAmount("EUR/USD", 1) = before
+            End Try
+            Assert.That(captions, [Has].Count.EqualTo(2).And.All.EndsWith(3000000000L.ToString("#,##0")))
+        End Sub
     End Class
 End Namespace
