@@ -144,7 +144,8 @@ Public Class FrmClosePosition
             InitializeData()
             _formHelper.Initialize(LotCtrl1, False)
         Catch ex As Exception
-
+            ' As FrmProtectPosition, the caller that opens the form gets the error.
+            Throw
         End Try
     End Sub
     ''' <summary>

@@ -1,6 +1,7 @@
 Imports OurForms
 Imports OurControls
 Imports Utilities
+Imports TradeBaseClasses
 Imports Side = Utilities.QuickFixEngineConstants.SideType
 Imports T = Processing.Tests.Tickets.TicketTests
 
@@ -37,6 +38,21 @@ Namespace Global.Processing.Tests.Tickets
             Assert.That(order.OrderType, [Is].EqualTo(BaseOrderType.MarketOrder))
             Assert.That({order.Size, order.Side, order.WhenToExpire}, [Is].EqualTo({amount, Side.Sell, QF_TIF_GoodTillCancel}))
             StringAssert.EndsWith("C", order.ClientOrderId)
+        End Sub
+
+        <Test>
+        Public Sub CloseFormForAnIdTheTrackerDoesNotHoldIsNotBuilt()
+            Dim id As String = OpenPosition("USD/CHF")
+            Dim pricer = T.Model("USD/CHF").GetPriceHelper(Side.Sell)
+            Dim failure As Exception = Nothing
+            TestEnvironment.OnUiThread(Sub()
+                                           Try
+                                               ClsGlobalConfig.ViewFactory.CreateView(Utils.CLOSEFORM, New ArrayList From {pricer, "USD/CHF", id & "0", New Dictionary(Of String, positionItem), Side.Sell})
+                                           Catch ex As Exception
+                                               failure = ex
+                                           End Try
+                                       End Sub)
+            Assert.That(failure, [Is].InstanceOf(Of KeyNotFoundException))
         End Sub
 
         <TestCase("AUD/USD", True, False), TestCase("USD/CAD", False, True), TestCase("EUR/GBP", True, True)>
