@@ -685,33 +685,33 @@ Public Class ClsDataStorage
         Next
     End Sub
     ''' <summary>
-    ''' index counts bars by position from the oldest; when the series exists but the index is out
-    ''' of range, 0.0 is returned. GetLow, GetOpen and GetClose use the same lookup.
+    ''' index counts bars by position from the oldest; when the series is missing or the index is
+    ''' out of range, 0.0 is returned. GetLow, GetOpen and GetClose use the same lookup.
     ''' </summary>
     Public Function GetHigh(ByVal index As Integer, ByVal amount As Integer, ByVal incrementType As TimeIncrement) As Double
         Dim retstr As String = CStr(amount) & "_" & CStr(incrementType)
-        If m_flatSeriesStorage.ContainsKey(retstr) And index >= 0 And index < m_flatSeriesStorage(retstr).m_series.Count Then
+        If m_flatSeriesStorage.ContainsKey(retstr) AndAlso index >= 0 AndAlso index < m_flatSeriesStorage(retstr).m_series.Count Then
             Return m_flatSeriesStorage(retstr).m_series.Values(index).High
         End If
         Return 0.0
     End Function
     Public Function GetLow(ByVal index As Integer, ByVal amount As Integer, ByVal incrementType As TimeIncrement) As Double
         Dim retstr As String = CStr(amount) & "_" & CStr(incrementType)
-        If m_flatSeriesStorage.ContainsKey(retstr) And index >= 0 And index < m_flatSeriesStorage(retstr).m_series.Count Then
+        If m_flatSeriesStorage.ContainsKey(retstr) AndAlso index >= 0 AndAlso index < m_flatSeriesStorage(retstr).m_series.Count Then
             Return m_flatSeriesStorage(retstr).m_series.Values(index).Low
         End If
         Return 0.0
     End Function
     Public Function GetOpen(ByVal index As Integer, ByVal amount As Integer, ByVal incrementType As TimeIncrement) As Double
         Dim retstr As String = CStr(amount) & "_" & CStr(incrementType)
-        If m_flatSeriesStorage.ContainsKey(retstr) And index >= 0 And index < m_flatSeriesStorage(retstr).m_series.Count Then
+        If m_flatSeriesStorage.ContainsKey(retstr) AndAlso index >= 0 AndAlso index < m_flatSeriesStorage(retstr).m_series.Count Then
             Return m_flatSeriesStorage(retstr).m_series.Values(index).Open
         End If
         Return 0.0
     End Function
     Public Function GetClose(ByVal index As Integer, ByVal amount As Integer, ByVal incrementType As TimeIncrement) As Double
         Dim retstr As String = CStr(amount) & "_" & CStr(incrementType)
-        If m_flatSeriesStorage.ContainsKey(retstr) And index >= 0 And index < m_flatSeriesStorage(retstr).m_series.Count Then
+        If m_flatSeriesStorage.ContainsKey(retstr) AndAlso index >= 0 AndAlso index < m_flatSeriesStorage(retstr).m_series.Count Then
             Return m_flatSeriesStorage(retstr).m_series.Values(index).Close
         End If
         Return 0.0
@@ -800,7 +800,7 @@ Public Class ClsDataStorage
         ' example, bar 4 ends 10:25 and bar 5 ends 10:30, so 4 is returned.
         If m_flatSeriesStorage(retstr).m_series.Values(id).Ndate < updateDate Then
             Dim endval As Long = m_flatSeriesStorage(retstr).m_series.Count
-            While m_flatSeriesStorage(retstr).m_series.Values(id).Ndate < updateDate And id < endval
+            While id < endval AndAlso m_flatSeriesStorage(retstr).m_series.Values(id).Ndate < updateDate
                 id = id + 1
             End While
             id = id - 1

@@ -77,6 +77,10 @@ Public Class ClsDataStorageTests
             Assert.AreEqual({DataUpdateType.Bar, DataUpdateType.Bar, DataUpdateType.NewBar}, updates)
             Assert.AreEqual(5, fiveMin.Count())
             Assert.AreEqual(1.1003, fiveMin.GetData(4, ChartDataType.OPEN))
+
+            ' A date after the last bar gives the last position; a time frame it doesn't keep gives 0.
+            Assert.AreEqual(4, storage.GetRecordIdByDate(New Date(2024, 1, 6), 5, TimeIncrement.MinuteIncrement))
+            Assert.AreEqual(0.0, storage.GetHigh(0, 1, TimeIncrement.HourIncrement))
         Finally
             listener.Close()
         End Try
