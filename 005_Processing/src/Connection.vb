@@ -1112,7 +1112,11 @@ Public Class Connection
             ' out of thread callbacks need the UI thread for UI changes.  
             ' in order to process through the threads, we need meth that handles output for both threaded, and non-threaded conditions.
 
-            Consume(req)
+            Try
+                Consume(req)
+            Catch exs As Exception
+                logger.AddLine(logger.MessageType.Connection, "Exception in Connection/consumer: " & exs.Message & vbCrLf & exs.StackTrace)
+            End Try
 
         Loop While Not Me.Abort
     End Sub
