@@ -1918,9 +1918,10 @@ Public Class Connection
                             End If
                         ElseIf name.Equals("action") Then
                             action = Web.HttpUtility.UrlDecode(rssTextReader.ReadElementString)
+                        Else
+                            rssTextReader.Read()
                         End If
 
-                        rssTextReader.Read()
                         rssTextReader.MoveToContent()
                     End While
 

@@ -743,8 +743,7 @@ namespace TradingServer
                     new XElement("guid", HttpUtility.UrlEncode("news-" + x.i.ToString(Inv))),
                     new XElement("pubDate", x.time.ToString("R", Inv)),
                     new XElement("description", (string)x.n.Attribute("description"))))));
-            // One element a line, as feeds are written: the client's reader steps over the node
-            // after each element it reads.
+            // One element a line, as feeds are written.
             return rss.ToString();
         }
 

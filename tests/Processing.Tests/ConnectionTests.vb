@@ -24,5 +24,19 @@ Namespace Global.Processing.Tests
             RemoveHandler ClsGlobalConfig.Connection.ReceivedTrades, handler
             Assert.That(received.userID, [Is].EqualTo("demo"))
         End Sub
+
+        <Test>
+        Public Sub NewsFeedWithoutWhitespaceBetweenElementsKeepsEachItem()
+            Dim feed As String = "<rss version=""2.0""><channel><title>news</title>" &
+                "<item><title>First</title><link>news/0</link><guid>news-0</guid><pubDate>Mon, 01 Jun 2026 10:00:00 GMT</pubDate><description>One</description></item>" &
+                "<item><title>Second</title><link>news/1</link><guid>news-1</guid><pubDate>Mon, 01 Jun 2026 11:00:00 GMT</pubDate><description>Two</description></item>" &
+                "</channel></rss>"
+            Dim items As Dictionary(Of String, Object()) = Nothing
+            ClsGlobalConfig.NotificationModel.RegisterForNotification(Me, Models.NotificationType.News, Sub(n) items = CType(CType(n.info, NewsCalendarObject)._results1, Dictionary(Of String, Object())))
+            Dim process = GetType(Connection).GetMethod("ProcessNewsNoValidation", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            process.Invoke(ClsGlobalConfig.Connection, {New MemoryStream(Text.Encoding.UTF8.GetBytes(feed)), "test"})
+            Assert.That(items, [Is].Not.Null)
+            Assert.That(items.Values.Select(Function(item) CStr(item(3)) & "/" & CStr(item(4))), [Is].EquivalentTo({"First/One", "Second/Two"}))
+        End Sub
     End Class
 End Namespace
