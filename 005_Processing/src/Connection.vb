@@ -2039,6 +2039,7 @@ Public Class Connection
 
         RemoveHandler RetailWrapper.wTradeSummaryCompletedEvent, AddressOf OnTradeSummaryCompleted
         AddHandler RetailWrapper.wTradeSummaryCompletedEvent, AddressOf OnTradeSummaryCompleted
+        RemoveHandler RetailWrapper.wTradeSummaryFollowNyCompletedEvent, AddressOf OnTradeSummaryFollowNyCompleted
         AddHandler RetailWrapper.wTradeSummaryFollowNyCompletedEvent, AddressOf OnTradeSummaryFollowNyCompleted
 
         Dim tsr As tradeSummaryResponse = Nothing

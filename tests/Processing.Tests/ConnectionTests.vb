@@ -26,6 +26,27 @@ Namespace Global.Processing.Tests
         End Sub
 
         <Test>
+        Public Sub FollowNyTradeSummaryAskedTwiceRaisesReceivedTradesOncePerAnswer()
+            Assert.That(TestEnvironment.LogOn(), [Is].True)
+            Dim mapping As String = WhiteLabelSupport.PropertyMapping(WhiteLabelSupport.WhiteLabelItem.USE_TRADEDOWNLOAD_NY.ToString()).mapping
+            WhiteLabelSupport.SetUserProperty(mapping, "True", False)
+            Dim count As Integer = 0
+            Dim handler As Connection.ReceivedTradesEventHandler = Sub(ByRef response As tradeSummaryResponse) Interlocked.Increment(count)
+            AddHandler ClsGlobalConfig.Connection.ReceivedTrades, handler
+            Try
+                ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.TradeSummaryRqst, New tradeSummaryRequest())
+                Assert.That(TestEnvironment.WaitFor(Function() count > 0), [Is].True)
+                ClsGlobalConfig.Connection.MakeWebRequest(WebRequests.TradeSummaryRqst, New tradeSummaryRequest())
+                Assert.That(TestEnvironment.WaitFor(Function() count > 1), [Is].True)
+                Thread.Sleep(1000)
+                Assert.That(count, [Is].EqualTo(2))
+            Finally
+                RemoveHandler ClsGlobalConfig.Connection.ReceivedTrades, handler
+                WhiteLabelSupport.SetUserProperty(mapping, "", False)
+            End Try
+        End Sub
+
+        <Test>
         Public Sub NewsFeedWithoutWhitespaceBetweenElementsKeepsEachItem()
             Dim feed As String = "<rss version=""2.0""><channel><title>news</title>" &
                 "<item><title>First</title><link>news/0</link><guid>news-0</guid><pubDate>Mon, 01 Jun 2026 10:00:00 GMT</pubDate><description>One</description></item>" &
