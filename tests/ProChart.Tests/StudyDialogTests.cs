@@ -43,6 +43,25 @@ namespace ProChart.Tests
         }
 
         /// <summary>
+        /// A chart pattern value that does not parse keeps the pattern's value, and the values
+        /// after it stay with their own properties.
+        /// </summary>
+        [Test]
+        public void PatternDoneKeepsAValueThatDoesNotParseAndTheNextInItsPlace()
+        {
+            ChartPanel panel = ChartFixture.Chart(new double[152]);
+            panel.DoCommand("CHP;0;SpikeTop;7;40;0;-1");
+            Study pattern = panel.innerChart.GetChartPattern(0);
+            ChartPatternDialog dialog = new ChartPatternDialog(panel, null);
+            dialog.SetCurrentPattern((valrinex.prochart.studies.patterns.ChartPattern)pattern);
+            dialog.fields[0].SetText("-");
+            dialog.fields[1].SetText("30");
+            dialog.ActionPerformed(new net.awt.events.ActionEvent(dialog.doneButton, net.awt.events.ActionEvent.ACTION_PERFORMED, ""));
+            Assert.AreEqual(7, pattern.GetPropertyValues()[0]);
+            Assert.AreEqual(30, pattern.GetPropertyValues()[1]);
+        }
+
+        /// <summary>
         /// The custom colour chosen from the study properties' down colour row gives the line its
         /// down colour and leaves its main colour as it was.
         /// </summary>

@@ -309,7 +309,9 @@ namespace valrinex.prochart.ui
                         } 
                         catch (Exception) 
                         {
-
+                            // Text that is no number keeps the current value, so the values
+                            // after it stay in their own positions.
+                            parms[n] = props[n];
                         }
                     }
                 }
