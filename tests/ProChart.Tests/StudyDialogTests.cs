@@ -62,6 +62,25 @@ namespace ProChart.Tests
         }
 
         /// <summary>
+        /// The study properties dialog likewise keeps a value that does not parse and applies the
+        /// next value to its own property.
+        /// </summary>
+        [Test]
+        public void StudyDoneKeepsAValueThatDoesNotParseAndTheNextInItsPlace()
+        {
+            ChartPanel panel = ChartFixture.Chart(new double[152]);
+            panel.DoCommand("STA;0;SimpleMovingAverage;20;0;0");
+            Study sma = panel.innerChart.GetStudy(0);
+            IndividualStudyDialog dialog = new IndividualStudyDialog(panel, null);
+            dialog.SetCurrentStudy(sma);
+            dialog.fields[0].SetText("-");
+            dialog.fields[1].SetText("5");
+            dialog.ActionPerformed(new net.awt.events.ActionEvent(dialog.doneButton, net.awt.events.ActionEvent.ACTION_PERFORMED, ""));
+            Assert.AreEqual(20, sma.GetPropertyValues()[0]);
+            Assert.AreEqual(5, sma.GetPropertyValues()[1]);
+        }
+
+        /// <summary>
         /// The custom colour chosen from the study properties' down colour row gives the line its
         /// down colour and leaves its main colour as it was.
         /// </summary>

@@ -273,8 +273,9 @@ namespace valrinex.prochart.ui
 			}
 			if (id == - 1)
 				return ;
-			// Each property index j reads fields[j]. An empty field keeps the old value, while
-			// string and PriceType properties are always taken from the two choosers.
+			// Each property index j reads fields[j]. An empty field, or text that does not parse,
+			// keeps the old value, while string and PriceType properties are always taken from the
+			// two choosers.
 			Object[] currentPropertyValues = currentStudy.GetPropertyValues();
 			if (currentPropertyValues == null || currentPropertyValues.Length == 0)
 			{
@@ -337,6 +338,10 @@ namespace valrinex.prochart.ui
 					catch (System.Exception exc)
 					{
 					}
+					// A null from a failed parse keeps the old value, so the values after it stay
+					// in their own positions.
+					if (newPropertyValues[j] == null)
+						newPropertyValues[j] = currentPropertyValues[j];
 				}
 				else
 				{
