@@ -81,6 +81,16 @@ namespace ProChart.Tests
         }
 
         /// <summary>
+        /// An extra-indicators panel with no study takes a picked style without failing.
+        /// </summary>
+        [Test]
+        public void ExtraIndicatorStyleCanBePickedWithNoStudy()
+        {
+            MetaIndicatorPanel meta = new MetaIndicatorPanel();
+            Assert.DoesNotThrow(() => meta.indicatorStyleComboBox.SetSelectedIndex(1));
+        }
+
+        /// <summary>
         /// The custom colour chosen from the study properties' down colour row gives the line its
         /// down colour and leaves its main colour as it was.
         /// </summary>

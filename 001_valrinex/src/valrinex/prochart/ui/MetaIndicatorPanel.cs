@@ -166,10 +166,11 @@ public class MetaIndicatorPanel : JPanel, ListSelectionListener, ItemListener, A
     
     /// <summary>
     /// Handles picks in the style combo. Position 0 is the prompt, so it returns at once; this also
-    /// makes the reset to 0 below fire nothing further. Only state change 1 builds a panel.
+    /// makes the reset to 0 below fire nothing further. With no study it returns too, since every
+    /// new indicator and sub-panel reads the study. Only state change 1 builds a panel.
     /// </summary>
     public virtual void  ItemStateChanged(ItemEvent e) {
-        if (indicatorStyleComboBox.GetSelectedIndex() == 0)
+        if (indicatorStyleComboBox.GetSelectedIndex() == 0 || parentStudy == null)
             return ;
         if (e.GetStateChange() == 1) {
             AWTComponent[] comps = propertiesContainer.GetComponents();
@@ -177,8 +178,6 @@ public class MetaIndicatorPanel : JPanel, ListSelectionListener, ItemListener, A
                 propertiesContainer.Remove(comps[i]);
             PropertiesPanel newPanel = GetPropertiesPanel(indicatorStyleComboBox.GetSelectedItem());
             if (parentStudy != null) {
-                // When there is no study, the indicator is only listed and is not added to any
-                // study.
                 parentStudy.AddMetaIndicator(newPanel.metaIndicator);
             }
             propertiesContainer.Add((AWTComponent) newPanel);
