@@ -114,6 +114,8 @@ namespace ILOG.J2CsMapping.XML.Sax
 								}
 								break;
 							case XmlNodeType.Text:
+							case XmlNodeType.CDATA:
+							case XmlNodeType.SignificantWhitespace:
 								handler.Characters(reader.Value.ToCharArray(), 0, reader.Value.Length);
 								break;
 							case XmlNodeType.ProcessingInstruction:
@@ -126,15 +128,10 @@ namespace ILOG.J2CsMapping.XML.Sax
 							case XmlNodeType.Entity:
 								handler.SkippedEntity(reader.Name);
 								break;
-							// Attribute, CDATA, entity reference and significant whitespace nodes
-							// produce no callback.
+							// Attribute and entity reference nodes produce no callback.
 							case XmlNodeType.Attribute:
 								break;
-							case XmlNodeType.CDATA:
-								break;
 							case XmlNodeType.EntityReference:
-								break;
-							case XmlNodeType.SignificantWhitespace:
 								break;
 						}
 					}
