@@ -18,8 +18,8 @@ Public Class FullBookType
     ''' </summary>
     Private ReadOnly _topBookOffer As MarketDataItem
     ''' <summary>
-    ''' Every column is String, so quantities and rates are stored as text and converted only
-    ''' when the top of book is read.
+    ''' Quantities and rates are Decimal columns, so the views sort them by value; the other
+    ''' columns are String.
     ''' </summary>
     Private _bidTable As DataTable
     Private _offerTable As DataTable
@@ -118,12 +118,12 @@ Public Class FullBookType
         ' Column order here fixes the indices SortedView uses for bids: 0 entryid, 1 qtybid, 2
         ' cptybid, 3 bidpip, 4 bid.
         s1(0) = New DataColumn(BidTableColumns.entryid.ToString, GetType(String))
-        s1(1) = New DataColumn(BidTableColumns.qtybid.ToString, GetType(String))
+        s1(1) = New DataColumn(BidTableColumns.qtybid.ToString, GetType(Decimal))
         s1(2) = New DataColumn(BidTableColumns.cptybid.ToString, GetType(String))
         ' displays only 2 decimal placeds
         s1(3) = New DataColumn(BidTableColumns.bidpip.ToString, GetType(String))
-        ' full string
-        s1(4) = New DataColumn(BidTableColumns.bid.ToString, GetType(String))
+        ' full price
+        s1(4) = New DataColumn(BidTableColumns.bid.ToString, GetType(Decimal))
 
         ' The offer order differs from the bid order: 1 offerpip, 2 cptyoffer, 3 qtyoffer, 4
         ' offer. That is why _qtyCol is 3 for offers but 1 for bids, while the rate is at 4 on
@@ -132,9 +132,9 @@ Public Class FullBookType
         ' displays only 2 decimal places
         s2(1) = New DataColumn(OfferTableColumns.offerpip.ToString, GetType(String))
         s2(2) = New DataColumn(OfferTableColumns.cptyoffer.ToString, GetType(String))
-        s2(3) = New DataColumn(OfferTableColumns.qtyoffer.ToString, GetType(String))
-        ' full string
-        s2(4) = New DataColumn(OfferTableColumns.offer.ToString, GetType(String))
+        s2(3) = New DataColumn(OfferTableColumns.qtyoffer.ToString, GetType(Decimal))
+        ' full price
+        s2(4) = New DataColumn(OfferTableColumns.offer.ToString, GetType(Decimal))
 
 
         For i As Integer = 0 To NUM_COLUMNS - 1
@@ -298,9 +298,9 @@ Public Class FullBookType
 
     ''' <summary>
     ''' Gets the side's rate-sorted view through SortedView, which also sets _rateCol and
-    ''' _qtyCol, then reads row 0. If the first row holds bid "1.2345" and qty "2000000", Bid
+    ''' _qtyCol, then reads row 0. If the first row holds bid 1.2345 and qty 2000000, Bid
     ''' becomes 1.2345 and Amount becomes 2000000. An empty side gives 0 for both, so 0 means no
-    ''' quote. The text is parsed with CDec and CDbl under the current culture.
+    ''' quote.
     ''' </summary>
     Private Sub GetTopOfBook(ByVal sd As Utilities.QuickFixEngineConstants.ExecutionSide)
         Dim t As Utilities.ChartDataType = Utilities.ChartDataType.SellLevels

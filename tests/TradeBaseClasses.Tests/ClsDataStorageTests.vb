@@ -85,4 +85,15 @@ Public Class ClsDataStorageTests
             listener.Close()
         End Try
     End Sub
+
+    <Test>
+    Public Sub FullBookRanksRatesAndAmountsByValue()
+        Dim storage As New ClsDataStorage("USD/JPY", 3, MarketLevel.FullBook, 1, 2)
+        storage.ProcessMarketDataItems(New ArrayList From {
+            New MarketDataItem With {.Bid = 99.98D, .Amount = 2, .EntryId = "b1", .action = MarketDataItem.MDUPDATEACTION.New_, .BidLastUpdated = Date.UtcNow},
+            New MarketDataItem With {.Bid = 100.02D, .Amount = 10, .EntryId = "b2", .action = MarketDataItem.MDUPDATEACTION.New_, .BidLastUpdated = Date.UtcNow}})
+        ' The best bid is the higher rate, and the ladder puts the smaller amount first, shown as before.
+        Assert.AreEqual(100.02D, storage.TopOfBook.Bid)
+        Assert.AreEqual({"2.0", "10.0"}, storage.FullBook.BidViewByAmount.Cast(Of DataRowView)().Select(Function(r) CStr(r("qtybid"))).ToArray())
+    End Sub
 End Class
