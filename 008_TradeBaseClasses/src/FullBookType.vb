@@ -167,7 +167,7 @@ Public Class FullBookType
     ''' Returns either the live row found by trimmed entry id, or a new detached row that is not
     ''' yet in the table. For a live row existingrow is set True and the fields are overwritten
     ''' in place, which shows in the views at once. existingrow is never set False, so the
-    ''' caller must pass in False.
+    ''' caller must pass in False. A row that could not be built is returned as Nothing.
     ''' </summary>
     Private Function GetRowInfo(ByVal item As MarketDataItem, ByVal sd As Utilities.QuickFixEngineConstants.ExecutionSide, ByVal amountMultiplier As ULong, ByRef existingrow As Boolean) As DataRow
         Dim retrow As DataRow = Nothing
@@ -218,9 +218,9 @@ Public Class FullBookType
             End If
 
         Catch ex As Exception
-            ' Errors are logged and not rethrown, so the returned row may be Nothing or only
-            ' partly filled.
+            ' Errors are logged and not rethrown; Nothing tells Add to load no row.
             Foundation.logger.AddLine(Foundation.logger.MessageType.error, "Exception in fullBookType/GetRowInfo: " & ex.Message & vbNewLine & ex.StackTrace)
+            retrow = Nothing
         End Try
 
         Return retrow
@@ -236,7 +236,7 @@ Public Class FullBookType
         If sd = Utilities.QuickFixEngineConstants.ExecutionSide.Bid Then
             Dim retrow As DataRow
             retrow = GetRowInfo(item, Utilities.QuickFixEngineConstants.ExecutionSide.Bid, amountMultiplier, exist)
-            If Not exist Then
+            If Not exist AndAlso retrow IsNot Nothing Then
                 ' The detached row's values are copied in through ItemArray. With the primary
                 ' key set, LoadDataRow appends the row as new, and passing True accepts it so
                 ' its RowState is Unchanged. BeginLoadData and EndLoadData suspend
@@ -248,7 +248,7 @@ Public Class FullBookType
         Else
             Dim retrow As DataRow
             retrow = GetRowInfo(item, Utilities.QuickFixEngineConstants.ExecutionSide.Offer, amountMultiplier, exist)
-            If Not exist Then
+            If Not exist AndAlso retrow IsNot Nothing Then
                 _offerTable.BeginLoadData()
                 _offerTable.LoadDataRow(retrow.ItemArray, True)
                 _offerTable.EndLoadData()

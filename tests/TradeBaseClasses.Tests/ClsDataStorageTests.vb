@@ -87,7 +87,7 @@ Public Class ClsDataStorageTests
     End Sub
 
     <Test>
-    Public Sub FullBookRanksRatesAndAmountsByValue()
+    Public Sub FullBookRanksByValueAndLeavesOutAnEntryWithoutId()
         Dim storage As New ClsDataStorage("USD/JPY", 3, MarketLevel.FullBook, 1, 2)
         storage.ProcessMarketDataItems(New ArrayList From {
             New MarketDataItem With {.Bid = 99.98D, .Amount = 2, .EntryId = "b1", .action = MarketDataItem.MDUPDATEACTION.New_, .BidLastUpdated = Date.UtcNow},
@@ -95,5 +95,8 @@ Public Class ClsDataStorageTests
         ' The best bid is the higher rate, and the ladder puts the smaller amount first, shown as before.
         Assert.AreEqual(100.02D, storage.TopOfBook.Bid)
         Assert.AreEqual({"2.0", "10.0"}, storage.FullBook.BidViewByAmount.Cast(Of DataRowView)().Select(Function(r) CStr(r("qtybid"))).ToArray())
+        ' An entry that comes without an id is left out of the book.
+        storage.ProcessMarketDataItems(New ArrayList From {New MarketDataItem With {.Bid = 100.05D, .Amount = 1, .action = MarketDataItem.MDUPDATEACTION.New_, .BidLastUpdated = Date.UtcNow}})
+        Assert.AreEqual({100.02D, 2}, {storage.TopOfBook.Bid, storage.FullBook.BidViewByRate.Count})
     End Sub
 End Class
