@@ -786,6 +786,8 @@ Public Class ClsDataStorage
             Case TimeIncrement.MinuteIncrement
                 totalTimierval = New TimeSpan(0, amount, 0)
             Case TimeIncrement.Weekly
+                ' Week bars are always seven days long, whatever amount holds.
+                totalTimierval = New TimeSpan(7, 0, 0, 0)
         End Select
         ' For example, 5-minute bars with the first end at 10:05 and a date of 10:27 give 22
         ' minutes divided by 5, which is 4.4, and CInt rounds that to 4.

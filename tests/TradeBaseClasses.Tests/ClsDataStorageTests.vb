@@ -81,6 +81,21 @@ Public Class ClsDataStorageTests
             ' A date after the last bar gives the last position; a time frame it doesn't keep gives 0.
             Assert.AreEqual(4, storage.GetRecordIdByDate(New Date(2024, 1, 6), 5, TimeIncrement.MinuteIncrement))
             Assert.AreEqual(0.0, storage.GetHigh(0, 1, TimeIncrement.HourIncrement))
+
+            ' Week bars ending 12, 19 and 26 January: a date of the 20th is in the second.
+            Dim weeks As String = "Date,Time,Open,Low,High,Close" & vbLf & "20240105,1000,1.1,1.1,1.1,1.1" & vbLf &
+                "20240112,1000,1.1,1.1,1.1,1.1" & vbLf & "20240119,1000,1.1,1.1,1.1,1.1"
+            listener.GetContextAsync().ContinueWith(Sub(request)
+                                                        Dim body As Byte() = Encoding.ASCII.GetBytes(weeks)
+                                                        request.Result.Response.OutputStream.Write(body, 0, body.Length)
+                                                        request.Result.Response.Close()
+                                                    End Sub)
+            storage.AddGraphTime(1, TimeIncrement.Weekly)
+            done.Reset()
+            range.SetRange(New Date(2024, 1, 1), New Date(2024, 1, 26))
+            storage.MakeDataRequest(Me, GraphTime.Weekly, range, Sub(t, s, v) done.Set(), "EUR/USD", True)
+            Assert.IsTrue(done.WaitOne(10000), "no answer to the weekly history request")
+            Assert.AreEqual(1, storage.GetRecordIdByDate(New Date(2024, 1, 20), 1, TimeIncrement.Weekly))
         Finally
             listener.Close()
         End Try
