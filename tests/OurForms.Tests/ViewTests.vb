@@ -93,15 +93,18 @@ Namespace Global.Processing.Tests.Tickets
                 End Sub)
             Dim grid = T.Find(Of DataGridView)(tile.FullBookControl, "NGridBid")
             Assert.That(TestEnvironment.WaitFor(Function() grid.RowCount > 0), [Is].True)
-            Dim row As DataRowView = Nothing
+            Dim bid As Double, qty As ULong
             TestEnvironment.OnUiThread(
                 Sub()
-                    row = CType(grid.Rows(0).DataBoundItem, DataRowView)
+                    ' The rate as the row holds it when clicked; the live rates move on.
+                    Dim row = CType(grid.Rows(0).DataBoundItem, DataRowView)
+                    bid = CDbl(row("bid"))
+                    qty = CULng(CDbl(row("qtybid")))
                     GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(1, 0)})
                 End Sub)
-            Assert.That(request, [Is].EqualTo(Tuple.Create(CDbl(row("bid")), CULng(CDbl(row("qtybid"))), Side.Sell)))
+            Assert.That(request, [Is].EqualTo(Tuple.Create(bid, qty, Side.Sell)))
             Dim ticket = m.ActiveOrderForm
-            Assert.That({ticket.Price, ticket.Side}, [Is].EqualTo({CDbl(row("bid")), Side.Sell}))
+            Assert.That({ticket.Price, ticket.Side}, [Is].EqualTo({bid, Side.Sell}))
             TestEnvironment.OnUiThread(Sub()
                                            ticket.CloseMe()
                                            tile.Dispose()
