@@ -113,8 +113,8 @@ Partial Public Class FrmMain
 
     ''' <summary>
     ''' Called through TemplateSavedEvent of the save form. If a toolbar command already has this
-    ''' template's text, only its Tag is replaced. Otherwise new toolbar and context-menu entries
-    ''' are added.
+    ''' template's text, only its Tag and that of the context-menu entry are replaced. Otherwise
+    ''' new toolbar and context-menu entries are added.
     ''' </summary>
     Private Sub TemplateSaved(ByVal template As String, ByVal description As String)
         ' update existing ctrl if already exists , otherwise build separate ctrl
@@ -122,6 +122,7 @@ Partial Public Class FrmMain
             If item.Properties.Text = template Then
                 item.Properties.Text = template
                 item.Properties.Tag = description
+                _ctxLoadTemplate.DropDownItems(template).Tag = description
                 Exit Sub
             End If
         Next

@@ -77,33 +77,52 @@ Namespace Global.LanroTra.Tests
             Assert.That(TestEnvironment.Member(Of Double)(header, "bid"), [Is].EqualTo(ClsGlobalConfig.InstrumentModelManager.GetCurrency("GBP/USD").Bid).Within(0.01))
         End Sub
 
-        <Test>
-        Public Sub ATemplateSavedFromOneChartsMenuLoadsOntoAnotherThroughItsMenu()
-            Dim first = NewChart("EUR/USD")
-            _main.Invoke(Sub() first.AddUpperStudy("SimpleMovingAverage"))
-            Dim second = NewChart("USD/JPY")
-
-            Dim menu = ShowMenu(first)
+        ''' <summary>Saves the chart's template under the name through its menu.</summary>
+        Private Sub SaveTemplate(chart As Displayer, name As String)
+            Dim menu = ShowMenu(chart)
             _main.Invoke(Sub()
                              TestEnvironment.Member(Of ToolStripItem)(_main, "_ctxSaveTemplate").PerformClick()
                              menu.Close()
                          End Sub)
             Dim form = TestEnvironment.WaitForForm(Of frmSaveTemplate)()
             form.Invoke(Sub()
-                            TestEnvironment.Find(form, "ComboBoxItems").Text = "With average"
+                            TestEnvironment.Find(form, "ComboBoxItems").Text = name
                             form.AcceptButton.PerformClick()
                         End Sub)
             Assert.That(TestEnvironment.WaitFor(Function() form.IsDisposed), [Is].True)
+        End Sub
 
-            menu = ShowMenu(second)
+        ''' <summary>Loads the template of that name onto the chart through its menu.</summary>
+        Private Sub LoadTemplate(chart As Displayer, name As String)
+            Dim menu = ShowMenu(chart)
             Dim load = TestEnvironment.Member(Of ToolStripMenuItem)(_main, "_ctxLoadTemplate")
             Dim shown As Boolean
             _main.Invoke(Sub()
                              shown = load.Visible
-                             load.DropDownItems("With average").PerformClick()
+                             load.DropDownItems(name).PerformClick()
                              menu.Close()
                          End Sub)
             Assert.That(shown, [Is].True, "the menu shows its Load template command")
+        End Sub
+
+        <Test>
+        Public Sub ATemplateSavedFromOneChartsMenuLoadsOntoAnotherThroughItsMenu()
+            Dim first = NewChart("EUR/USD")
+            _main.Invoke(Sub() first.AddUpperStudy("SimpleMovingAverage"))
+            Dim second = NewChart("USD/JPY")
+            SaveTemplate(first, "With average")
+            LoadTemplate(second, "With average")
+            Assert.That(TestEnvironment.WaitFor(Function() TypeOf Panel(second).GetChartPanel().innerChart.GetStudy(0) Is valrinex.prochart.studies.SimpleMovingAverage), [Is].True)
+        End Sub
+
+        <Test>
+        Public Sub ATemplateSavedAgainUnderItsNameLoadsWithItsNewContentsThroughTheMenu()
+            Dim first = NewChart("EUR/USD")
+            Dim second = NewChart("USD/JPY")
+            SaveTemplate(first, "Saved twice")
+            _main.Invoke(Sub() first.AddUpperStudy("SimpleMovingAverage"))
+            SaveTemplate(first, "Saved twice")
+            LoadTemplate(second, "Saved twice")
             Assert.That(TestEnvironment.WaitFor(Function() TypeOf Panel(second).GetChartPanel().innerChart.GetStudy(0) Is valrinex.prochart.studies.SimpleMovingAverage), [Is].True)
         End Sub
 
