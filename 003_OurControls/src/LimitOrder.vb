@@ -128,11 +128,12 @@ Public Class LimitOrder
     End Sub
 
     ''' <summary>
-    ''' Undoes both steps of InstallInChartPanel. The delegate must be the same instance used to
-    ''' register.
+    ''' Undoes both steps of InstallInChartPanel and leaves the panel's user tool actions that the
+    ''' constructor joined. The delegate must be the same instance used to register.
     ''' </summary>
     Public Sub RemoveFromChartPanel()
         chart.priceWindow.foregroundDrawObjects.Remove(Me)
+        panel.RemoveUserToolAction(Me)
         _originalPrice = Nothing
         _cinfo.DataStorage.UnregisterForData(Me, _realtimeupdateDel, Utilities.DataUpdateType.QUOTE)
 

@@ -100,5 +100,26 @@ Namespace Global.OurControls.Tests
                 Assert.AreEqual(10, ctrl.StartBar)
             End Using
         End Sub
+
+        <Test>
+        Public Sub ALimitOrderTakenOffTheChartLeavesThePanelsToolActions()
+            Dim chart As New veProChart()
+            Dim form As New Form With {.ClientSize = New Drawing.Size(800, 600)}
+            chart.Dock = DockStyle.Fill
+            form.Controls.Add(chart)
+            form.Show()
+            Try
+                Dim instrument As New Instrument()
+                chart.Start(instrument, 4, 8, 1)
+                Dim flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                Dim panel = CType(GetType(veProChart).GetProperty("chartApplicationPanel1", flags).GetValue(chart), valrinex.prochart.control.ChartApplicationPanel).GetChartPanel()
+                Dim order As New LimitOrder(panel, 1.1, "1", Nothing, Utilities.QuickFixEngineConstants.SideType.Buy, 5, "EUR/USD", instrument, "2"c)
+                order.InstallInChartPanel()
+                order.RemoveFromChartPanel()
+                Assert.That(CType(GetType(valrinex.prochart.ChartPanel).GetField("userToolActions", flags).GetValue(panel), ArrayList), Has.No.Member(order))
+            Finally
+                form.Close()
+            End Try
+        End Sub
     End Class
 End Namespace
