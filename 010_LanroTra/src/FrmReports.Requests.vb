@@ -303,9 +303,11 @@ Partial Public Class FrmReports
                 EnableSave(False)
             End If
         Catch ex As Exception
-            ' Any exception is logged with its stack trace and then shown to the user in full. The
-            ' form is not re-enabled here.
+            ' Any exception is logged with its stack trace, the form is enabled again with an error
+            ' status, and the exception is then shown to the user in full.
             logger.AddLine(logger.MessageType.Reporting, "Exception in frmDownLoadTrades/ButtonRequest: " & ex.Message + vbCrLf + ex.StackTrace)
+            SetProgressBarStatus(My.Resources.errorgenreport, 0)
+            RequestFormEnabled(True)
             MsgBox(ex.ToString)
         End Try
     End Sub
