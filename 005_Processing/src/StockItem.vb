@@ -160,10 +160,11 @@ Public Class StockItem
             If e.ClickedItem.Text = My.Resources.Resources.deletesymbol Then
                 Dim symbols As String = WhiteLabelSupport.WhiteLabelString(WhiteLabelSupport.WhiteLabelItem.Stocks, WhiteLabelSupport.WhitelabelSection.Stocks) 'The string that contains the preffered symbols
 
-                ' The symbol is cut together with the one separator character before it; e.g.
-                ' in "AAA;BBB" BBB is at index 4, so 4 characters are removed from index 3,
-                ' leaving "AAA". A symbol at the very start is removed with the separator after it.
-                Dim index As Integer = symbols.IndexOf(_symbol)
+                ' The symbol is found as a whole entry between commas and cut together with the
+                ' one separator character before it; e.g. in "AAA,BBB" BBB is at index 4, so 4
+                ' characters are removed from index 3, leaving "AAA". A symbol at the very start is
+                ' removed with the separator after it.
+                Dim index As Integer = ("," & symbols & ",").IndexOf("," & _symbol & ",")
                 If index >= 0 Then
                     If index = 0 Then 'symbol is at the beginning
                         symbols = symbols.Remove(index, Math.Min(_symbol.Length + 1, symbols.Length))
