@@ -36,10 +36,10 @@ Public Class InstrumentModelManager
     ''' </summary>
     Private _del As New OnPriceUpdateDel(AddressOf OnMarketUpdate)
     ''' <summary>
-    ''' Per-pair count of Subscribe calls that passed a real-time delegate. The delegates are
-    ''' unregistered only when this count returns to zero.
+    ''' Per-pair list of the real-time delegates passed to Subscribe, one entry per call. A delegate
+    ''' is unregistered only when its last entry is removed.
     ''' </summary>
-    Private _realtimeupdaters As New Dictionary(Of String, Integer)
+    Private _realtimeupdaters As New Dictionary(Of String, List(Of OnDataUpdate))
 
     ''' <summary>
     ''' Set when the FIX session logs out and consumed by the next logon, to fill the data gap
@@ -171,11 +171,11 @@ Public Class InstrumentModelManager
             'Tell quickfix to start retrieving marketdepth and order updates.
             If realtimeupdateDel IsNot Nothing Then
                 If Not _realtimeupdaters.ContainsKey(currencyPair) Then
-                    _realtimeupdaters.Add(currencyPair, 0)
+                    _realtimeupdaters.Add(currencyPair, New List(Of OnDataUpdate))
                 End If
                 ' Each call with a delegate registers it again for bid and ask refreshes,
-                ' while the counter tracks how many such calls are outstanding.
-                _realtimeupdaters(currencyPair) += 1
+                ' while the list keeps one entry for each such call outstanding.
+                _realtimeupdaters(currencyPair).Add(realtimeupdateDel)
                 'Register the delegate with the instrument model.
                 i.DataStorage.RegisterForData(Me, realtimeupdateDel, DataUpdateType.BidRefresh)
                 i.DataStorage.RegisterForData(Me, realtimeupdateDel, DataUpdateType.AskRefresh)
@@ -213,15 +213,15 @@ Public Class InstrumentModelManager
     End Sub
 
     ''' <summary>
-    ''' Pairs with no model are ignored. Bid and ask delegates are unregistered, using the
-    ''' delegate given in this call, only when the real-time count reaches zero.
+    ''' Pairs with no model are ignored. The delegate given in this call is unregistered for bid
+    ''' and ask only when no outstanding Subscribe call for the pair still uses it.
     ''' </summary>
     Public Overrides Sub UnSubscribe(ByVal currencypair As String, Optional ByVal realtimeupdateDel As OnDataUpdate = Nothing)
         If _instrumentModels.ContainsKey(currencypair) Then
             Dim instrument As InstrumentModel = _instrumentModels(currencypair)
             If realtimeupdateDel IsNot Nothing AndAlso _realtimeupdaters.ContainsKey(currencypair) Then
-                _realtimeupdaters(currencypair) -= 1
-                If _realtimeupdaters(currencypair) = 0 Then
+                _realtimeupdaters(currencypair).Remove(realtimeupdateDel)
+                If Not _realtimeupdaters(currencypair).Contains(realtimeupdateDel) Then
                     instrument.DataStorage.UnregisterForData(Me, realtimeupdateDel, DataUpdateType.BidRefresh)
                     instrument.DataStorage.UnregisterForData(Me, realtimeupdateDel, DataUpdateType.AskRefresh)
                 End If
