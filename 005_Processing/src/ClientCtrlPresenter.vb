@@ -266,7 +266,7 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
 
     Public Sub New()
         ' Subscribes to account updates and registers for balance and enable callbacks;
-        ' Dispose undoes only the UpdateUserEvent handler and the balance registration.
+        ' Dispose undoes all four.
         AddHandler ClsGlobalConfig.ClientManager.UpdateUserEvent, AddressOf ProcessUserStatusChangedEvent
         _accountbalancechangeddel = AddressOf AccountBalanceChanged
         ClsGlobalConfig.AccountInfoModel.RegisterForBalanceChanged(Me, _accountbalancechangeddel)
@@ -992,8 +992,9 @@ Partial Public Class ClientCtrlPresenter : Implements Views.IPresenter
 
     Public Sub Dispose() Implements Views.IPresenter.Dispose
         RemoveHandler ClsGlobalConfig.ClientManager.UpdateUserEvent, AddressOf ProcessUserStatusChangedEvent
-        ' Only these two subscriptions are undone here.
         ClsGlobalConfig.AccountInfoModel.UnRegisterForBalanceChanged(Me)
+        ClsGlobalConfig.AccountInfoModel.UnRegisterForEnabledUser(Me)
+        RemoveHandler ClsGlobalConfig.ClientManager.UpdateAccountEvent, AddressOf UpdateAccountDisplay
     End Sub
     Private Sub AllocationModeChanged(ByVal sender As Object, ByVal e As Views.AllocationModeEventArgs)
         ' Ignored while ChangeTemplateGroup is updating the view.

@@ -29,6 +29,12 @@ Namespace Global.Models
             End SyncLock
         End Sub
 
+        Public Sub UnRegisterForEnabledUser(ByVal obj As Object)
+            SyncLock _userEnabled
+                _userEnabled.Remove(obj)
+            End SyncLock
+        End Sub
+
         Public Sub BalanceChanged(ByVal c As Object)
             Dim targets As List(Of BalanceChangedDel)
             SyncLock _balanceChanged
