@@ -9,6 +9,7 @@ Partial Class ClientAllocationCtrl
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing AndAlso _presenter IsNot Nothing Then _presenter.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try

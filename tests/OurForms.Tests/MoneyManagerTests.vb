@@ -29,7 +29,11 @@ Namespace Global.Processing.Tests.Tickets
             TestEnvironment.OnUiThread(Sub() accounts = omitted.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("accountomittedUsersGrid").Value)).ToList())
             Assert.That(control.AllocationGroup, [Is].EqualTo("Default"))
             Assert.That(accounts, [Is].EquivalentTo({"client1", "client2", "client3"}))
+            Dim presenter = GetType(ClientAllocationCtrl).GetField("_presenter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(control)
             TestEnvironment.OnUiThread(AddressOf form.Close)
+            ' The closed window's presenter no longer takes the account updates.
+            Dim updates = CType(GetType(ClientManager).GetField("UpdateAccountEventEvent", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(ClsGlobalConfig.ClientManager), [Delegate])
+            Assert.That(updates.GetInvocationList().Select(Function(d) d.Target), Has.No.Member(presenter))
         End Sub
 
         ''' <summary>
